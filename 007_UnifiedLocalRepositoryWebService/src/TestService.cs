@@ -1,0 +1,19 @@
+using System;
+using System.ServiceModel;
+using System.ServiceModel.Activation;
+using System.ServiceModel.Web;
+
+namespace UnifiedLocalRepositoryWebService
+{
+    [ServiceContract(Namespace = "")]
+    [AspNetCompatibilityRequirements(RequirementsMode = AspNetCompatibilityRequirementsMode.Allowed)]
+    public class TestService
+    {
+        [WebGet(UriTemplate = "/UnifiedPing")]
+        public string Ping()
+        {
+            // Uses the server's local time and culture format, so the text differs between hosts.
+            return "Unified: " + DateTime.Now.ToLongTimeString();
+        }
+    }
+}

@@ -1,0 +1,53 @@
+Partial Class fDebug
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents grpDeviceMsg As System.Windows.Forms.GroupBox
+    Friend WithEvents lblCurrentBlows As System.Windows.Forms.Label
+    Friend WithEvents lblCurrentBlowsLabel As System.Windows.Forms.Label
+    Friend WithEvents lblLogCount As System.Windows.Forms.Label
+    Friend WithEvents lblTimeTillBlow As System.Windows.Forms.Label
+    Friend WithEvents lblCountDown As System.Windows.Forms.Label
+    Friend WithEvents txtDeviceMessage As System.Windows.Forms.TextBox
+    Friend WithEvents grpClientInformation As System.Windows.Forms.GroupBox
+    Friend WithEvents txtLastCalibration As System.Windows.Forms.TextBox
+    Friend WithEvents txtClientID As System.Windows.Forms.TextBox
+    Friend WithEvents txtNSD As System.Windows.Forms.TextBox
+    Friend WithEvents Label3 As System.Windows.Forms.Label
+    Friend WithEvents Label2 As System.Windows.Forms.Label
+    Friend WithEvents Label1 As System.Windows.Forms.Label
+    Friend WithEvents butConnect As System.Windows.Forms.Button
+    Friend WithEvents Label5 As System.Windows.Forms.Label
+    Friend WithEvents txtSerials As System.Windows.Forms.TextBox
+    Friend WithEvents grpDebugging As System.Windows.Forms.GroupBox
+    Friend WithEvents grpConnection As System.Windows.Forms.GroupBox
+    Friend WithEvents ToolStrip1 As System.Windows.Forms.ToolStrip
+    Friend WithEvents tbutDebug As System.Windows.Forms.ToolStripDropDownButton
+    Friend WithEvents DiagnosticToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents FC250ToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents OptionSimulatorToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents RebuildEventlogToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents EnableDLLDebuggingToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents SwitchEngineRunTypeToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ResetRecallFlagToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents SetClientIDInDeviceToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents SetVehicleIDInDeviceToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ViewFlexFieldToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents tbutDebugCalibration As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents tsmiDebugCalibration_Calibrate As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents tsmiDebugCalibration_UpdateBottle As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents PrintVerboseCalibrationStateToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents tbutDebugSelfTest As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents tbutDebugIgnitionRelay As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents tbutDebugHornRelay As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents LightsRelayToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents tbutDebugIgnitionSwitch As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents tbutDebugTachometer As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents tbutDebugAlternator As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents tbutDebugCarBattery As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents tbutDebugOverrideSwitch As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents tbutDebugDisplay As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents tbutDebugSpeaker As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents tbutDebugPump As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents tbutDebugBackupBattery As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents tbutDebugFlow As System.Windows.Forms.ToolStripMenuItem
+End Class

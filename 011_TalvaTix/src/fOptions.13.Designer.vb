@@ -1,0 +1,57 @@
+Partial Class fOptions
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents chkDisplayWarnBrac As System.Windows.Forms.CheckBox
+    Friend WithEvents chkDisplayPassBrac As System.Windows.Forms.CheckBox
+    Friend WithEvents chkNoPromptRRT As System.Windows.Forms.CheckBox
+    Friend WithEvents chkCountAborts As System.Windows.Forms.CheckBox
+    Friend WithEvents lblCountAbortsAsAttemptsDesc As System.Windows.Forms.Label
+    Friend WithEvents lblCountAbortsAsAttempts As System.Windows.Forms.Label
+    Friend WithEvents Label167 As System.Windows.Forms.Label
+    Friend WithEvents txtRelaySanctionViolation As System.Windows.Forms.TextBox
+    Friend WithEvents Label166 As System.Windows.Forms.Label
+    Friend WithEvents txtRelaySanctionHorn As System.Windows.Forms.TextBox
+    Friend WithEvents Label165 As System.Windows.Forms.Label
+    Friend WithEvents txtRelaySanctionTone As System.Windows.Forms.TextBox
+    Friend WithEvents chkNoReattemptsUntilRetest As System.Windows.Forms.CheckBox
+    Friend WithEvents lblNoReAttemptsUntilRetestDesc As System.Windows.Forms.Label
+    Friend WithEvents lblNoReAttemptsUntilRetest As System.Windows.Forms.Label
+    Friend WithEvents chkLockoutAfterRetest As System.Windows.Forms.CheckBox
+    Friend WithEvents lblLockoutAfterRetestEnableDesc As System.Windows.Forms.Label
+    Friend WithEvents lblLockoutAfterRetestEnable As System.Windows.Forms.Label
+    Friend WithEvents Label175 As System.Windows.Forms.Label
+    Friend WithEvents txtRunRise As System.Windows.Forms.TextBox
+    Friend WithEvents lblRunRiseDesc As System.Windows.Forms.Label
+    Friend WithEvents lblRunRise As System.Windows.Forms.Label
+    Friend WithEvents Label172 As System.Windows.Forms.Label
+    Friend WithEvents txtRunLevel As System.Windows.Forms.TextBox
+    Friend WithEvents lblRunLevelDesc As System.Windows.Forms.Label
+    Friend WithEvents lblRunLevel As System.Windows.Forms.Label
+    Friend WithEvents Label178 As System.Windows.Forms.Label
+    Friend WithEvents txtMaxRunLevel As System.Windows.Forms.TextBox
+    Friend WithEvents lblMaxRunLevelDesc As System.Windows.Forms.Label
+    Friend WithEvents lblMaxRunLevel As System.Windows.Forms.Label
+    Friend WithEvents dtImmoTime As System.Windows.Forms.DateTimePicker
+    Friend WithEvents dtAllowTimesTo6 As System.Windows.Forms.DateTimePicker
+    Friend WithEvents dtAllowTimesTo5 As System.Windows.Forms.DateTimePicker
+    Friend WithEvents dtAllowTimesFrom6 As System.Windows.Forms.DateTimePicker
+    Friend WithEvents dtAllowTimesFrom5 As System.Windows.Forms.DateTimePicker
+    Friend WithEvents dtAllowTimesTo4 As System.Windows.Forms.DateTimePicker
+    Friend WithEvents dtAllowTimesFrom4 As System.Windows.Forms.DateTimePicker
+    Friend WithEvents dtAllowTimesTo3 As System.Windows.Forms.DateTimePicker
+    Friend WithEvents dtAllowTimesFrom3 As System.Windows.Forms.DateTimePicker
+    Friend WithEvents dtAllowTimesTo2 As System.Windows.Forms.DateTimePicker
+    Friend WithEvents dtAllowTimesFrom2 As System.Windows.Forms.DateTimePicker
+    Friend WithEvents dtAllowTimesTo1 As System.Windows.Forms.DateTimePicker
+    Friend WithEvents dtAllowTimesFrom1 As System.Windows.Forms.DateTimePicker
+    Friend WithEvents dtWarmup3 As System.Windows.Forms.DateTimePicker
+    Friend WithEvents dtWarmup2 As System.Windows.Forms.DateTimePicker
+    Friend WithEvents dtWarmup1 As System.Windows.Forms.DateTimePicker
+    Friend WithEvents dtProgTime6 As System.Windows.Forms.DateTimePicker
+    Friend WithEvents dtProgTime5 As System.Windows.Forms.DateTimePicker
+    Friend WithEvents dtProgTime4 As System.Windows.Forms.DateTimePicker
+    Friend WithEvents dtProgTime3 As System.Windows.Forms.DateTimePicker
+    Friend WithEvents dtProgTime2 As System.Windows.Forms.DateTimePicker
+    Friend WithEvents dtProgTime1 As System.Windows.Forms.DateTimePicker
+    Friend WithEvents dtRtEndTime As System.Windows.Forms.DateTimePicker
+End Class

@@ -1,0 +1,4 @@
+Partial Class fQSInvoice
+    Inherits System.Windows.Forms.Form
+
+End Class

@@ -1,0 +1,57 @@
+Partial Class fServiceR
+    Inherits System.Windows.Forms.Form
+
+    Friend WithEvents ToolStrip1 As System.Windows.Forms.ToolStrip
+    Friend WithEvents tbutConnect As System.Windows.Forms.ToolStripButton
+    Friend WithEvents tbutDisconnect As System.Windows.Forms.ToolStripButton
+    Friend WithEvents butInstall As System.Windows.Forms.Button
+    Friend WithEvents butMonitor As System.Windows.Forms.Button
+    Friend WithEvents chkMonitorCalibration As System.Windows.Forms.CheckBox
+    Friend WithEvents grpGeneral As System.Windows.Forms.GroupBox
+    Friend WithEvents lblVehicle As System.Windows.Forms.Label
+    Friend WithEvents lblClient As System.Windows.Forms.Label
+    Friend WithEvents lblNextDate As System.Windows.Forms.Label
+    Friend WithEvents grpComments As System.Windows.Forms.GroupBox
+    Friend WithEvents lblTampComments As System.Windows.Forms.Label
+    Friend WithEvents txtTamperingComment As System.Windows.Forms.TextBox
+    Friend WithEvents chkTampering As System.Windows.Forms.CheckBox
+    Friend WithEvents lblTechComments As System.Windows.Forms.Label
+    Friend WithEvents lblClientComments As System.Windows.Forms.Label
+    Friend WithEvents txtClientComment As System.Windows.Forms.TextBox
+    Friend WithEvents txtTechComment As System.Windows.Forms.TextBox
+    Friend WithEvents grpDeviceMsg As System.Windows.Forms.GroupBox
+    Friend WithEvents txtDeviceMessage As System.Windows.Forms.TextBox
+    Friend WithEvents butSwapout As System.Windows.Forms.Button
+    Friend WithEvents butSwapin As System.Windows.Forms.Button
+    Friend WithEvents butReceiveMail As System.Windows.Forms.Button
+    Friend WithEvents butDeinstall As System.Windows.Forms.Button
+    Friend WithEvents butSendMail As System.Windows.Forms.Button
+    Friend WithEvents butEarlyRecall As System.Windows.Forms.Button
+    Friend WithEvents cboRelay As System.Windows.Forms.ComboBox
+    Friend WithEvents lblRelay As System.Windows.Forms.Label
+    Friend WithEvents grpAction As System.Windows.Forms.GroupBox
+    Friend WithEvents grpEntry As System.Windows.Forms.GroupBox
+    Friend WithEvents butContinue As System.Windows.Forms.Button
+    Friend WithEvents lblCountDown As System.Windows.Forms.Label
+    Friend WithEvents lblTimeTillBlow As System.Windows.Forms.Label
+    Friend WithEvents tbutUploadOption As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents tbutDebug As System.Windows.Forms.ToolStripDropDownButton
+    Friend WithEvents DiagnosticToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents UnitInformationToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents SpecialToolStripMenuItem As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents ToolStripSeparator1 As System.Windows.Forms.ToolStripSeparator
+    Friend WithEvents tbutDebugCalibration As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents tsmiDebugCalibration_Calibrate As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents tsmiDebugCalibration_UpdateBottle As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents tbutDebugSelfTest As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents tbutDebugIgnitionRelay As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents tbutDebugHornRelay As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents tbutDebugIgnitionSwitch As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents tbutDebugTachometer As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents tbutDebugAlternator As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents tbutDebugCarBattery As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents tbutDebugOverrideSwitch As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents tbutDebugDisplay As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents tbutDebugSpeaker As System.Windows.Forms.ToolStripMenuItem
+    Friend WithEvents tbutDebugPump As System.Windows.Forms.ToolStripMenuItem
+End Class

@@ -1,0 +1,13 @@
+using PlusCommon;
+using System.ComponentModel.DataAnnotations;
+using System.Data.Objects;
+using System.Data.Objects.DataClasses;
+using System.Xml.Schema;
+using System.Xml.Serialization;
+
+namespace PlusDomain
+{
+    public partial class MailInstallStatu : MailInstallStatuDO
+    {
+    }
+}

@@ -1,0 +1,18 @@
+using PlusCommon;
+using System.ComponentModel.DataAnnotations;
+using System.Data.Objects;
+using System.Data.Objects.DataClasses;
+using System.Xml.Schema;
+using System.Xml.Serialization;
+
+namespace PlusDomain
+{
+    public partial class MonitorXREF : MonitorXREFDO
+    {
+        /// <summary>
+        /// Navigations from the cross-reference to its region and its user.
+        /// </summary>
+        public virtual Region Region { get; set; }
+        public virtual WebUser WebUser { get; set; }
+    }
+}

@@ -1,0 +1,23 @@
+using System;
+
+namespace PlusDomain
+{
+	[Serializable]
+	public partial class NMEventDO
+	{
+		/// <summary>
+		/// Exception and ReSentAs stay null unless the event failed or was sent again as another
+		/// row.
+		/// </summary>
+		public int NMEventID { get; set; }
+		public int EventLogID { get; set; }
+		public DateTime? DateSent { get; set; }
+		public string SerialNum { get; set; }
+		public DateTime? EventTime { get; set; }
+		public int? EventSequenceNumber { get; set; }
+		public int? EventCode { get; set; }
+		public string EventReading { get; set; }
+		public int? Exception { get; set; }
+		public int? ReSentAs { get; set; }
+    }
+}

@@ -1,0 +1,9 @@
+namespace PlusDomain.Sched
+{
+    /// <summary>
+    /// Adds nothing to the base class.
+    /// </summary>
+    public class TaskRunVehicle : TaskRunVehicleDO
+    {
+    }
+}

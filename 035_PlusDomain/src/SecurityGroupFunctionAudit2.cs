@@ -1,0 +1,6 @@
+namespace PlusDomain
+{
+    public partial class SecurityGroupFunctionAudit2 : SecurityGroupFunctionAudit2DO
+    {
+    }
+}

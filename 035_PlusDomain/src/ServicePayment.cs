@@ -1,0 +1,7 @@
+using System.ComponentModel.DataAnnotations;
+
+namespace PlusDomain
+{
+    [MetadataType(typeof(ServicePaymentMetaData))]
+    public partial class ServicePayment { }
+}

@@ -1,0 +1,6 @@
+namespace PlusDomain
+{
+    public partial class uvw_SearchClientVehicle : uvw_SearchClientVehicleDO
+    {
+    }
+}

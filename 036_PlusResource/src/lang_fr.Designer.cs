@@ -1,0 +1,826 @@
+namespace PlusResource {
+    public partial class lang_fr {
+
+        public static string TXT_SERVICE_DIAGNOSTIC_REBUILD_EVENT_LOG {
+            get {
+                return ResourceManager.GetString("TXT_SERVICE_DIAGNOSTIC_REBUILD_EVENT_LOG", resourceCulture);
+            }
+        }
+        
+        public static string TXT_SERVICE_DIAGNOSTIC_RESET_RECALL_FLAG {
+            get {
+                return ResourceManager.GetString("TXT_SERVICE_DIAGNOSTIC_RESET_RECALL_FLAG", resourceCulture);
+            }
+        }
+        
+        public static string TXT_SERVICE_DIAGNOSTIC_SELF_TEST {
+            get {
+                return ResourceManager.GetString("TXT_SERVICE_DIAGNOSTIC_SELF_TEST", resourceCulture);
+            }
+        }
+        
+        public static string TXT_SERVICE_DIAGNOSTIC_SET_CLIENT_ID_IN_DEVICE {
+            get {
+                return ResourceManager.GetString("TXT_SERVICE_DIAGNOSTIC_SET_CLIENT_ID_IN_DEVICE", resourceCulture);
+            }
+        }
+        
+        public static string TXT_SERVICE_DIAGNOSTIC_SPEAKER {
+            get {
+                return ResourceManager.GetString("TXT_SERVICE_DIAGNOSTIC_SPEAKER", resourceCulture);
+            }
+        }
+        
+        public static string TXT_SERVICE_DIAGNOSTIC_SWITCH_ENGINE_RUN_TYPE {
+            get {
+                return ResourceManager.GetString("TXT_SERVICE_DIAGNOSTIC_SWITCH_ENGINE_RUN_TYPE", resourceCulture);
+            }
+        }
+        
+        public static string TXT_SERVICE_DIAGNOSTIC_TECHOMETER {
+            get {
+                return ResourceManager.GetString("TXT_SERVICE_DIAGNOSTIC_TECHOMETER", resourceCulture);
+            }
+        }
+        
+        public static string TXT_SERVICE_DISCONNECT {
+            get {
+                return ResourceManager.GetString("TXT_SERVICE_DISCONNECT", resourceCulture);
+            }
+        }
+        
+        public static string TXT_SERVICE_EARLYRECALL {
+            get {
+                return ResourceManager.GetString("TXT_SERVICE_EARLYRECALL", resourceCulture);
+            }
+        }
+        
+        public static string TXT_SERVICE_EOP_ELEIGIBLE_DATE {
+            get {
+                return ResourceManager.GetString("TXT_SERVICE_EOP_ELEIGIBLE_DATE", resourceCulture);
+            }
+        }
+        
+        public static string TXT_SERVICE_ERROR_DISPLAYING_DOCUMENT {
+            get {
+                return ResourceManager.GetString("TXT_SERVICE_ERROR_DISPLAYING_DOCUMENT", resourceCulture);
+            }
+        }
+        
+        public static string TXT_SERVICE_FEEGROUP {
+            get {
+                return ResourceManager.GetString("TXT_SERVICE_FEEGROUP", resourceCulture);
+            }
+        }
+        
+        public static string TXT_SERVICE_FINALDOWNLOAD {
+            get {
+                return ResourceManager.GetString("TXT_SERVICE_FINALDOWNLOAD", resourceCulture);
+            }
+        }
+        
+        public static string TXT_SERVICE_FINALDOWNLOADTITLE {
+            get {
+                return ResourceManager.GetString("TXT_SERVICE_FINALDOWNLOADTITLE", resourceCulture);
+            }
+        }
+        
+        public static string TXT_SERVICE_GENERAL {
+            get {
+                return ResourceManager.GetString("TXT_SERVICE_GENERAL", resourceCulture);
+            }
+        }
+        
+        public static string TXT_SERVICE_INCLUDCALIBRAT {
+            get {
+                return ResourceManager.GetString("TXT_SERVICE_INCLUDCALIBRAT", resourceCulture);
+            }
+        }
+        
+        public static string TXT_SERVICE_INJECT_EVENT_LOG_INTO_MENIFEST_LOG_NAME {
+            get {
+                return ResourceManager.GetString("TXT_SERVICE_INJECT_EVENT_LOG_INTO_MENIFEST_LOG_NAME", resourceCulture);
+            }
+        }
+        
+        public static string TXT_SERVICE_INJECT_FIRMWARE_UPDATE_INTO_MENIFEST_FOR_UNIT {
+            get {
+                return ResourceManager.GetString("TXT_SERVICE_INJECT_FIRMWARE_UPDATE_INTO_MENIFEST_FOR_UNIT", resourceCulture);
+            }
+        }
+        
+        public static string TXT_SERVICE_INJECTIING_CLIENT_NEW_END_DATE {
+            get {
+                return ResourceManager.GetString("TXT_SERVICE_INJECTIING_CLIENT_NEW_END_DATE", resourceCulture);
+            }
+        }
+        
+        public static string TXT_SERVICE_INJECTING_APPOINMENT_INTO_MENIFEST_APPT_ID {
+            get {
+                return ResourceManager.GetString("TXT_SERVICE_INJECTING_APPOINMENT_INTO_MENIFEST_APPT_ID", resourceCulture);
+            }
+        }
+        
+        public static string TXT_SERVICE_INJECTION_CALIBRATION_INTO_MANIFEST_FOR_SERIAL {
+            get {
+                return ResourceManager.GetString("TXT_SERVICE_INJECTION_CALIBRATION_INTO_MANIFEST_FOR_SERIAL", resourceCulture);
+            }
+        }
+        
+        public static string TXT_SERVICE_INJECTION_DEVICE_FAILUE_INTO_MANIFEST {
+            get {
+                return ResourceManager.GetString("TXT_SERVICE_INJECTION_DEVICE_FAILUE_INTO_MANIFEST", resourceCulture);
+            }
+        }
+        
+        public static string TXT_SERVICE_INST_DATE {
+            get {
+                return ResourceManager.GetString("TXT_SERVICE_INST_DATE", resourceCulture);
+            }
+        }
+        
+        public static string TXT_SERVICE_INST_HEAD {
+            get {
+                return ResourceManager.GetString("TXT_SERVICE_INST_HEAD", resourceCulture);
+            }
+        }
+        
+        public static string TXT_SERVICE_INST_RELAY {
+            get {
+                return ResourceManager.GetString("TXT_SERVICE_INST_RELAY", resourceCulture);
+            }
+        }
+        
+        public static string TXT_SERVICE_INST_SAVE {
+            get {
+                return ResourceManager.GetString("TXT_SERVICE_INST_SAVE", resourceCulture);
+            }
+        }
+        
+        public static string TXT_SERVICE_INST_VEHICLE {
+            get {
+                return ResourceManager.GetString("TXT_SERVICE_INST_VEHICLE", resourceCulture);
+            }
+        }
+        
+        public static string TXT_SERVICE_INSTALL_REINSTATE {
+            get {
+                return ResourceManager.GetString("TXT_SERVICE_INSTALL_REINSTATE", resourceCulture);
+            }
+        }
+        
+        public static string TXT_SERVICE_INTRVL_DAYS {
+            get {
+                return ResourceManager.GetString("TXT_SERVICE_INTRVL_DAYS", resourceCulture);
+            }
+        }
+        
+        public static string TXT_SERVICE_INTRVL_IS {
+            get {
+                return ResourceManager.GetString("TXT_SERVICE_INTRVL_IS", resourceCulture);
+            }
+        }
+        
+        public static string TXT_SERVICE_INTRVL_MONTHS {
+            get {
+                return ResourceManager.GetString("TXT_SERVICE_INTRVL_MONTHS", resourceCulture);
+            }
+        }
+        
+        public static string TXT_SERVICE_LAST_CALIBRATION {
+            get {
+                return ResourceManager.GetString("TXT_SERVICE_LAST_CALIBRATION", resourceCulture);
+            }
+        }
+        
+        public static string TXT_SERVICE_MONITOR_LIST {
+            get {
+                return ResourceManager.GetString("TXT_SERVICE_MONITOR_LIST", resourceCulture);
+            }
+        }
+        
+        public static string TXT_SERVICE_MSG_ALTERNATOR {
+            get {
+                return ResourceManager.GetString("TXT_SERVICE_MSG_ALTERNATOR", resourceCulture);
+            }
+        }
+        
+        public static string TXT_SERVICE_MSG_BENCH_SWAPIN_MAIL {
+            get {
+                return ResourceManager.GetString("TXT_SERVICE_MSG_BENCH_SWAPIN_MAIL", resourceCulture);
+            }
+        }
+        
+        public static string TXT_SERVICE_MSG_CALIB_EXPIRED {
+            get {
+                return ResourceManager.GetString("TXT_SERVICE_MSG_CALIB_EXPIRED", resourceCulture);
+            }
+        }
+        
+        public static string TXT_SERVICE_MSG_CAMERA_NOCAMERACLIENT {
+            get {
+                return ResourceManager.GetString("TXT_SERVICE_MSG_CAMERA_NOCAMERACLIENT", resourceCulture);
+            }
+        }
+        
+        public static string TXT_SERVICE_MSG_CAMERAREQD_NOCAMERA {
+            get {
+                return ResourceManager.GetString("TXT_SERVICE_MSG_CAMERAREQD_NOCAMERA", resourceCulture);
+            }
+        }
+        
+        public static string TXT_SERVICE_MSG_CAMERAREQD_NOCAMERA2 {
+            get {
+                return ResourceManager.GetString("TXT_SERVICE_MSG_CAMERAREQD_NOCAMERA2", resourceCulture);
+            }
+        }
+        
+        public static string TXT_SERVICE_MSG_CLIENT_AFTER_INFO_CHECK {
+            get {
+                return ResourceManager.GetString("TXT_SERVICE_MSG_CLIENT_AFTER_INFO_CHECK", resourceCulture);
+            }
+        }
+        
+        public static string TXT_SERVICE_MSG_CLIENT_BASE_SERIAL {
+            get {
+                return ResourceManager.GetString("TXT_SERVICE_MSG_CLIENT_BASE_SERIAL", resourceCulture);
+            }
+        }
+        
+        public static string TXT_SERVICE_MSG_CLIENT_CANT_DEINSTALLED {
+            get {
+                return ResourceManager.GetString("TXT_SERVICE_MSG_CLIENT_CANT_DEINSTALLED", resourceCulture);
+            }
+        }
+        
+        public static string TXT_SERVICE_MSG_CLIENT_CHECKING_STATUS {
+            get {
+                return ResourceManager.GetString("TXT_SERVICE_MSG_CLIENT_CHECKING_STATUS", resourceCulture);
+            }
+        }
+        
+        public static string TXT_SERVICE_MSG_CLIENT_DEVICE_NULL {
+            get {
+                return ResourceManager.GetString("TXT_SERVICE_MSG_CLIENT_DEVICE_NULL", resourceCulture);
+            }
+        }
+        
+        public static string TXT_SERVICE_MSG_CLIENT_DONE_WITH_CONNECT {
+            get {
+                return ResourceManager.GetString("TXT_SERVICE_MSG_CLIENT_DONE_WITH_CONNECT", resourceCulture);
+            }
+        }
+        
+        public static string TXT_SERVICE_MSG_CLIENT_EXCEPTION_ON_CONNECT {
+            get {
+                return ResourceManager.GetString("TXT_SERVICE_MSG_CLIENT_EXCEPTION_ON_CONNECT", resourceCulture);
+            }
+        }
+        
+        public static string TXT_SERVICE_MSG_CLIENT_EXCEPTION_ON_CONNECTION {
+            get {
+                return ResourceManager.GetString("TXT_SERVICE_MSG_CLIENT_EXCEPTION_ON_CONNECTION", resourceCulture);
+            }
+        }
+        
+        public static string TXT_SERVICE_MSG_CLIENT_HANDSET_SERIAL {
+            get {
+                return ResourceManager.GetString("TXT_SERVICE_MSG_CLIENT_HANDSET_SERIAL", resourceCulture);
+            }
+        }
+        
+        public static string TXT_SERVICE_MSG_CLIENT_IN_AVAILABLE {
+            get {
+                return ResourceManager.GetString("TXT_SERVICE_MSG_CLIENT_IN_AVAILABLE", resourceCulture);
+            }
+        }
+        
+        public static string TXT_SERVICE_MSG_CLIENT_IN_INSTALLED {
+            get {
+                return ResourceManager.GetString("TXT_SERVICE_MSG_CLIENT_IN_INSTALLED", resourceCulture);
+            }
+        }
+        
+        public static string TXT_SERVICE_MSG_CLIENT_IN_NO_BASE {
+            get {
+                return ResourceManager.GetString("TXT_SERVICE_MSG_CLIENT_IN_NO_BASE", resourceCulture);
+            }
+        }
+        
+        public static string TXT_SERVICE_MSG_CLIENT_IN_NO_HANDSET {
+            get {
+                return ResourceManager.GetString("TXT_SERVICE_MSG_CLIENT_IN_NO_HANDSET", resourceCulture);
+            }
+        }
+        
+        public static string TXT_SERVICE_MSG_CLIENT_INFO_NOT_FOUND {
+            get {
+                return ResourceManager.GetString("TXT_SERVICE_MSG_CLIENT_INFO_NOT_FOUND", resourceCulture);
+            }
+        }
+        
+        public static string TXT_SERVICE_MSG_CLIENT_IS_NOT_VALID {
+            get {
+                return ResourceManager.GetString("TXT_SERVICE_MSG_CLIENT_IS_NOT_VALID", resourceCulture);
+            }
+        }
+        
+        public static string TXT_SERVICE_MSG_CLIENT_MMU_OPTIONS {
+            get {
+                return ResourceManager.GetString("TXT_SERVICE_MSG_CLIENT_MMU_OPTIONS", resourceCulture);
+            }
+        }
+        
+        public static string TXT_SERVICE_MSG_CLIENT_MMU_OPTIONS2 {
+            get {
+                return ResourceManager.GetString("TXT_SERVICE_MSG_CLIENT_MMU_OPTIONS2", resourceCulture);
+            }
+        }
+        
+        public static string TXT_SERVICE_MSG_CLIENT_MMU_SERVICES_REQUIRE {
+            get {
+                return ResourceManager.GetString("TXT_SERVICE_MSG_CLIENT_MMU_SERVICES_REQUIRE", resourceCulture);
+            }
+        }
+        
+        public static string TXT_SERVICE_MSG_CLIENT_MMU_SERVICES_REQUIRE_PLUSCLIENT {
+            get {
+                return ResourceManager.GetString("TXT_SERVICE_MSG_CLIENT_MMU_SERVICES_REQUIRE_PLUSCLIENT", resourceCulture);
+            }
+        }
+        
+        public static string TXT_SERVICE_MSG_CLIENT_NOT_FOUND {
+            get {
+                return ResourceManager.GetString("TXT_SERVICE_MSG_CLIENT_NOT_FOUND", resourceCulture);
+            }
+        }
+        
+        public static string TXT_SERVICE_MSG_CLIENT_POWERED_DOWN {
+            get {
+                return ResourceManager.GetString("TXT_SERVICE_MSG_CLIENT_POWERED_DOWN", resourceCulture);
+            }
+        }
+        
+        public static string TXT_SERVICE_MSG_CLIENT_UNIT_ASSIGNED {
+            get {
+                return ResourceManager.GetString("TXT_SERVICE_MSG_CLIENT_UNIT_ASSIGNED", resourceCulture);
+            }
+        }
+        
+        public static string TXT_SERVICE_MSG_CLIENT_UNIT_IS_READY {
+            get {
+                return ResourceManager.GetString("TXT_SERVICE_MSG_CLIENT_UNIT_IS_READY", resourceCulture);
+            }
+        }
+        
+        public static string TXT_SERVICE_MSG_CLIENT_VERIFICATION_ERR1 {
+            get {
+                return ResourceManager.GetString("TXT_SERVICE_MSG_CLIENT_VERIFICATION_ERR1", resourceCulture);
+            }
+        }
+        
+        public static string TXT_SERVICE_MSG_CLIENT_VERIFICATION_ERR2 {
+            get {
+                return ResourceManager.GetString("TXT_SERVICE_MSG_CLIENT_VERIFICATION_ERR2", resourceCulture);
+            }
+        }
+        
+        public static string TXT_SERVICE_MSG_CLIENT_VERIFICATION_ERR3 {
+            get {
+                return ResourceManager.GetString("TXT_SERVICE_MSG_CLIENT_VERIFICATION_ERR3", resourceCulture);
+            }
+        }
+        
+        public static string TXT_SERVICE_MSG_CLIENTCALIBRATION_ERR1 {
+            get {
+                return ResourceManager.GetString("TXT_SERVICE_MSG_CLIENTCALIBRATION_ERR1", resourceCulture);
+            }
+        }
+        
+        public static string TXT_SERVICE_MSG_CLIENTCALIBRATION_ERR2 {
+            get {
+                return ResourceManager.GetString("TXT_SERVICE_MSG_CLIENTCALIBRATION_ERR2", resourceCulture);
+            }
+        }
+        
+        public static string TXT_SERVICE_MSG_CLIENTIMAGE_NOTUPLOADED {
+            get {
+                return ResourceManager.GetString("TXT_SERVICE_MSG_CLIENTIMAGE_NOTUPLOADED", resourceCulture);
+            }
+        }
+        
+        public static string TXT_SERVICE_MSG_CLIENTIMAGE_UPLOADED1 {
+            get {
+                return ResourceManager.GetString("TXT_SERVICE_MSG_CLIENTIMAGE_UPLOADED1", resourceCulture);
+            }
+        }
+        
+        public static string TXT_SERVICE_MSG_CLIENTIMAGE_UPLOADED2 {
+            get {
+                return ResourceManager.GetString("TXT_SERVICE_MSG_CLIENTIMAGE_UPLOADED2", resourceCulture);
+            }
+        }
+        
+        public static string TXT_SERVICE_MSG_CONNECT_DEVICE_FIRST {
+            get {
+                return ResourceManager.GetString("TXT_SERVICE_MSG_CONNECT_DEVICE_FIRST", resourceCulture);
+            }
+        }
+        
+        public static string TXT_SERVICE_MSG_CONNECT_TRYAGAIN {
+            get {
+                return ResourceManager.GetString("TXT_SERVICE_MSG_CONNECT_TRYAGAIN", resourceCulture);
+            }
+        }
+        
+        public static string TXT_SERVICE_MSG_CONNECTED_DEVICE_SELECTED_ERR {
+            get {
+                return ResourceManager.GetString("TXT_SERVICE_MSG_CONNECTED_DEVICE_SELECTED_ERR", resourceCulture);
+            }
+        }
+        
+        public static string TXT_SERVICE_MSG_CONTACT_LS_B4SVC {
+            get {
+                return ResourceManager.GetString("TXT_SERVICE_MSG_CONTACT_LS_B4SVC", resourceCulture);
+            }
+        }
+        
+        public static string TXT_SERVICE_MSG_CONTINUE_B4CLOSING {
+            get {
+                return ResourceManager.GetString("TXT_SERVICE_MSG_CONTINUE_B4CLOSING", resourceCulture);
+            }
+        }
+        
+        public static string TXT_SERVICE_MSG_CONTINUE_SVC_CLIENT {
+            get {
+                return ResourceManager.GetString("TXT_SERVICE_MSG_CONTINUE_SVC_CLIENT", resourceCulture);
+            }
+        }
+        
+        public static string TXT_SERVICE_MSG_CURRENT_INSTALL_NOTOUND {
+            get {
+                return ResourceManager.GetString("TXT_SERVICE_MSG_CURRENT_INSTALL_NOTOUND", resourceCulture);
+            }
+        }
+        
+        public static string TXT_SERVICE_MSG_DEINSTALL_FAILED {
+            get {
+                return ResourceManager.GetString("TXT_SERVICE_MSG_DEINSTALL_FAILED", resourceCulture);
+            }
+        }
+        
+        public static string TXT_SERVICE_MSG_DEVICE_INSTALLED_NOLOCALDATA {
+            get {
+                return ResourceManager.GetString("TXT_SERVICE_MSG_DEVICE_INSTALLED_NOLOCALDATA", resourceCulture);
+            }
+        }
+        
+        public static string TXT_SERVICE_MSG_DEVICE_RECALLED {
+            get {
+                return ResourceManager.GetString("TXT_SERVICE_MSG_DEVICE_RECALLED", resourceCulture);
+            }
+        }
+        
+        public static string TXT_SERVICE_MSG_DEVICE_RECALLED_SWAPIN {
+            get {
+                return ResourceManager.GetString("TXT_SERVICE_MSG_DEVICE_RECALLED_SWAPIN", resourceCulture);
+            }
+        }
+        
+        public static string TXT_SERVICE_MSG_DEVICE_RECALLED_TOLS {
+            get {
+                return ResourceManager.GetString("TXT_SERVICE_MSG_DEVICE_RECALLED_TOLS", resourceCulture);
+            }
+        }
+        
+        public static string TXT_SERVICE_MSG_DEVICE_SET4RECALL {
+            get {
+                return ResourceManager.GetString("TXT_SERVICE_MSG_DEVICE_SET4RECALL", resourceCulture);
+            }
+        }
+        
+        public static string TXT_SERVICE_MSG_DIFFDEVICE_SWAPIN {
+            get {
+                return ResourceManager.GetString("TXT_SERVICE_MSG_DIFFDEVICE_SWAPIN", resourceCulture);
+            }
+        }
+        
+        public static string TXT_SERVICE_MSG_DIFFDEVICE_SWAPIN_REPLACE {
+            get {
+                return ResourceManager.GetString("TXT_SERVICE_MSG_DIFFDEVICE_SWAPIN_REPLACE", resourceCulture);
+            }
+        }
+        
+        public static string TXT_SERVICE_MSG_DISCONNECT_TRYOVER {
+            get {
+                return ResourceManager.GetString("TXT_SERVICE_MSG_DISCONNECT_TRYOVER", resourceCulture);
+            }
+        }
+        
+        public static string TXT_SERVICE_MSG_DOWNLOAD_PHOTOLOG {
+            get {
+                return ResourceManager.GetString("TXT_SERVICE_MSG_DOWNLOAD_PHOTOLOG", resourceCulture);
+            }
+        }
+        
+        public static string TXT_SERVICE_MSG_DOWNLOADING_EVENT {
+            get {
+                return ResourceManager.GetString("TXT_SERVICE_MSG_DOWNLOADING_EVENT", resourceCulture);
+            }
+        }
+        
+        public static string TXT_SERVICE_MSG_DOWNLOADING_IMAGE {
+            get {
+                return ResourceManager.GetString("TXT_SERVICE_MSG_DOWNLOADING_IMAGE", resourceCulture);
+            }
+        }
+        
+        public static string TXT_SERVICE_MSG_EARLYRECALL_FAILED {
+            get {
+                return ResourceManager.GetString("TXT_SERVICE_MSG_EARLYRECALL_FAILED", resourceCulture);
+            }
+        }
+        
+        public static string TXT_SERVICE_MSG_ENTER_COMMENT {
+            get {
+                return ResourceManager.GetString("TXT_SERVICE_MSG_ENTER_COMMENT", resourceCulture);
+            }
+        }
+        
+        public static string TXT_SERVICE_MSG_EVENTLOG_DOWNLOAD {
+            get {
+                return ResourceManager.GetString("TXT_SERVICE_MSG_EVENTLOG_DOWNLOAD", resourceCulture);
+            }
+        }
+        
+        public static string TXT_SERVICE_MSG_EVENTLOG_OPENFAILED {
+            get {
+                return ResourceManager.GetString("TXT_SERVICE_MSG_EVENTLOG_OPENFAILED", resourceCulture);
+            }
+        }
+        
+        public static string TXT_SERVICE_MSG_EVTLOGPREV_DNLDFAILED {
+            get {
+                return ResourceManager.GetString("TXT_SERVICE_MSG_EVTLOGPREV_DNLDFAILED", resourceCulture);
+            }
+        }
+        
+        public static string TXT_SERVICE_MSG_EVTLOGPREV_FAILED {
+            get {
+                return ResourceManager.GetString("TXT_SERVICE_MSG_EVTLOGPREV_FAILED", resourceCulture);
+            }
+        }
+        
+        public static string TXT_SERVICE_MSG_FAILED2CONNECT1 {
+            get {
+                return ResourceManager.GetString("TXT_SERVICE_MSG_FAILED2CONNECT1", resourceCulture);
+            }
+        }
+        
+        public static string TXT_SERVICE_MSG_FAILED2CONNECT2 {
+            get {
+                return ResourceManager.GetString("TXT_SERVICE_MSG_FAILED2CONNECT2", resourceCulture);
+            }
+        }
+        
+        public static string TXT_SERVICE_MSG_FAILED2CONNECT3 {
+            get {
+                return ResourceManager.GetString("TXT_SERVICE_MSG_FAILED2CONNECT3", resourceCulture);
+            }
+        }
+        
+        public static string TXT_SERVICE_MSG_FEATURE_NOTSUPPORTED {
+            get {
+                return ResourceManager.GetString("TXT_SERVICE_MSG_FEATURE_NOTSUPPORTED", resourceCulture);
+            }
+        }
+        
+        public static string TXT_SERVICE_MSG_FIRMWARE_UPDATE {
+            get {
+                return ResourceManager.GetString("TXT_SERVICE_MSG_FIRMWARE_UPDATE", resourceCulture);
+            }
+        }
+        
+        public static string TXT_SERVICE_MSG_HORN_RELAY {
+            get {
+                return ResourceManager.GetString("TXT_SERVICE_MSG_HORN_RELAY", resourceCulture);
+            }
+        }
+        
+        public static string TXT_SERVICE_MSG_IGNITION_SWITCH {
+            get {
+                return ResourceManager.GetString("TXT_SERVICE_MSG_IGNITION_SWITCH", resourceCulture);
+            }
+        }
+        
+        public static string TXT_SERVICE_MSG_INFO_DOWNLOAD {
+            get {
+                return ResourceManager.GetString("TXT_SERVICE_MSG_INFO_DOWNLOAD", resourceCulture);
+            }
+        }
+        
+        public static string TXT_SERVICE_MSG_INSTALL_NOTOUND {
+            get {
+                return ResourceManager.GetString("TXT_SERVICE_MSG_INSTALL_NOTOUND", resourceCulture);
+            }
+        }
+        
+        public static string TXT_SERVICE_MSG_INSTALLATION_FAILED {
+            get {
+                return ResourceManager.GetString("TXT_SERVICE_MSG_INSTALLATION_FAILED", resourceCulture);
+            }
+        }
+        
+        public static string TXT_SERVICE_MSG_INVALID_CAMERA_SN {
+            get {
+                return ResourceManager.GetString("TXT_SERVICE_MSG_INVALID_CAMERA_SN", resourceCulture);
+            }
+        }
+        
+        public static string TXT_SERVICE_MSG_INVALID_DATA_B4SVC {
+            get {
+                return ResourceManager.GetString("TXT_SERVICE_MSG_INVALID_DATA_B4SVC", resourceCulture);
+            }
+        }
+        
+        public static string TXT_SERVICE_MSG_INVALID_HEADSET_SN {
+            get {
+                return ResourceManager.GetString("TXT_SERVICE_MSG_INVALID_HEADSET_SN", resourceCulture);
+            }
+        }
+        
+        public static string TXT_SERVICE_MSG_INVALID_RELAY_SN {
+            get {
+                return ResourceManager.GetString("TXT_SERVICE_MSG_INVALID_RELAY_SN", resourceCulture);
+            }
+        }
+        
+        public static string TXT_SERVICE_MSG_INVALID_RELAYSN1 {
+            get {
+                return ResourceManager.GetString("TXT_SERVICE_MSG_INVALID_RELAYSN1", resourceCulture);
+            }
+        }
+        
+        public static string TXT_SERVICE_MSG_INVALID_RELAYSN2 {
+            get {
+                return ResourceManager.GetString("TXT_SERVICE_MSG_INVALID_RELAYSN2", resourceCulture);
+            }
+        }
+        
+        public static string TXT_SERVICE_MSG_INVALID_SN_ERR1 {
+            get {
+                return ResourceManager.GetString("TXT_SERVICE_MSG_INVALID_SN_ERR1", resourceCulture);
+            }
+        }
+        
+        public static string TXT_SERVICE_MSG_INVALID_SN_ERR2 {
+            get {
+                return ResourceManager.GetString("TXT_SERVICE_MSG_INVALID_SN_ERR2", resourceCulture);
+            }
+        }
+        
+        public static string TXT_SERVICE_MSG_INVALID_SN_ERR3 {
+            get {
+                return ResourceManager.GetString("TXT_SERVICE_MSG_INVALID_SN_ERR3", resourceCulture);
+            }
+        }
+        
+        public static string TXT_SERVICE_MSG_LARGEWINDOW_TITLE {
+            get {
+                return ResourceManager.GetString("TXT_SERVICE_MSG_LARGEWINDOW_TITLE", resourceCulture);
+            }
+        }
+        
+        public static string TXT_SERVICE_MSG_MONITOR_FAILED {
+            get {
+                return ResourceManager.GetString("TXT_SERVICE_MSG_MONITOR_FAILED", resourceCulture);
+            }
+        }
+        
+        public static string TXT_SERVICE_MSG_MTOARIS_NOTICE {
+            get {
+                return ResourceManager.GetString("TXT_SERVICE_MSG_MTOARIS_NOTICE", resourceCulture);
+            }
+        }
+        
+        public static string TXT_SERVICE_MSG_NO_EVTLOG_DOWNLOADED {
+            get {
+                return ResourceManager.GetString("TXT_SERVICE_MSG_NO_EVTLOG_DOWNLOADED", resourceCulture);
+            }
+        }
+        
+        public static string TXT_SERVICE_MSG_NODEVICE_CONNECTED_250 {
+            get {
+                return ResourceManager.GetString("TXT_SERVICE_MSG_NODEVICE_CONNECTED_250", resourceCulture);
+            }
+        }
+        
+        public static string TXT_SERVICE_MSG_NODEVICE_FOUND_ENSURECORRECT {
+            get {
+                return ResourceManager.GetString("TXT_SERVICE_MSG_NODEVICE_FOUND_ENSURECORRECT", resourceCulture);
+            }
+        }
+        
+        public static string TXT_SERVICE_MSG_NOPERM_2SETCLIENTID {
+            get {
+                return ResourceManager.GetString("TXT_SERVICE_MSG_NOPERM_2SETCLIENTID", resourceCulture);
+            }
+        }
+        
+        public static string TXT_SERVICE_MSG_NOPERMISSION_4OPTIONS {
+            get {
+                return ResourceManager.GetString("TXT_SERVICE_MSG_NOPERMISSION_4OPTIONS", resourceCulture);
+            }
+        }
+        
+        public static string TXT_SERVICE_MSG_NOSERVICE_EVTLOGSNLD_FAILED {
+            get {
+                return ResourceManager.GetString("TXT_SERVICE_MSG_NOSERVICE_EVTLOGSNLD_FAILED", resourceCulture);
+            }
+        }
+        
+        public static string TXT_SERVICE_MSG_NOTELIG_DEINSTALL {
+            get {
+                return ResourceManager.GetString("TXT_SERVICE_MSG_NOTELIG_DEINSTALL", resourceCulture);
+            }
+        }
+        
+        public static string TXT_SERVICE_MSG_NOTELIG_DEINSTALL_PED1 {
+            get {
+                return ResourceManager.GetString("TXT_SERVICE_MSG_NOTELIG_DEINSTALL_PED1", resourceCulture);
+            }
+        }
+        
+        public static string TXT_SERVICE_MSG_NOTELIG_DEINSTALL_PED2 {
+            get {
+                return ResourceManager.GetString("TXT_SERVICE_MSG_NOTELIG_DEINSTALL_PED2", resourceCulture);
+            }
+        }
+        
+        public static string TXT_SERVICE_MSG_NOTELIG_DEINSTALL_VIOL1 {
+            get {
+                return ResourceManager.GetString("TXT_SERVICE_MSG_NOTELIG_DEINSTALL_VIOL1", resourceCulture);
+            }
+        }
+        
+        public static string TXT_SERVICE_MSG_NOTELIG_DEINSTALL_VIOL2 {
+            get {
+                return ResourceManager.GetString("TXT_SERVICE_MSG_NOTELIG_DEINSTALL_VIOL2", resourceCulture);
+            }
+        }
+        
+        public static string TXT_SERVICE_MSG_NOTELIG_DEINSTALL2 {
+            get {
+                return ResourceManager.GetString("TXT_SERVICE_MSG_NOTELIG_DEINSTALL2", resourceCulture);
+            }
+        }
+        
+        public static string TXT_SERVICE_MSG_ONLYHEADSET_DETECTED {
+            get {
+                return ResourceManager.GetString("TXT_SERVICE_MSG_ONLYHEADSET_DETECTED", resourceCulture);
+            }
+        }
+        
+        public static string TXT_SERVICE_MSG_OPTION_DOWNLOAD {
+            get {
+                return ResourceManager.GetString("TXT_SERVICE_MSG_OPTION_DOWNLOAD", resourceCulture);
+            }
+        }
+        
+        public static string TXT_SERVICE_MSG_OPTION_UPLOAD {
+            get {
+                return ResourceManager.GetString("TXT_SERVICE_MSG_OPTION_UPLOAD", resourceCulture);
+            }
+        }
+        
+        public static string TXT_SERVICE_MSG_OPTION_UPLOAD_PERCENT {
+            get {
+                return ResourceManager.GetString("TXT_SERVICE_MSG_OPTION_UPLOAD_PERCENT", resourceCulture);
+            }
+        }
+        
+        public static string TXT_SERVICE_MSG_OVERRIDE_SWITCH {
+            get {
+                return ResourceManager.GetString("TXT_SERVICE_MSG_OVERRIDE_SWITCH", resourceCulture);
+            }
+        }
+        
+        public static string TXT_SERVICE_MSG_PROGENDDATE_ERRMSG1 {
+            get {
+                return ResourceManager.GetString("TXT_SERVICE_MSG_PROGENDDATE_ERRMSG1", resourceCulture);
+            }
+        }
+        
+        public static string TXT_SERVICE_MSG_PROGENDDATE_ERRMSG2 {
+            get {
+                return ResourceManager.GetString("TXT_SERVICE_MSG_PROGENDDATE_ERRMSG2", resourceCulture);
+            }
+        }
+        
+        public static string TXT_SERVICE_MSG_PROGENDDATE_ERRMSG3 {
+            get {
+                return ResourceManager.GetString("TXT_SERVICE_MSG_PROGENDDATE_ERRMSG3", resourceCulture);
+            }
+        }
+    }
+}
