@@ -1,7 +1,5 @@
 using PlusCommon;
 using System.ComponentModel.DataAnnotations;
-using System.Data.Objects;
-using System.Data.Objects.DataClasses;
 using System.Xml.Schema;
 using System.Xml.Serialization;
 

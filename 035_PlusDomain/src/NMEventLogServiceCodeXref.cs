@@ -1,8 +1,6 @@
 using PlusCommon;
 using System.ComponentModel.DataAnnotations;
-using System.Data.Objects;
 using System.Xml.Serialization;
-using System.Data.Objects.DataClasses;
 using System.Xml.Schema;
 
 

@@ -1,4 +1,5 @@
 using System;
+using PlusDomain.Manu;
 
 namespace PlusDomain
 {

@@ -1,5 +1,3 @@
-using PlusCommon.Core;
-using PlusCommon.Presentation;
 
 	namespace PlusDomain
 {
@@ -45,7 +43,14 @@ using PlusCommon.Presentation;
 		Kept = 2,
 		Missed = 3,
 		Deleted = 4,
-		Canceled = 5
+		Canceled = 5,
+		Assigned = 6,
+		Cancelled = 7,
+		CancelOK = 8,
+		COMPLETED = 9,
+		NoStatus = 10,
+		Pending = 11,
+		Scheduled = 12,
 	}
 
 	[Serializable, DataContract]
@@ -54,6 +59,20 @@ using PlusCommon.Presentation;
 		CydeZo = 1,
 		Guardian = 2,
 		Alremex = 3,
+		AMS = 4,
+		Blueline = 5,
+		Breathalyzer = 6,
+		CydeZoAlcoholInterlock = 7,
+		iid = 8,
+		Lifesaver = 9,
+		Lion = 10,
+		Monitech = 11,
+		PLUS = 12,
+		QT2 = 13,
+		QT2000 = 14,
+		QuickStart = 15,
+		RenbeRo = 16,
+		SOS = 17,
 	}
 
 	[Serializable, DataContract]
@@ -85,7 +104,16 @@ using PlusCommon.Presentation;
 	{
 		INTERLOCK = 0,
 		MMU = 1,
-		INTERLOCK_QUICKSERVICE = 2
+		INTERLOCK_QUICKSERVICE = 2,
+		AnyClient = 3,
+		ClientName = 4,
+		Install = 5,
+		InstallClient = 6,
+		Normal = 7,
+		QuickSkin = 8,
+		SerialNumber = 9,
+		ServiceInstall = 10,
+		Unknown = 11,
 	}
 
 	[Serializable, DataContract]
@@ -107,7 +135,10 @@ using PlusCommon.Presentation;
 		OntarioUnenrolled = 7,
 		[Description("Ontario Final Appointment")]
 		OntarioFinalAppointment = 8,
-		OntarioUninstall = 9
+		OntarioUninstall = 9,
+		NotServed = 10,
+		UnenrolledUnacceptable = 11,
+		Unserved = 12,
 	}
 
 	[Serializable, DataContract]
@@ -118,6 +149,16 @@ using PlusCommon.Presentation;
 		DirectMail = 3,
 		ClickAndGo = 4,
 		MMU = 5,
+		Commercial = 6,
+		CourtOrdered = 7,
+		eIIDClient = 8,
+		Enforcement = 9,
+		iid = 10,
+		MedicalWaiver = 11,
+		PersonalVehicleDriver = 12,
+		PooledVehicle = 13,
+		Self = 14,
+		YOA = 15,
 	}
 
 	/// <summary>
@@ -144,6 +185,8 @@ using PlusCommon.Presentation;
 		APPROVED = 2,
 		PENDING = 3,
 		FAILED = 4,
+		Apr_Sent = 5,
+		Sent_Failed = 6,
 	}
 
 	public enum DHSMVReportTypeID
@@ -155,7 +198,11 @@ using PlusCommon.Presentation;
 		Replacement = 5,
 		Service = 6,
 		Exception = 7,
-		Change = 8
+		Change = 8,
+		Add = 9,
+		Comment = 10,
+		Delete = 11,
+		Swap = 12,
 	}
 
 	/// <summary>
@@ -167,6 +214,8 @@ using PlusCommon.Presentation;
 		Null = -1,
 		Success = 0,
 		Error_Invalid_Date = 1,
+		NotServed = 2,
+		Served = 3,
 	}
 
 	/// <summary>
@@ -243,5 +292,9 @@ using PlusCommon.Presentation;
 		WEB = 2,
 		WEBService = 3,
 		LSWebService = 4,
+		BUSINESS_PLUS = 5,
+		PlusBusi = 6,
+		ProCare = 7,
+		Unknown = 8,
 	}
 }

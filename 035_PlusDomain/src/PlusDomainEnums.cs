@@ -237,7 +237,11 @@ namespace PlusDomain
         ND_STATE = 6272,
         OR_STATE = 4909,
         SD_STATE = 6273,
-        TN_STATE = 6274
+        TN_STATE = 6274,
+        Colorado_DRIVES = 7583,
+        IL = 7584,
+        MA = 7585,
+        UT = 7586,
     }
 
     [Serializable]
@@ -249,7 +253,9 @@ namespace PlusDomain
         City,
         IndCity,
         Country,
-        Court
+        Court,
+        Offline_County = 7,
+        USState = 8,
     }
 
     /// <summary>
@@ -372,7 +378,11 @@ namespace PlusDomain
         /// <summary>
         /// MAX is a high marker value, far above the other ids.
         /// </summary>
-        MAX = 1000000
+        MAX = 1000000,
+        Invalid = 5374,
+        LSA = 5375,
+        NA = 5376,
+        None = 5377,
     }    
 
     [Serializable]
@@ -401,7 +411,21 @@ namespace PlusDomain
 
         TaldeTo_CreditCardPayment = 24,
         
-        CREDIT_CARD = 27
+        CREDIT_CARD = 27,
+        CashCard = 28,
+        CC_CHARGE_ON_FILE = 29,
+        CC_RECURRING = 30,
+        Checking = 31,
+        CreditCard = 32,
+        DebitCard = 33,
+        MC_CHARGE_ON_FILE = 34,
+        PLUSGRANT = 35,
+        RECURRING_BILLING = 36,
+        Savings = 37,
+        StateOfColorado = 38,
+        TaldeTo = 39,
+        TaldeToCreditCard = 40,
+        VISA_CHARGE_ON_FILE = 41,
     }
 
     /// <summary>
@@ -517,8 +541,21 @@ namespace PlusDomain
         Diversion_Oregon_Only = 28,
         Not_Diversion_Oregon_Only,
         ON_STREAM_D_IQ,
-        ON_STREAM_C_I6
-
+        ON_STREAM_C_I6,
+        D1 = 32,
+        D14 = 33,
+        D2 = 34,
+        D30 = 35,
+        D6Months = 36,
+        DUILicense = 37,
+        Expansion = 38,
+        FLT = 39,
+        FLT_CAM = 40,
+        IIP = 41,
+        IIPP = 42,
+        LTM = 43,
+        REGISTRATION = 44,
+        ReverseCourt = 45,
     }
 
     [Serializable]
@@ -566,7 +603,10 @@ namespace PlusDomain
         INSTALL_CHANGE,
         REPLACE_DEVICE,
         INSTALLATION_CHECK,
-        FORCE_CAMERA_SWAP
+        FORCE_CAMERA_SWAP,
+        DownloadEventLog = 21,
+        EmptyDeviceCheck = 22,
+        ExportPAMEventlog = 23,
     }
 
     [Serializable]
@@ -578,7 +618,26 @@ namespace PlusDomain
         DEINSTALL,
         VEHICLE_SWAP,
         INTERLOCK_EXCHANGE,
-        EARLYRECALL
+        EARLYRECALL,
+        CameraSwap = 7,
+        Exchange = 8,
+        FleetDeInstall = 9,
+        FleetInstall = 10,
+        FleetInstallChange = 11,
+        FleetInstallSwap = 12,
+        FleetMonitor = 13,
+        FleetSwap = 14,
+        FleetTransferVehicle = 15,
+        InstallService = 16,
+        MonitorQSService = 17,
+        ReceiveMail = 18,
+        ReInstall = 19,
+        Removal = 20,
+        SCHED_CALIBRATION = 21,
+        ServiceRoutine = 22,
+        Swap = 23,
+        SwapVehicleService = 24,
+        TransferVehicle = 25,
     }
 
     /// <summary>
@@ -699,7 +758,15 @@ namespace PlusDomain
         WarningNextLock = -5,
         [Description(@"Please change your password")]
         MustChangePW = -6,
-        NoLoginDatFile = -7
+        NoLoginDatFile = -7,
+        ChangePassword = 3,
+        ChangePasswordSucceeded = 4,
+        Inactive = 5,
+        InvalidUserNameOrPassword = 6,
+        MissingJurisdictionInLocationInWebUserLocationXREF = 7,
+        PasswordExpired = 8,
+        Success = 9,
+        Success_WillBePasswordExipredSoon = 10,
     }
 
     /// <summary>
@@ -1054,7 +1121,124 @@ namespace PlusDomain
 
         [Description(@"Veritrak")]
         [EnumMember]
-        MONIT = 78
+        MONIT = 78,
+        [EnumMember] AKR2R = 79,
+        [EnumMember] AKTMP = 80,
+        [EnumMember] Arizona = 81,
+        [EnumMember] ARNVNP = 82,
+        [EnumMember] ARVNVP = 83,
+        [EnumMember] AZ = 84,
+        [EnumMember] CA = 85,
+        [EnumMember] CAAlamedaARS = 86,
+        [EnumMember] CALCOMP = 87,
+        [EnumMember] CO = 88,
+        [EnumMember] DC = 89,
+        [EnumMember] DE = 90,
+        [EnumMember] DL_FLORIDA = 91,
+        [EnumMember] Durango = 92,
+        [EnumMember] France = 93,
+        [EnumMember] GemJur = 94,
+        [EnumMember] HI = 95,
+        [EnumMember] iAZPP = 96,
+        [EnumMember] iCAPP = 97,
+        [EnumMember] iCTMA = 98,
+        [EnumMember] iCTPP = 99,
+        [EnumMember] ID = 100,
+        [EnumMember] iDCPP = 101,
+        [EnumMember] iFLPP = 102,
+        [EnumMember] iGANPP = 103,
+        [EnumMember] iGHS = 104,
+        [EnumMember] iIAPP = 105,
+        [EnumMember] iILPP = 106,
+        [EnumMember] iKSPP = 107,
+        [EnumMember] iKYPP = 108,
+        [EnumMember] IL = 109,
+        [EnumMember] iLnD = 110,
+        [EnumMember] iMDPP = 111,
+        [EnumMember] iMEPP = 112,
+        [EnumMember] iMICHPP = 113,
+        [EnumMember] iMNMP = 114,
+        [EnumMember] iMNPP = 115,
+        [EnumMember] iMOPP = 116,
+        [EnumMember] IN = 117,
+        [EnumMember] iNCPP = 118,
+        [EnumMember] iNDPP = 119,
+        [EnumMember] iNJPP = 120,
+        [EnumMember] iNSPP = 121,
+        [EnumMember] iNVPP = 122,
+        [EnumMember] iNYPP = 123,
+        [EnumMember] ioFLPP = 124,
+        [EnumMember] ioGANPP = 125,
+        [EnumMember] ioGHS = 126,
+        [EnumMember] iOH = 127,
+        [EnumMember] ioILPP = 128,
+        [EnumMember] ioILS = 129,
+        [EnumMember] ioINPP = 130,
+        [EnumMember] iOKPP = 131,
+        [EnumMember] ioMNMP = 132,
+        [EnumMember] ioNCPP = 133,
+        [EnumMember] iORPP = 134,
+        [EnumMember] ioSCPP = 135,
+        [EnumMember] ioSDPP = 136,
+        [EnumMember] ioVAPP = 137,
+        [EnumMember] iPLUSPP = 138,
+        [EnumMember] iPNCPP = 139,
+        [EnumMember] iRI = 140,
+        [EnumMember] iSFWM = 141,
+        [EnumMember] iTNPP = 142,
+        [EnumMember] iTXPP = 143,
+        [EnumMember] iUsSoc = 144,
+        [EnumMember] iVAPP = 145,
+        [EnumMember] iVAZEN = 146,
+        [EnumMember] iWCPP = 147,
+        [EnumMember] iWYPP = 148,
+        [EnumMember] JI1 = 149,
+        [EnumMember] LION_IN_TX2_TX_CV = 150,
+        [EnumMember] LS = 151,
+        [EnumMember] MD = 152,
+        [EnumMember] ME = 153,
+        [EnumMember] MI = 154,
+        [EnumMember] MIOLNM = 155,
+        [EnumMember] MO = 156,
+        [EnumMember] MRS5 = 157,
+        [EnumMember] MT = 158,
+        [EnumMember] NC = 159,
+        [EnumMember] ND = 160,
+        [EnumMember] NewYork = 161,
+        [EnumMember] NJ = 162,
+        [EnumMember] NorthCarolina = 163,
+        [EnumMember] NV = 164,
+        [EnumMember] NY = 165,
+        [EnumMember] NYCOMP = 166,
+        [EnumMember] OH = 167,
+        [EnumMember] OHAMP = 168,
+        [EnumMember] OHENFR = 169,
+        [EnumMember] OHOLD = 170,
+        [EnumMember] OHOLNM = 171,
+        [EnumMember] OHONP = 172,
+        [EnumMember] OK = 173,
+        [EnumMember] PA = 174,
+        [EnumMember] PALCOMP = 175,
+        [EnumMember] PAOLD = 176,
+        [EnumMember] PatriotNE = 177,
+        [EnumMember] PatriotPA = 178,
+        [EnumMember] PaymentByCheck = 179,
+        [EnumMember] RI = 180,
+        [EnumMember] SC = 181,
+        [EnumMember] Susquehanna = 182,
+        [EnumMember] TN = 183,
+        [EnumMember] Tucson = 184,
+        [EnumMember] TX = 185,
+        [EnumMember] TXAMP = 186,
+        [EnumMember] TXTMP = 187,
+        [EnumMember] Undefined = 188,
+        [EnumMember] VA = 189,
+        [EnumMember] VT = 190,
+        [EnumMember] Washington = 191,
+        [EnumMember] WashingtonCommercial = 192,
+        [EnumMember] WI = 193,
+        [EnumMember] WV = 194,
+        [EnumMember] WY = 195,
     }    
 
     public enum OntarioReportStatusID
@@ -1095,7 +1279,8 @@ namespace PlusDomain
         M9 = 3,
         MIMS = 4,
         GARNORENApp = 5,
-        PlusClient = 6
+        PlusClient = 6,
+        PAM = 7,
     }
 
     [Serializable]
@@ -1170,7 +1355,8 @@ namespace PlusDomain
     {
         PlusClient = 1,
         WebService,
-        PlusM        
+        PlusM,
+        Service = 4,
     }
 
     [Serializable]
@@ -1199,7 +1385,11 @@ namespace PlusDomain
         Approved = 2,
         Sent = 3,
         Exception = 4,
-        Hidden = 6
+        Hidden = 6,
+        Closed = 7,
+        Deleted = 8,
+        Error = 9,
+        Waiting = 10,
     }
 
     [Serializable]
@@ -1211,6 +1401,7 @@ namespace PlusDomain
         XtraReports,
         SprocToCsv,
         SSRS,
+        Installation = 6,
     }    
 
     public enum MIEventTypeID
@@ -1272,7 +1463,18 @@ namespace PlusDomain
         [EnumMember]
         AmountPaid = 10,
         [EnumMember]
-        MailFee = 11
+        MailFee = 11,
+        [EnumMember] Agency = 12,
+        [EnumMember] AllowanceBilling = 13,
+        [EnumMember] BillingPayment = 14,
+        [EnumMember] Client = 15,
+        [EnumMember] County = 16,
+        [EnumMember] InstallationBillingCash = 17,
+        [EnumMember] LeaseBillingPayment = 18,
+        [EnumMember] Lessee = 19,
+        [EnumMember] ModuleTestBilling = 20,
+        [EnumMember] TamperServiceCash = 21,
+        [EnumMember] Vendor = 22,
     }
 
     public enum MMUReferenceImageUploadResult
@@ -1285,6 +1487,10 @@ namespace PlusDomain
         ERROR_NO_FACES = -2,
         ERROR_BAD_IMAGE = -1,
         FACE_VERIFIED_OK = 0,
+        IncorrectFormat = 1,
+        JurisdictionDisabled = 2,
+        PhotoTooLarge = 3,
+        Success = 4,
     }
 
     

@@ -4,4 +4,10 @@ namespace PlusDomain
 {
     [MetadataType(typeof(ServicePaymentMetaData))]
     public partial class ServicePayment { }
+
+    /// <summary>Buddy class of ServicePayment's attributes (see MetadataType).</summary>
+    public class ServicePaymentMetaData
+    {
+        public string Description { get; set; }
+    }
 }

@@ -15,7 +15,7 @@ namespace PlusDomain
     /// <summary>
     /// ServicePayment Domain Object, used for data entry.
     /// </summary>
-    public class ServicePayment : ServicePaymentDO
+    public partial class ServicePayment : ServicePaymentDO
     {
         public ServicePayment()
         {

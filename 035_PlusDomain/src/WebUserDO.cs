@@ -772,7 +772,7 @@ namespace PlusDomain
 
             // The address and phone rules below apply only to technicians. Other user types may
             // leave Zip, City, State and Phone empty.
-            if (this.WebUserTypeID == (int)WebUserType.Technician)
+            if (this.WebUserTypeID == (int)PlusDomain.WebUserTypeID.Technician)
             {
 
                 // Only null and zero-length values fail. A value of only spaces passes this check,

@@ -1,8 +1,6 @@
 using PlusCommon;
 using System;
 using System.ComponentModel.DataAnnotations;
-using System.Data.Objects;
-using System.Data.Objects.DataClasses;
 using System.Xml.Schema;
 using System.Xml.Serialization;
 

@@ -1,0 +1,610 @@
+using System;
+using System.Runtime.Serialization;
+
+namespace PlusDomain
+{
+    // Enums the callers name, with the members they use; values are DB keys, numbered in order where no code fixes them.
+    [Serializable, DataContract]
+    public enum ApptTypeID
+    {
+        [EnumMember] Reinstall = 1,
+    }
+
+    [Serializable, DataContract]
+    public enum BypassCodeTypeID
+    {
+        [EnumMember] MechanicsCode = 1,
+        [EnumMember] OverrideCode = 2,
+        [EnumMember] NaturalDisasterCode = 3,
+    }
+
+    [Serializable, DataContract]
+    public enum BypassMeasurementTypeID
+    {
+        [EnumMember] CalendarTime = 1,
+        [EnumMember] CumulativeTime = 2,
+    }
+
+    [Serializable, DataContract]
+    public enum BypassUnitsTypeID
+    {
+        [EnumMember] NumberOfStarts = 1,
+        [EnumMember] OneHourIncrements = 2,
+        [EnumMember] OneDayIncrements = 3,
+    }
+
+    [Serializable, DataContract]
+    public enum CountryID
+    {
+        [EnumMember] All = 1,
+        [EnumMember] AUS = 2,
+        [EnumMember] UnitedStates = 3,
+    }
+
+    [Serializable, DataContract]
+    public enum CreditCardStatusID
+    {
+        [EnumMember] A = 1,
+        [EnumMember] I = 2,
+    }
+
+    [Serializable, DataContract]
+    public enum DeviceTypeID
+    {
+        [EnumMember] C3 = 1,
+        [EnumMember] FC250 = 2,
+        [EnumMember] Handset = 3,
+        [EnumMember] ND_Ser100 = 4,
+        [EnumMember] ND_Ser200 = 5,
+        [EnumMember] ND_Ser250 = 6,
+        [EnumMember] R2 = 7,
+    }
+
+    [Serializable, DataContract]
+    public enum eRegionRuleID
+    {
+        [EnumMember] CauGuardDetailHireChange = 1,
+        [EnumMember] CheckForCamera = 2,
+        [EnumMember] CheckInstallServiceCameraType = 3,
+        [EnumMember] COSpeakerUpOnCamera = 4,
+        [EnumMember] FinalDownload = 5,
+        [EnumMember] FinalDownloadCaptureXRangeAllRecs = 6,
+        [EnumMember] NAL250V1CalFailRetries = 7,
+        [EnumMember] QuickService_VerifyBacteriaSuppressorStartup = 8,
+        [EnumMember] QuickService_VerifyPressurePrompt = 9,
+        [EnumMember] REQIUIRE_STATE_OF_CONVICTION = 10,
+        [EnumMember] SvcClientOptions = 11,
+    }
+
+    [Serializable, DataContract]
+    public enum eServicePayment
+    {
+        [EnumMember] InstallService = 1,
+        [EnumMember] VehicleSwap = 2,
+    }
+
+    [Serializable, DataContract]
+    public enum EventLogCodeID
+    {
+        [EnumMember] AlarmNoReset = 1,
+        [EnumMember] AlcoholFail = 2,
+        [EnumMember] AlcoholHighTemp = 3,
+        [EnumMember] AlcoholLowTemp = 4,
+        [EnumMember] AlcoholSaturation = 5,
+        [EnumMember] AlcoholWarning = 6,
+        [EnumMember] BatteryHigh = 7,
+        [EnumMember] BatteryLow = 8,
+        [EnumMember] BatteryRemovedWarning = 9,
+        [EnumMember] BlowInterrupted = 10,
+        [EnumMember] BlowTooShort = 11,
+        [EnumMember] BreathTempHigh = 12,
+        [EnumMember] BreathTempLow = 13,
+        [EnumMember] BreathTestFail = 14,
+        [EnumMember] BreathTestFailAttempt = 15,
+        [EnumMember] BreathTestWarn = 16,
+        [EnumMember] BufferError = 17,
+        [EnumMember] BypassStart = 18,
+        [EnumMember] CanBusConnectionLost = 19,
+        [EnumMember] CanLimiterExpired = 20,
+        [EnumMember] CaptiveReset = 21,
+        [EnumMember] ClientAtTOCDisconnect = 22,
+        [EnumMember] CurrentStart = 23,
+        [EnumMember] DirectStart = 24,
+        [EnumMember] DisconnectViolation = 25,
+        [EnumMember] DisconnectViolation_HolderDisconnect = 26,
+        [EnumMember] DisconnectViolationLogon = 27,
+        [EnumMember] DSFail = 28,
+        [EnumMember] EngineRunningNoStart = 29,
+        [EnumMember] EngineStopLong = 30,
+        [EnumMember] EngineStopped = 31,
+        [EnumMember] EngineStopUnexpected = 32,
+        [EnumMember] FeatureLLFErrorBeg = 33,
+        [EnumMember] FeatureLLFErrorEnd = 34,
+        [EnumMember] FSAStartFail = 35,
+        [EnumMember] FSAStartPass = 36,
+        [EnumMember] HighBrAC = 37,
+        [EnumMember] HolderDisconnectViolation = 38,
+        [EnumMember] HolderRetestTSTFailViolation = 39,
+        [EnumMember] HolderStartMissedRetest1Viol_ServiceRstPend = 40,
+        [EnumMember] HolderStartMissedRetest1Viol_ServiceRstReq = 41,
+        [EnumMember] HolderStartTSTFail_AwaitingServiceRestart = 42,
+        [EnumMember] HolderStartTSTFailViolation = 43,
+        [EnumMember] IgnitionHookup = 44,
+        [EnumMember] IgnitionRetestResult = 45,
+        [EnumMember] InitialBreathTestFail = 46,
+        [EnumMember] InvalidSample = 47,
+        [EnumMember] LanguageChgEntryNotAccepted = 48,
+        [EnumMember] LockoutFailAttempt = 49,
+        [EnumMember] LockoutViolation = 50,
+        [EnumMember] Logon = 51,
+        [EnumMember] Logout = 52,
+        [EnumMember] ManualRetestResult = 53,
+        [EnumMember] MissedRetestViolation = 54,
+        [EnumMember] NDIRClosedness = 55,
+        [EnumMember] None = 0,
+        [EnumMember] NotUsedForLongTime = 56,
+        [EnumMember] PowerOnMECondition = 57,
+        [EnumMember] PowerOnTooManyTestFailures = 58,
+        [EnumMember] PowerRemoved = 59,
+        [EnumMember] PowerResent = 60,
+        [EnumMember] PowerReset = 61,
+        [EnumMember] PwdResetEsc = 62,
+        [EnumMember] PwrOn = 63,
+        [EnumMember] RandomRetestSkip = 64,
+        [EnumMember] RelayReboot = 65,
+        [EnumMember] RemoteStart = 66,
+        [EnumMember] RetestFail = 67,
+        [EnumMember] RetestMissed = 68,
+        [EnumMember] RetestNoStart = 69,
+        [EnumMember] RetestPass = 70,
+        [EnumMember] RetestRefused = 71,
+        [EnumMember] RollingRetestResult = 72,
+        [EnumMember] RunningFeatureMissedRetest1 = 73,
+        [EnumMember] RunningFeatureMissedRetest1ViolationAndHorn = 74,
+        [EnumMember] RunningFeatureMissedRetest2 = 75,
+        [EnumMember] RunningFeatureMissedRetest2ViolationAndHorn = 76,
+        [EnumMember] RunningFeatureTooManyClientTSTFailures = 77,
+        [EnumMember] RunningFeatureTooManyTestFailures = 78,
+        [EnumMember] ServiceStart = 79,
+        [EnumMember] StartAttempt = 80,
+        [EnumMember] StartFail = 81,
+        [EnumMember] StartNoViolationCode = 82,
+        [EnumMember] StartPass = 83,
+        [EnumMember] StartPwrOn = 84,
+        [EnumMember] TamperingAttempt = 85,
+        [EnumMember] TempAlarm = 86,
+        [EnumMember] TempStart = 87,
+        [EnumMember] UserEndTest = 88,
+    }
+
+    [Serializable, DataContract]
+    public enum EventLogReportID
+    {
+    }
+
+    // Install/deinstall values as in PlusData.EventLogServiceInstalls {0,5,11,7} and EventLogServiceDeinstalls {2,3,6}.
+    [Serializable, DataContract]
+    public enum EventLogServiceID
+    {
+        [EnumMember] AlcoholTest = 1,
+        [EnumMember] BypassCalCor = 4,
+        [EnumMember] Calibration = 8,
+        [EnumMember] Clean = 9,
+        [EnumMember] DATADOWNLOADEND = 10,
+        [EnumMember] Deinstall = 2,
+        [EnumMember] DeinstallNonactivation = 6,
+        [EnumMember] DeinstallOtherVehicle = 3,
+        [EnumMember] Early_Recall = 12,
+        [EnumMember] EarlyRecall = 13,
+        [EnumMember] EarlyRecallReset = 14,
+        [EnumMember] eGasSensorCheck = 15,
+        [EnumMember] ePonsse54Calibration = 16,
+        [EnumMember] ERecall = 17,
+        [EnumMember] ErrorLog = 18,
+        [EnumMember] eSensorCalibration = 19,
+        [EnumMember] EventLogService = 20,
+        [EnumMember] FinalDownload = 21,
+        [EnumMember] FinalRemoval = 22,
+        [EnumMember] FirmwareUpgrade = 23,
+        [EnumMember] FSTest = 24,
+        [EnumMember] GeneralService = 25,
+        [EnumMember] GlobalEventLog = 26,
+        [EnumMember] GPSTracking = 27,
+        [EnumMember] Ind = 28,
+        [EnumMember] Initial = 29,
+        [EnumMember] Inspection = 30,
+        [EnumMember] InspSvcCam = 31,
+        [EnumMember] InspSvcVeh = 32,
+        [EnumMember] Install = 5,
+        [EnumMember] InterlockExchange = 33,
+        [EnumMember] InventoryReceive = 34,
+        [EnumMember] L3 = 35,
+        [EnumMember] LOBSetup = 36,
+        [EnumMember] LOF = 37,
+        [EnumMember] LOFU = 38,
+        [EnumMember] ManualDownloadReport = 39,
+        [EnumMember] Misc = 40,
+        [EnumMember] Monitor = 41,
+        [EnumMember] Monitor_Start = 42,
+        [EnumMember] MonitoringCheck = 43,
+        [EnumMember] MonthlyMonitor = 44,
+        [EnumMember] NO_SERVICE = 45,
+        [EnumMember] NoCommDeInstall = 46,
+        [EnumMember] NoCommSwapOut = 47,
+        [EnumMember] None = 48,
+        [EnumMember] Normal = 49,
+        [EnumMember] Other = 0,
+        [EnumMember] PrecisionTest = 50,
+        [EnumMember] QS_MONITOR = 51,
+        [EnumMember] RANDOM = 52,
+        [EnumMember] Recall = 7,
+        [EnumMember] Recall_Start = 53,
+        [EnumMember] Receive_from_Factory = 54,
+        [EnumMember] ReceiveMail = 55,
+        [EnumMember] ReInstall = 56,
+        [EnumMember] ReinstallSameVehicle = 11,
+        [EnumMember] Removal = 57,
+        [EnumMember] Repair = 58,
+        [EnumMember] Reset = 59,
+        [EnumMember] SendMail = 60,
+        [EnumMember] Service = 61,
+        [EnumMember] ServiceStart = 62,
+        [EnumMember] Swap_Out = 63,
+        [EnumMember] SwapdeviceOut = 64,
+        [EnumMember] SwapIn = 65,
+        [EnumMember] SwapOut = 66,
+        [EnumMember] Tampering = 67,
+        [EnumMember] V25 = 68,
+        [EnumMember] VehicleUpgrade = 69,
+    }
+
+    [Serializable, DataContract]
+    public enum Fc250HumID
+    {
+        [EnumMember] NotPresent = 0,
+    }
+
+    [Serializable, DataContract]
+    public enum FeeGroupTypeID
+    {
+        [EnumMember] BUS = 1,
+        [EnumMember] CaliforniaSCRAM = 2,
+        [EnumMember] CM40 = 3,
+        [EnumMember] FC250 = 4,
+        [EnumMember] Impact = 5,
+        [EnumMember] OffRoadCA = 6,
+        [EnumMember] OH = 7,
+        [EnumMember] SD = 8,
+        [EnumMember] Special = 9,
+        [EnumMember] TAS = 10,
+        [EnumMember] VID = 11,
+        [EnumMember] VIDR = 12,
+        [EnumMember] VIR = 13,
+    }
+
+    [Serializable, DataContract]
+    public enum FileArea
+    {
+        [EnumMember] ClientCameraCaptureImage = 1,
+        [EnumMember] ClientDiagnostics = 2,
+        [EnumMember] CompanyLogo = 3,
+        [EnumMember] CrystalReport = 4,
+        [EnumMember] ErrorLog = 5,
+        [EnumMember] EventLogError = 6,
+        [EnumMember] Failed = 7,
+        [EnumMember] Llf = 8,
+        [EnumMember] OfflineFirmware = 9,
+        [EnumMember] Other = 10,
+        [EnumMember] ServerProfiled = 11,
+        [EnumMember] ServerUnprofiled = 12,
+    }
+
+    [Serializable, DataContract]
+    public enum HornSettingID
+    {
+    }
+
+    [Serializable, DataContract]
+    public enum HumID
+    {
+    }
+
+    [Serializable, DataContract]
+    public enum InstallStatusID
+    {
+        [EnumMember] AlreadyInstalled = 1,
+        [EnumMember] Available = 2,
+        [EnumMember] AvailableForInstall = 3,
+        [EnumMember] ClientInstalled = 4,
+        [EnumMember] Deinstall = 5,
+        [EnumMember] DiffClient = 6,
+        [EnumMember] Error_ = 7,
+        [EnumMember] FULL_INSTALL = 8,
+        [EnumMember] InInventory = 9,
+        [EnumMember] Install = 10,
+        [EnumMember] INSTALL_COMPLETE = 11,
+        [EnumMember] Installed = 12,
+        [EnumMember] MultipleClientMatch = 13,
+        [EnumMember] NA = 14,
+        [EnumMember] NoSpot = 15,
+        [EnumMember] NotAvailableForInstall = 16,
+        [EnumMember] NotInstalled = 17,
+        [EnumMember] ReInstall = 18,
+        [EnumMember] RemovedFromInstalledVehicle = 19,
+        [EnumMember] ToBeInstalled = 20,
+        [EnumMember] Uninstalled = 21,
+        [EnumMember] UsedOnAnotherClient = 22,
+    }
+
+    [Serializable, DataContract]
+    public enum ProductID
+    {
+        [EnumMember] Breathalyzer = 1,
+    }
+
+    [Serializable, DataContract]
+    public enum SecTokID
+    {
+        [EnumMember] AllowCleanDevice = 1,
+        [EnumMember] AllowEditServiceDate = 2,
+        [EnumMember] AllowEventLogAccess = 3,
+        [EnumMember] AllowFirmwareUpdate = 4,
+        [EnumMember] AllowModifyNonCCPayment = 5,
+        [EnumMember] AllowOptionDownload = 6,
+        [EnumMember] AllowRemoveFinancialAssistancePayments = 7,
+        [EnumMember] AllowRemoveTaldeToPayments = 8,
+        [EnumMember] AllowTaldeToPayment = 9,
+        [EnumMember] AllowZeroQuantitiesForDefaults = 10,
+        [EnumMember] aUD_CanSendEngineFingerPrint = 11,
+        [EnumMember] CanChangeServiceType = 12,
+        [EnumMember] CanChangeServiceTypeInvoice = 13,
+        [EnumMember] CanEditPrice = 14,
+        [EnumMember] CanEditServiceDate = 15,
+        [EnumMember] CanRemoveInvoice = 16,
+        [EnumMember] CanSkipMAReturnDateValidation = 17,
+        [EnumMember] CanViewAdjustments = 18,
+        [EnumMember] CleanDevice = 19,
+        [EnumMember] ClientDebugOptions = 20,
+        [EnumMember] ClientView = 21,
+        [EnumMember] Debug = 22,
+        [EnumMember] Disable_Time_Sync = 23,
+        [EnumMember] DriveTimeRestriction = 24,
+        [EnumMember] eCanRunOptionSimulator = 25,
+        [EnumMember] eServiceL250 = 26,
+        [EnumMember] FleetService = 27,
+        [EnumMember] HmuService = 28,
+        [EnumMember] InvoiceAllowPriceChange = 29,
+        [EnumMember] InvoicePermitToRemove = 30,
+        [EnumMember] InvoicePermitToView = 31,
+        [EnumMember] IsAllowedToOpenOptionSimulator = 32,
+        [EnumMember] ManualUpload = 33,
+        [EnumMember] NonCCPayments = 34,
+        [EnumMember] OfflineClientEnroll = 35,
+        [EnumMember] OptionUpdates = 36,
+        [EnumMember] QB = 37,
+        [EnumMember] QSvcSelectPrimary = 38,
+        [EnumMember] ReInstall = 39,
+        [EnumMember] serviceCam = 40,
+        [EnumMember] SetClientInForm = 41,
+        [EnumMember] SetOption = 42,
+        [EnumMember] SwitchToL250 = 43,
+        [EnumMember] tFC250Calibration = 44,
+        [EnumMember] tok_630_SetDeviceVehicleID = 45,
+        [EnumMember] TurnONBYP = 46,
+        [EnumMember] UpdateFirmware = 47,
+        [EnumMember] ViewEventLog = 48,
+        [EnumMember] WarmupSettings = 49,
+        [EnumMember] WarmupTimes = 50,
+        [EnumMember] WizAddNewClient = 51,
+    }
+
+    // Install and Deinstall as in PlusData.InstallServices {1,13} and RemovalServices {52,6}.
+    [Serializable, DataContract]
+    public enum ServiceID
+    {
+        [EnumMember] addMonitorIsLps = 2,
+        [EnumMember] AddMonitorVaLP = 3,
+        [EnumMember] Allowance = 4,
+        [EnumMember] CableLocationChange = 5,
+        [EnumMember] CableRepositioning = 6,
+        [EnumMember] CalibrationOnTheSpot = 7,
+        [EnumMember] CalService = 8,
+        [EnumMember] CameraTamper = 9,
+        [EnumMember] CompanyChangeOut = 10,
+        [EnumMember] CompleteSystem = 11,
+        [EnumMember] Deinstall = 52,
+        [EnumMember] DEVICE_CALIBRATION = 12,
+        [EnumMember] DeviceEMS = 13,
+        [EnumMember] DeviceServiceFEP_NC1_Monitor = 14,
+        [EnumMember] Disable = 15,
+        [EnumMember] DTC = 16,
+        [EnumMember] EarlyRecall = 17,
+        [EnumMember] EarlySetupFee = 18,
+        [EnumMember] ECMCalibration = 19,
+        [EnumMember] Exchange = 20,
+        [EnumMember] FC250Calibration = 21,
+        [EnumMember] Final = 22,
+        [EnumMember] FleetInstall = 23,
+        [EnumMember] FleetSwap = 24,
+        [EnumMember] Function_Simulator = 25,
+        [EnumMember] Hopkins = 26,
+        [EnumMember] IgnitionInterlock = 27,
+        [EnumMember] Install = 1,
+        [EnumMember] Install_IE = 28,
+        [EnumMember] Installation = 29,
+        [EnumMember] InstallInspection = 30,
+        [EnumMember] InstallModule = 31,
+        [EnumMember] InstallOnSpotLearn = 32,
+        [EnumMember] InstallPrimary = 33,
+        [EnumMember] InstallPrimaryCellular = 34,
+        [EnumMember] InstallService = 35,
+        [EnumMember] InstVssLps = 36,
+        [EnumMember] Interlock_Exchange = 37,
+        [EnumMember] InvoiceCorrection = 38,
+        [EnumMember] KEY_LOG_IN = 39,
+        [EnumMember] LampReplace = 40,
+        [EnumMember] LDVCreationOnly = 41,
+        [EnumMember] LeaseServices = 42,
+        [EnumMember] LIMITED_TIME_SERVICE = 43,
+        [EnumMember] LkverTake = 44,
+        [EnumMember] LOAD_KEY_CARD = 45,
+        [EnumMember] MissedAppointment = 46,
+        [EnumMember] MissedAppt = 47,
+        [EnumMember] MN_MVDTITLEADM = 48,
+        [EnumMember] MN_MVDTITLEFEE = 49,
+        [EnumMember] ModuleTesting = 50,
+        [EnumMember] monitor = 51,
+        [EnumMember] Monitoring = 53,
+        [EnumMember] MonitorInvoice = 54,
+        [EnumMember] MonitorLP = 55,
+        [EnumMember] MonitorNoActivationFee = 56,
+        [EnumMember] MonitorWaterfallSwap = 57,
+        [EnumMember] NewVehicleSetup = 58,
+        [EnumMember] NII_Combined = 59,
+        [EnumMember] NII_Medicaid = 60,
+        [EnumMember] NII_TANF = 61,
+        [EnumMember] NMServiceBatchFee = 62,
+        [EnumMember] NoCharge = 63,
+        [EnumMember] NonCommunication = 64,
+        [EnumMember] OBD = 65,
+        [EnumMember] OBDNoCAN = 66,
+        [EnumMember] OH_ADMINFEE = 67,
+        [EnumMember] OH_FLOATVERIFY = 68,
+        [EnumMember] OH_NONUSEPERMIT = 69,
+        [EnumMember] OH_TITLE = 70,
+        [EnumMember] OHDUPLICATE = 71,
+        [EnumMember] OHTITLEVOID = 72,
+        [EnumMember] PackageMMU = 73,
+        [EnumMember] PAM_DailyMonitor = 74,
+        [EnumMember] PAM_Deinstall = 75,
+        [EnumMember] PAM_EarlyRecallReset = 76,
+        [EnumMember] PAM_Install = 77,
+        [EnumMember] PAM_InterlockExchange = 78,
+        [EnumMember] PAM_MonthlyMonitor = 79,
+        [EnumMember] PortableBreathTestKit = 80,
+        [EnumMember] ProcessDIEM_ActiveUserONLY = 81,
+        [EnumMember] PROGRAM_REGULAR_SERVICE = 82,
+        [EnumMember] QSEarlyRecall = 83,
+        [EnumMember] Recallap = 84,
+        [EnumMember] RECEIVEMAIL = 85,
+        [EnumMember] Reinstall = 86,
+        [EnumMember] ReinstallService = 87,
+        [EnumMember] Reinstate = 88,
+        [EnumMember] ReinstateService = 89,
+        [EnumMember] RemoveFromDevice = 90,
+        [EnumMember] ReplaceCamera = 91,
+        [EnumMember] ReplaceEquipment = 92,
+        [EnumMember] ReplacementModule = 93,
+        [EnumMember] ReplaceRelay = 94,
+        [EnumMember] SCHEDULED_CAL = 95,
+        [EnumMember] SCRAM = 96,
+        [EnumMember] SendMail = 97,
+        [EnumMember] ServiceCheck = 98,
+        [EnumMember] ServiceReminder = 99,
+        [EnumMember] StaticRamp = 100,
+        [EnumMember] SWAP_GAS = 101,
+        [EnumMember] Swap_Install_Fee_Required = 102,
+        [EnumMember] Swap_Install_No_Fee = 103,
+        [EnumMember] SwapCamera = 104,
+        [EnumMember] SwapFromDeviceToDevice = 105,
+        [EnumMember] SwapIn = 106,
+        [EnumMember] SwapOut = 107,
+        [EnumMember] TaldeTo = 108,
+        [EnumMember] TamperService = 109,
+        [EnumMember] ToC = 110,
+        [EnumMember] ToRetest = 111,
+        [EnumMember] Undefined = 112,
+        [EnumMember] ValidationData = 113,
+        [EnumMember] VEH_TRANSFER_DWN = 114,
+        [EnumMember] VEHICLE_SWAP = 115,
+        [EnumMember] VehicleImmobilization = 116,
+        [EnumMember] VehicleImmobilizationReset = 117,
+        [EnumMember] VehicleLogServices = 118,
+        [EnumMember] VehicleReset = 119,
+        [EnumMember] VehicleSearch = 120,
+        [EnumMember] VehicleTracking = 121,
+        [EnumMember] VideoMonitoring = 122,
+        [EnumMember] WINTER_SERVICE_CALL = 123,
+    }
+
+    [Serializable, DataContract]
+    public enum StateID
+    {
+        [EnumMember] CO = 1,
+        [EnumMember] MA = 2,
+    }
+
+    [Serializable, DataContract]
+    public enum SystemMessageTypeID
+    {
+        [EnumMember] Alert_Client = 1,
+        [EnumMember] Alert_Vehicle = 2,
+        [EnumMember] Client = 3,
+        [EnumMember] CLIENT_INSTALL = 4,
+        [EnumMember] QuickServiceClient = 5,
+        [EnumMember] QuickServiceVehicle = 6,
+        [EnumMember] StartupMessage = 7,
+        [EnumMember] User = 8,
+        [EnumMember] Vehicle = 9,
+        [EnumMember] VEHICLE_INSTALL = 10,
+    }
+
+    [Serializable, DataContract]
+    public enum UnitTypeID
+    {
+        [EnumMember] BLESampleHead250AlreMex = 1,
+        [EnumMember] BLESAMPLEHEAD250G = 2,
+        [EnumMember] BLESAMPLEHEAD250L = 3,
+        [EnumMember] BLESampleHead250WiFi = 4,
+        [EnumMember] Camera = 5,
+        [EnumMember] CameraFW = 6,
+        [EnumMember] CB = 7,
+        [EnumMember] CM500_70 = 8,
+        [EnumMember] Handset = 9,
+        [EnumMember] HandsetFW = 10,
+        [EnumMember] MMU = 11,
+        [EnumMember] MMU_Base = 12,
+        [EnumMember] PAMV3_Controller = 13,
+        [EnumMember] PAMV3_Sampler = 14,
+        [EnumMember] Protocol = 15,
+        [EnumMember] Relay = 16,
+        [EnumMember] Relay2 = 17,
+        [EnumMember] Relay_Old = 18,
+        [EnumMember] RelayFW = 19,
+        [EnumMember] RTU = 20,
+        [EnumMember] Sampler = 21,
+        [EnumMember] ServerUI = 22,
+        [EnumMember] SL_500_70 = 23,
+    }
+
+    [Serializable, DataContract]
+    public enum VehicleMakeID
+    {
+    }
+
+    [Serializable, DataContract]
+    public enum WebBrowserEvent
+    {
+        [EnumMember] BrowserCloseFromUser = 1,
+        [EnumMember] ClientEnrolled = 2,
+        [EnumMember] CloseParentWindow = 3,
+        [EnumMember] WebSiteClose = 4,
+    }
+
+    [Serializable, DataContract]
+    public enum WebUserID
+    {
+        [EnumMember] Application = 1,
+        [EnumMember] Empty = 2,
+        [EnumMember] None = 0,
+        [EnumMember] NotSet = 3,
+        [EnumMember] System = 4,
+        [EnumMember] Undefined = 5,
+    }
+
+    [Serializable, DataContract]
+    public enum WebUserTypeID
+    {
+        [EnumMember] Technician = 1,
+    }
+}

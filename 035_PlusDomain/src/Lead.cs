@@ -1,0 +1,6 @@
+namespace PlusDomain
+{
+    public class Lead : LeadDO
+    {
+    }
+}

@@ -1,0 +1,10 @@
+using System;
+
+namespace PlusDomain
+{
+    [Serializable]
+    public class MailInstallStatuDO
+    {
+        public int MailInstallStatusID { get; set; }
+    }
+}
