@@ -7,14 +7,15 @@ namespace PlusCommon
     /// <summary>
     /// Converts values between the database and the program: null, DBNull, SqlTypes values (INullable)
     /// and plain values are all accepted. ToSys* give a plain value (a default for null), ToN* keep
-    /// null, ToDB gives DBNull for null.
+    /// null, ToDB gives DBNull for null. A date not set (MinValue, SqlSmallDateTimeMin) counts as null.
     /// </summary>
     public class cNull
     {
-        /// <summary>null, DBNull, a null SqlTypes value, or a date not set (MinValue, SqlSmallDateTimeMin).</summary>
+        /// <summary>null, DBNull, a null SqlTypes value, a date not set (MinValue, SqlSmallDateTimeMin) or the id -1.</summary>
         public static bool IsNullVal(object oValue)
         {
-            return Plain(oValue) == null;
+            object o = Plain(oValue);
+            return o == null || (o is int i && i == -1) || (o is long l && l == -1) || (o is short n && n == -1);
         }
 
         public static bool isNullValStr(string sValue)

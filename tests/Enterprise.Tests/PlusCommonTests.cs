@@ -25,12 +25,14 @@ namespace Enterprise.Tests
         }
 
         [Fact]
-        public void cNull_UnsetDatesAreNull()
+        public void cNull_UnsetDatesAndIdsAreNull()
         {
-            // VB's Nothing date and the smalldatetime minimum both mean "no date".
+            // VB's Nothing date and the smalldatetime minimum mean "no date"; -1 is a new appointment's id.
             Assert.True(cNull.IsNullVal(DateTime.MinValue));
             Assert.True(cNull.IsNullVal(SQLHelper.SqlSmallDateTimeMin));
             Assert.False(cNull.IsNullVal(new DateTime(2020, 5, 1)));
+            Assert.True(cNull.IsNullVal(-1));
+            Assert.False(cNull.IsNullVal(-3));
             Assert.Equal(SQLHelper.SqlSmallDateTimeMin, cNull.ToSysSmallDateTime(DBNull.Value));
         }
 
