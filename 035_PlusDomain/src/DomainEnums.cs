@@ -583,15 +583,6 @@ namespace PlusDomain
     }
 
     [Serializable, DataContract]
-    public enum WebBrowserEvent
-    {
-        [EnumMember] BrowserCloseFromUser = 1,
-        [EnumMember] ClientEnrolled = 2,
-        [EnumMember] CloseParentWindow = 3,
-        [EnumMember] WebSiteClose = 4,
-    }
-
-    [Serializable, DataContract]
     public enum WebUserID
     {
         [EnumMember] Application = 1,

@@ -1,0 +1,10 @@
+using System;
+
+namespace PlusDataTransfer
+{
+    [Serializable]
+    public class ClientMMUInstallDR
+    {
+        public int InstallStatus { get; set; }
+    }
+}

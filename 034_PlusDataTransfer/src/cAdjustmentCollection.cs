@@ -1,0 +1,10 @@
+using System;
+using System.Collections.Generic;
+
+namespace PlusDataTransfer
+{
+    [Serializable]
+    public class cAdjustmentCollection : List<cAdjustment>
+    {
+    }
+}

@@ -1,0 +1,10 @@
+using System;
+
+namespace PlusDataTransfer
+{
+    [Serializable]
+    public class cClientSearchCriteria
+    {
+        public int JurisdictionID { get; set; }
+    }
+}

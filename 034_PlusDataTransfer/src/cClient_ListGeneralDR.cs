@@ -1,0 +1,9 @@
+using System;
+
+namespace PlusDataTransfer
+{
+    [Serializable]
+    public class cClient_ListGeneralDR
+    {
+    }
+}

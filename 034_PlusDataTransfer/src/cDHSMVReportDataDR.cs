@@ -1,0 +1,11 @@
+using System;
+
+namespace PlusDataTransfer
+{
+    [Serializable]
+    public class cDHSMVReportDataDR
+    {
+        public string VIN { get; set; }
+        public string Rectype { get; set; }
+    }
+}

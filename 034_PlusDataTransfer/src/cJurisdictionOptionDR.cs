@@ -1,0 +1,11 @@
+using System;
+
+namespace PlusDataTransfer
+{
+    [Serializable]
+    public class cJurisdictionOptionDR
+    {
+        public int JurisdictionID { get; set; }
+        public int ClientTypeId { get; set; }
+    }
+}

@@ -1,0 +1,11 @@
+using System;
+
+namespace PlusDataTransfer
+{
+    [Serializable]
+    public class cMDReportClientIDVehicleIDDR
+    {
+        public long ClientID { get; set; }
+        public long VehicleID { get; set; }
+    }
+}

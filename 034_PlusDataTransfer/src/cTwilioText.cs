@@ -1,0 +1,11 @@
+using System;
+
+namespace PlusDataTransfer
+{
+    [Serializable]
+    public class cTwilioText
+    {
+        public string ToNumber { get; set; }
+        public string TextMessage { get; set; }
+    }
+}

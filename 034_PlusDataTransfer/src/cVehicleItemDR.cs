@@ -1,0 +1,10 @@
+using System;
+
+namespace PlusDataTransfer
+{
+    [Serializable]
+    public class cVehicleItemDR
+    {
+        public int ConvictionStateID { get; set; }
+    }
+}
