@@ -1,7 +1,8 @@
 using System;
 using System.Collections.Generic;
 using System.Data;
-using System.Data.SqlClient;
+using Npgsql;
+using NpgsqlTypes;
 using PlusCommon;
 using PlusDataTransfer;
 
@@ -43,18 +44,18 @@ namespace PlusDataMgr
         /// becomes -1, so callers should treat -1 as "no value" rather than a real key. The other
         /// columns use the cNull defaults for their types.
         /// </summary>
-        private cAZReportGridData PopulateAZReport_GetList(SqlDataReader oDR, AZReport_GetListOrdinals oOrd)
+        private cAZReportGridData PopulateAZReport_GetList(NpgsqlDataReader oDR, AZReport_GetListOrdinals oOrd)
         {
             cAZReportGridData o_AZReport = new cAZReportGridData();
-            o_AZReport.AZReportID = cNull.ToSysInt32(oDR.GetSqlValue(oOrd.ordAZReportID), -1);
-            o_AZReport.EventLogID = cNull.ToSysInt32(oDR.GetSqlValue(oOrd.ordEventLogID), -1);
-            o_AZReport.ClientID = cNull.ToSysInt64(oDR.GetSqlValue(oOrd.ordClientID));
-            o_AZReport.LastName = cNull.ToSysString(oDR.GetSqlValue(oOrd.ordLastName));
-            o_AZReport.FirstName = cNull.ToSysString(oDR.GetSqlValue(oOrd.ordFirstName));
-            o_AZReport.ReportType = cNull.ToSysString(oDR.GetSqlValue(oOrd.ordReportType));
-            o_AZReport.SendDt = cNull.ToSysDateTime(oDR.GetSqlValue(oOrd.ordSendDt));
-            o_AZReport.ServiceDt = cNull.ToSysDateTime(oDR.GetSqlValue(oOrd.ordServiceDt));
-            o_AZReport.AddDt = cNull.ToSysDateTime(oDR.GetSqlValue(oOrd.ordAddDt));
+            o_AZReport.AZReportID = cNull.ToSysInt32(oDR.GetValue(oOrd.ordAZReportID), -1);
+            o_AZReport.EventLogID = cNull.ToSysInt32(oDR.GetValue(oOrd.ordEventLogID), -1);
+            o_AZReport.ClientID = cNull.ToSysInt64(oDR.GetValue(oOrd.ordClientID));
+            o_AZReport.LastName = cNull.ToSysString(oDR.GetValue(oOrd.ordLastName));
+            o_AZReport.FirstName = cNull.ToSysString(oDR.GetValue(oOrd.ordFirstName));
+            o_AZReport.ReportType = cNull.ToSysString(oDR.GetValue(oOrd.ordReportType));
+            o_AZReport.SendDt = cNull.ToSysDateTime(oDR.GetValue(oOrd.ordSendDt));
+            o_AZReport.ServiceDt = cNull.ToSysDateTime(oDR.GetValue(oOrd.ordServiceDt));
+            o_AZReport.AddDt = cNull.ToSysDateTime(oDR.GetValue(oOrd.ordAddDt));
 
             return o_AZReport;
         }
@@ -71,9 +72,9 @@ namespace PlusDataMgr
 
             // ExecuteReader needs an open connection, so GetConnectionJur has to return one that
             // is already open.
-            using (SqlConnection oDBConnection = GetConnectionJur())
+            using (NpgsqlConnection oDBConnection = GetConnectionJur())
             {
-                using (SqlCommand oDBCommand = new SqlCommand())
+                using (NpgsqlCommand oDBCommand = new NpgsqlCommand())
                 {
                     oDBCommand.CommandType = CommandType.StoredProcedure;
                     oDBCommand.CommandText = "usp_AZReport_FailedList";
@@ -95,7 +96,7 @@ namespace PlusDataMgr
                     // CloseConnection ties the connection's lifetime to the reader. Closing or
                     // disposing the reader also closes the connection, so the later explicit Close
                     // has no further effect.
-                    using (SqlDataReader oDR = oDBCommand.ExecuteReader(CommandBehavior.CloseConnection))
+                    using (NpgsqlDataReader oDR = oDBCommand.ExecuteReader(CommandBehavior.CloseConnection))
                     {
                         if (oDR != null)
                         {
@@ -140,9 +141,9 @@ namespace PlusDataMgr
         {
             List<cAZReportGridData> lstData = new List<cAZReportGridData>();
 
-            using (SqlConnection oDBConnection = GetConnectionJur())
+            using (NpgsqlConnection oDBConnection = GetConnectionJur())
             {
-                using (SqlCommand oDBCommand = new SqlCommand())
+                using (NpgsqlCommand oDBCommand = new NpgsqlCommand())
                 {
                     oDBCommand.CommandType = CommandType.StoredProcedure;
                     oDBCommand.CommandText = "usp_AZReport_NotSentList";
@@ -160,7 +161,7 @@ namespace PlusDataMgr
 
                     // With CloseConnection, the reader closes the connection when it is closed or
                     // disposed.
-                    using (SqlDataReader oDR = oDBCommand.ExecuteReader(CommandBehavior.CloseConnection))
+                    using (NpgsqlDataReader oDR = oDBCommand.ExecuteReader(CommandBehavior.CloseConnection))
                     {
                         if (oDR != null)
                         {
@@ -201,9 +202,9 @@ namespace PlusDataMgr
         {
             List<cAZReportGridData> lstData = new List<cAZReportGridData>();
 
-            using (SqlConnection oDBConnection = GetConnectionJur())
+            using (NpgsqlConnection oDBConnection = GetConnectionJur())
             {
-                using (SqlCommand oDBCommand = new SqlCommand())
+                using (NpgsqlCommand oDBCommand = new NpgsqlCommand())
                 {
                     oDBCommand.CommandType = CommandType.StoredProcedure;
                     oDBCommand.CommandText = "usp_AZReport_SentList";
@@ -221,7 +222,7 @@ namespace PlusDataMgr
 
                     // The reader owns the connection from here on. Closing it releases the
                     // connection.
-                    using (SqlDataReader oDR = oDBCommand.ExecuteReader(CommandBehavior.CloseConnection))
+                    using (NpgsqlDataReader oDR = oDBCommand.ExecuteReader(CommandBehavior.CloseConnection))
                     {
                         if (oDR != null)
                         {
@@ -261,9 +262,9 @@ namespace PlusDataMgr
         {
             List<cAZReportGridData> lstData = new List<cAZReportGridData>();
 
-            using (SqlConnection oDBConnection = GetConnectionJur())
+            using (NpgsqlConnection oDBConnection = GetConnectionJur())
             {
-                using (SqlCommand oDBCommand = new SqlCommand())
+                using (NpgsqlCommand oDBCommand = new NpgsqlCommand())
                 {
                     oDBCommand.CommandType = CommandType.StoredProcedure;
                     oDBCommand.CommandText = "usp_AZReport_HeldList";
@@ -280,7 +281,7 @@ namespace PlusDataMgr
                     oDBCommand.Parameters.AddWithValue("@SendDt", cNull.ToDB(dSendDt));
 
                     // With CloseConnection, disposing the reader also closes the connection.
-                    using (SqlDataReader oDR = oDBCommand.ExecuteReader(CommandBehavior.CloseConnection))
+                    using (NpgsqlDataReader oDR = oDBCommand.ExecuteReader(CommandBehavior.CloseConnection))
                     {
                         if (oDR != null)
                         {
@@ -321,9 +322,9 @@ namespace PlusDataMgr
         {
             List<cAZReportGridData> lstData = new List<cAZReportGridData>();
 
-            using (SqlConnection oDBConnection = GetConnectionJur())
+            using (NpgsqlConnection oDBConnection = GetConnectionJur())
             {
-                using (SqlCommand oDBCommand = new SqlCommand())
+                using (NpgsqlCommand oDBCommand = new NpgsqlCommand())
                 {
                     oDBCommand.CommandType = CommandType.StoredProcedure;
                     oDBCommand.CommandText = "usp_AZReport_ToApproveList";
@@ -341,7 +342,7 @@ namespace PlusDataMgr
                     oDBCommand.Parameters.AddWithValue("@ServiceDt", cNull.ToDB(dServiceDt));
 
                     // With CloseConnection, the reader closes the connection when it is disposed.
-                    using (SqlDataReader oDR = oDBCommand.ExecuteReader(CommandBehavior.CloseConnection))
+                    using (NpgsqlDataReader oDR = oDBCommand.ExecuteReader(CommandBehavior.CloseConnection))
                     {
                         if (oDR != null)
                         {
@@ -382,9 +383,9 @@ namespace PlusDataMgr
             // leaves the parameter as it was.
             Int32 iTaskRunDetailID = -1;
 
-            using (SqlConnection oDBConnection = GetConnectionJur())
+            using (NpgsqlConnection oDBConnection = GetConnectionJur())
             {
-                using (SqlCommand oDBCommand = new SqlCommand())
+                using (NpgsqlCommand oDBCommand = new NpgsqlCommand())
                 {
                     oDBCommand.CommandType = CommandType.StoredProcedure;
                     oDBCommand.CommandText = "usp_AZReportTamper";
@@ -392,9 +393,9 @@ namespace PlusDataMgr
 
                     oDBCommand.Parameters.AddWithValue("@JurisdictionID", iJurisdictionID);
                     oDBCommand.Parameters.AddWithValue("@EventLogDetailID", iEventLogDetailID);
-                    // The parameter is declared as SqlDbType.Int explicitly, because it is read
+                    // The parameter is declared as NpgsqlDbType.Integer explicitly, because it is read
                     // back as Int32. The procedure's parameter must be an int OUTPUT parameter.
-                    oDBCommand.Parameters.Add("@TaskRunDetailID", System.Data.SqlDbType.Int);
+                    oDBCommand.Parameters.Add("@TaskRunDetailID", NpgsqlDbType.Integer);
                     oDBCommand.Parameters["@TaskRunDetailID"].Direction = System.Data.ParameterDirection.InputOutput;
                     oDBCommand.Parameters["@TaskRunDetailID"].Value = iTaskRunDetailID;
 
@@ -416,9 +417,9 @@ namespace PlusDataMgr
         {
             Int32 iTaskRunDetailID = -1;
 
-            using (SqlConnection oDBConnection = GetConnectionJur())
+            using (NpgsqlConnection oDBConnection = GetConnectionJur())
             {
-                using (SqlCommand oDBCommand = new SqlCommand())
+                using (NpgsqlCommand oDBCommand = new NpgsqlCommand())
                 {
                     oDBCommand.CommandType = CommandType.StoredProcedure;
                     oDBCommand.CommandText = "usp_AZReportTamper";
@@ -427,7 +428,7 @@ namespace PlusDataMgr
                     oDBCommand.Parameters.AddWithValue("@JurisdictionID", iJurisdictionID);
                     oDBCommand.Parameters.AddWithValue("@EventLogDetailID", iEventLogDetailID);
                     oDBCommand.Parameters.AddWithValue("@WebUserID", iWebUserID);
-                    oDBCommand.Parameters.Add("@TaskRunDetailID", System.Data.SqlDbType.Int);
+                    oDBCommand.Parameters.Add("@TaskRunDetailID", NpgsqlDbType.Integer);
                     oDBCommand.Parameters["@TaskRunDetailID"].Direction = System.Data.ParameterDirection.InputOutput;
                     // The -1 goes in as the input half of the InputOutput parameter and comes back
                     // unchanged unless the procedure assigns it.
@@ -449,9 +450,9 @@ namespace PlusDataMgr
         {
             Int32 iTaskRunDetailID = -1;
 
-            using (SqlConnection oDBConnection = GetConnectionJur())
+            using (NpgsqlConnection oDBConnection = GetConnectionJur())
             {
-                using (SqlCommand oDBCommand = new SqlCommand())
+                using (NpgsqlCommand oDBCommand = new NpgsqlCommand())
                 {
                     oDBCommand.CommandType = CommandType.StoredProcedure;
                     oDBCommand.CommandText = "usp_AZReportTamper_RealTime";
@@ -462,7 +463,7 @@ namespace PlusDataMgr
                     oDBCommand.Parameters.AddWithValue("@WebUserID", iWebUserID);
                     // The output parameter is typed Int so that the cast after execution gets an
                     // Int32.
-                    oDBCommand.Parameters.Add("@TaskRunDetailID", System.Data.SqlDbType.Int);
+                    oDBCommand.Parameters.Add("@TaskRunDetailID", NpgsqlDbType.Integer);
                     oDBCommand.Parameters["@TaskRunDetailID"].Direction = System.Data.ParameterDirection.InputOutput;
                     oDBCommand.Parameters["@TaskRunDetailID"].Value = iTaskRunDetailID;
                     // @EventJurID is added after the output parameter. That order has no effect,

@@ -1,6 +1,6 @@
 using System;
 using System.Collections.Generic;
-using System.Data.SqlClient;
+using Npgsql;
 using PlusCommon;
 using PlusDataTransfer;
 using PlusDomain;
@@ -45,9 +45,9 @@ namespace PlusDataMgr
         {
             List<cLocationClientActivityDR> lstData = new List<cLocationClientActivityDR>();
 
-            using (SqlConnection oDBConnection = GetConnectionJur())
+            using (NpgsqlConnection oDBConnection = GetConnectionJur())
             {
-                using (SqlCommand oDBCommand = new SqlCommand())
+                using (NpgsqlCommand oDBCommand = new NpgsqlCommand())
                 {
                     oDBCommand.CommandType = System.Data.CommandType.StoredProcedure;
                     if (isMMUActivity)
@@ -59,16 +59,16 @@ namespace PlusDataMgr
                     // The language is sent as its integer value, so the procedure receives the
                     // numeric code rather than the enum name.
                     oDBCommand.Parameters.AddWithValue("@LanguageID", (int)languageID);
-                    oDBCommand.Parameters.AddWithValue("@LocationID", iLocationID);
+                    oDBCommand.Parameters.AddWithValue("@LocationID", (int)iLocationID);
                     // Unlike the report lists, these dates are passed without cNull.ToDB.
                     oDBCommand.Parameters.AddWithValue("@BeginDT", dBeginDT);
                     oDBCommand.Parameters.AddWithValue("@EndDT", dEndDT);
-                    // This allows 60 seconds instead of the SqlCommand default of 30 before a
+                    // This allows 60 seconds instead of the NpgsqlCommand default of 30 before a
                     // timeout exception.
                     oDBCommand.CommandTimeout = 60;
 
                     // With CloseConnection, disposing the reader also closes the connection.
-                    using (SqlDataReader oDR = oDBCommand.ExecuteReader(System.Data.CommandBehavior.CloseConnection))
+                    using (NpgsqlDataReader oDR = oDBCommand.ExecuteReader(System.Data.CommandBehavior.CloseConnection))
                     {
                         if (oDR != null)
                         {
@@ -104,21 +104,21 @@ namespace PlusDataMgr
         /// NULL count. A ViolationCount or MonitorCount of -1 therefore means "no value", not a
         /// count.
         /// </summary>
-        private cLocationClientActivityDR PopulateClientActivity(SqlDataReader oDR, ClientActivityOrdinals oOrd)
+        private cLocationClientActivityDR PopulateClientActivity(NpgsqlDataReader oDR, ClientActivityOrdinals oOrd)
         {
             cLocationClientActivityDR oClientActivityDR = new cLocationClientActivityDR();
 
-            oClientActivityDR.LocationID = cNull.ToSysInt32(oDR.GetSqlValue(oOrd.ordLocationID), -1);
-            oClientActivityDR.BeginDT = cNull.ToSysDateTime(oDR.GetSqlValue(oOrd.ordBeginDT));
-            oClientActivityDR.ClientID = cNull.ToSysInt64(oDR.GetSqlValue(oOrd.ordClientID));
-            oClientActivityDR.ClientName = cNull.ToSysString(oDR.GetSqlValue(oOrd.ordClientName));
-            oClientActivityDR.ServiceDescription = cNull.ToSysString(oDR.GetSqlValue(oOrd.ordServiceDescription));
-            oClientActivityDR.AppointmentStatusDescription = cNull.ToSysString(oDR.GetSqlValue(oOrd.ordAppointmentStatusDescription));
-            oClientActivityDR.EventlogID = cNull.ToSysInt32(oDR.GetSqlValue(oOrd.ordEventlogID), -1);
-            oClientActivityDR.InvoiceID = cNull.ToSysInt32(oDR.GetSqlValue(oOrd.ordInvoiceID), -1);
-            oClientActivityDR.Serial = cNull.ToSysString(oDR.GetSqlValue(oOrd.ordSerial));
-            oClientActivityDR.ViolationCount = cNull.ToSysInt32(oDR.GetSqlValue(oOrd.ordViolationCount), -1);
-            oClientActivityDR.MonitorCount = cNull.ToSysInt32(oDR.GetSqlValue(oOrd.ordMonitorCount), -1);
+            oClientActivityDR.LocationID = cNull.ToSysInt32(oDR.GetValue(oOrd.ordLocationID), -1);
+            oClientActivityDR.BeginDT = cNull.ToSysDateTime(oDR.GetValue(oOrd.ordBeginDT));
+            oClientActivityDR.ClientID = cNull.ToSysInt64(oDR.GetValue(oOrd.ordClientID));
+            oClientActivityDR.ClientName = cNull.ToSysString(oDR.GetValue(oOrd.ordClientName));
+            oClientActivityDR.ServiceDescription = cNull.ToSysString(oDR.GetValue(oOrd.ordServiceDescription));
+            oClientActivityDR.AppointmentStatusDescription = cNull.ToSysString(oDR.GetValue(oOrd.ordAppointmentStatusDescription));
+            oClientActivityDR.EventlogID = cNull.ToSysInt32(oDR.GetValue(oOrd.ordEventlogID), -1);
+            oClientActivityDR.InvoiceID = cNull.ToSysInt32(oDR.GetValue(oOrd.ordInvoiceID), -1);
+            oClientActivityDR.Serial = cNull.ToSysString(oDR.GetValue(oOrd.ordSerial));
+            oClientActivityDR.ViolationCount = cNull.ToSysInt32(oDR.GetValue(oOrd.ordViolationCount), -1);
+            oClientActivityDR.MonitorCount = cNull.ToSysInt32(oDR.GetValue(oOrd.ordMonitorCount), -1);
 
             return oClientActivityDR;
         }

@@ -1,6 +1,6 @@
 using System;
 using System.Data;
-using System.Data.SqlClient;
+using Npgsql;
 using System.Collections.Generic;
 using PlusCommon;
 using PlusDataTransfer;
@@ -29,9 +29,9 @@ namespace PlusDataMgr
 
             // This relies on GetConnectionJur handing back an open connection, because
             // ExecuteReader throws on a closed one.
-            using (SqlConnection oConnJur = GetConnectionJur())
+            using (NpgsqlConnection oConnJur = GetConnectionJur())
             {
-                using (SqlCommand oCommand = oConnJur.CreateCommand())
+                using (NpgsqlCommand oCommand = oConnJur.CreateCommand())
                 {
                     oCommand.CommandType = System.Data.CommandType.StoredProcedure;
                     oCommand.CommandText = "usp_ClientAudit_ByClientID";
@@ -41,7 +41,7 @@ namespace PlusDataMgr
                     // Each column below is read by name. If the procedure stops returning any of
                     // these columns, the indexer throws IndexOutOfRangeException on the first row,
                     // even for a column that would always be null.
-                    SqlDataReader oDR = oCommand.ExecuteReader();
+                    NpgsqlDataReader oDR = oCommand.ExecuteReader();
 
                     // A column holding DBNull is skipped, so its property keeps whatever value a
                     // new cClientAuditDR starts with. A null column and an unset one therefore

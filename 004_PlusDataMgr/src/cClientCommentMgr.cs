@@ -1,6 +1,6 @@
 using System;
 using System.Data;
-using System.Data.SqlClient;
+using Npgsql;
 using System.Collections.Generic;
 using PlusDataTransfer;
 using System.Linq;
@@ -28,9 +28,9 @@ namespace PlusDataMgr
         {
             List<cClientComment_ListClientDR> oClientComment_ListClientDRs = new List<cClientComment_ListClientDR>();
 
-            using (SqlConnection oConnJur = GetConnectionJur())
+            using (NpgsqlConnection oConnJur = GetConnectionJur())
             {
-                using (SqlCommand oCommand = new SqlCommand())
+                using (NpgsqlCommand oCommand = new NpgsqlCommand())
                 {
                     oCommand.CommandType = System.Data.CommandType.StoredProcedure;
                     oCommand.CommandText = "usp_ClientComment_ListClient";
@@ -42,7 +42,7 @@ namespace PlusDataMgr
                     // With CommandBehavior.CloseConnection, disposing the reader also closes
                     // oConnJur. The explicit Close calls after it have no further effect, because
                     // closing a closed connection does nothing.
-                    using (SqlDataReader oDR = oCommand.ExecuteReader(CommandBehavior.CloseConnection))
+                    using (NpgsqlDataReader oDR = oCommand.ExecuteReader(CommandBehavior.CloseConnection))
                     {
                         if (oDR != null)
                         {
@@ -79,21 +79,21 @@ namespace PlusDataMgr
         /// <summary>
         /// Populates cClientComment_ListClientDR.
         /// </summary>
-        private cClientComment_ListClientDR PopulateClientComment_ListClient(SqlDataReader oDR, ClientComment_ListClientOrdinals oOrd)
+        private cClientComment_ListClientDR PopulateClientComment_ListClient(NpgsqlDataReader oDR, ClientComment_ListClientOrdinals oOrd)
         {
             cClientComment_ListClientDR oClientComment_ListClientDR = new cClientComment_ListClientDR();
 
             // The -1 passed for the ID columns is the fallback handed to cNull.ToSysInt32. Callers
             // should treat -1 as "no value", not as a real ID.
-            oClientComment_ListClientDR.ClientCommentID = cNull.ToSysInt32(oDR.GetSqlValue(oOrd.ordClientCommentID), -1);
-            oClientComment_ListClientDR.Comments = cNull.ToSysString(oDR.GetSqlValue(oOrd.ordComments));
-            oClientComment_ListClientDR.CommentDT = cNull.ToSysDateTime(oDR.GetSqlValue(oOrd.ordCommentDT));
-            oClientComment_ListClientDR.Source = cNull.ToSysString(oDR.GetSqlValue(oOrd.ordSource));
-            oClientComment_ListClientDR.Trans = cNull.ToSysString(oDR.GetSqlValue(oOrd.ordTrans));
-            oClientComment_ListClientDR.AddBy = cNull.ToSysInt32(oDR.GetSqlValue(oOrd.ordAddBy), -1);
-            oClientComment_ListClientDR.FirstName = cNull.ToSysString(oDR.GetSqlValue(oOrd.ordFirstName));
-            oClientComment_ListClientDR.LastName = cNull.ToSysString(oDR.GetSqlValue(oOrd.ordLastName));
-            oClientComment_ListClientDR.JurisdictionID = cNull.ToSysInt32(oDR.GetSqlValue(oOrd.ordJurisdictionID), -1);
+            oClientComment_ListClientDR.ClientCommentID = cNull.ToSysInt32(oDR.GetValue(oOrd.ordClientCommentID), -1);
+            oClientComment_ListClientDR.Comments = cNull.ToSysString(oDR.GetValue(oOrd.ordComments));
+            oClientComment_ListClientDR.CommentDT = cNull.ToSysDateTime(oDR.GetValue(oOrd.ordCommentDT));
+            oClientComment_ListClientDR.Source = cNull.ToSysString(oDR.GetValue(oOrd.ordSource));
+            oClientComment_ListClientDR.Trans = cNull.ToSysString(oDR.GetValue(oOrd.ordTrans));
+            oClientComment_ListClientDR.AddBy = cNull.ToSysInt32(oDR.GetValue(oOrd.ordAddBy), -1);
+            oClientComment_ListClientDR.FirstName = cNull.ToSysString(oDR.GetValue(oOrd.ordFirstName));
+            oClientComment_ListClientDR.LastName = cNull.ToSysString(oDR.GetValue(oOrd.ordLastName));
+            oClientComment_ListClientDR.JurisdictionID = cNull.ToSysInt32(oDR.GetValue(oOrd.ordJurisdictionID), -1);
 
             return oClientComment_ListClientDR;
         }
@@ -105,9 +105,9 @@ namespace PlusDataMgr
         {
             List<cClientComment_ListClientDR> oClientNotes = new List<cClientComment_ListClientDR>();
 
-            using (SqlConnection oConnJur = GetConnectionJur())
+            using (NpgsqlConnection oConnJur = GetConnectionJur())
             {
-                using (SqlCommand oCommand = new SqlCommand())
+                using (NpgsqlCommand oCommand = new NpgsqlCommand())
                 {
                     oCommand.CommandType = CommandType.StoredProcedure;
                     oCommand.CommandText = "usp_ClientMissedInstallNotes";
@@ -115,7 +115,7 @@ namespace PlusDataMgr
 
                     oCommand.Parameters.AddWithValue("@ClientID", lClientID);
 
-                    using (SqlDataReader oDR = oCommand.ExecuteReader(CommandBehavior.CloseConnection))
+                    using (NpgsqlDataReader oDR = oCommand.ExecuteReader(CommandBehavior.CloseConnection))
                     {
                         if (oDR != null)
                         {
@@ -126,15 +126,15 @@ namespace PlusDataMgr
                                 // The ordinal is looked up on every row here instead of being
                                 // cached. The results are the same, but the lookup repeats for
                                 // each row.
-                                THEComment.ClientCommentID = cNull.ToSysInt32(oDR.GetSqlValue(oDR.GetOrdinal("ClientCommentID")), -1);
-                                THEComment.Comments = cNull.ToSysString(oDR.GetSqlValue(oDR.GetOrdinal("Comments")));
-                                THEComment.CommentDT = cNull.ToSysDateTime(oDR.GetSqlValue(oDR.GetOrdinal("CommentDT")));
+                                THEComment.ClientCommentID = cNull.ToSysInt32(oDR.GetValue(oDR.GetOrdinal("ClientCommentID")), -1);
+                                THEComment.Comments = cNull.ToSysString(oDR.GetValue(oDR.GetOrdinal("Comments")));
+                                THEComment.CommentDT = cNull.ToSysDateTime(oDR.GetValue(oDR.GetOrdinal("CommentDT")));
                                 // This procedure names the author columns AddByFirstName and
                                 // AddByLastName, and they map onto FirstName and LastName. The
                                 // column names differ from usp_ClientComment_ListClient, so the
                                 // two procedures cannot share an ordinals struct.
-                                THEComment.FirstName = cNull.ToSysString(oDR.GetSqlValue(oDR.GetOrdinal("AddByFirstName")));
-                                THEComment.LastName = cNull.ToSysString(oDR.GetSqlValue(oDR.GetOrdinal("AddByLastName")));
+                                THEComment.FirstName = cNull.ToSysString(oDR.GetValue(oDR.GetOrdinal("AddByFirstName")));
+                                THEComment.LastName = cNull.ToSysString(oDR.GetValue(oDR.GetOrdinal("AddByLastName")));
                                 oClientNotes.Add(THEComment);
                             }
                         }
@@ -157,9 +157,9 @@ namespace PlusDataMgr
             // DBNull or non-numeric result makes int.TryParse set the value to 0 instead.
             int iClientCommentID = -1;
 
-            using (SqlConnection oConnJur = this.GetConnectionJur())
+            using (NpgsqlConnection oConnJur = this.GetConnectionJur())
             {
-                using (SqlCommand oCommand = new SqlCommand())
+                using (NpgsqlCommand oCommand = new NpgsqlCommand())
                 {
                     oCommand.CommandType = System.Data.CommandType.StoredProcedure;
                     oCommand.CommandText = "usp_ClientComment_Save";
@@ -173,9 +173,9 @@ namespace PlusDataMgr
                     // clock.
                     oCommand.Parameters.AddWithValue("@AuditID", oClientCommentDR.ModBy);
                     oCommand.Parameters.AddWithValue("@LocalTime", oClientCommentDR.ModDT);
-                    // ClientCommentTypeID goes through cNull.ToNInt32 before binding, while the
-                    // other values are bound as they stand.
-                    oCommand.Parameters.AddWithValue("@ClientCommentTypeID", cNull.ToNInt32(oClientCommentDR.ClientCommentTypeID));
+                    // ClientCommentTypeID goes through cNull.ToDB (no type is sent as NULL) before
+                    // binding, while the other values are bound as they stand.
+                    oCommand.Parameters.AddWithValue("@ClientCommentTypeID", cNull.ToDB(oClientCommentDR.ClientCommentTypeID));
                     oCommand.Parameters.AddWithValue("@PublicComment", oClientCommentDR.PublicComment);
                     oCommand.Parameters.AddWithValue("@IsSticky", oClientCommentDR.IsSticky);
 

@@ -1,7 +1,7 @@
 using System.Collections.Generic;
 using System.Configuration;
 using System.Data;
-using System.Data.SqlClient;
+using Npgsql;
 using PlusDataTransfer;
 using PlusCommon;
 
@@ -24,9 +24,9 @@ namespace PlusDataMgr
         public List<cCPUser> GetCPClientsByClientID(long iClientID, int iJurID)
         {
             var arr = new List<cCPUser>();
-            using (SqlConnection conn = new SqlConnection(HyperionConnstring))
+            using (NpgsqlConnection conn = new NpgsqlConnection(HyperionConnstring))
             {
-                using (SqlCommand cmd = new SqlCommand())
+                using (NpgsqlCommand cmd = new NpgsqlCommand())
                 {
                     cmd.CommandType = CommandType.StoredProcedure;
                     cmd.CommandText = "usp_CP_GetUserByClientID";
@@ -34,7 +34,7 @@ namespace PlusDataMgr
                     cmd.Parameters.AddWithValue("@ClientID", iClientID);
                     cmd.Parameters.AddWithValue("@JurID", iJurID);
                     conn.Open();
-                    using (SqlDataReader reader = cmd.ExecuteReader(CommandBehavior.CloseConnection))
+                    using (NpgsqlDataReader reader = cmd.ExecuteReader(CommandBehavior.CloseConnection))
                     {
                         if (reader != null)
                         {
@@ -48,15 +48,15 @@ namespace PlusDataMgr
                                 user.JurisdictionID = iJurID;
                                 // Null ID columns become -1 rather than 0, so callers must test
                                 // for -1 to spot a missing value.
-                                user.UserID = cNull.ToSysInt32(reader.GetSqlValue(reader.GetOrdinal("UserID")), -1);
-                                user.Email = cNull.ToSysString(reader.GetSqlValue(reader.GetOrdinal("Email")));
-                                user.LocationID = cNull.ToSysInt32(reader.GetSqlValue(reader.GetOrdinal("LocationID")), -1); ;
-                                user.FirstName = cNull.ToSysString(reader.GetSqlValue(reader.GetOrdinal("FirstName")));
-                                user.LastName = cNull.ToSysString(reader.GetSqlValue(reader.GetOrdinal("LastName")));
-                                user.BrandId = cNull.ToSysInt32(reader.GetSqlValue(reader.GetOrdinal("BrandID")), -1);
+                                user.UserID = cNull.ToSysInt32(reader.GetValue(reader.GetOrdinal("UserID")), -1);
+                                user.Email = cNull.ToSysString(reader.GetValue(reader.GetOrdinal("Email")));
+                                user.LocationID = cNull.ToSysInt32(reader.GetValue(reader.GetOrdinal("LocationID")), -1); ;
+                                user.FirstName = cNull.ToSysString(reader.GetValue(reader.GetOrdinal("FirstName")));
+                                user.LastName = cNull.ToSysString(reader.GetValue(reader.GetOrdinal("LastName")));
+                                user.BrandId = cNull.ToSysInt32(reader.GetValue(reader.GetOrdinal("BrandID")), -1);
                                 // LastLoginDate stays nullable, so a user who has never logged in
                                 // keeps null instead of a placeholder date.
-                                user.LastLoginDate = cNull.ToNDateTime(reader.GetSqlValue(reader.GetOrdinal("LastLoginDate")));
+                                user.LastLoginDate = cNull.ToNDateTime(reader.GetValue(reader.GetOrdinal("LastLoginDate")));
                                 arr.Add(user);
                             }
                         }
@@ -75,9 +75,9 @@ namespace PlusDataMgr
         public List<cCPUser> GetCPClientsUsingSameEmail(string sEmail, int iBrandID)
         {
             var arr = new List<cCPUser>();
-            using (SqlConnection conn = new SqlConnection(HyperionConnstring))
+            using (NpgsqlConnection conn = new NpgsqlConnection(HyperionConnstring))
             {
-                using (SqlCommand cmd = new SqlCommand())
+                using (NpgsqlCommand cmd = new NpgsqlCommand())
                 {
                     cmd.CommandType = CommandType.StoredProcedure;
                     cmd.CommandText = "usp_CP_GetClientsUsingSameEmail";
@@ -85,21 +85,21 @@ namespace PlusDataMgr
                     cmd.Parameters.AddWithValue("@Email", sEmail);
                     cmd.Parameters.AddWithValue("@BrandId", iBrandID);
                     conn.Open();
-                    using (SqlDataReader reader = cmd.ExecuteReader(CommandBehavior.CloseConnection))
+                    using (NpgsqlDataReader reader = cmd.ExecuteReader(CommandBehavior.CloseConnection))
                     {
                         if (reader != null)
                         {
                             while (reader.Read())
                             {
                                 cCPUser user = new cCPUser();
-                                user.ClientID = cNull.ToSysInt64(reader.GetSqlValue(reader.GetOrdinal("ClientID")));
-                                user.UserID = cNull.ToSysInt32(reader.GetSqlValue(reader.GetOrdinal("UserID")), -1);
-                                user.Email = cNull.ToSysString(reader.GetSqlValue(reader.GetOrdinal("Email")));
-                                user.JurisdictionID = cNull.ToSysInt32(reader.GetSqlValue(reader.GetOrdinal("JurisdictionID")), -1);
-                                user.LocationID = cNull.ToSysInt32(reader.GetSqlValue(reader.GetOrdinal("LocationID")), -1); 
-                                user.FirstName = cNull.ToSysString(reader.GetSqlValue(reader.GetOrdinal("FirstName")));
-                                user.LastName = cNull.ToSysString(reader.GetSqlValue(reader.GetOrdinal("LastName")));
-                                user.BrandId = cNull.ToSysInt32(reader.GetSqlValue(reader.GetOrdinal("BrandID")), -1);
+                                user.ClientID = cNull.ToSysInt64(reader.GetValue(reader.GetOrdinal("ClientID")));
+                                user.UserID = cNull.ToSysInt32(reader.GetValue(reader.GetOrdinal("UserID")), -1);
+                                user.Email = cNull.ToSysString(reader.GetValue(reader.GetOrdinal("Email")));
+                                user.JurisdictionID = cNull.ToSysInt32(reader.GetValue(reader.GetOrdinal("JurisdictionID")), -1);
+                                user.LocationID = cNull.ToSysInt32(reader.GetValue(reader.GetOrdinal("LocationID")), -1); 
+                                user.FirstName = cNull.ToSysString(reader.GetValue(reader.GetOrdinal("FirstName")));
+                                user.LastName = cNull.ToSysString(reader.GetValue(reader.GetOrdinal("LastName")));
+                                user.BrandId = cNull.ToSysInt32(reader.GetValue(reader.GetOrdinal("BrandID")), -1);
                                 arr.Add(user);
                             }
                         }
@@ -117,9 +117,9 @@ namespace PlusDataMgr
         /// </summary>
         public virtual void CreateCPUserHUBSpotNotify(long iClientID, string sEmail)
         {
-            using (SqlConnection conn = SQLHelper.GetConnectionFrom(ConfigurationManager.ConnectionStrings["HyperionDb"].ConnectionString))
+            using (NpgsqlConnection conn = SQLHelper.GetConnectionFrom(ConfigurationManager.ConnectionStrings["HyperionDb"].ConnectionString))
             {
-                using (SqlCommand cmd = new SqlCommand())
+                using (NpgsqlCommand cmd = new NpgsqlCommand())
                 {
                     cmd.CommandType = CommandType.StoredProcedure;
                     cmd.CommandText = "usp_HubSpot_CreateUserAndNotification";
@@ -138,9 +138,9 @@ namespace PlusDataMgr
         /// </summary>
         public virtual void SyncCPUserFromPlus(long iClientID, int iJurID)
         {
-            using (SqlConnection conn = new SqlConnection(HyperionConnstring))
+            using (NpgsqlConnection conn = new NpgsqlConnection(HyperionConnstring))
             {
-                using (SqlCommand cmd = new SqlCommand())
+                using (NpgsqlCommand cmd = new NpgsqlCommand())
                 {
                     cmd.CommandType = CommandType.StoredProcedure;
                     cmd.CommandText = "usp_CP_SyncUserFromPlus";
@@ -160,9 +160,9 @@ namespace PlusDataMgr
         /// </summary>
         public virtual void LogInvitation(long iClientID, string sInviteType, int iWebUserID)
         {
-            using (SqlConnection conn = new SqlConnection(PlusBaseConnstring))
+            using (NpgsqlConnection conn = new NpgsqlConnection(PlusBaseConnstring))
             {
-                using (SqlCommand cmd = new SqlCommand())
+                using (NpgsqlCommand cmd = new NpgsqlCommand())
                 {
                     cmd.CommandType = CommandType.StoredProcedure;
                     cmd.CommandText = "usp_InvitationLog_Save";
@@ -187,16 +187,16 @@ namespace PlusDataMgr
         public cTrustPilotReview GetTrustPilotReview(string sEmail)
         {
             cTrustPilotReview trustPilotReview = new cTrustPilotReview();
-            using (SqlConnection conn = new SqlConnection(PlusBaseConnstring))
+            using (NpgsqlConnection conn = new NpgsqlConnection(PlusBaseConnstring))
             {
-                using (SqlCommand cmd = new SqlCommand())
+                using (NpgsqlCommand cmd = new NpgsqlCommand())
                 {
                     cmd.CommandType = CommandType.StoredProcedure;
                     cmd.CommandText = "usp_TrustPilotReviews_Get";
                     cmd.Connection = conn;
                     cmd.Parameters.AddWithValue("@Email", sEmail);
                     conn.Open();
-                    using (SqlDataReader reader = cmd.ExecuteReader(CommandBehavior.CloseConnection))
+                    using (NpgsqlDataReader reader = cmd.ExecuteReader(CommandBehavior.CloseConnection))
                     {
                         if (reader != null)
                         {
@@ -204,12 +204,12 @@ namespace PlusDataMgr
                             // last row read is the one returned.
                             while (reader.Read())
                             {
-                                trustPilotReview.Email = cNull.ToSysString(reader.GetSqlValue(reader.GetOrdinal("Email")));
-                                trustPilotReview.Stars = cNull.ToSysInt32(reader.GetSqlValue(reader.GetOrdinal("Stars")), -1); ;
-                                trustPilotReview.Brand = cNull.ToSysString(reader.GetSqlValue(reader.GetOrdinal("Brand")));
-                                trustPilotReview.Product = cNull.ToSysString(reader.GetSqlValue(reader.GetOrdinal("Product")));
-                                trustPilotReview.createdAt = cNull.ToSysDateTime((reader.GetSqlValue(reader.GetOrdinal("createdAt"))));
-                                trustPilotReview.updatedAt = cNull.ToSysDateTime((reader.GetSqlValue(reader.GetOrdinal("updatedAt"))));
+                                trustPilotReview.Email = cNull.ToSysString(reader.GetValue(reader.GetOrdinal("Email")));
+                                trustPilotReview.Stars = cNull.ToSysInt32(reader.GetValue(reader.GetOrdinal("Stars")), -1); ;
+                                trustPilotReview.Brand = cNull.ToSysString(reader.GetValue(reader.GetOrdinal("Brand")));
+                                trustPilotReview.Product = cNull.ToSysString(reader.GetValue(reader.GetOrdinal("Product")));
+                                trustPilotReview.createdAt = cNull.ToSysDateTime((reader.GetValue(reader.GetOrdinal("createdAt"))));
+                                trustPilotReview.updatedAt = cNull.ToSysDateTime((reader.GetValue(reader.GetOrdinal("updatedAt"))));
                             }
                         }
                     }

@@ -1,6 +1,6 @@
 using System;
 using System.Data;
-using System.Data.SqlClient;
+using Npgsql;
 using System.Linq;
 using PlusCommon;
 using PlusDataTransfer;

@@ -1,5 +1,5 @@
 using System.Configuration;
-using System.Data.SqlClient;
+using Npgsql;
 using PlusDataMgr.PlusBaseContext;
 using PlusCommon;
 

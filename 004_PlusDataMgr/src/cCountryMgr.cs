@@ -1,7 +1,7 @@
 using System;
 using System.Collections.Generic;
 using System.Data;
-using System.Data.SqlClient;
+using Npgsql;
 using System.Linq;
 using PlusCommon;
 using PlusDataTransfer;
@@ -30,9 +30,9 @@ namespace PlusDataMgr
         {
             List<cCountryDR> alCountries = new List<cCountryDR>();
 
-            using (SqlConnection oConn = GetConnectionBase())
+            using (NpgsqlConnection oConn = GetConnectionBase())
             {
-                using (SqlCommand cmd = new SqlCommand())
+                using (NpgsqlCommand cmd = new NpgsqlCommand())
                 {
                     cmd.Connection = oConn;
                     cmd.CommandType = System.Data.CommandType.StoredProcedure;
@@ -44,7 +44,7 @@ namespace PlusDataMgr
                     if (oConn.State == ConnectionState.Closed)
                         cmd.Connection.Open();
 
-                    SqlDataReader reader = cmd.ExecuteReader();
+                    NpgsqlDataReader reader = cmd.ExecuteReader();
                     while (reader.Read())
                     {
                         cCountryDR oCountryDR = new cCountryDR();
@@ -56,7 +56,7 @@ namespace PlusDataMgr
                         oCountryDR.AddDT = Convert.ToDateTime(reader["AddDT"]);
                         oCountryDR.ModBy = Convert.ToInt32(reader["ModBy"]);
                         oCountryDR.ModDT = Convert.ToDateTime(reader["ModDT"]);
-                        oCountryDR.RegionID = cNull.ToSysInt32(reader.GetSqlValue(reader.GetOrdinal("RegionID")), -1);
+                        oCountryDR.RegionID = cNull.ToSysInt32(reader.GetValue(reader.GetOrdinal("RegionID")), -1);
                         oCountryDR.GoogleCode = reader["GoogleCode"].ToString();
                         alCountries.Add(oCountryDR);
                     }

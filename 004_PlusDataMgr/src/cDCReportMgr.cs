@@ -1,5 +1,6 @@
 using System.Data;
-using System.Data.SqlClient;
+using Npgsql;
+using NpgsqlTypes;
 using PlusCommon;
 
 namespace PlusDataMgr
@@ -24,9 +25,9 @@ namespace PlusDataMgr
 
             // No Open call follows, so this relies on GetConnectionJur returning an open
             // connection.
-            using (SqlConnection oConn = GetConnectionJur())
+            using (NpgsqlConnection oConn = GetConnectionJur())
             {
-                using (SqlCommand cmd = new SqlCommand())
+                using (NpgsqlCommand cmd = new NpgsqlCommand())
                 {
                     cmd.CommandType = CommandType.StoredProcedure;
                     cmd.CommandText = "usp_DCReportTamper";
@@ -35,7 +36,7 @@ namespace PlusDataMgr
                     cmd.Parameters.AddWithValue("@EventLogDetailID", iEventLogDetailID);
                     cmd.Parameters.AddWithValue("@WebUserID", iWebUserID);
                     cmd.Parameters.AddWithValue("@DCViolationDescription", sDCViolationDescription);
-                    cmd.Parameters.Add("@TaskRunDetailID", SqlDbType.Int);
+                    cmd.Parameters.Add("@TaskRunDetailID", NpgsqlDbType.Integer);
                     cmd.Parameters["@TaskRunDetailID"].Direction = ParameterDirection.InputOutput;
                     cmd.Parameters["@TaskRunDetailID"].Value = iTaskRunDetailID;
                     cmd.ExecuteNonQuery();

@@ -1,6 +1,7 @@
 using System.Collections.Generic;
 using System.Data;
-using System.Data.SqlClient;
+using Npgsql;
+using NpgsqlTypes;
 using System.Linq;
 using PlusDataTransfer;
 using PlusCommon;
@@ -42,31 +43,23 @@ namespace PlusDataMgr
         }
 
         /// <summary>
-        /// Sends the whole list in a single call as a table-valued parameter; how the procedure
+        /// Sends the whole list in a single call as an integer array; how the procedure
         /// treats rows not in the list is decided by the procedure.
         /// </summary>
         public void SaveEmailReportXREFs(int iEmailReportID, List<int> iProgramTypeIDs)
         {
-            using (var cnn = new SqlConnection(GetConnectionStringAs(true)))
+            using (var cnn = new NpgsqlConnection(GetConnectionStringAs(true)))
             {
                 using (var cmd = cnn.CreateCommand())
                 {
                     cmd.CommandType = CommandType.StoredProcedure;
                     cmd.CommandText = "usp_EmailReportProgramXREF_SaveList";
                     cmd.Parameters.AddWithValue("@EmailReportID", iEmailReportID);
-                    var d = new DataTable();
-                    // The one int column must match the shape of the SQL table type the procedure
-                    // expects; renaming or retyping it breaks the call.
-                    d.Columns.Add(new DataColumn("n", typeof(int)));
-                    // An empty list still sends an empty table, and duplicate IDs go through
+                    // An empty list still sends an empty array, and duplicate IDs go through
                     // unchanged.
-                    foreach (var item in iProgramTypeIDs)
-                        d.Rows.Add(new object[] { item });
-
-                    var parameter = cmd.Parameters.AddWithValue("@ProgramTypeIDs", d);
-                    // Structured must be set explicitly, because AddWithValue cannot infer a
-                    // table-valued parameter from a DataTable.
-                    parameter.SqlDbType = SqlDbType.Structured;
+                    var parameter = cmd.Parameters.AddWithValue("@ProgramTypeIDs", iProgramTypeIDs.ToArray());
+                    // The procedure takes the IDs as an integer array.
+                    parameter.NpgsqlDbType = NpgsqlDbType.Array | NpgsqlDbType.Integer;
                     cnn.Open();
                     cmd.ExecuteNonQuery();
                     cnn.Close();
@@ -76,20 +69,15 @@ namespace PlusDataMgr
 
         public void SaveEmailReportConvictionLevelXREFs(int iEmailReportID, List<int> iConvictionLevelTypeIDs)
         {
-            using (var cnn = new SqlConnection(GetConnectionStringAs(true)))
+            using (var cnn = new NpgsqlConnection(GetConnectionStringAs(true)))
             {
                 using (var cmd = cnn.CreateCommand())
                 {
                     cmd.CommandType = CommandType.StoredProcedure;
                     cmd.CommandText = "usp_EmailReportConvictionLevelXREF_SaveList";
                     cmd.Parameters.AddWithValue("@EmailReportID", iEmailReportID);
-                    var d = new DataTable();
-                    d.Columns.Add(new DataColumn("n", typeof(int)));
-                    foreach (var item in iConvictionLevelTypeIDs)
-                        d.Rows.Add(new object[] { item });
-
-                    var parameter = cmd.Parameters.AddWithValue("@ConvictionLevelIDs", d);
-                    parameter.SqlDbType = SqlDbType.Structured;
+                    var parameter = cmd.Parameters.AddWithValue("@ConvictionLevelIDs", iConvictionLevelTypeIDs.ToArray());
+                    parameter.NpgsqlDbType = NpgsqlDbType.Array | NpgsqlDbType.Integer;
                     cnn.Open();
                     cmd.ExecuteNonQuery();
                     cnn.Close();
@@ -101,9 +89,9 @@ namespace PlusDataMgr
         {
             var oEmailReportProgramXREFList = new List<cEmailReportProgramXREF>();
 
-            using (SqlConnection oConn = new SqlConnection(GetConnectionStringAs(true)))
+            using (NpgsqlConnection oConn = new NpgsqlConnection(GetConnectionStringAs(true)))
             {
-                using (SqlCommand cmd = oConn.CreateCommand())
+                using (NpgsqlCommand cmd = oConn.CreateCommand())
                 {
                     cmd.CommandType = CommandType.StoredProcedure;
                     cmd.CommandText = "usp_EmailReportProgramXREFs_Get";
@@ -111,7 +99,7 @@ namespace PlusDataMgr
                     oConn.Open();
                     // The reader is not in a using block; closing the connection below is what
                     // releases it.
-                    SqlDataReader reader = cmd.ExecuteReader();
+                    NpgsqlDataReader reader = cmd.ExecuteReader();
                     if (reader != null)
                     {
                         while (reader.Read())
@@ -136,15 +124,15 @@ namespace PlusDataMgr
         {
             var oEmailReportConvictionLevelXREFList = new List<cEmailReportConvictionLevelXREF>();
 
-            using (SqlConnection oConn = new SqlConnection(GetConnectionStringAs(true)))
+            using (NpgsqlConnection oConn = new NpgsqlConnection(GetConnectionStringAs(true)))
             {
-                using (SqlCommand cmd = oConn.CreateCommand())
+                using (NpgsqlCommand cmd = oConn.CreateCommand())
                 {
                     cmd.CommandType = CommandType.StoredProcedure;
                     cmd.CommandText = "usp_EmailReportConvictionLevelXREFs_Get";
                     cmd.Parameters.AddWithValue("@EmailReportID", iEmailReportID);
                     oConn.Open();
-                    SqlDataReader reader = cmd.ExecuteReader();
+                    NpgsqlDataReader reader = cmd.ExecuteReader();
                     if (reader != null)
                     {
                         while (reader.Read())
@@ -171,15 +159,15 @@ namespace PlusDataMgr
         {
             cEmailReport_StateXREF cEmailReport_StateXREF = new cEmailReport_StateXREF();
 
-            using (SqlConnection oConn = new SqlConnection(GetConnectionStringAs(true)))
+            using (NpgsqlConnection oConn = new NpgsqlConnection(GetConnectionStringAs(true)))
             {
-                using (SqlCommand cmd = oConn.CreateCommand())
+                using (NpgsqlCommand cmd = oConn.CreateCommand())
                 {
                     cmd.CommandType = CommandType.StoredProcedure;
                     cmd.CommandText = "usp_EmailReportStateXREFs_Get";
                     cmd.Parameters.AddWithValue("@EmailReportID", iEmailReportID);
                     oConn.Open();
-                    SqlDataReader reader = cmd.ExecuteReader();
+                    NpgsqlDataReader reader = cmd.ExecuteReader();
                     if (reader != null)
                     {
                         // When more than one row comes back, later rows overwrite earlier ones
@@ -208,9 +196,9 @@ namespace PlusDataMgr
         {
             bool bSucceed = false;
 
-            using (SqlConnection oConn = new SqlConnection(GetConnectionStringAs(true)))
+            using (NpgsqlConnection oConn = new NpgsqlConnection(GetConnectionStringAs(true)))
             {
-                using (SqlCommand cmd = oConn.CreateCommand())
+                using (NpgsqlCommand cmd = oConn.CreateCommand())
                 {
                     cmd.CommandType = CommandType.StoredProcedure;
                     cmd.CommandText = "usp_EmailReportStateXREF_Save";

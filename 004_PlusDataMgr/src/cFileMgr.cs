@@ -2,7 +2,7 @@ using System;
 using System.Collections.Generic;
 using PlusCommon;
 using PlusDataTransfer;
-using System.Data.SqlClient;
+using Npgsql;
 
 
 namespace PlusDataMgr
@@ -29,9 +29,9 @@ namespace PlusDataMgr
         /// </summary>
         public void updateReuploadListItemAsReuploaded(int iReuploadQueueID, int TerminalID, DateTimeOffset ReuploadDate)
         {
-            using (SqlConnection sqlConn = GetConnectionBase())
+            using (NpgsqlConnection sqlConn = GetConnectionBase())
             {
-                using (SqlCommand sqlComm = new SqlCommand())
+                using (NpgsqlCommand sqlComm = new NpgsqlCommand())
                 {
                     sqlComm.CommandType = System.Data.CommandType.StoredProcedure;
                     sqlComm.CommandText = "usp_ReuploadList_Update_Reuploaded";
@@ -56,9 +56,9 @@ namespace PlusDataMgr
         {
             List<Tuple<int, int, string>> reuploadListData = new List<Tuple<int, int, string>>();
 
-            using (SqlConnection sqlConn = GetConnectionBase())
+            using (NpgsqlConnection sqlConn = GetConnectionBase())
             {
-                using (SqlCommand sqlComm = new SqlCommand())
+                using (NpgsqlCommand sqlComm = new NpgsqlCommand())
                 {
                     sqlComm.CommandType = System.Data.CommandType.StoredProcedure;
                     sqlComm.CommandText = "usp_ReuploadList_Get";
@@ -66,7 +66,7 @@ namespace PlusDataMgr
                     sqlComm.CommandTimeout = 60;
                     // CloseConnection closes the connection when the reader is closed, so the
                     // later Close call has no further effect.
-                    using (SqlDataReader oDataReader = sqlComm.ExecuteReader(System.Data.CommandBehavior.CloseConnection))
+                    using (NpgsqlDataReader oDataReader = sqlComm.ExecuteReader(System.Data.CommandBehavior.CloseConnection))
                     {
                         if (oDataReader != null)
                         {
@@ -77,9 +77,9 @@ namespace PlusDataMgr
                                 // The starting values are overwritten on every row before use.
                                 string sFileName = "0";
 
-                                iReuploadQueueID = cNull.ToSysInt32(oDataReader.GetSqlValue(oDataReader.GetOrdinal("ReuploadQueueID")), -1);
-                                iFileArea = cNull.ToSysInt32(oDataReader.GetSqlValue(oDataReader.GetOrdinal("FileArea")), -1);
-                                sFileName = cNull.ToSysString(oDataReader.GetSqlValue(oDataReader.GetOrdinal("FileName")));
+                                iReuploadQueueID = cNull.ToSysInt32(oDataReader.GetValue(oDataReader.GetOrdinal("ReuploadQueueID")), -1);
+                                iFileArea = cNull.ToSysInt32(oDataReader.GetValue(oDataReader.GetOrdinal("FileArea")), -1);
+                                sFileName = cNull.ToSysString(oDataReader.GetValue(oDataReader.GetOrdinal("FileName")));
 
                                 reuploadListData.Add(new Tuple<int, int, string>(iReuploadQueueID, iFileArea, sFileName));
                             }

@@ -1,7 +1,7 @@
 using PlusCommon;
 using PlusDataTransfer;
 using System.Collections.Generic;
-using System.Data.SqlClient;
+using Npgsql;
 using System.Linq;
 using System.Text;
 
@@ -76,7 +76,7 @@ namespace PlusDataMgr
         /// Reads columns by name, so the procedure must return all eight columns; a missing column
         /// throws, while a null value leaves the property at its default.
         /// </summary>
-        private cGeneralEmailRecipientDR MapToDataTransfer(SqlDataReader oDataReader)
+        private cGeneralEmailRecipientDR MapToDataTransfer(NpgsqlDataReader oDataReader)
         {
             var oGER = new cGeneralEmailRecipientDR();
 

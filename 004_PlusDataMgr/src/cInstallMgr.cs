@@ -1,5 +1,6 @@
 using System;
-using System.Data.SqlClient;
+using Npgsql;
+using NpgsqlTypes;
 using System.Data;
 using PlusCommon;
 
@@ -27,30 +28,30 @@ namespace PlusDataMgr
                                              int iUnitID)
         {
             int iInstallID = 0;
-            using (SqlConnection sqlConn = GetConnectionBase())
+            using (NpgsqlConnection sqlConn = GetConnectionBase())
             {
-                using (SqlCommand sqlComm = new SqlCommand())
+                using (NpgsqlCommand sqlComm = new NpgsqlCommand())
                 {
                     sqlComm.CommandType = System.Data.CommandType.StoredProcedure;
                     sqlComm.CommandText = "usp_Install_insert";
                     sqlComm.Connection = sqlConn;
                     // The output parameter is typed as Int so that its value can be cast straight
                     // to int after the call.
-                    sqlComm.Parameters.Add("@installID", SqlDbType.Int);
+                    sqlComm.Parameters.Add("@installID", NpgsqlDbType.Integer);
                     sqlComm.Parameters["@installID"].Direction = System.Data.ParameterDirection.Output;
-                    sqlComm.Parameters.Add("@addby", SqlDbType.Int);
+                    sqlComm.Parameters.Add("@addby", NpgsqlDbType.Integer);
                     sqlComm.Parameters["@addby"].Direction = System.Data.ParameterDirection.Input;
                     sqlComm.Parameters["@addby"].Value = iAddBy;
-                    sqlComm.Parameters.Add("@NextSvcDT", SqlDbType.DateTime);
+                    sqlComm.Parameters.Add("@NextSvcDT", NpgsqlDbType.Timestamp);
                     sqlComm.Parameters["@NextSvcDT"].Direction = System.Data.ParameterDirection.Input;
                     sqlComm.Parameters["@NextSvcDT"].Value = dtNextSvc;
-                    sqlComm.Parameters.Add("@InstDT", SqlDbType.DateTime);
+                    sqlComm.Parameters.Add("@InstDT", NpgsqlDbType.Timestamp);
                     sqlComm.Parameters["@InstDT"].Direction = System.Data.ParameterDirection.Input;
                     sqlComm.Parameters["@InstDT"].Value = dtInstall;
-                    sqlComm.Parameters.Add("@VehicleID", SqlDbType.BigInt);
+                    sqlComm.Parameters.Add("@VehicleID", NpgsqlDbType.Bigint);
                     sqlComm.Parameters["@VehicleID"].Direction = System.Data.ParameterDirection.Input;
                     sqlComm.Parameters["@VehicleID"].Value = lVehicleID;
-                    sqlComm.Parameters.Add("@UnitID", SqlDbType.Int);
+                    sqlComm.Parameters.Add("@UnitID", NpgsqlDbType.Integer);
                     sqlComm.Parameters["@UnitID"].Direction = System.Data.ParameterDirection.Input;
                     sqlComm.Parameters["@UnitID"].Value = iUnitID;
                     sqlComm.ExecuteNonQuery();
@@ -83,7 +84,7 @@ namespace PlusDataMgr
                     {
                         if (SQLReader.Read())
                         {
-                            HasBeenInstalled = cNull.ToSysBoolean(SQLReader.GetSqlValue(SQLReader.GetOrdinal("HasBeenInstalled")));
+                            HasBeenInstalled = cNull.ToSysBoolean(SQLReader.GetValue(SQLReader.GetOrdinal("HasBeenInstalled")));
                         }
                         SQLReader.Close();
                     }

@@ -1,7 +1,7 @@
 using System;
 using System.Collections.Generic;
 using System.Linq;
-using System.Data.SqlClient;
+using Npgsql;
 using System.Data;
 using PlusCommon;
 
@@ -30,27 +30,26 @@ namespace PlusDataMgr
         {
             int invRequestID = 0;
 
-            using (SqlConnection oConn = GetConnectionBase())
+            using (NpgsqlConnection oConn = GetConnectionBase())
             {
-                using (SqlCommand sqlComm = oConn.CreateCommand())
+                using (NpgsqlCommand sqlComm = oConn.CreateCommand())
                 {
                     try
                     {
                         sqlComm.CommandType = CommandType.StoredProcedure;
                         sqlComm.CommandText = "usp_InventoryRequest_Create";
 
-                        List<SqlParameter> parameters = new List<SqlParameter>();
+                        List<NpgsqlParameter> parameters = new List<NpgsqlParameter>();
 
-                        parameters.Add(new SqlParameter("@LocationID", iLocationID));
-                        parameters.Add(new SqlParameter("@InvRequestStatus", invRequestStatusID));
-                        parameters.Add(new SqlParameter("@SpecialInstruction", spInstuction));
-                        parameters.Add(new SqlParameter("@WebUserID", iWebUserID));
+                        parameters.Add(new NpgsqlParameter("@LocationID", iLocationID));
+                        parameters.Add(new NpgsqlParameter("@InvRequestStatus", invRequestStatusID));
+                        parameters.Add(new NpgsqlParameter("@SpecialInstruction", spInstuction));
+                        parameters.Add(new NpgsqlParameter("@WebUserID", iWebUserID));
                         // The flag is sent as the integers 1 or 0 rather than as a boolean.
-                        parameters.Add(new SqlParameter("@IsPurchase", isPurchase ? 1 : 0)); 
-                        // When lClientID is null the parameter value is null rather than
-                        // DBNull.Value, and SqlClient then treats it as not supplied, so the
-                        // procedure's default for @ClientID applies.
-                        parameters.Add(new SqlParameter("@ClientID", lClientID));
+                        parameters.Add(new NpgsqlParameter("@IsPurchase", isPurchase ? 1 : 0)); 
+                        // When lClientID is null the parameter is sent as DBNull.Value, so the
+                        // procedure gets NULL, its default for @ClientID.
+                        parameters.Add(new NpgsqlParameter("@ClientID", (object)lClientID ?? DBNull.Value));
 
                         if (parameters != null)
                         {
@@ -81,9 +80,9 @@ namespace PlusDataMgr
         public bool CancelInventoryRequestByClientID(long lClientID, int iJurID, long lVehicleID = 0)
         {
             bool result = false;
-            using (SqlConnection oConn = GetConnectionBase())
+            using (NpgsqlConnection oConn = GetConnectionBase())
             {
-                using (SqlCommand sqlComm = oConn.CreateCommand())
+                using (NpgsqlCommand sqlComm = oConn.CreateCommand())
                 {
                     try
                     {
@@ -116,34 +115,34 @@ namespace PlusDataMgr
         {
             List<int> iUnitTypes = new List<int>();
 
-            using (SqlConnection oConn = GetConnectionBase())
+            using (NpgsqlConnection oConn = GetConnectionBase())
             {
-                using (SqlCommand sqlComm = oConn.CreateCommand())
+                using (NpgsqlCommand sqlComm = oConn.CreateCommand())
                 {
                     try
                     {
                         sqlComm.CommandType = CommandType.StoredProcedure;
                         sqlComm.CommandText = "usp_InventoryRequest_GetUnitTypesForInstall";
 
-                        List<SqlParameter> parameters = new List<SqlParameter>();
+                        List<NpgsqlParameter> parameters = new List<NpgsqlParameter>();
 
-                        parameters.Add(new SqlParameter("@AptDate", aptStartDate));
-                        parameters.Add(new SqlParameter("@ClientID", lClientID));
-                        parameters.Add(new SqlParameter("@LocationID", iLocationID));
-                        parameters.Add(new SqlParameter("@ServiceID", iServiceID));
+                        parameters.Add(new NpgsqlParameter("@AptDate", aptStartDate));
+                        parameters.Add(new NpgsqlParameter("@ClientID", lClientID));
+                        parameters.Add(new NpgsqlParameter("@LocationID", iLocationID));
+                        parameters.Add(new NpgsqlParameter("@ServiceID", iServiceID));
 
                         if (parameters != null)
                         {
                             sqlComm.Parameters.AddRange(parameters.ToArray());
                         }
 
-                        using (SqlDataReader oDataReader = sqlComm.ExecuteReader(CommandBehavior.CloseConnection))
+                        using (NpgsqlDataReader oDataReader = sqlComm.ExecuteReader(CommandBehavior.CloseConnection))
                         {
                             if (oDataReader != null)
                             {
                                 while (oDataReader.Read())
                                 {
-                                    int iUnitTypeID = cNull.ToSysInt32(oDataReader.GetSqlValue(oDataReader.GetOrdinal("UnitTypeID")), -1);
+                                    int iUnitTypeID = cNull.ToSysInt32(oDataReader.GetValue(oDataReader.GetOrdinal("UnitTypeID")), -1);
                                     iUnitTypes.Add(iUnitTypeID);
                                 }
                             }
@@ -161,26 +160,21 @@ namespace PlusDataMgr
         }
 
         /// <summary>
-        /// The table must have columns with exactly these six names, as the mappings match by name;
-        /// columns not mapped are not copied.
+        /// The table must have columns with exactly these six names, as they are read by name;
+        /// other columns are not copied.
         /// </summary>
         public void BulkInsertToInventoryRequestDetail(DataTable dt)
         {
-            using (SqlConnection sqlConn = GetConnectionBase())
+            using (NpgsqlConnection sqlConn = GetConnectionBase())
             {
-                using (SqlBulkCopy oBulk = new SqlBulkCopy(sqlConn))
+                using (NpgsqlBinaryImporter oBulk = sqlConn.BeginBinaryImport("COPY InventoryRequestDetail (InventoryRequestId, UnitTypeId, NBUnitTypeId, Description, QuantityRequested, OverOrdered) FROM STDIN (FORMAT BINARY)"))
                 {
-                    oBulk.DestinationTableName = "InventoryRequestDetail";
-                    oBulk.ColumnMappings.Add("InventoryRequestId", "InventoryRequestId");
-                    oBulk.ColumnMappings.Add("UnitTypeId", "UnitTypeId");
-                    oBulk.ColumnMappings.Add("NBUnitTypeId", "NBUnitTypeId");
-                    oBulk.ColumnMappings.Add("Description", "Description");
-                    oBulk.ColumnMappings.Add("QuantityRequested", "QuantityRequested");
-                    oBulk.ColumnMappings.Add("OverOrdered", "OverOrdered");
+                    foreach (DataRow oRow in dt.Rows)
+                        oBulk.WriteRow(oRow["InventoryRequestId"], oRow["UnitTypeId"], oRow["NBUnitTypeId"],
+                            oRow["Description"], oRow["QuantityRequested"], oRow["OverOrdered"]);
 
-                    // WriteToServer sends all rows without an explicit transaction, so rows
-                    // already sent before a failure may remain in the table.
-                    oBulk.WriteToServer(dt);
+                    // COPY is one statement: a failure leaves none of the rows in the table.
+                    oBulk.Complete();
                 }
                 sqlConn.Close();
             }

@@ -1,7 +1,8 @@
 using System;
 using System.Collections.Generic;
 using System.Data;
-using System.Data.SqlClient;
+using Npgsql;
+using NpgsqlTypes;
 using System.Linq;
 using PlusDataTransfer;
 using PlusDataMgr.PlusJurContext;
@@ -29,15 +30,15 @@ namespace PlusDataMgr
             int iInvoiceID = 0;
             // GetConnectionJur is used here with BeginTransaction and no Open call, so the
             // returned connection must already be open.
-            using (SqlConnection oConn = this.GetConnectionJur())
+            using (NpgsqlConnection oConn = this.GetConnectionJur())
             {
-                using (SqlTransaction oTrans = oConn.BeginTransaction())
+                using (NpgsqlTransaction oTrans = oConn.BeginTransaction())
                 {
                     try
                     {
 
                         #region Create Invoice
-                        using (SqlCommand oCmd = new SqlCommand()) // The parent 
+                        using (NpgsqlCommand oCmd = new NpgsqlCommand()) // The parent 
                         {
                             oCmd.CommandType = CommandType.StoredProcedure;
                             oCmd.CommandText = "usp_Invoice_Save";
@@ -47,79 +48,79 @@ namespace PlusDataMgr
                             // InputOutput lets the procedure read an existing ID and hand back the
                             // ID it used. The value read back after execution is what the child
                             // rows are tied to.
-                            oCmd.Parameters.Add("@InvoiceID", SqlDbType.Int);
+                            oCmd.Parameters.Add("@InvoiceID", NpgsqlDbType.Integer);
                             oCmd.Parameters["@InvoiceID"].Direction = ParameterDirection.InputOutput;
                             oCmd.Parameters["@InvoiceID"].Value = cNull.ToDB(oInvoice.InvoiceID);
 
-                            oCmd.Parameters.Add("@AppointmentID", SqlDbType.Int);
+                            oCmd.Parameters.Add("@AppointmentID", NpgsqlDbType.Integer);
                             oCmd.Parameters["@AppointmentID"].Direction = ParameterDirection.Input;
                             oCmd.Parameters["@AppointmentID"].Value = cNull.ToDB(oInvoice.AppointmentID);
 
-                            oCmd.Parameters.Add("@InvoiceDate", SqlDbType.DateTime);
+                            oCmd.Parameters.Add("@InvoiceDate", NpgsqlDbType.Timestamp);
                             oCmd.Parameters["@InvoiceDate"].Direction = ParameterDirection.Input;
                             oCmd.Parameters["@InvoiceDate"].Value = cNull.ToDB(oInvoice.InvoiceDate);
 
-                            oCmd.Parameters.Add("@InvoiceNumber", SqlDbType.BigInt);
+                            oCmd.Parameters.Add("@InvoiceNumber", NpgsqlDbType.Bigint);
                             oCmd.Parameters["@InvoiceNumber"].Direction = ParameterDirection.Input;
                             oCmd.Parameters["@InvoiceNumber"].Value = cNull.ToDB(oInvoice.InvoiceNumber);
 
-                            oCmd.Parameters.Add("@InvoiceAmt", SqlDbType.SmallMoney);
+                            oCmd.Parameters.Add("@InvoiceAmt", NpgsqlDbType.Numeric);
                             oCmd.Parameters["@InvoiceAmt"].Direction = ParameterDirection.Input;
                             oCmd.Parameters["@InvoiceAmt"].Value = cNull.ToDB(oInvoice.InvoiceAmt);
 
-                            oCmd.Parameters.Add("@NonTaxAmt", SqlDbType.SmallMoney);
+                            oCmd.Parameters.Add("@NonTaxAmt", NpgsqlDbType.Numeric);
                             oCmd.Parameters["@NonTaxAmt"].Direction = ParameterDirection.Input;
                             oCmd.Parameters["@NonTaxAmt"].Value = cNull.ToDB(oInvoice.NonTaxAmt);
 
-                            oCmd.Parameters.Add("@TaxableAmt", SqlDbType.SmallMoney);
+                            oCmd.Parameters.Add("@TaxableAmt", NpgsqlDbType.Numeric);
                             oCmd.Parameters["@TaxableAmt"].Direction = ParameterDirection.Input;
                             oCmd.Parameters["@TaxableAmt"].Value = cNull.ToDB(oInvoice.TaxableAmt);
 
-                            oCmd.Parameters.Add("@TotalTax", SqlDbType.SmallMoney);
+                            oCmd.Parameters.Add("@TotalTax", NpgsqlDbType.Numeric);
                             oCmd.Parameters["@TotalTax"].Direction = ParameterDirection.Input;
                             oCmd.Parameters["@TotalTax"].Value = cNull.ToDB(oInvoice.TotalTax);
 
-                            oCmd.Parameters.Add("@SecTax", SqlDbType.SmallMoney);
+                            oCmd.Parameters.Add("@SecTax", NpgsqlDbType.Numeric);
                             oCmd.Parameters["@SecTax"].Direction = ParameterDirection.Input;
                             oCmd.Parameters["@SecTax"].Value = cNull.ToDB(oInvoice.SecTax);
 
-                            oCmd.Parameters.Add("@PrevBal", SqlDbType.SmallMoney);
+                            oCmd.Parameters.Add("@PrevBal", NpgsqlDbType.Numeric);
                             oCmd.Parameters["@PrevBal"].Direction = ParameterDirection.Input;
                             oCmd.Parameters["@PrevBal"].Value = cNull.ToDB(oInvoice.PrevBal);
 
-                            oCmd.Parameters.Add("@PaidToDT", SqlDbType.DateTime);
+                            oCmd.Parameters.Add("@PaidToDT", NpgsqlDbType.Timestamp);
                             oCmd.Parameters["@PaidToDT"].Direction = ParameterDirection.Input;
                             oCmd.Parameters["@PaidToDT"].Value = cNull.ToDB(oInvoice.PaidToDT);
 
-                            oCmd.Parameters.Add("@Note", SqlDbType.VarChar);
+                            oCmd.Parameters.Add("@Note", NpgsqlDbType.Varchar);
                             oCmd.Parameters["@Note"].Direction = ParameterDirection.Input;
                             oCmd.Parameters["@Note"].Value = cNull.ToDB(oInvoice.Note);
 
-                            oCmd.Parameters.Add("@Void", SqlDbType.Bit);
+                            oCmd.Parameters.Add("@Void", NpgsqlDbType.Boolean);
                             oCmd.Parameters["@Void"].Direction = ParameterDirection.Input;
                             oCmd.Parameters["@Void"].Value = cNull.ToDB(oInvoice.Void);
 
-                            oCmd.Parameters.Add("@LocationID", SqlDbType.Int);
+                            oCmd.Parameters.Add("@LocationID", NpgsqlDbType.Integer);
                             oCmd.Parameters["@LocationID"].Direction = ParameterDirection.Input;
                             oCmd.Parameters["@LocationID"].Value = cNull.ToDB(oInvoice.LocationID);
 
-                            oCmd.Parameters.Add("@ServiceID", SqlDbType.Int);
+                            oCmd.Parameters.Add("@ServiceID", NpgsqlDbType.Integer);
                             oCmd.Parameters["@ServiceID"].Direction = ParameterDirection.Input;
                             oCmd.Parameters["@ServiceID"].Value = cNull.ToDB(oInvoice.ServiceID);
 
-                            oCmd.Parameters.Add("@VehicleID", SqlDbType.BigInt);
+                            oCmd.Parameters.Add("@VehicleID", NpgsqlDbType.Bigint);
                             oCmd.Parameters["@VehicleID"].Direction = ParameterDirection.Input;
                             oCmd.Parameters["@VehicleID"].Value = cNull.ToDB(oInvoice.VehicleID);
 
-                            oCmd.Parameters.Add("@ClientID", SqlDbType.BigInt);
+                            oCmd.Parameters.Add("@ClientID", NpgsqlDbType.Bigint);
                             oCmd.Parameters["@ClientID"].Direction = ParameterDirection.Input;
                             oCmd.Parameters["@ClientID"].Value = cNull.ToDB(oInvoice.ClientID);
 
-                            oCmd.Parameters.Add("@Odometer", SqlDbType.Int);
+                            oCmd.Parameters.Add("@Odometer", NpgsqlDbType.Integer);
                             oCmd.Parameters["@Odometer"].Direction = ParameterDirection.Input;
                             oCmd.Parameters["@Odometer"].Value = cNull.ToDB(oInvoice.Odometer);
 
-                            oCmd.Parameters.Add("@DaysSold", SqlDbType.Int);
+                            oCmd.Parameters.Add("@DaysSold", NpgsqlDbType.Integer);
                             oCmd.Parameters["@DaysSold"].Direction = ParameterDirection.Input;
                             oCmd.Parameters["@DaysSold"].Value = cNull.ToDB(oInvoice.DaysSold);
 
@@ -138,7 +139,7 @@ namespace PlusDataMgr
                             // below and skips every child save and the commit.
                             oInvoice.InvoiceID = cNull.ToSysInt32(oCmd.Parameters["@InvoiceID"].Value, -1);
 
-                        }//using (SqlCommand oCmd = new SqlCommand()) // The parent
+                        }//using (NpgsqlCommand oCmd = new NpgsqlCommand()) // The parent
                         #endregion Create Invoice
 
                         // Child rows need the parent's ID, so they can only be written after the
@@ -157,7 +158,7 @@ namespace PlusDataMgr
                             // procedure below is used instead.
                             if (!bVoidingInvoiceNew || oInvoice.VehicleID > 0)
                             {
-                                using (SqlCommand oCmd = new SqlCommand()) // Sql and server snap shot
+                                using (NpgsqlCommand oCmd = new NpgsqlCommand()) // Sql and server snap shot
                                 {
                                     oCmd.CommandType = CommandType.StoredProcedure;
                                     oCmd.CommandText = "usp_Invoice_MakeSnapshot";
@@ -176,15 +177,15 @@ namespace PlusDataMgr
 
                                     // The database procedure receives at most 8 characters for
                                     // @SerialNum, because the parameter is declared as Char(8).
-                                    oCmd.Parameters.Add("@SerialNum", SqlDbType.Char, 8); // Device serial number
+                                    oCmd.Parameters.Add("@SerialNum", NpgsqlDbType.Char, 8); // Device serial number
                                     oCmd.Parameters["@SerialNum"].Direction = ParameterDirection.Input;
                                     oCmd.Parameters["@SerialNum"].Value = cNull.ToDB(oInvoice.SerialNumber);
 
-                                    oCmd.Parameters.Add("@VehicleID", SqlDbType.BigInt);
+                                    oCmd.Parameters.Add("@VehicleID", NpgsqlDbType.Bigint);
                                     oCmd.Parameters["@VehicleID"].Direction = ParameterDirection.Input;
                                     oCmd.Parameters["@VehicleID"].Value = cNull.ToDB(oInvoice.VehicleID);
 
-                                    oCmd.Parameters.Add("@NextServiceDate", SqlDbType.DateTime);
+                                    oCmd.Parameters.Add("@NextServiceDate", NpgsqlDbType.Timestamp);
                                     oCmd.Parameters["@NextServiceDate"].Direction = ParameterDirection.Input;
                                     oCmd.Parameters["@NextServiceDate"].Value = cNull.ToDB(oInvoice.NextServiceDate);
 
@@ -198,10 +199,10 @@ namespace PlusDataMgr
                                 // catch never sees this failure.
                                 try//Save snapshot in MMU if invoice is INCOMPLETE
                                 {
-                                    using (SqlCommand oCmd = new SqlCommand())
+                                    using (NpgsqlCommand oCmd = new NpgsqlCommand())
                                     {
                                         oCmd.CommandType = CommandType.StoredProcedure;
-                                        oCmd.CommandText = "[usp_MMU_Invoice_MakeSnapshot]";
+                                        oCmd.CommandText = "usp_MMU_Invoice_MakeSnapshot";
                                         oCmd.Connection = oConn;
                                         if (oTrans != null)
                                         {
@@ -214,15 +215,15 @@ namespace PlusDataMgr
                                         oCmd.Parameters.AddWithValue("@Revision", 1);
                                         oCmd.Parameters["@Revision"].Direction = ParameterDirection.Input;
 
-                                        oCmd.Parameters.Add("@SerialNum", SqlDbType.Char, 8); // Device serial number
+                                        oCmd.Parameters.Add("@SerialNum", NpgsqlDbType.Char, 8); // Device serial number
                                         oCmd.Parameters["@SerialNum"].Direction = ParameterDirection.Input;
                                         oCmd.Parameters["@SerialNum"].Value = cNull.ToDB(oInvoice.SerialNumber);
 
-                                        oCmd.Parameters.Add("@ClientID", SqlDbType.BigInt);
+                                        oCmd.Parameters.Add("@ClientID", NpgsqlDbType.Bigint);
                                         oCmd.Parameters["@ClientID"].Direction = ParameterDirection.Input;
                                         oCmd.Parameters["@ClientID"].Value = cNull.ToDB(oInvoice.ClientID);
 
-                                        oCmd.Parameters.Add("@NextServiceDate", SqlDbType.DateTime);
+                                        oCmd.Parameters.Add("@NextServiceDate", NpgsqlDbType.Timestamp);
                                         oCmd.Parameters["@NextServiceDate"].Direction = ParameterDirection.Input;
                                         oCmd.Parameters["@NextServiceDate"].Value = cNull.ToDB(oInvoice.NextServiceDate);
 
@@ -250,11 +251,11 @@ namespace PlusDataMgr
                         oConn.Close();
                         throw exc;
                     }// catch
-                }//SqlTransaction oTrans = oConn.BeginTransaction() 
+                }//NpgsqlTransaction oTrans = oConn.BeginTransaction() 
                 // This is reached only on success or when the header ID was not positive, because
                 // the catch rethrows.
                 oConn.Close();
-            }//SqlConnection oConn = this.GetConnectionJur() 
+            }//NpgsqlConnection oConn = this.GetConnectionJur() 
 
 
             return iInvoiceID;
@@ -270,12 +271,12 @@ namespace PlusDataMgr
         {
             try
             {
-                using (SqlConnection oConn = this.GetConnectionJur())
+                using (NpgsqlConnection oConn = this.GetConnectionJur())
                 {
-                    using (SqlCommand oCmd = new SqlCommand()) // Sql and server snap shot
+                    using (NpgsqlCommand oCmd = new NpgsqlCommand()) // Sql and server snap shot
                     {
                         oCmd.CommandType = CommandType.StoredProcedure;
-                        oCmd.CommandText = "[usp_MMU_Invoice_MakeSnapshot]";
+                        oCmd.CommandText = "usp_MMU_Invoice_MakeSnapshot";
                         oCmd.Connection = oConn;
 
                         oCmd.Parameters.AddWithValue("@InvoiceID", iInvoiceID);
@@ -284,17 +285,17 @@ namespace PlusDataMgr
                         oCmd.Parameters.AddWithValue("@Revision", 1);
                         oCmd.Parameters["@Revision"].Direction = ParameterDirection.Input;
 
-                        oCmd.Parameters.Add("@SerialNum", SqlDbType.Char, 8); // Device serial number
+                        oCmd.Parameters.Add("@SerialNum", NpgsqlDbType.Char, 8); // Device serial number
                         oCmd.Parameters["@SerialNum"].Direction = ParameterDirection.Input;
                         oCmd.Parameters["@SerialNum"].Value = cNull.ToDB(sSerialNumber);
 
-                        oCmd.Parameters.Add("@ClientID", SqlDbType.BigInt);
+                        oCmd.Parameters.Add("@ClientID", NpgsqlDbType.Bigint);
                         oCmd.Parameters["@ClientID"].Direction = ParameterDirection.Input;
                         // lClientID is a non-nullable long here, so the value passed to ToDB is
                         // always a number, never null.
                         oCmd.Parameters["@ClientID"].Value = cNull.ToDB(lClientID);
 
-                        oCmd.Parameters.Add("@NextServiceDate", SqlDbType.DateTime);
+                        oCmd.Parameters.Add("@NextServiceDate", NpgsqlDbType.Timestamp);
                         oCmd.Parameters["@NextServiceDate"].Direction = ParameterDirection.Input;
                         oCmd.Parameters["@NextServiceDate"].Value = cNull.ToDB(NSD);
 
@@ -317,9 +318,9 @@ namespace PlusDataMgr
         {
             try
             {
-                using (SqlConnection oConn = this.GetConnectionJur())
+                using (NpgsqlConnection oConn = this.GetConnectionJur())
                 {
-                    using (SqlCommand oCmd = new SqlCommand()) // Sql and server snap shot
+                    using (NpgsqlCommand oCmd = new NpgsqlCommand()) // Sql and server snap shot
                     {
                         oCmd.CommandType = CommandType.StoredProcedure;
                         oCmd.CommandText = "usp_Invoice_MakeSnapshot";
@@ -331,15 +332,15 @@ namespace PlusDataMgr
                         oCmd.Parameters.AddWithValue("@Revision", 1);
                         oCmd.Parameters["@Revision"].Direction = ParameterDirection.Input;
 
-                        oCmd.Parameters.Add("@SerialNum", SqlDbType.Char, 8); // Device serial number
+                        oCmd.Parameters.Add("@SerialNum", NpgsqlDbType.Char, 8); // Device serial number
                         oCmd.Parameters["@SerialNum"].Direction = ParameterDirection.Input;
                         oCmd.Parameters["@SerialNum"].Value = cNull.ToDB(sSerialNumber);
 
-                        oCmd.Parameters.Add("@VehicleID", SqlDbType.BigInt);
+                        oCmd.Parameters.Add("@VehicleID", NpgsqlDbType.Bigint);
                         oCmd.Parameters["@VehicleID"].Direction = ParameterDirection.Input;
                         oCmd.Parameters["@VehicleID"].Value = cNull.ToDB(lVehicleID);
 
-                        oCmd.Parameters.Add("@NextServiceDate", SqlDbType.DateTime);
+                        oCmd.Parameters.Add("@NextServiceDate", NpgsqlDbType.Timestamp);
                         oCmd.Parameters["@NextServiceDate"].Direction = ParameterDirection.Input;
                         oCmd.Parameters["@NextServiceDate"].Value = cNull.ToDB(NSD);
 
@@ -358,13 +359,13 @@ namespace PlusDataMgr
         /// Saves each detail line under iInvoiceID, using the caller's connection and transaction.
         /// It returns the same collection with the database-assigned detail IDs filled in.
         /// </summary>
-        public virtual cInvoiceDetailCollection SaveDetail(SqlConnection oConn, SqlTransaction oTrans, cInvoiceDetailCollection oDetailCol, int iInvoiceID, WebUserID AuditID)
+        public virtual cInvoiceDetailCollection SaveDetail(NpgsqlConnection oConn, NpgsqlTransaction oTrans, cInvoiceDetailCollection oDetailCol, int iInvoiceID, WebUserID AuditID)
         {
 
             foreach (cInvoiceDetail oItem in oDetailCol)
             {
                 oItem.InvoiceID = iInvoiceID;
-                using (SqlCommand oCmd = new SqlCommand())
+                using (NpgsqlCommand oCmd = new NpgsqlCommand())
                 {
                     cInvoiceDetailDR oDR = oItem.GetInvoiceDetailDR();
 
@@ -376,11 +377,11 @@ namespace PlusDataMgr
                     oCmd.CommandText = "usp_InvoiceDetail_Save";
                     oCmd.Connection = oConn;
                     oCmd.Transaction = oTrans;
-                    oCmd.Parameters.Add("@InvoiceDetailID", SqlDbType.Int);
+                    oCmd.Parameters.Add("@InvoiceDetailID", NpgsqlDbType.Integer);
                     oCmd.Parameters["@InvoiceDetailID"].Direction = ParameterDirection.InputOutput;
                     oCmd.Parameters["@InvoiceDetailID"].Value = cNull.ToDB(oDR.InvoiceDetailID);
 
-                    oCmd.Parameters.Add("@InvoiceID", SqlDbType.Int);
+                    oCmd.Parameters.Add("@InvoiceID", NpgsqlDbType.Integer);
                     oCmd.Parameters["@InvoiceID"].Direction = ParameterDirection.Input;
                     // -1 marks a data row that has no parent yet; any other value is sent exactly
                     // as it already is.
@@ -389,29 +390,29 @@ namespace PlusDataMgr
 
                     oCmd.Parameters["@InvoiceID"].Value = cNull.ToDB(oDR.InvoiceID);
 
-                    oCmd.Parameters.Add("@FeeID", SqlDbType.Int);
+                    oCmd.Parameters.Add("@FeeID", NpgsqlDbType.Integer);
                     oCmd.Parameters["@FeeID"].Direction = ParameterDirection.Input;
                     oCmd.Parameters["@FeeID"].Value = cNull.ToDB(oDR.FeeID);
 
-                    oCmd.Parameters.Add("@Description", SqlDbType.VarChar);
+                    oCmd.Parameters.Add("@Description", NpgsqlDbType.Varchar);
                     oCmd.Parameters["@Description"].Direction = ParameterDirection.Input;
                     oCmd.Parameters["@Description"].Value = cNull.ToDB(oDR.Description);
 
-                    oCmd.Parameters.Add("@Qty", SqlDbType.SmallInt);
+                    oCmd.Parameters.Add("@Qty", NpgsqlDbType.Smallint);
                     oCmd.Parameters["@Qty"].Direction = ParameterDirection.Input;
                     oCmd.Parameters["@Qty"].Value = cNull.ToDB(oDR.Qty);
 
-                    oCmd.Parameters.Add("@UnitPrice", SqlDbType.SmallMoney);
+                    oCmd.Parameters.Add("@UnitPrice", NpgsqlDbType.Numeric);
                     oCmd.Parameters["@UnitPrice"].Direction = ParameterDirection.Input;
                     // UnitPrice, BasePrice and Cost are sent directly, without the cNull.ToDB
                     // conversion used for the other fields.
                     oCmd.Parameters["@UnitPrice"].Value = oDR.UnitPrice;
 
-                    oCmd.Parameters.Add("@BasePrice", SqlDbType.SmallMoney);
+                    oCmd.Parameters.Add("@BasePrice", NpgsqlDbType.Numeric);
                     oCmd.Parameters["@BasePrice"].Direction = ParameterDirection.Input;
                     oCmd.Parameters["@BasePrice"].Value = oDR.BasePrice;
 
-                    oCmd.Parameters.Add("@Taxed", SqlDbType.Bit);
+                    oCmd.Parameters.Add("@Taxed", NpgsqlDbType.Boolean);
                     oCmd.Parameters["@Taxed"].Direction = ParameterDirection.Input;
                     oCmd.Parameters["@Taxed"].Value = cNull.ToDB(oDR.Taxed);
 
@@ -420,11 +421,11 @@ namespace PlusDataMgr
                     oCmd.Parameters["@AuditID"].Direction = ParameterDirection.Input;
 
 
-                    oCmd.Parameters.Add("@Cost", SqlDbType.SmallMoney);
+                    oCmd.Parameters.Add("@Cost", NpgsqlDbType.Numeric);
                     oCmd.Parameters["@Cost"].Direction = ParameterDirection.Input;
                     oCmd.Parameters["@Cost"].Value = oDR.Cost;
 
-                    oCmd.Parameters.Add("@UnInvoicedID", SqlDbType.Int);
+                    oCmd.Parameters.Add("@UnInvoicedID", NpgsqlDbType.Integer);
                     oCmd.Parameters["@UnInvoicedID"].Direction = ParameterDirection.Input;
                     oCmd.Parameters["@UnInvoicedID"].Value = cNull.ToDB(oDR.UnInvoicedID);
 
@@ -432,7 +433,7 @@ namespace PlusDataMgr
 
                     // The raw output object is stored as returned, with no conversion to int.
                     oItem.InvoiceDetailID = oCmd.Parameters["@InvoiceDetailID"].Value;
-                }//using (SqlCommand oCmd = new SqlCommand()) // on Invoice Detail
+                }//using (NpgsqlCommand oCmd = new NpgsqlCommand()) // on Invoice Detail
 
 
             }//foreach : oPaymentCol 
@@ -446,7 +447,7 @@ namespace PlusDataMgr
         /// Saves payments for iInvoiceID, opening a connection only when none is passed. With a
         /// null oTrans, each payment is written outside any transaction.
         /// </summary>
-        public virtual cPaymentCollection SavePayment(SqlConnection oConn, SqlTransaction oTrans, cPaymentCollection oPaymentCol, int iInvoiceID, WebUserID AuditID)
+        public virtual cPaymentCollection SavePayment(NpgsqlConnection oConn, NpgsqlTransaction oTrans, cPaymentCollection oPaymentCol, int iInvoiceID, WebUserID AuditID)
         {
 
             List<int> paymentPaymentType = new List<int>();
@@ -466,36 +467,36 @@ namespace PlusDataMgr
                     paymentPaymentType.Add(oItem.PaymentTypeID);
                     cPaymentDR oDR = oItem.GetPaymentDR();
 
-                    using (SqlCommand oCmd = new SqlCommand())
+                    using (NpgsqlCommand oCmd = new NpgsqlCommand())
                     {
                         oCmd.CommandType = CommandType.StoredProcedure;
                         oCmd.CommandText = "usp_Payment_Save";
                         oCmd.Connection = oConn;
                         if (oTrans != null)
                             oCmd.Transaction = oTrans;
-                        oCmd.Parameters.Add("@PaymentID", SqlDbType.Int);
+                        oCmd.Parameters.Add("@PaymentID", NpgsqlDbType.Integer);
                         oCmd.Parameters["@PaymentID"].Direction = ParameterDirection.InputOutput;
                         oCmd.Parameters["@PaymentID"].Value = cNull.ToDB(oDR.PaymentID);
 
-                        oCmd.Parameters.Add("@InvoiceID", SqlDbType.Int);
+                        oCmd.Parameters.Add("@InvoiceID", NpgsqlDbType.Integer);
                         oCmd.Parameters["@InvoiceID"].Direction = ParameterDirection.Input;
                         if (oDR.InvoiceID == -1)
                             oDR.InvoiceID = iInvoiceID;
                         oCmd.Parameters["@InvoiceID"].Value = cNull.ToDB(oDR.InvoiceID);
 
-                        oCmd.Parameters.Add("@PaymentTypeID", SqlDbType.Int);
+                        oCmd.Parameters.Add("@PaymentTypeID", NpgsqlDbType.Integer);
                         oCmd.Parameters["@PaymentTypeID"].Direction = ParameterDirection.Input;
                         oCmd.Parameters["@PaymentTypeID"].Value = cNull.ToDB(oDR.PaymentTypeID);
 
-                        oCmd.Parameters.Add("@PaymentDT", SqlDbType.DateTime);
+                        oCmd.Parameters.Add("@PaymentDT", NpgsqlDbType.Timestamp);
                         oCmd.Parameters["@PaymentDT"].Direction = ParameterDirection.Input;
                         oCmd.Parameters["@PaymentDT"].Value = cNull.ToDB(oDR.PaymentDT);
 
-                        oCmd.Parameters.Add("@RefNo", SqlDbType.VarChar);
+                        oCmd.Parameters.Add("@RefNo", NpgsqlDbType.Varchar);
                         oCmd.Parameters["@RefNo"].Direction = ParameterDirection.Input;
                         oCmd.Parameters["@RefNo"].Value = cNull.ToDB(oDR.RefNo);
 
-                        oCmd.Parameters.Add("@Amt", SqlDbType.SmallMoney);
+                        oCmd.Parameters.Add("@Amt", NpgsqlDbType.Numeric);
                         oCmd.Parameters["@Amt"].Direction = ParameterDirection.Input;
                         oCmd.Parameters["@Amt"].Value = oDR.Amt;
 
@@ -506,7 +507,7 @@ namespace PlusDataMgr
                         oCmd.ExecuteNonQuery();
 
                         oItem.PaymentID = oCmd.Parameters["@PaymentID"].Value;
-                    }//using (SqlCommand oCmd = new SqlCommand()) // Payment
+                    }//using (NpgsqlCommand oCmd = new NpgsqlCommand()) // Payment
                 }
             }//foreach : oPaymentCol 
 
@@ -518,13 +519,13 @@ namespace PlusDataMgr
         /// Saves adjustments under iInvoiceID on the caller's connection and transaction. A NULL
         /// returned ID becomes -1 on the item.
         /// </summary>
-        public virtual cAdjustmentCollection SaveAdjustment(SqlConnection oConn, SqlTransaction oTrans, cAdjustmentCollection oAdjustmentCol, int iInvoiceID, WebUserID AuditID)
+        public virtual cAdjustmentCollection SaveAdjustment(NpgsqlConnection oConn, NpgsqlTransaction oTrans, cAdjustmentCollection oAdjustmentCol, int iInvoiceID, WebUserID AuditID)
         {
 
             foreach (cAdjustment oItem in oAdjustmentCol)
             {
                 oItem.InvoiceID = iInvoiceID;
-                using (SqlCommand oCmd = new SqlCommand())
+                using (NpgsqlCommand oCmd = new NpgsqlCommand())
                 {
                     cAdjustmentDR oDR = oItem.GetAdjustmentDR();
                     oCmd.CommandType = CommandType.StoredProcedure;
@@ -532,29 +533,29 @@ namespace PlusDataMgr
                     oCmd.Connection = oConn;
                     oCmd.Transaction = oTrans;
 
-                    oCmd.Parameters.Add("@AdjustmentID", SqlDbType.Int);
+                    oCmd.Parameters.Add("@AdjustmentID", NpgsqlDbType.Integer);
                     oCmd.Parameters["@AdjustmentID"].Direction = ParameterDirection.InputOutput;
                     oCmd.Parameters["@AdjustmentID"].Value = cNull.ToDB(oDR.AdjustmentID);
 
-                    oCmd.Parameters.Add("@InvoiceID", SqlDbType.Int);
+                    oCmd.Parameters.Add("@InvoiceID", NpgsqlDbType.Integer);
                     oCmd.Parameters["@InvoiceID"].Direction = ParameterDirection.Input;
                     if (oDR.InvoiceID == -1)
                         oDR.InvoiceID = iInvoiceID;
                     oCmd.Parameters["@InvoiceID"].Value = cNull.ToDB(oDR.InvoiceID);
 
-                    oCmd.Parameters.Add("@AdjustmentTypeID", SqlDbType.Int);
+                    oCmd.Parameters.Add("@AdjustmentTypeID", NpgsqlDbType.Integer);
                     oCmd.Parameters["@AdjustmentTypeID"].Direction = ParameterDirection.Input;
                     oCmd.Parameters["@AdjustmentTypeID"].Value = cNull.ToDB(oDR.AdjustmentTypeID);
 
-                    oCmd.Parameters.Add("@AdjustmentDT", SqlDbType.DateTime);
+                    oCmd.Parameters.Add("@AdjustmentDT", NpgsqlDbType.Timestamp);
                     oCmd.Parameters["@AdjustmentDT"].Direction = ParameterDirection.Input;
                     oCmd.Parameters["@AdjustmentDT"].Value = cNull.ToDB(oDR.AdjustmentDT);
 
-                    oCmd.Parameters.Add("@Note", SqlDbType.VarChar);
+                    oCmd.Parameters.Add("@Note", NpgsqlDbType.Varchar);
                     oCmd.Parameters["@Note"].Direction = ParameterDirection.Input;
                     oCmd.Parameters["@Note"].Value = cNull.ToDB(oDR.Note);
 
-                    oCmd.Parameters.Add("@Amt", SqlDbType.SmallMoney);
+                    oCmd.Parameters.Add("@Amt", NpgsqlDbType.Numeric);
                     oCmd.Parameters["@Amt"].Direction = ParameterDirection.Input;
                     oCmd.Parameters["@Amt"].Value = cNull.ToDB(oDR.Amt);
 
@@ -565,7 +566,7 @@ namespace PlusDataMgr
                     oCmd.ExecuteNonQuery();
 
                     oItem.AdjustmentID = cNull.ToSysInt32(oCmd.Parameters["@AdjustmentID"].Value, -1);
-                }//using (SqlCommand oCmd = new SqlCommand()) // on Adjustment Detail 
+                }//using (NpgsqlCommand oCmd = new NpgsqlCommand()) // on Adjustment Detail 
 
             }//foreach : oPaymentCol 
 
@@ -576,12 +577,12 @@ namespace PlusDataMgr
         /// Saves tax rows under iInvoiceID. When oConn is null, each row gets a connection from
         /// GetConnectionJur.
         /// </summary>
-        public virtual List<cInvoiceTaxDR> SaveTax(SqlConnection oConn, SqlTransaction oTrans, List<cInvoiceTaxDR> oTaxCol, int iInvoiceID, WebUserID AuditID)
+        public virtual List<cInvoiceTaxDR> SaveTax(NpgsqlConnection oConn, NpgsqlTransaction oTrans, List<cInvoiceTaxDR> oTaxCol, int iInvoiceID, WebUserID AuditID)
         {
             foreach (cInvoiceTaxDR oItem in oTaxCol)
             {
                 oItem.InvoiceID = iInvoiceID;
-                using (SqlCommand oCmd = new SqlCommand())
+                using (NpgsqlCommand oCmd = new NpgsqlCommand())
                 {
                     oCmd.CommandType = CommandType.StoredProcedure;
                     oCmd.CommandText = "usp_InvoiceTax_Save";
@@ -595,26 +596,26 @@ namespace PlusDataMgr
                     }
                     oCmd.Transaction = oTrans;
 
-                    oCmd.Parameters.Add("@InvoiceTaxID", SqlDbType.Int);
+                    oCmd.Parameters.Add("@InvoiceTaxID", NpgsqlDbType.Integer);
                     oCmd.Parameters["@InvoiceTaxID"].Direction = ParameterDirection.InputOutput;
                     oCmd.Parameters["@InvoiceTaxID"].Value = cNull.ToDB(oItem.InvoiceTaxID);
 
-                    oCmd.Parameters.Add("@InvoiceID", SqlDbType.Int);
+                    oCmd.Parameters.Add("@InvoiceID", NpgsqlDbType.Integer);
                     oCmd.Parameters["@InvoiceID"].Direction = ParameterDirection.Input;
                     if (oItem.InvoiceID == -1)
                         oItem.InvoiceID = iInvoiceID;
                     oCmd.Parameters["@InvoiceID"].Value = cNull.ToDB(oItem.InvoiceID);
 
-                    oCmd.Parameters.Add("@TaxRegionID", SqlDbType.Int);
+                    oCmd.Parameters.Add("@TaxRegionID", NpgsqlDbType.Integer);
                     oCmd.Parameters["@TaxRegionID"].Direction = ParameterDirection.Input;
                     oCmd.Parameters["@TaxRegionID"].Value = cNull.ToDB(oItem.TaxRegionID);
 
-                    oCmd.Parameters.Add("@Amt", SqlDbType.SmallMoney);
+                    oCmd.Parameters.Add("@Amt", NpgsqlDbType.Numeric);
                     oCmd.Parameters["@Amt"].Direction = ParameterDirection.Input;
                     oCmd.Parameters["@Amt"].Value = oItem.Amt;
 
                     //Audit fileds
-                    oCmd.Parameters.AddWithValue("@AuditID", AuditID);
+                    oCmd.Parameters.AddWithValue("@AuditID", (int)AuditID);
                     oCmd.Parameters["@AuditID"].Direction = ParameterDirection.Input;
 
                     oCmd.ExecuteNonQuery();
@@ -630,9 +631,9 @@ namespace PlusDataMgr
         public virtual List<cInvoiceHistDR> GetInvoiceHist(long iClientID, bool MultipleJurisdictionSearch = true)
         {
             List<cInvoiceHistDR> oInfoCol = new List<cInvoiceHistDR>();
-            using (SqlConnection oConn = this.GetConnectionJur())
+            using (NpgsqlConnection oConn = this.GetConnectionJur())
             {
-                using (SqlCommand oCmd = new SqlCommand())
+                using (NpgsqlCommand oCmd = new NpgsqlCommand())
                 {
                     oCmd.CommandType = CommandType.StoredProcedure;
                     oCmd.CommandText = "usp_Invoice_ListHistory";
@@ -641,7 +642,7 @@ namespace PlusDataMgr
                     oCmd.Parameters.AddWithValue("@GetOtherJurs", MultipleJurisdictionSearch);
                     // CloseConnection closes the connection when the reader closes. The later
                     // Close call on the connection is then harmless.
-                    using (SqlDataReader oDR = oCmd.ExecuteReader(CommandBehavior.CloseConnection))
+                    using (NpgsqlDataReader oDR = oCmd.ExecuteReader(CommandBehavior.CloseConnection))
                     {
                         if (oDR != null)
                         {
@@ -682,25 +683,25 @@ namespace PlusDataMgr
         /// <summary>
         /// Maps one history row; NULL text becomes the cNull default, and NULL IDs become -1.
         /// </summary>
-        private cInvoiceHistDR PopulateAcctHist(SqlDataReader oDR, AcctHistOrdinals oOrd)
+        private cInvoiceHistDR PopulateAcctHist(NpgsqlDataReader oDR, AcctHistOrdinals oOrd)
         {
             cInvoiceHistDR oInfo = new cInvoiceHistDR();
 
-            oInfo.TransDT = cNull.ToSysDateTime(oDR.GetSqlValue(oOrd.ordTransDT));
-            oInfo.Trans = cNull.ToSysString(oDR.GetSqlValue(oOrd.ordTrans));
-            oInfo.InvoiceNumber = cNull.ToSysInt64(oDR.GetSqlValue(oOrd.ordInvoiceNumber));
-            oInfo.InvoiceID = cNull.ToSysInt32(oDR.GetSqlValue(oOrd.ordInvoiceID), -1);
-            oInfo.InvoiceAmt = cNull.ToSysDecimal(oDR.GetSqlValue(oOrd.ordInvoiceAmt));
-            oInfo.CreditAmt = cNull.ToSysDecimal(oDR.GetSqlValue(oOrd.ordCreditAmt));
-            oInfo.RefundAmt = cNull.ToSysDecimal(oDR.GetSqlValue(oOrd.ordRefundAmt));
-            oInfo.DebitAmt = cNull.ToSysDecimal(oDR.GetSqlValue(oOrd.ordDebitAmt));
+            oInfo.TransDT = cNull.ToSysDateTime(oDR.GetValue(oOrd.ordTransDT));
+            oInfo.Trans = cNull.ToSysString(oDR.GetValue(oOrd.ordTrans));
+            oInfo.InvoiceNumber = cNull.ToSysInt64(oDR.GetValue(oOrd.ordInvoiceNumber));
+            oInfo.InvoiceID = cNull.ToSysInt32(oDR.GetValue(oOrd.ordInvoiceID), -1);
+            oInfo.InvoiceAmt = cNull.ToSysDecimal(oDR.GetValue(oOrd.ordInvoiceAmt));
+            oInfo.CreditAmt = cNull.ToSysDecimal(oDR.GetValue(oOrd.ordCreditAmt));
+            oInfo.RefundAmt = cNull.ToSysDecimal(oDR.GetValue(oOrd.ordRefundAmt));
+            oInfo.DebitAmt = cNull.ToSysDecimal(oDR.GetValue(oOrd.ordDebitAmt));
             // Void is read as an int with -1 for NULL here, while the location list reads it as a
             // bool.
-            oInfo.Void = cNull.ToSysInt32(oDR.GetSqlValue(oOrd.ordVoid), -1);
-            oInfo.PaymentType = cNull.ToSysString(oDR.GetSqlValue(oOrd.ordPaymentType));
-            oInfo.RefNo = cNull.ToSysString(oDR.GetSqlValue(oOrd.ordRefNo));
-            oInfo.PmtAmt = cNull.ToSysDecimal(oDR.GetSqlValue(oOrd.ordPmtAmt));
-            oInfo.ReportID = cNull.ToSysInt32(oDR.GetSqlValue(oOrd.ordReportID), -1);
+            oInfo.Void = cNull.ToSysInt32(oDR.GetValue(oOrd.ordVoid), -1);
+            oInfo.PaymentType = cNull.ToSysString(oDR.GetValue(oOrd.ordPaymentType));
+            oInfo.RefNo = cNull.ToSysString(oDR.GetValue(oOrd.ordRefNo));
+            oInfo.PmtAmt = cNull.ToSysDecimal(oDR.GetValue(oOrd.ordPmtAmt));
+            oInfo.ReportID = cNull.ToSysInt32(oDR.GetValue(oOrd.ordReportID), -1);
 
 
             return oInfo;
@@ -713,9 +714,9 @@ namespace PlusDataMgr
         public virtual List<cInvoiceDetailDR> GetInvoiceDefaults(int iApptID = 0, long iVehicleID = 0, ServiceID iServiceID = 0, JurisdictionID iJurisdictionID = 0, long iClientID = 0)
         {
             List<cInvoiceDetailDR> oInfoCol = new List<cInvoiceDetailDR>();
-            using (SqlConnection oConn = this.GetConnectionJur())
+            using (NpgsqlConnection oConn = this.GetConnectionJur())
             {
-                using (SqlCommand oCmd = new SqlCommand())
+                using (NpgsqlCommand oCmd = new NpgsqlCommand())
                 {
                     oCmd.CommandType = CommandType.StoredProcedure;
                     oCmd.Connection = oConn;
@@ -723,11 +724,11 @@ namespace PlusDataMgr
 
                     oCmd.Parameters.AddWithValue("@AppointmentID", iApptID);
                     oCmd.Parameters.AddWithValue("@VehicleID", iVehicleID);
-                    oCmd.Parameters.AddWithValue("@ServiceID", iServiceID);
-                    oCmd.Parameters.AddWithValue("@JurisdictionID", iJurisdictionID);
+                    oCmd.Parameters.AddWithValue("@ServiceID", (int)iServiceID);
+                    oCmd.Parameters.AddWithValue("@JurisdictionID", (int)iJurisdictionID);
                     oCmd.Parameters.AddWithValue("@ClientID", iClientID);
 
-                    using (SqlDataReader oDR = oCmd.ExecuteReader(CommandBehavior.CloseConnection))
+                    using (NpgsqlDataReader oDR = oCmd.ExecuteReader(CommandBehavior.CloseConnection))
                     {
                         if (oDR != null)
                         {
@@ -764,24 +765,24 @@ namespace PlusDataMgr
 
             return oInfoCol; ;
         }
-        private cInvoiceDetailDR PopulateInvoiceDetail(SqlDataReader oDR, InvoiceDetailOrdinals oOrd)
+        private cInvoiceDetailDR PopulateInvoiceDetail(NpgsqlDataReader oDR, InvoiceDetailOrdinals oOrd)
         {
             cInvoiceDetailDR oInfo = new cInvoiceDetailDR();
 
 
-            oInfo.InvoiceDetailID = cNull.ToSysInt32(oDR.GetSqlValue(oOrd.ordInvoiceDetailID), -1);
-            oInfo.InvoiceID = cNull.ToSysInt32(oDR.GetSqlValue(oOrd.ordInvoiceID), -1);
-            oInfo.FeeID = cNull.ToSysInt32(oDR.GetSqlValue(oOrd.ordFeeID), -1);
-            oInfo.ServiceID = cNull.ToSysInt32(oDR.GetSqlValue(oOrd.ordServiceID), -1);
-            oInfo.Description = cNull.ToSysString(oDR.GetSqlValue(oOrd.ordDescription));
-            oInfo.Qty = cNull.ToSysInt16(oDR.GetSqlValue(oOrd.ordQty));
-            oInfo.UnitPrice = cNull.ToSysDecimal(oDR.GetSqlValue(oOrd.ordUnitPrice));
-            oInfo.BasePrice = cNull.ToSysDecimal(oDR.GetSqlValue(oOrd.ordBasePrice));
-            oInfo.Taxed = cNull.ToSysBoolean(oDR.GetSqlValue(oOrd.ordTaxed));
-            oInfo.Cost = cNull.ToSysDecimal(oDR.GetSqlValue(oOrd.ordCost));
-            oInfo.FeeServiceID = cNull.ToSysInt32(oDR.GetSqlValue(oOrd.ordFeeServiceID), -1);
-            oInfo.AutoPopulated = cNull.ToSysBoolean(oDR.GetSqlValue(oOrd.ordAutoPopluated));
-            oInfo.QtyLinked = cNull.ToSysBoolean(oDR.GetSqlValue(oOrd.ordQuantityLinked));
+            oInfo.InvoiceDetailID = cNull.ToSysInt32(oDR.GetValue(oOrd.ordInvoiceDetailID), -1);
+            oInfo.InvoiceID = cNull.ToSysInt32(oDR.GetValue(oOrd.ordInvoiceID), -1);
+            oInfo.FeeID = cNull.ToSysInt32(oDR.GetValue(oOrd.ordFeeID), -1);
+            oInfo.ServiceID = cNull.ToSysInt32(oDR.GetValue(oOrd.ordServiceID), -1);
+            oInfo.Description = cNull.ToSysString(oDR.GetValue(oOrd.ordDescription));
+            oInfo.Qty = cNull.ToSysInt16(oDR.GetValue(oOrd.ordQty));
+            oInfo.UnitPrice = cNull.ToSysDecimal(oDR.GetValue(oOrd.ordUnitPrice));
+            oInfo.BasePrice = cNull.ToSysDecimal(oDR.GetValue(oOrd.ordBasePrice));
+            oInfo.Taxed = cNull.ToSysBoolean(oDR.GetValue(oOrd.ordTaxed));
+            oInfo.Cost = cNull.ToSysDecimal(oDR.GetValue(oOrd.ordCost));
+            oInfo.FeeServiceID = cNull.ToSysInt32(oDR.GetValue(oOrd.ordFeeServiceID), -1);
+            oInfo.AutoPopulated = cNull.ToSysBoolean(oDR.GetValue(oOrd.ordAutoPopluated));
+            oInfo.QtyLinked = cNull.ToSysBoolean(oDR.GetValue(oOrd.ordQuantityLinked));
 
             return oInfo;
         }
@@ -790,9 +791,9 @@ namespace PlusDataMgr
                 int iPageSize)
         {
             List<cInvoiceList_LocationDR> oInfoCol = new List<cInvoiceList_LocationDR>();
-            using (SqlConnection oConn = this.GetConnectionJur())
+            using (NpgsqlConnection oConn = this.GetConnectionJur())
             {
-                using (SqlCommand oCmd = new SqlCommand())
+                using (NpgsqlCommand oCmd = new NpgsqlCommand())
                 {
                     oCmd.CommandType = CommandType.StoredProcedure;
                     oCmd.CommandText = "usp_Invoice_ListLocation";
@@ -803,7 +804,7 @@ namespace PlusDataMgr
                     oCmd.Parameters.AddWithValue("@PageSize", iPageSize);
 
 
-                    using (SqlDataReader oDR = oCmd.ExecuteReader(CommandBehavior.CloseConnection))
+                    using (NpgsqlDataReader oDR = oCmd.ExecuteReader(CommandBehavior.CloseConnection))
                     {
                         if (oDR != null)
                         {
@@ -838,9 +839,9 @@ namespace PlusDataMgr
         public virtual List<cInvoiceList_LocationDR> GetInvoice_ByInvoiceID(int invNum)
         {
             List<cInvoiceList_LocationDR> oInfoCol = new List<cInvoiceList_LocationDR>();
-            using (SqlConnection oConn = this.GetConnectionJur())
+            using (NpgsqlConnection oConn = this.GetConnectionJur())
             {
-                using (SqlCommand oCmd = new SqlCommand())
+                using (NpgsqlCommand oCmd = new NpgsqlCommand())
                 {
                     oCmd.CommandType = CommandType.StoredProcedure;
                     oCmd.CommandText = "usp_Invoice_ByInvoiceID";
@@ -849,7 +850,7 @@ namespace PlusDataMgr
                     oCmd.Parameters.AddWithValue("@InvoiceID", Convert.ToInt32(invNum));
 
 
-                    using (SqlDataReader oDR = oCmd.ExecuteReader(CommandBehavior.CloseConnection))
+                    using (NpgsqlDataReader oDR = oCmd.ExecuteReader(CommandBehavior.CloseConnection))
                     {
                         if (oDR != null)
                         {
@@ -885,20 +886,20 @@ namespace PlusDataMgr
         /// Shared mapper for the location-list and by-ID results; both queries must return the same
         /// ten columns.
         /// </summary>
-        private cInvoiceList_LocationDR PopulateInvoiceList_Location(SqlDataReader oDR, InvoiceList_LocationOrdinals oOrd)
+        private cInvoiceList_LocationDR PopulateInvoiceList_Location(NpgsqlDataReader oDR, InvoiceList_LocationOrdinals oOrd)
         {
             cInvoiceList_LocationDR oInfo = new cInvoiceList_LocationDR();
 
-            oInfo.InvoiceID = cNull.ToSysInt32(oDR.GetSqlValue(oOrd.ordInvoiceID), -1);
-            oInfo.Void = cNull.ToSysBoolean(oDR.GetSqlValue(oOrd.ordVoid));
-            oInfo.FirstName = cNull.ToSysString(oDR.GetSqlValue(oOrd.ordFirstName));
-            oInfo.MiddleName = cNull.ToSysString(oDR.GetSqlValue(oOrd.ordMiddleName));
-            oInfo.LastName = cNull.ToSysString(oDR.GetSqlValue(oOrd.ordLastName));
-            oInfo.ApptTime = cNull.ToSysDateTime(oDR.GetSqlValue(oOrd.ordApptTime));
-            oInfo.InvoiceNumber = cNull.ToSysInt64(oDR.GetSqlValue(oOrd.ordInvoiceNumber));
-            oInfo.ReportID = cNull.ToSysInt32(oDR.GetSqlValue(oOrd.ReportID), -1);
-            oInfo.Note = cNull.ToSysString(oDR.GetSqlValue(oOrd.ordNote));
-            oInfo.InvoiceAmt = cNull.ToSysDecimal(oDR.GetSqlValue(oOrd.ordInvoiceAmt));
+            oInfo.InvoiceID = cNull.ToSysInt32(oDR.GetValue(oOrd.ordInvoiceID), -1);
+            oInfo.Void = cNull.ToSysBoolean(oDR.GetValue(oOrd.ordVoid));
+            oInfo.FirstName = cNull.ToSysString(oDR.GetValue(oOrd.ordFirstName));
+            oInfo.MiddleName = cNull.ToSysString(oDR.GetValue(oOrd.ordMiddleName));
+            oInfo.LastName = cNull.ToSysString(oDR.GetValue(oOrd.ordLastName));
+            oInfo.ApptTime = cNull.ToSysDateTime(oDR.GetValue(oOrd.ordApptTime));
+            oInfo.InvoiceNumber = cNull.ToSysInt64(oDR.GetValue(oOrd.ordInvoiceNumber));
+            oInfo.ReportID = cNull.ToSysInt32(oDR.GetValue(oOrd.ReportID), -1);
+            oInfo.Note = cNull.ToSysString(oDR.GetValue(oOrd.ordNote));
+            oInfo.InvoiceAmt = cNull.ToSysDecimal(oDR.GetValue(oOrd.ordInvoiceAmt));
 
             return oInfo;
         }
@@ -909,9 +910,9 @@ namespace PlusDataMgr
         /// </summary>
         public virtual void VoidInvoice(int iInvoiceID, string strVoidReason, WebUserID iWebUserID)
         {
-            using (SqlConnection oConn = this.GetConnectionJur())
+            using (NpgsqlConnection oConn = this.GetConnectionJur())
             {
-                using (SqlCommand oCmd = new SqlCommand())
+                using (NpgsqlCommand oCmd = new NpgsqlCommand())
                 {
                     oCmd.CommandType = CommandType.StoredProcedure;
                     oCmd.CommandText = "usp_Invoice_Void";
@@ -939,9 +940,9 @@ namespace PlusDataMgr
         /// </summary>
         public virtual void UnVoidInvoice(int iInvoiceID, WebUserID iWebUserID)
         {
-            using (SqlConnection oConn = this.GetConnectionJur())
+            using (NpgsqlConnection oConn = this.GetConnectionJur())
             {
-                using (SqlCommand oCmd = new SqlCommand())
+                using (NpgsqlCommand oCmd = new NpgsqlCommand())
                 {
                     oCmd.CommandType = CommandType.StoredProcedure;
                     oCmd.CommandText = "usp_Invoice_UnVoid";
@@ -968,9 +969,9 @@ namespace PlusDataMgr
         {
             cInvoiceServiceInfoDR oInfo = new cInvoiceServiceInfoDR();
 
-            using (SqlConnection oConn = this.GetConnectionJur())
+            using (NpgsqlConnection oConn = this.GetConnectionJur())
             {
-                using (SqlCommand oCmd = new SqlCommand())
+                using (NpgsqlCommand oCmd = new NpgsqlCommand())
                 {
                     oCmd.CommandType = CommandType.StoredProcedure;
                     oCmd.CommandText = "usp_Invoice_GetServiceInfo";
@@ -978,22 +979,22 @@ namespace PlusDataMgr
 
                     oCmd.Parameters.AddWithValue("@InvoiceID", iInvoiceID);
 
-                    oCmd.Parameters.Add("@AppointmentID", SqlDbType.Int, 0);
+                    oCmd.Parameters.Add("@AppointmentID", NpgsqlDbType.Integer, 0);
                     oCmd.Parameters["@AppointmentID"].Direction = ParameterDirection.Output;
 
-                    oCmd.Parameters.Add("@ClientID", SqlDbType.BigInt, 0);
+                    oCmd.Parameters.Add("@ClientID", NpgsqlDbType.Bigint, 0);
                     oCmd.Parameters["@ClientID"].Direction = ParameterDirection.Output;
 
-                    oCmd.Parameters.Add("@VehicleID", SqlDbType.BigInt, 0);
+                    oCmd.Parameters.Add("@VehicleID", NpgsqlDbType.Bigint, 0);
                     oCmd.Parameters["@VehicleID"].Direction = ParameterDirection.Output;
 
-                    oCmd.Parameters.Add("@ServiceID", SqlDbType.Int, 0);
+                    oCmd.Parameters.Add("@ServiceID", NpgsqlDbType.Integer, 0);
                     oCmd.Parameters["@ServiceID"].Direction = ParameterDirection.Output;
 
-                    oCmd.Parameters.Add("@PaidToDate", SqlDbType.SmallDateTime, 0);
+                    oCmd.Parameters.Add("@PaidToDate", NpgsqlDbType.Timestamp, 0);
                     oCmd.Parameters["@PaidToDate"].Direction = ParameterDirection.Output;
 
-                    oCmd.Parameters.Add("@NextMonitorDate", SqlDbType.SmallDateTime, 0);
+                    oCmd.Parameters.Add("@NextMonitorDate", NpgsqlDbType.Timestamp, 0);
                     oCmd.Parameters["@NextMonitorDate"].Direction = ParameterDirection.Output;
 
                     oCmd.ExecuteNonQuery();
@@ -1017,9 +1018,9 @@ namespace PlusDataMgr
         {
             cNewInvoiceDataDR oInfo = new cNewInvoiceDataDR();
 
-            using (SqlConnection oConn = this.GetConnectionJur())
+            using (NpgsqlConnection oConn = this.GetConnectionJur())
             {
-                using (SqlCommand oCmd = new SqlCommand())
+                using (NpgsqlCommand oCmd = new NpgsqlCommand())
                 {
                     oCmd.CommandType = CommandType.StoredProcedure;
                     oCmd.CommandText = "usp_Invoice_GetNewInvoiceData";
@@ -1030,42 +1031,42 @@ namespace PlusDataMgr
                     oCmd.Parameters.AddWithValue("@VehicleID", iVehicleID);
                     oCmd.Parameters["@VehicleID"].Direction = ParameterDirection.InputOutput;
 
-                    oCmd.Parameters.Add("@PrevBal", SqlDbType.SmallMoney, 0);
+                    oCmd.Parameters.Add("@PrevBal", NpgsqlDbType.Numeric, 0);
                     oCmd.Parameters["@PrevBal"].Direction = ParameterDirection.Output;
 
-                    oCmd.Parameters.Add("@PaidToDT", SqlDbType.DateTime, 0);
+                    oCmd.Parameters.Add("@PaidToDT", NpgsqlDbType.Timestamp, 0);
                     oCmd.Parameters["@PaidToDT"].Direction = ParameterDirection.Output;
 
-                    oCmd.Parameters.Add("@NextMonitorDate", SqlDbType.DateTime, 0);
+                    oCmd.Parameters.Add("@NextMonitorDate", NpgsqlDbType.Timestamp, 0);
                     oCmd.Parameters["@NextMonitorDate"].Direction = ParameterDirection.Output;
 
-                    oCmd.Parameters.Add("@NextAppointmentDT", SqlDbType.DateTime, 0);
+                    oCmd.Parameters.Add("@NextAppointmentDT", NpgsqlDbType.Timestamp, 0);
                     oCmd.Parameters["@NextAppointmentDT"].Direction = ParameterDirection.Output;
 
                     // Output text longer than 40 characters is cut to 40 when it comes back.
-                    oCmd.Parameters.Add("@ServiceDescription", SqlDbType.VarChar, 40);
+                    oCmd.Parameters.Add("@ServiceDescription", NpgsqlDbType.Varchar, 40);
                     oCmd.Parameters["@ServiceDescription"].Direction = ParameterDirection.Output;
 
-                    oCmd.Parameters.Add("@NextAppointmentID", SqlDbType.Int, 0);
+                    oCmd.Parameters.Add("@NextAppointmentID", NpgsqlDbType.Integer, 0);
                     oCmd.Parameters["@NextAppointmentID"].Direction = ParameterDirection.Output;
-                    oCmd.Parameters.Add("@ProgEOPEligibleDate", SqlDbType.DateTime, 0);
+                    oCmd.Parameters.Add("@ProgEOPEligibleDate", NpgsqlDbType.Timestamp, 0);
                     oCmd.Parameters["@ProgEOPEligibleDate"].Direction = ParameterDirection.Output;
-                    oCmd.Parameters.Add("@MonitorDiscount", SqlDbType.Int, 0);
+                    oCmd.Parameters.Add("@MonitorDiscount", NpgsqlDbType.Integer, 0);
                     oCmd.Parameters["@MonitorDiscount"].Direction = ParameterDirection.Output;
 
-                    oCmd.Parameters.Add("@ProtPlan", SqlDbType.Bit, 0);
+                    oCmd.Parameters.Add("@ProtPlan", NpgsqlDbType.Boolean, 0);
                     oCmd.Parameters["@ProtPlan"].Direction = ParameterDirection.Output;
 
-                    oCmd.Parameters.Add("@HomeLocationID", SqlDbType.Int, 0);
+                    oCmd.Parameters.Add("@HomeLocationID", NpgsqlDbType.Integer, 0);
                     oCmd.Parameters["@HomeLocationID"].Direction = ParameterDirection.Output;
                     
-                    oCmd.Parameters.Add("@Indigent", SqlDbType.Bit, 0);
+                    oCmd.Parameters.Add("@Indigent", NpgsqlDbType.Boolean, 0);
                     oCmd.Parameters["@Indigent"].Direction = ParameterDirection.Output;
 
-                    oCmd.Parameters.Add("@ProgramTypeID", SqlDbType.Int, 0);
+                    oCmd.Parameters.Add("@ProgramTypeID", NpgsqlDbType.Integer, 0);
                     oCmd.Parameters["@ProgramTypeID"].Direction = ParameterDirection.Output;
 
-                    oCmd.Parameters.Add("@Indian", SqlDbType.Bit, 0);
+                    oCmd.Parameters.Add("@Indian", NpgsqlDbType.Boolean, 0);
                     oCmd.Parameters["@Indian"].Direction = ParameterDirection.Output;
 
                     
@@ -1097,9 +1098,9 @@ namespace PlusDataMgr
         public virtual List<cInvoice_ListIncompleteDR> GetInvoiceIncompleteList(long iVehicleID, bool bNoComm)
         {
             List<cInvoice_ListIncompleteDR> oInfoCol = new List<cInvoice_ListIncompleteDR>();
-            using (SqlConnection oConn = this.GetConnectionJur())
+            using (NpgsqlConnection oConn = this.GetConnectionJur())
             {
-                using (SqlCommand oCmd = new SqlCommand())
+                using (NpgsqlCommand oCmd = new NpgsqlCommand())
                 {
                     oCmd.CommandType = CommandType.StoredProcedure;
                     oCmd.CommandText = "usp_Invoice_ListIncomplete";
@@ -1108,7 +1109,7 @@ namespace PlusDataMgr
                     oCmd.Parameters.AddWithValue("@VehicleID", iVehicleID);
                     oCmd.Parameters.AddWithValue("@NoComm", bNoComm);
 
-                    using (SqlDataReader oDR = oCmd.ExecuteReader(CommandBehavior.CloseConnection))
+                    using (NpgsqlDataReader oDR = oCmd.ExecuteReader(CommandBehavior.CloseConnection))
                     {
                         if (oDR != null)
                         {
@@ -1141,22 +1142,22 @@ namespace PlusDataMgr
 
             return oInfoCol; ;
         }
-        private cInvoice_ListIncompleteDR PopulateInvoice_ListIncomplete(SqlDataReader oDR, Invoice_ListIncompleteOrdinals oOrd)
+        private cInvoice_ListIncompleteDR PopulateInvoice_ListIncomplete(NpgsqlDataReader oDR, Invoice_ListIncompleteOrdinals oOrd)
         {
             cInvoice_ListIncompleteDR oInfo = new cInvoice_ListIncompleteDR();
 
-            oInfo.InvoiceID = cNull.ToSysInt32(oDR.GetSqlValue(oOrd.ordInvoiceID), -1);
-            oInfo.InvoiceNumber = cNull.ToSysInt64(oDR.GetSqlValue(oOrd.ordInvoiceNumber));
-            oInfo.InvoiceAmt = cNull.ToSysMoney(oDR.GetSqlValue(oOrd.ordInvoiceAmt));
-            oInfo.InvoiceDate = cNull.ToSysDateTime(oDR.GetSqlValue(oOrd.ordInvoiceDate));
-            oInfo.AppointmentID = cNull.ToSysInt32(oDR.GetSqlValue(oOrd.ordAppointmentID), -1);
-            oInfo.ServiceID = cNull.ToSysInt32(oDR.GetSqlValue(oOrd.ordServiceID), -1);
-            oInfo.PaidToDt = cNull.ToSysDateTime(oDR.GetSqlValue(oOrd.ordPaidToDt));
-            oInfo.NextMonitorDate = cNull.ToSysDateTime(oDR.GetSqlValue(oOrd.ordNextMonitorDate));
-            oInfo.ServiceDescription = cNull.ToSysString(oDR.GetSqlValue(oOrd.ordServiceDescription));
-            oInfo.Odometer = cNull.ToSysInt32(oDR.GetSqlValue(oOrd.ordOdometer), -1);
-            oInfo.SerialNumber = cNull.ToSysString(oDR.GetSqlValue(oOrd.ordSerialNumber));
-            oInfo.InvoiceSnaphotID = cNull.ToSysInt32(oDR.GetSqlValue(oOrd.ordInvoiceSnaphotID), -1);
+            oInfo.InvoiceID = cNull.ToSysInt32(oDR.GetValue(oOrd.ordInvoiceID), -1);
+            oInfo.InvoiceNumber = cNull.ToSysInt64(oDR.GetValue(oOrd.ordInvoiceNumber));
+            oInfo.InvoiceAmt = cNull.ToSysMoney(oDR.GetValue(oOrd.ordInvoiceAmt));
+            oInfo.InvoiceDate = cNull.ToSysDateTime(oDR.GetValue(oOrd.ordInvoiceDate));
+            oInfo.AppointmentID = cNull.ToSysInt32(oDR.GetValue(oOrd.ordAppointmentID), -1);
+            oInfo.ServiceID = cNull.ToSysInt32(oDR.GetValue(oOrd.ordServiceID), -1);
+            oInfo.PaidToDt = cNull.ToSysDateTime(oDR.GetValue(oOrd.ordPaidToDt));
+            oInfo.NextMonitorDate = cNull.ToSysDateTime(oDR.GetValue(oOrd.ordNextMonitorDate));
+            oInfo.ServiceDescription = cNull.ToSysString(oDR.GetValue(oOrd.ordServiceDescription));
+            oInfo.Odometer = cNull.ToSysInt32(oDR.GetValue(oOrd.ordOdometer), -1);
+            oInfo.SerialNumber = cNull.ToSysString(oDR.GetValue(oOrd.ordSerialNumber));
+            oInfo.InvoiceSnaphotID = cNull.ToSysInt32(oDR.GetValue(oOrd.ordInvoiceSnaphotID), -1);
 
             return oInfo;
         }
@@ -1168,9 +1169,9 @@ namespace PlusDataMgr
         public virtual int GetNextInvoiceNumber(LocationID iLocationID)
         {
             int oInfo;
-            using (SqlConnection oConn = this.GetConnectionJur())
+            using (NpgsqlConnection oConn = this.GetConnectionJur())
             {
-                using (SqlCommand oCmd = new SqlCommand())
+                using (NpgsqlCommand oCmd = new NpgsqlCommand())
                 {
                     oCmd.CommandType = CommandType.StoredProcedure;
                     oCmd.CommandText = "usp_Invoice_GetNextNum";
@@ -1178,7 +1179,7 @@ namespace PlusDataMgr
 
                     oCmd.Parameters.AddWithValue("@AppointmentID", DBNull.Value);
                     oCmd.Parameters.AddWithValue("@ClientID", DBNull.Value);
-                    oCmd.Parameters.Add("@InvoiceNum", SqlDbType.Int, 4);
+                    oCmd.Parameters.Add("@InvoiceNum", NpgsqlDbType.Integer, 4);
                     oCmd.Parameters["@InvoiceNum"].Direction = ParameterDirection.Output;
 
                     oCmd.Parameters.AddWithValue("@LocationID", (int)iLocationID);
@@ -1201,9 +1202,9 @@ namespace PlusDataMgr
         /// </summary>
         public virtual bool SaveCTReport(cInvoiceReportRecordGeneric oReport, WebUserID AuditID)
         {
-            using (SqlConnection oConn = this.GetConnectionJur())
+            using (NpgsqlConnection oConn = this.GetConnectionJur())
             {
-                using (SqlCommand oCmd = new SqlCommand())
+                using (NpgsqlCommand oCmd = new NpgsqlCommand())
                 {
                     oCmd.CommandType = CommandType.StoredProcedure;
                     oCmd.Connection = oConn;
@@ -1237,42 +1238,42 @@ namespace PlusDataMgr
             DateTime dtServiceDate, int iServiceID, int iWebUserID, int iJurisdictionID, List<LocationServicePaymentXref> oServicePayments)
         {
             int iContInvoiceID = -1;
-            using (SqlConnection oConn = this.GetConnectionJur())
+            using (NpgsqlConnection oConn = this.GetConnectionJur())
             {
-                using (SqlTransaction oTrans = oConn.BeginTransaction())
+                using (NpgsqlTransaction oTrans = oConn.BeginTransaction())
                 {
-                    SqlCommand oCmd;
+                    NpgsqlCommand oCmd;
                     #region Create Contractor Invoice
-                    oCmd = new SqlCommand();
+                    oCmd = new NpgsqlCommand();
                     oCmd.CommandType = CommandType.StoredProcedure;
                     oCmd.CommandText = "usp_ContractorInvoice_Save";
                     oCmd.Connection = oConn;
                     oCmd.Transaction = oTrans;
 
-                    oCmd.Parameters.Add("@ContractorInvoiceID", SqlDbType.Int);
+                    oCmd.Parameters.Add("@ContractorInvoiceID", NpgsqlDbType.Integer);
                     oCmd.Parameters["@ContractorInvoiceID"].Direction = ParameterDirection.Output;
 
-                    oCmd.Parameters.Add("@ClientID", SqlDbType.BigInt);
+                    oCmd.Parameters.Add("@ClientID", NpgsqlDbType.Bigint);
                     oCmd.Parameters["@ClientID"].Direction = ParameterDirection.Input;
                     oCmd.Parameters["@ClientID"].Value = cNull.ToDB(lClientID);
 
-                    oCmd.Parameters.Add("@VehicleID", SqlDbType.BigInt);
+                    oCmd.Parameters.Add("@VehicleID", NpgsqlDbType.Bigint);
                     oCmd.Parameters["@VehicleID"].Direction = ParameterDirection.Input;
                     oCmd.Parameters["@VehicleID"].Value = cNull.ToDB(lVehicleID);
 
-                    oCmd.Parameters.Add("@LocationID", SqlDbType.Int);
+                    oCmd.Parameters.Add("@LocationID", NpgsqlDbType.Integer);
                     oCmd.Parameters["@LocationID"].Direction = ParameterDirection.Input;
                     oCmd.Parameters["@LocationID"].Value = cNull.ToDB(iLocationID);
 
-                    oCmd.Parameters.Add("@ServiceDate", SqlDbType.SmallDateTime);
+                    oCmd.Parameters.Add("@ServiceDate", NpgsqlDbType.Timestamp);
                     oCmd.Parameters["@ServiceDate"].Direction = ParameterDirection.Input;
                     oCmd.Parameters["@ServiceDate"].Value = cNull.ToDB(dtServiceDate);
 
-                    oCmd.Parameters.Add("@ServiceID", SqlDbType.Int);
+                    oCmd.Parameters.Add("@ServiceID", NpgsqlDbType.Integer);
                     oCmd.Parameters["@ServiceID"].Direction = ParameterDirection.Input;
                     oCmd.Parameters["@ServiceID"].Value = cNull.ToDB(iServiceID);
 
-                    oCmd.Parameters.Add("@WebUserID", SqlDbType.Int);
+                    oCmd.Parameters.Add("@WebUserID", NpgsqlDbType.Integer);
                     oCmd.Parameters["@WebUserID"].Direction = ParameterDirection.Input;
                     oCmd.Parameters["@WebUserID"].Value = cNull.ToDB(iWebUserID);
 
@@ -1290,34 +1291,34 @@ namespace PlusDataMgr
                         if (oServicePayments.Count == 0)
                         {
                             #region  Create Contractor Invoice Detail Record
-                            oCmd = new SqlCommand();
+                            oCmd = new NpgsqlCommand();
                             oCmd.CommandType = CommandType.StoredProcedure;
                             oCmd.CommandText = "usp_ContractorInvoiceDetail_Ins";
                             oCmd.Connection = oConn;
                             oCmd.Transaction = oTrans;
 
-                            oCmd.Parameters.Add("@ContractorInvoiceID", SqlDbType.Int);
+                            oCmd.Parameters.Add("@ContractorInvoiceID", NpgsqlDbType.Integer);
                             oCmd.Parameters["@ContractorInvoiceID"].Direction = ParameterDirection.Input;
                             oCmd.Parameters["@ContractorInvoiceID"].Value = cNull.ToDB(iContInvoiceID);
 
-                            oCmd.Parameters.Add("@UnitPrice", SqlDbType.Decimal);
+                            oCmd.Parameters.Add("@UnitPrice", NpgsqlDbType.Numeric);
                             oCmd.Parameters["@UnitPrice"].Direction = ParameterDirection.Input;
                             // The default line's price is fixed at 18 and its quantity at 1.
                             oCmd.Parameters["@UnitPrice"].Value = cNull.ToDB(18d);    // this is query price stuff
 
-                            oCmd.Parameters.Add("@Description", SqlDbType.VarChar);
+                            oCmd.Parameters.Add("@Description", NpgsqlDbType.Varchar);
                             oCmd.Parameters["@Description"].Direction = ParameterDirection.Input;
                             oCmd.Parameters["@Description"].Value = cNull.ToDB("Calibration Service Fee");
 
-                            oCmd.Parameters.Add("@Qty", SqlDbType.SmallInt);
+                            oCmd.Parameters.Add("@Qty", NpgsqlDbType.Smallint);
                             oCmd.Parameters["@Qty"].Direction = ParameterDirection.Input;
                             oCmd.Parameters["@Qty"].Value = cNull.ToDB(1);
 
-                            oCmd.Parameters.Add("@ServicePaymentID", SqlDbType.Int);
+                            oCmd.Parameters.Add("@ServicePaymentID", NpgsqlDbType.Integer);
                             oCmd.Parameters["@ServicePaymentID"].Direction = ParameterDirection.Input;
                             oCmd.Parameters["@ServicePaymentID"].Value = cNull.ToDB(16);
 
-                            oCmd.Parameters.Add("@WebUserID", SqlDbType.Int);
+                            oCmd.Parameters.Add("@WebUserID", NpgsqlDbType.Integer);
                             oCmd.Parameters["@WebUserID"].Direction = ParameterDirection.Input;
                             oCmd.Parameters["@WebUserID"].Value = cNull.ToDB(iWebUserID);
 
@@ -1331,33 +1332,33 @@ namespace PlusDataMgr
                         foreach (LocationServicePaymentXref ps in oServicePayments)
                         {
                             #region  Create Contractor Invoice Detail Record
-                            oCmd = new SqlCommand();
+                            oCmd = new NpgsqlCommand();
                             oCmd.CommandType = CommandType.StoredProcedure;
                             oCmd.CommandText = "usp_ContractorInvoiceDetail_Ins";
                             oCmd.Connection = oConn;
                             oCmd.Transaction = oTrans;
 
-                            oCmd.Parameters.Add("@ContractorInvoiceID", SqlDbType.Int);
+                            oCmd.Parameters.Add("@ContractorInvoiceID", NpgsqlDbType.Integer);
                             oCmd.Parameters["@ContractorInvoiceID"].Direction = ParameterDirection.Input;
                             oCmd.Parameters["@ContractorInvoiceID"].Value = cNull.ToDB(iContInvoiceID);
 
-                            oCmd.Parameters.Add("@UnitPrice", SqlDbType.Decimal);
+                            oCmd.Parameters.Add("@UnitPrice", NpgsqlDbType.Numeric);
                             oCmd.Parameters["@UnitPrice"].Direction = ParameterDirection.Input;
                             oCmd.Parameters["@UnitPrice"].Value = cNull.ToDB(ps.Amount);    // this is query price stuff
 
-                            oCmd.Parameters.Add("@Description", SqlDbType.VarChar);
+                            oCmd.Parameters.Add("@Description", NpgsqlDbType.Varchar);
                             oCmd.Parameters["@Description"].Direction = ParameterDirection.Input;
                             oCmd.Parameters["@Description"].Value = cNull.ToDB(ps.ServicePayment.Description);
 
-                            oCmd.Parameters.Add("@Qty", SqlDbType.SmallInt);
+                            oCmd.Parameters.Add("@Qty", NpgsqlDbType.Smallint);
                             oCmd.Parameters["@Qty"].Direction = ParameterDirection.Input;
                             oCmd.Parameters["@Qty"].Value = cNull.ToDB(1);
 
-                            oCmd.Parameters.Add("@ServicePaymentID", SqlDbType.Int);
+                            oCmd.Parameters.Add("@ServicePaymentID", NpgsqlDbType.Integer);
                             oCmd.Parameters["@ServicePaymentID"].Direction = ParameterDirection.Input;
                             oCmd.Parameters["@ServicePaymentID"].Value = cNull.ToDB(ps.ServicePaymentId);
 
-                            oCmd.Parameters.Add("@WebUserID", SqlDbType.Int);
+                            oCmd.Parameters.Add("@WebUserID", NpgsqlDbType.Integer);
                             oCmd.Parameters["@WebUserID"].Direction = ParameterDirection.Input;
                             oCmd.Parameters["@WebUserID"].Value = cNull.ToDB(iWebUserID);
 
@@ -1384,13 +1385,13 @@ namespace PlusDataMgr
         {
             // This connection is not wrapped in a using block, so it stays open after the method
             // returns.
-            SqlConnection oConn = this.GetConnectionJur();
-            using (SqlCommand oCmd = new SqlCommand())
+            NpgsqlConnection oConn = this.GetConnectionJur();
+            using (NpgsqlCommand oCmd = new NpgsqlCommand())
             {
                 oCmd.CommandText = "select dbo.ClientBalance(@ClientID)";
                 oCmd.Connection = oConn;
 
-                oCmd.Parameters.Add("@ClientID", SqlDbType.BigInt);
+                oCmd.Parameters.Add("@ClientID", NpgsqlDbType.Bigint);
                 oCmd.Parameters["@ClientID"].Value = iClientID;
 
                 decimal oVal = Convert.ToDecimal(oCmd.ExecuteScalar());
@@ -1430,15 +1431,15 @@ namespace PlusDataMgr
         {
             decimal retValue = 0;
 
-            using (SqlConnection oConn = this.GetConnectionJur())
+            using (NpgsqlConnection oConn = this.GetConnectionJur())
             {
-                using (SqlCommand oCmd = new SqlCommand())
+                using (NpgsqlCommand oCmd = new NpgsqlCommand())
                 {
                     oCmd.CommandType = CommandType.StoredProcedure;
                     oCmd.CommandText = "usp_MissedApptChargeBalance";
                     oCmd.Connection = oConn;
 
-                    oCmd.Parameters.Add("@ClientID", SqlDbType.BigInt);
+                    oCmd.Parameters.Add("@ClientID", NpgsqlDbType.Bigint);
                     oCmd.Parameters["@ClientID"].Direction = ParameterDirection.Input;
                     oCmd.Parameters["@ClientID"].Value = cNull.ToDB(iClientID);
 
@@ -1456,34 +1457,34 @@ namespace PlusDataMgr
         /// </summary>
         public virtual void SaveCreditCardPayment(cPayment oItem, int iInvoiceID, WebUserID AuditID)
         {
-            SqlConnection oConn = this.GetConnectionJur();
-            using (SqlCommand oCmd = new SqlCommand())
+            NpgsqlConnection oConn = this.GetConnectionJur();
+            using (NpgsqlCommand oCmd = new NpgsqlCommand())
             {
                 oCmd.CommandType = CommandType.StoredProcedure;
                 oCmd.CommandText = "usp_Payment_Save";
                 oCmd.Connection = oConn;
 
-                oCmd.Parameters.Add("@PaymentID", SqlDbType.Int);
+                oCmd.Parameters.Add("@PaymentID", NpgsqlDbType.Integer);
                 oCmd.Parameters["@PaymentID"].Direction = ParameterDirection.InputOutput;
                 oCmd.Parameters["@PaymentID"].Value = cNull.ToDB(oItem.PaymentID);
 
-                oCmd.Parameters.Add("@InvoiceID", SqlDbType.Int);
+                oCmd.Parameters.Add("@InvoiceID", NpgsqlDbType.Integer);
                 oCmd.Parameters["@InvoiceID"].Direction = ParameterDirection.Input;
                 oCmd.Parameters["@InvoiceID"].Value = cNull.ToDB(iInvoiceID);
 
-                oCmd.Parameters.Add("@PaymentTypeID", SqlDbType.Int);
+                oCmd.Parameters.Add("@PaymentTypeID", NpgsqlDbType.Integer);
                 oCmd.Parameters["@PaymentTypeID"].Direction = ParameterDirection.Input;
                 oCmd.Parameters["@PaymentTypeID"].Value = cNull.ToDB(oItem.PaymentTypeID);
 
-                oCmd.Parameters.Add("@PaymentDT", SqlDbType.DateTime);
+                oCmd.Parameters.Add("@PaymentDT", NpgsqlDbType.Timestamp);
                 oCmd.Parameters["@PaymentDT"].Direction = ParameterDirection.Input;
                 oCmd.Parameters["@PaymentDT"].Value = cNull.ToDB(oItem.PaymentDT);
 
-                oCmd.Parameters.Add("@RefNo", SqlDbType.VarChar);
+                oCmd.Parameters.Add("@RefNo", NpgsqlDbType.Varchar);
                 oCmd.Parameters["@RefNo"].Direction = ParameterDirection.Input;
                 oCmd.Parameters["@RefNo"].Value = cNull.ToDB(oItem.RefNo);
 
-                oCmd.Parameters.Add("@Amt", SqlDbType.SmallMoney);
+                oCmd.Parameters.Add("@Amt", NpgsqlDbType.Numeric);
                 oCmd.Parameters["@Amt"].Direction = ParameterDirection.Input;
                 oCmd.Parameters["@Amt"].Value = oItem.Amt;
 
@@ -1492,22 +1493,22 @@ namespace PlusDataMgr
                 oCmd.Parameters["@AuditID"].Direction = ParameterDirection.Input;
 
                 oCmd.ExecuteNonQuery();
-            }//using (SqlCommand oCmd = new SqlCommand()) // Payment
+            }//using (NpgsqlCommand oCmd = new NpgsqlCommand()) // Payment
         }
 
         public List<cUnInvoicedDR> GetUnpaidUnInvoicedItems(long lClientID, bool bUpdateDT)
         {
             List<cUnInvoicedDR> nonTaxList = new List<cUnInvoicedDR>();
-            using (SqlConnection oConn = GetConnectionBase())
+            using (NpgsqlConnection oConn = GetConnectionBase())
             {
-                using (SqlCommand oCmd = oConn.CreateCommand())
+                using (NpgsqlCommand oCmd = oConn.CreateCommand())
                 {
                     oCmd.CommandText = "usp_UnInvoiced_GetUnpaid";
                     oCmd.CommandType = CommandType.StoredProcedure;
                     oCmd.Parameters.Clear();
                     oCmd.Parameters.AddWithValue("@ClientID", lClientID);
                     oCmd.Parameters.AddWithValue("@UpdateDate", bUpdateDT);
-                    using (SqlDataReader dr = oCmd.ExecuteReader())
+                    using (NpgsqlDataReader dr = oCmd.ExecuteReader())
                     {
                         while (dr.Read())
                         {
@@ -1527,7 +1528,7 @@ namespace PlusDataMgr
         /// Each column is read only when it is not NULL, so NULL columns leave the cUnInvoicedDR
         /// defaults in place.
         /// </summary>
-        private cUnInvoicedDR MapToDataTransfer(SqlDataReader oDataReader)
+        private cUnInvoicedDR MapToDataTransfer(NpgsqlDataReader oDataReader)
         {
             cUnInvoicedDR oUnInvoicedDR = new cUnInvoicedDR();
 
@@ -1582,15 +1583,15 @@ namespace PlusDataMgr
         public List<cInvoiceDetailDR> GetInvoiceDetails(int iInvoiceID)
         {
             List<cInvoiceDetailDR> oInvoiceDetailList = new List<cInvoiceDetailDR>();
-            using (SqlConnection oConn = this.GetConnectionJur())
+            using (NpgsqlConnection oConn = this.GetConnectionJur())
             {
-                using (SqlCommand oCmd = oConn.CreateCommand())
+                using (NpgsqlCommand oCmd = oConn.CreateCommand())
                 {
                     oCmd.CommandText = "usp_InvoiceDetail_Fetch";
                     oCmd.CommandType = CommandType.StoredProcedure;
                     oCmd.Parameters.Clear();
                     oCmd.Parameters.AddWithValue("@InvoiceID", iInvoiceID);
-                    using (SqlDataReader dr = oCmd.ExecuteReader())
+                    using (NpgsqlDataReader dr = oCmd.ExecuteReader())
                     {
                         while (dr.Read())
                         {
@@ -1606,7 +1607,7 @@ namespace PlusDataMgr
             return oInvoiceDetailList;
         }
 
-        private cInvoiceDetailDR MapInvoiceDetail(SqlDataReader oDataReader)
+        private cInvoiceDetailDR MapInvoiceDetail(NpgsqlDataReader oDataReader)
         {
             cInvoiceDetailDR oInvoiceDetailDR = new cInvoiceDetailDR();
 
@@ -1653,15 +1654,15 @@ namespace PlusDataMgr
         {            
             List<int> invoicedItems = new List<int>();
             int iInvoicedID = 0;
-            using (SqlConnection oConn = GetConnectionBase())
+            using (NpgsqlConnection oConn = GetConnectionBase())
             {
-                using (SqlCommand oCmd = oConn.CreateCommand())
+                using (NpgsqlCommand oCmd = oConn.CreateCommand())
                 {
                     oCmd.CommandText = "usp_InvoicedRecordsFromLastTwoHours_Get";
                     oCmd.CommandType = CommandType.StoredProcedure;
                     oCmd.Parameters.Clear();
                     oCmd.Parameters.AddWithValue("@ClientID", lClientID);
-                    using (SqlDataReader dr = oCmd.ExecuteReader())
+                    using (NpgsqlDataReader dr = oCmd.ExecuteReader())
                     {
                         while (dr.Read())
                         {                            
@@ -1686,16 +1687,16 @@ namespace PlusDataMgr
         {
             List<int> contInvItems = new List<int>();
             int iServicePaymentID = 0;
-            using (SqlConnection oConn = GetConnectionBase())
+            using (NpgsqlConnection oConn = GetConnectionBase())
             {
-                using (SqlCommand oCmd = oConn.CreateCommand())
+                using (NpgsqlCommand oCmd = oConn.CreateCommand())
                 {
                     oCmd.CommandText = "usp_ContractorInvoiceZeroDollarItemsGet";
                     oCmd.CommandType = CommandType.StoredProcedure;
                     oCmd.Parameters.Clear();
                     oCmd.Parameters.AddWithValue("@LocationID", iLocationID);
                     oCmd.Parameters.AddWithValue("@ServiceID", iServiceID);
-                    using (SqlDataReader dr = oCmd.ExecuteReader())
+                    using (NpgsqlDataReader dr = oCmd.ExecuteReader())
                     {
                         while (dr.Read())
                         {
@@ -1727,9 +1728,9 @@ namespace PlusDataMgr
             // result.
             DateTime dtCurrentDate = DateTime.Now.Date;
 
-            using (SqlConnection oConn = this.GetConnectionJur())
+            using (NpgsqlConnection oConn = this.GetConnectionJur())
             {
-                using (SqlCommand oCmd = oConn.CreateCommand())
+                using (NpgsqlCommand oCmd = oConn.CreateCommand())
                 {
                     oCmd.CommandText = "usp_MaxNextCheckInDate_Get";
                     oCmd.CommandType = CommandType.StoredProcedure;
@@ -1737,7 +1738,7 @@ namespace PlusDataMgr
                     oCmd.Parameters.AddWithValue("@VehicleID", lVehicleID);
                     oCmd.Parameters.AddWithValue("@WebUserID", iWebUserID);
                     oCmd.Parameters.AddWithValue("@CurrentDate", dtCurrentDate);
-                    using (SqlDataReader dr = oCmd.ExecuteReader())
+                    using (NpgsqlDataReader dr = oCmd.ExecuteReader())
                     {
                         while (dr.Read())
                         {
@@ -1767,16 +1768,16 @@ namespace PlusDataMgr
 
             DateTime dtCurrentDate = DateTime.Now.Date;
 
-            using (SqlConnection oConn = this.GetConnectionBase())
+            using (NpgsqlConnection oConn = this.GetConnectionBase())
             {
-                using (SqlCommand oCmd = oConn.CreateCommand())
+                using (NpgsqlCommand oCmd = oConn.CreateCommand())
                 {
                     oCmd.CommandText = "usp_LastNextServiceDate_Get";
                     oCmd.CommandType = CommandType.StoredProcedure;
                     oCmd.Parameters.Clear();
                     oCmd.Parameters.AddWithValue("@VehicleID", lVehicleID);
                     oCmd.Parameters.AddWithValue("@JurisdictionID", iJurisdictionID);
-                    using (SqlDataReader dr = oCmd.ExecuteReader())
+                    using (NpgsqlDataReader dr = oCmd.ExecuteReader())
                     {
                         while (dr.Read())
                         {
@@ -1804,16 +1805,16 @@ namespace PlusDataMgr
 
             DateTime dtCurrentDate = DateTime.Now.Date;
 
-            using (SqlConnection oConn = this.GetConnectionBase())
+            using (NpgsqlConnection oConn = this.GetConnectionBase())
             {
-                using (SqlCommand oCmd = oConn.CreateCommand())
+                using (NpgsqlCommand oCmd = oConn.CreateCommand())
                 {
                     oCmd.CommandText = "usp_LastNextServiceDatePAM_Get";
                     oCmd.CommandType = CommandType.StoredProcedure;
                     oCmd.Parameters.Clear();
                     oCmd.Parameters.AddWithValue("@ClientID", lClientID);
                     oCmd.Parameters.AddWithValue("@JurisdictionID", iJurisdictionID);
-                    using (SqlDataReader dr = oCmd.ExecuteReader())
+                    using (NpgsqlDataReader dr = oCmd.ExecuteReader())
                     {
                         while (dr.Read())
                         {

@@ -1,6 +1,6 @@
 using System.Collections.Generic;
 using System.Data;
-using System.Data.SqlClient;
+using Npgsql;
 
 using PlusDataTransfer;
 using PlusCommon;
@@ -23,9 +23,9 @@ namespace PlusDataMgr
 		{
 			List<cTupleID> oStates = new List<cTupleID>();
 
-			using(SqlConnection oConn = GetConnectionBase())
+			using(NpgsqlConnection oConn = GetConnectionBase())
 			{
-				using (SqlCommand oCommand = new SqlCommand())
+				using (NpgsqlCommand oCommand = new NpgsqlCommand())
 				{
 					oCommand.CommandType = CommandType.StoredProcedure;
 					oCommand.CommandText = "usp_Jurisdiction_GetStatesList";
@@ -35,7 +35,7 @@ namespace PlusDataMgr
 
 					// CloseConnection makes disposing the reader close the connection too, so the
 					// later Close is only a repeat and is harmless.
-					using (SqlDataReader oRdr = oCommand.ExecuteReader(CommandBehavior.CloseConnection))
+					using (NpgsqlDataReader oRdr = oCommand.ExecuteReader(CommandBehavior.CloseConnection))
 					{
 						if (oRdr != null)
 						{
@@ -43,9 +43,9 @@ namespace PlusDataMgr
 							{
 								cTupleID oUser = new cTupleID();
 
-								oUser.ID = cNull.ToSysInt32(oRdr.GetSqlValue(oRdr.GetOrdinal("RegionID"))
+								oUser.ID = cNull.ToSysInt32(oRdr.GetValue(oRdr.GetOrdinal("RegionID"))
 									, -1);
-								oUser.Description = cNull.ToSysString(oRdr.GetSqlValue(oRdr.GetOrdinal("Description")));
+								oUser.Description = cNull.ToSysString(oRdr.GetValue(oRdr.GetOrdinal("Description")));
 								
 								oStates.Add(oUser);
 							}

@@ -4,7 +4,8 @@ using System.Linq;
 using System.Text;
 using System.Configuration;
 using System.Data;
-using System.Data.SqlClient;
+using Npgsql;
+using NpgsqlTypes;
 using PlusDataTransfer;
 using PlusCommon;
 using PlusDomain;
@@ -24,9 +25,9 @@ namespace PlusDataMgr
         {
             List<cTupleID> oNameSuffixList = new List<cTupleID>();
 
-            using (SqlConnection oConn = GetConnectionBase())
+            using (NpgsqlConnection oConn = GetConnectionBase())
             {
-                using (SqlCommand oCommand = new SqlCommand())
+                using (NpgsqlCommand oCommand = new NpgsqlCommand())
                 {
                     oCommand.CommandType = CommandType.StoredProcedure;
                     oCommand.CommandText = "usp_NameSuffixLanguageByLangID_Get";
@@ -34,7 +35,7 @@ namespace PlusDataMgr
 
                     oCommand.Parameters.AddWithValue("@LanguageID", iLanguageID);
 
-                    using (SqlDataReader oRdr = oCommand.ExecuteReader(CommandBehavior.CloseConnection))
+                    using (NpgsqlDataReader oRdr = oCommand.ExecuteReader(CommandBehavior.CloseConnection))
                     {
                         if (oRdr != null)
                         {
@@ -42,8 +43,8 @@ namespace PlusDataMgr
                             {
                                 cTupleID oNameSuffix = new cTupleID();
 
-                                oNameSuffix.ID = cNull.ToSysInt32(oRdr.GetSqlValue(oRdr.GetOrdinal("NameSuffixID")), -1);
-                                oNameSuffix.Description = cNull.ToSysString(oRdr.GetSqlValue(oRdr.GetOrdinal("Description")));
+                                oNameSuffix.ID = cNull.ToSysInt32(oRdr.GetValue(oRdr.GetOrdinal("NameSuffixID")), -1);
+                                oNameSuffix.Description = cNull.ToSysString(oRdr.GetValue(oRdr.GetOrdinal("Description")));
 
                                 oNameSuffixList.Add(oNameSuffix);
                             }
@@ -65,9 +66,9 @@ namespace PlusDataMgr
 		{
 			List<cSiteMenuDR> oSiteMenuCollection = new List<cSiteMenuDR>();
 
-			using (SqlConnection oConn = GetConnectionBase())
+			using (NpgsqlConnection oConn = GetConnectionBase())
 			{
-				using (SqlCommand oCommand = new SqlCommand())
+				using (NpgsqlCommand oCommand = new NpgsqlCommand())
 				{
 					oCommand.CommandType = CommandType.StoredProcedure;
 					oCommand.CommandText = "usp_SiteMenu_Get";
@@ -75,9 +76,9 @@ namespace PlusDataMgr
 
 					oCommand.Parameters.AddWithValue("@WebUserID", iWebUserID);
 					oCommand.Parameters.AddWithValue("@LanguageID", iLanguageID);
-					oCommand.Parameters.AddWithValue("@GARNORENApplicationID", GARNORENApplicationID.PAM);
+					oCommand.Parameters.AddWithValue("@GARNORENApplicationID", (int)GARNORENApplicationID.PAM);
 
-					using (SqlDataReader oRdr = oCommand.ExecuteReader(CommandBehavior.CloseConnection))
+					using (NpgsqlDataReader oRdr = oCommand.ExecuteReader(CommandBehavior.CloseConnection))
 					{
 						if (oRdr != null)
 						{
@@ -85,18 +86,18 @@ namespace PlusDataMgr
 							{
 								cSiteMenuDR oSiteMenu = new cSiteMenuDR();
 
-								oSiteMenu.SiteMenuID = cNull.ToSysInt32(oRdr.GetSqlValue(oRdr.GetOrdinal("SiteMenuID"))
+								oSiteMenu.SiteMenuID = cNull.ToSysInt32(oRdr.GetValue(oRdr.GetOrdinal("SiteMenuID"))
 									, -1);
-								oSiteMenu.Text = cNull.ToSysString(oRdr.GetSqlValue(oRdr.GetOrdinal("Text")));
-								oSiteMenu.NavigateURL = cNull.ToSysString(oRdr.GetSqlValue(oRdr.GetOrdinal("NavigateURL")));
-								oSiteMenu.LinkTarget = cNull.ToSysString(oRdr.GetSqlValue(oRdr.GetOrdinal("LinkTarget")));
-								oSiteMenu.OrderNum = cNull.ToSysInt32(oRdr.GetSqlValue(oRdr.GetOrdinal("OrderNum"))
+								oSiteMenu.Text = cNull.ToSysString(oRdr.GetValue(oRdr.GetOrdinal("Text")));
+								oSiteMenu.NavigateURL = cNull.ToSysString(oRdr.GetValue(oRdr.GetOrdinal("NavigateURL")));
+								oSiteMenu.LinkTarget = cNull.ToSysString(oRdr.GetValue(oRdr.GetOrdinal("LinkTarget")));
+								oSiteMenu.OrderNum = cNull.ToSysInt32(oRdr.GetValue(oRdr.GetOrdinal("OrderNum"))
 									, -1);
-								oSiteMenu.ParentID = cNull.ToSysInt32(oRdr.GetSqlValue(oRdr.GetOrdinal("ParentID"))
+								oSiteMenu.ParentID = cNull.ToSysInt32(oRdr.GetValue(oRdr.GetOrdinal("ParentID"))
 									, -1);
-								oSiteMenu.FunctionID = cNull.ToSysInt32(oRdr.GetSqlValue(oRdr.GetOrdinal("FunctionID"))
+								oSiteMenu.FunctionID = cNull.ToSysInt32(oRdr.GetValue(oRdr.GetOrdinal("FunctionID"))
 									, -1);
-								oSiteMenu.GARNORENApplicationID = cNull.ToSysInt32(oRdr.GetSqlValue(oRdr.GetOrdinal("GARNORENApplicationID"))
+								oSiteMenu.GARNORENApplicationID = cNull.ToSysInt32(oRdr.GetValue(oRdr.GetOrdinal("GARNORENApplicationID"))
 									, -1);
 
 								oSiteMenuCollection.Add(oSiteMenu);
@@ -123,9 +124,9 @@ namespace PlusDataMgr
 				// Uses the "UnifiedContext" connection string from the application config rather
 				// than the base connection; a missing entry throws NullReferenceException before
 				// any query runs.
-				using (SqlConnection oConn = SQLHelper.GetConnectionFrom(ConfigurationManager.ConnectionStrings["UnifiedContext"].ConnectionString))
+				using (NpgsqlConnection oConn = SQLHelper.GetConnectionFrom(ConfigurationManager.ConnectionStrings["UnifiedContext"].ConnectionString))
 				{
-					using (SqlCommand oCommand = new SqlCommand())
+					using (NpgsqlCommand oCommand = new NpgsqlCommand())
 					{
 						//setup to call the stored procedure
 						oCommand.CommandType = CommandType.StoredProcedure;
@@ -133,7 +134,7 @@ namespace PlusDataMgr
 						oCommand.Connection = oConn;
 
 						//this is an input parameter
-						oCommand.Parameters.Add("@unitoptionsettingid", SqlDbType.Int);
+						oCommand.Parameters.Add("@unitoptionsettingid", NpgsqlDbType.Integer);
 						oCommand.Parameters["@unitoptionsettingid"].Direction = ParameterDirection.Input;
 						oCommand.Parameters["@unitoptionsettingid"].Value = unitoptionsettingid;
 
@@ -163,9 +164,9 @@ namespace PlusDataMgr
 		{
 			List<cTupleID> oFeeGroups = new List<cTupleID>();
 
-			using (SqlConnection oConn = GetConnectionBase())
+			using (NpgsqlConnection oConn = GetConnectionBase())
 			{
-				using (SqlCommand oCommand = new SqlCommand())
+				using (NpgsqlCommand oCommand = new NpgsqlCommand())
 				{
 					oCommand.CommandType = CommandType.StoredProcedure;
 					oCommand.CommandText = "usp_FeeGroup_DListLocationFGType";
@@ -178,7 +179,7 @@ namespace PlusDataMgr
 					oCommand.Parameters.AddWithValue("@ClientID", iClientID);
 					oCommand.Parameters.AddWithValue("@ClientType", oClientTypeID.ToString());
 
-					using (SqlDataReader oRdr = oCommand.ExecuteReader(CommandBehavior.CloseConnection))
+					using (NpgsqlDataReader oRdr = oCommand.ExecuteReader(CommandBehavior.CloseConnection))
 					{
 						if (oRdr != null)
 						{
@@ -186,9 +187,9 @@ namespace PlusDataMgr
 							{
 								cTupleID oFeeGroup = new cTupleID();
 
-								oFeeGroup.ID = cNull.ToSysInt32(oRdr.GetSqlValue(oRdr.GetOrdinal("FeeGroupID"))
+								oFeeGroup.ID = cNull.ToSysInt32(oRdr.GetValue(oRdr.GetOrdinal("FeeGroupID"))
 									, -1);
-								oFeeGroup.Description = cNull.ToSysString(oRdr.GetSqlValue(oRdr.GetOrdinal("Description")));
+								oFeeGroup.Description = cNull.ToSysString(oRdr.GetValue(oRdr.GetOrdinal("Description")));
 								
 								oFeeGroups.Add(oFeeGroup);
 							}
@@ -206,9 +207,9 @@ namespace PlusDataMgr
         {
             List<cTupleID> oFeeGroups = new List<cTupleID>();
 
-            using (SqlConnection oConn = GetConnectionBase())
+            using (NpgsqlConnection oConn = GetConnectionBase())
             {
-                using (SqlCommand oCommand = new SqlCommand())
+                using (NpgsqlCommand oCommand = new NpgsqlCommand())
                 {
                     oCommand.CommandType = CommandType.StoredProcedure;
                     oCommand.CommandText = "usp_FeeGroup_DListLocation";
@@ -217,7 +218,7 @@ namespace PlusDataMgr
                     oCommand.Parameters.AddWithValue("@LocationID", (int)iLocationID);
 					oCommand.Parameters.AddWithValue("@ClientID", iClientID);
 
-                    using (SqlDataReader oRdr = oCommand.ExecuteReader(CommandBehavior.CloseConnection))
+                    using (NpgsqlDataReader oRdr = oCommand.ExecuteReader(CommandBehavior.CloseConnection))
                     {
                         if (oRdr != null)
                         {
@@ -225,9 +226,9 @@ namespace PlusDataMgr
                             {
                                 cTupleID oFeeGroup = new cTupleID();
 
-                                oFeeGroup.ID = cNull.ToSysInt32(oRdr.GetSqlValue(oRdr.GetOrdinal("FeeGroupID"))
+                                oFeeGroup.ID = cNull.ToSysInt32(oRdr.GetValue(oRdr.GetOrdinal("FeeGroupID"))
                                     , -1);
-                                oFeeGroup.Description = cNull.ToSysString(oRdr.GetSqlValue(oRdr.GetOrdinal("Description")));
+                                oFeeGroup.Description = cNull.ToSysString(oRdr.GetValue(oRdr.GetOrdinal("Description")));
 
                                 oFeeGroups.Add(oFeeGroup);
                             }
@@ -248,9 +249,9 @@ namespace PlusDataMgr
 		{
 			List<cUnifiedStateOptionDR> oUnifiedStateOptions = new List<cUnifiedStateOptionDR>();
 
-			using (SqlConnection oConn = GetConnectionBase())
+			using (NpgsqlConnection oConn = GetConnectionBase())
 			{
-				using (SqlCommand oCommand = new SqlCommand())
+				using (NpgsqlCommand oCommand = new NpgsqlCommand())
 				{
 					oCommand.CommandType = CommandType.StoredProcedure;
 					oCommand.CommandText = "usp_UnifiedStateOptionsByState_Get";
@@ -260,7 +261,7 @@ namespace PlusDataMgr
 
 					oCommand.Parameters.AddWithValue("@ClientTypeId", iClientTypeId);
 
-					using (SqlDataReader oRdr = oCommand.ExecuteReader(CommandBehavior.CloseConnection))
+					using (NpgsqlDataReader oRdr = oCommand.ExecuteReader(CommandBehavior.CloseConnection))
 					{
 						if (oRdr != null)
 						{
@@ -268,14 +269,14 @@ namespace PlusDataMgr
 							{
 								cUnifiedStateOptionDR oUnifiedStateOption = new cUnifiedStateOptionDR();
 
-								oUnifiedStateOption.UnifiedStateOptionID = cNull.ToSysInt32(oRdr.GetSqlValue(oRdr.GetOrdinal("UnifiedStateOptionID"))
+								oUnifiedStateOption.UnifiedStateOptionID = cNull.ToSysInt32(oRdr.GetValue(oRdr.GetOrdinal("UnifiedStateOptionID"))
 									, -1);
-								oUnifiedStateOption.UnifiedUnitOptionSettingID = cNull.ToSysInt32(oRdr.GetSqlValue(oRdr.GetOrdinal("UnifiedUnitOptionSettingID"))
+								oUnifiedStateOption.UnifiedUnitOptionSettingID = cNull.ToSysInt32(oRdr.GetValue(oRdr.GetOrdinal("UnifiedUnitOptionSettingID"))
 									, -1);
-								oUnifiedStateOption.Description = cNull.ToSysString(oRdr.GetSqlValue(oRdr.GetOrdinal("Description")));
+								oUnifiedStateOption.Description = cNull.ToSysString(oRdr.GetValue(oRdr.GetOrdinal("Description")));
 								// The cNull helper decides what a null IsDefault becomes; no
 								// default is given here.
-								oUnifiedStateOption.IsDefault = cNull.ToSysBoolean(oRdr.GetSqlValue(oRdr.GetOrdinal("IsDefault")));
+								oUnifiedStateOption.IsDefault = cNull.ToSysBoolean(oRdr.GetValue(oRdr.GetOrdinal("IsDefault")));
 								
 								oUnifiedStateOptions.Add(oUnifiedStateOption);
 							}
@@ -296,9 +297,9 @@ namespace PlusDataMgr
 		{
 			List<cUnifiedStateOptionDR> oUnifiedStateOptions = new List<cUnifiedStateOptionDR>();
 
-			using (SqlConnection oConn = GetConnectionBase())
+			using (NpgsqlConnection oConn = GetConnectionBase())
 			{
-				using (SqlCommand oCommand = new SqlCommand())
+				using (NpgsqlCommand oCommand = new NpgsqlCommand())
 				{
 					oCommand.CommandType = CommandType.StoredProcedure;
 					oCommand.CommandText = "usp_PAMUnifiedStateOptionsByState_Get";
@@ -306,7 +307,7 @@ namespace PlusDataMgr
 
 					oCommand.Parameters.AddWithValue("@ConvictionStateRegionID", (int)iConvictionStateRegionID);
 
-					using (SqlDataReader oRdr = oCommand.ExecuteReader(CommandBehavior.CloseConnection))
+					using (NpgsqlDataReader oRdr = oCommand.ExecuteReader(CommandBehavior.CloseConnection))
 					{
 						if (oRdr != null)
 						{
@@ -314,12 +315,12 @@ namespace PlusDataMgr
 							{
 								cUnifiedStateOptionDR oUnifiedStateOption = new cUnifiedStateOptionDR();
 
-								oUnifiedStateOption.UnifiedStateOptionID = cNull.ToSysInt32(oRdr.GetSqlValue(oRdr.GetOrdinal("UnifiedStateOptionID"))
+								oUnifiedStateOption.UnifiedStateOptionID = cNull.ToSysInt32(oRdr.GetValue(oRdr.GetOrdinal("UnifiedStateOptionID"))
 									, -1);
-								oUnifiedStateOption.UnifiedUnitOptionSettingID = cNull.ToSysInt32(oRdr.GetSqlValue(oRdr.GetOrdinal("UnifiedUnitOptionSettingID"))
+								oUnifiedStateOption.UnifiedUnitOptionSettingID = cNull.ToSysInt32(oRdr.GetValue(oRdr.GetOrdinal("UnifiedUnitOptionSettingID"))
 									, -1);
-								oUnifiedStateOption.Description = cNull.ToSysString(oRdr.GetSqlValue(oRdr.GetOrdinal("Description")));
-								oUnifiedStateOption.IsDefault = cNull.ToSysBoolean(oRdr.GetSqlValue(oRdr.GetOrdinal("IsDefault")));
+								oUnifiedStateOption.Description = cNull.ToSysString(oRdr.GetValue(oRdr.GetOrdinal("Description")));
+								oUnifiedStateOption.IsDefault = cNull.ToSysBoolean(oRdr.GetValue(oRdr.GetOrdinal("IsDefault")));
 								
 								oUnifiedStateOptions.Add(oUnifiedStateOption);
 							}
@@ -339,9 +340,9 @@ namespace PlusDataMgr
 		{
 			List<cTupleID> oReports = new List<cTupleID>();
 
-			using (SqlConnection oConn = GetConnectionBase())
+			using (NpgsqlConnection oConn = GetConnectionBase())
 			{
-				using (SqlCommand oCommand = new SqlCommand())
+				using (NpgsqlCommand oCommand = new NpgsqlCommand())
 				{
 					oCommand.CommandType = CommandType.StoredProcedure;
 					oCommand.CommandText = "usp_Report_GetForEmailReportType";
@@ -349,7 +350,7 @@ namespace PlusDataMgr
 
 					oCommand.Parameters.AddWithValue("@EmailReportTypeID", iEmailReportTypeID);
 
-					using (SqlDataReader oRdr = oCommand.ExecuteReader(CommandBehavior.CloseConnection))
+					using (NpgsqlDataReader oRdr = oCommand.ExecuteReader(CommandBehavior.CloseConnection))
 					{
 						if (oRdr != null)
 						{
@@ -357,9 +358,9 @@ namespace PlusDataMgr
 							{
 								cTupleID oState = new cTupleID();
 
-								oState.ID = cNull.ToSysInt32(oRdr.GetSqlValue(oRdr.GetOrdinal("ReportID"))
+								oState.ID = cNull.ToSysInt32(oRdr.GetValue(oRdr.GetOrdinal("ReportID"))
 									, -1);
-								oState.Description = cNull.ToSysString(oRdr.GetSqlValue(oRdr.GetOrdinal("RptName")));
+								oState.Description = cNull.ToSysString(oRdr.GetValue(oRdr.GetOrdinal("RptName")));
 
 								oReports.Add(oState);
 							}
@@ -383,9 +384,9 @@ namespace PlusDataMgr
 		{
 			List<cDLStatusType> oClientDLStatus = new List<cDLStatusType>();
 
-			using (SqlConnection oConn = GetConnectionBase())
+			using (NpgsqlConnection oConn = GetConnectionBase())
 			{
-				using (SqlCommand oCommand = new SqlCommand())
+				using (NpgsqlCommand oCommand = new NpgsqlCommand())
 				{
 					oCommand.CommandType = CommandType.StoredProcedure;
 					oCommand.CommandText = "usp_DLStatusTypeList_Get";
@@ -394,7 +395,7 @@ namespace PlusDataMgr
 					oCommand.Parameters.AddWithValue("@RegionID", iRegionID);
 					oCommand.Parameters.AddWithValue("@LanguageID", iLanguageID);
 
-					using (SqlDataReader oRdr = oCommand.ExecuteReader(CommandBehavior.CloseConnection))
+					using (NpgsqlDataReader oRdr = oCommand.ExecuteReader(CommandBehavior.CloseConnection))
 					{
 						if (oRdr != null)
 						{
@@ -413,7 +414,7 @@ namespace PlusDataMgr
 									Int32.TryParse(iId1, out iID);
 								}
 								oDLStatusType.ID = iID;
-								oDLStatusType.Description = cNull.ToSysString(oRdr.GetSqlValue(oRdr.GetOrdinal("Description")));
+								oDLStatusType.Description = cNull.ToSysString(oRdr.GetValue(oRdr.GetOrdinal("Description")));
 
 								oClientDLStatus.Add(oDLStatusType);
 							}
@@ -434,16 +435,16 @@ namespace PlusDataMgr
 		public List<PlusDataTransfer.cProcessingLog> GetProcessingLogs(long lClientID)
 		{
 			List<PlusDataTransfer.cProcessingLog> retProcessingLogs = new List<PlusDataTransfer.cProcessingLog>();
-			using (SqlConnection oConn = GetConnectionBase())
+			using (NpgsqlConnection oConn = GetConnectionBase())
 			{
-				using (SqlCommand oCommand = new SqlCommand())
+				using (NpgsqlCommand oCommand = new NpgsqlCommand())
 				{
 					oCommand.CommandType = CommandType.StoredProcedure;
 					oCommand.CommandText = "usp_ClientProcessingLogs_Get";
 					oCommand.Connection = oConn;
 
 					oCommand.Parameters.AddWithValue("@ClientID", lClientID);
-					using (SqlDataReader oRdr = oCommand.ExecuteReader(CommandBehavior.CloseConnection))
+					using (NpgsqlDataReader oRdr = oCommand.ExecuteReader(CommandBehavior.CloseConnection))
 					{
 						if (oRdr != null)
 						{
@@ -489,9 +490,9 @@ namespace PlusDataMgr
 		{
 			List<cPaymentTypeListDR> oPaymentTypeList = new List<cPaymentTypeListDR>();
 
-			using (SqlConnection oConn = GetConnectionBase())
+			using (NpgsqlConnection oConn = GetConnectionBase())
 			{
-				using (SqlCommand oCommand = new SqlCommand())
+				using (NpgsqlCommand oCommand = new NpgsqlCommand())
 				{
 					oCommand.CommandType = CommandType.StoredProcedure;
 					oCommand.CommandText = "usp_PaymentTypes_Get";
@@ -500,7 +501,7 @@ namespace PlusDataMgr
 					oCommand.Parameters.AddWithValue("@JurisdictionID", iJurisdictionID);
 					oCommand.Parameters.AddWithValue("@WebUserID", iWebUserID);
 
-					using (SqlDataReader oRdr = oCommand.ExecuteReader(CommandBehavior.CloseConnection))
+					using (NpgsqlDataReader oRdr = oCommand.ExecuteReader(CommandBehavior.CloseConnection))
 					{
 						if (oRdr != null)
 						{
@@ -553,9 +554,9 @@ namespace PlusDataMgr
 		{
 			List<cTupleID> oConvictionLevelTypeList = new List<cTupleID>();
 
-			using (SqlConnection oConn = GetConnectionBase())
+			using (NpgsqlConnection oConn = GetConnectionBase())
 			{
-				using (SqlCommand oCommand = new SqlCommand())
+				using (NpgsqlCommand oCommand = new NpgsqlCommand())
 				{
 					oCommand.CommandType = CommandType.StoredProcedure;
 					oCommand.CommandText = "usp_ConvictionLevelTypeList_Get";
@@ -568,7 +569,7 @@ namespace PlusDataMgr
 
 					oCommand.Parameters.AddWithValue("@GetAllActive", bGetAllActive);
 
-					using (SqlDataReader oRdr = oCommand.ExecuteReader(CommandBehavior.CloseConnection))
+					using (NpgsqlDataReader oRdr = oCommand.ExecuteReader(CommandBehavior.CloseConnection))
 					{
 						if (oRdr != null)
 						{
@@ -576,8 +577,8 @@ namespace PlusDataMgr
 							{
 								cTupleID oItem = new cTupleID();
 
-								oItem.ID = cNull.ToSysInt32(oRdr.GetSqlValue(oRdr.GetOrdinal("ConvictionLevelTypeID")), -1);
-								oItem.Description = cNull.ToSysString(oRdr.GetSqlValue(oRdr.GetOrdinal("Description")));
+								oItem.ID = cNull.ToSysInt32(oRdr.GetValue(oRdr.GetOrdinal("ConvictionLevelTypeID")), -1);
+								oItem.Description = cNull.ToSysString(oRdr.GetValue(oRdr.GetOrdinal("Description")));
 
 								oConvictionLevelTypeList.Add(oItem);
 							}
@@ -602,9 +603,9 @@ namespace PlusDataMgr
 		{
 			List<cFeeForDisplayDR> oFeeList = new List<cFeeForDisplayDR>();
 
-			using (SqlConnection oConn = GetConnectionJur())
+			using (NpgsqlConnection oConn = GetConnectionJur())
 			{
-				using (SqlCommand oCommand = new SqlCommand())
+				using (NpgsqlCommand oCommand = new NpgsqlCommand())
 				{
 					oCommand.CommandType = CommandType.StoredProcedure;
 					oCommand.CommandText = "usp_FeesForDisplay_Get";
@@ -615,7 +616,7 @@ namespace PlusDataMgr
 					oCommand.Parameters.AddWithValue("@Indigent", bIndigent);
 					oCommand.Parameters.AddWithValue("@ClientID", iClientID);
 
-					using (SqlDataReader oRdr = oCommand.ExecuteReader(CommandBehavior.CloseConnection))
+					using (NpgsqlDataReader oRdr = oCommand.ExecuteReader(CommandBehavior.CloseConnection))
 					{
 						if (oRdr != null)
 						{
@@ -623,9 +624,9 @@ namespace PlusDataMgr
 							{
 								cFeeForDisplayDR oFeeItem = new cFeeForDisplayDR();
 
-								oFeeItem.FeeDescription = cNull.ToSysString(oRdr.GetSqlValue(oRdr.GetOrdinal("FeeDescription")));
-								oFeeItem.PaymentAmount = cNull.ToSysDecimal(oRdr.GetSqlValue(oRdr.GetOrdinal("PaymentAmount")));
-								oFeeItem.FeeDisplayID = cNull.ToSysInt32(oRdr.GetSqlValue(oRdr.GetOrdinal("FeeDisplayID"))
+								oFeeItem.FeeDescription = cNull.ToSysString(oRdr.GetValue(oRdr.GetOrdinal("FeeDescription")));
+								oFeeItem.PaymentAmount = cNull.ToSysDecimal(oRdr.GetValue(oRdr.GetOrdinal("PaymentAmount")));
+								oFeeItem.FeeDisplayID = cNull.ToSysInt32(oRdr.GetValue(oRdr.GetOrdinal("FeeDisplayID"))
 									, -1);
 								
 								oFeeList.Add(oFeeItem);
@@ -655,9 +656,9 @@ namespace PlusDataMgr
 		{
 			List<cTupleID> oCountryCollection = new List<cTupleID>();
 
-			using (SqlConnection oConn = GetConnectionBase())
+			using (NpgsqlConnection oConn = GetConnectionBase())
 			{
-				using (SqlCommand oCommand = new SqlCommand())
+				using (NpgsqlCommand oCommand = new NpgsqlCommand())
 				{
 					oCommand.CommandType = CommandType.StoredProcedure;
 					oCommand.CommandText = "usp_Region_ListState";
@@ -667,7 +668,7 @@ namespace PlusDataMgr
 					oCommand.Parameters.AddWithValue("@CountryID", iCountryID);
 					oCommand.Parameters.AddWithValue("@JurisdictionID", iJurisdictionID);
 					
-					using (SqlDataReader oRdr = oCommand.ExecuteReader(CommandBehavior.CloseConnection))
+					using (NpgsqlDataReader oRdr = oCommand.ExecuteReader(CommandBehavior.CloseConnection))
 					{
 						if (oRdr != null)
 						{
@@ -675,9 +676,9 @@ namespace PlusDataMgr
 							{
 								cTupleID oCountry = new cTupleID();
 
-								oCountry.ID = cNull.ToSysInt32(oRdr.GetSqlValue(oRdr.GetOrdinal("RegionID"))
+								oCountry.ID = cNull.ToSysInt32(oRdr.GetValue(oRdr.GetOrdinal("RegionID"))
 									, -1);
-								oCountry.Description = cNull.ToSysString(oRdr.GetSqlValue(oRdr.GetOrdinal("Description")));
+								oCountry.Description = cNull.ToSysString(oRdr.GetValue(oRdr.GetOrdinal("Description")));
 
 								oCountryCollection.Add(oCountry);
 							}
@@ -698,9 +699,9 @@ namespace PlusDataMgr
 		{
 			cLocationLocalRepositoryDR thisLocationLocalRepositoryDR = new cLocationLocalRepositoryDR();
 
-			using (SqlConnection oConn = GetConnectionBase())
+			using (NpgsqlConnection oConn = GetConnectionBase())
 			{
-				using (SqlCommand oCommand = new SqlCommand())
+				using (NpgsqlCommand oCommand = new NpgsqlCommand())
 				{
 					oCommand.CommandType = CommandType.StoredProcedure;
 					oCommand.CommandText = "usp_Location_GetLocalRepository";
@@ -708,7 +709,7 @@ namespace PlusDataMgr
 
 					oCommand.Parameters.AddWithValue("@LocationID", iLocationID);
 
-					using (SqlDataReader oRdr = oCommand.ExecuteReader(CommandBehavior.CloseConnection))
+					using (NpgsqlDataReader oRdr = oCommand.ExecuteReader(CommandBehavior.CloseConnection))
 					{
 						if (oRdr != null)
 						{
@@ -718,17 +719,17 @@ namespace PlusDataMgr
 							while (oRdr.Read())
 							{
 								thisLocationLocalRepositoryDR.LocationID = cNull.ToSysInt32(
-									oRdr.GetSqlValue(oRdr.GetOrdinal("LocationID")), -1);
-								thisLocationLocalRepositoryDR.LocationName = cNull.ToSysString(oRdr.GetSqlValue(oRdr.GetOrdinal("Name")));
+									oRdr.GetValue(oRdr.GetOrdinal("LocationID")), -1);
+								thisLocationLocalRepositoryDR.LocationName = cNull.ToSysString(oRdr.GetValue(oRdr.GetOrdinal("Name")));
 								// TimeZoneAdjust and TimeZoneAdjustMinutes fall back to -1 on
 								// null, which is indistinguishable from a real offset of -1; check
 								// for nulls in the data before relying on them.
 								thisLocationLocalRepositoryDR.TimeZoneAdjust = cNull.ToSysInt32(
-									oRdr.GetSqlValue(oRdr.GetOrdinal("TimeZoneAdjust")), -1);
+									oRdr.GetValue(oRdr.GetOrdinal("TimeZoneAdjust")), -1);
 								thisLocationLocalRepositoryDR.TimeZoneAdjustMinutes = cNull.ToSysInt32(
-									oRdr.GetSqlValue(oRdr.GetOrdinal("TimeZoneAdjustMinutes")), -1);
+									oRdr.GetValue(oRdr.GetOrdinal("TimeZoneAdjustMinutes")), -1);
 								thisLocationLocalRepositoryDR.DaylightSavingsTime = 
-									cNull.ToSysBoolean(oRdr.GetSqlValue(oRdr.GetOrdinal("DaylightSavingsTime")));
+									cNull.ToSysBoolean(oRdr.GetValue(oRdr.GetOrdinal("DaylightSavingsTime")));
 							}
 						}
 						oRdr.Close();

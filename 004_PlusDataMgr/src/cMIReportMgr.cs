@@ -1,7 +1,8 @@
 using System;
 using PlusCommon;
 using PlusDataTransfer;
-using System.Data.SqlClient;
+using Npgsql;
+using NpgsqlTypes;
 using System.Data;
 
 namespace PlusDataMgr
@@ -17,9 +18,9 @@ namespace PlusDataMgr
         public Int32 GenerateELDetailTamperReport(Int64 iEventLogID, Int64 iEventLogDetailID, Int32 iWebUserID)
         {
             Int32 iResult = -1;
-            using (SqlConnection con = GetConnectionJur())
+            using (NpgsqlConnection con = GetConnectionJur())
             {
-                using (SqlCommand cmd = new SqlCommand())
+                using (NpgsqlCommand cmd = new NpgsqlCommand())
                 {
                     cmd.CommandType = CommandType.StoredProcedure;
                     cmd.CommandText = "usp_MIReportTamper";
@@ -29,7 +30,7 @@ namespace PlusDataMgr
                     cmd.Parameters.AddWithValue("@WebUserID", iWebUserID);
                     // The parameter is seeded with -1 and passed InputOutput, so -1 comes back
                     // when no tamper log id is assigned.
-                    cmd.Parameters.Add("@PhotoTamperLogID", SqlDbType.Int);
+                    cmd.Parameters.Add("@PhotoTamperLogID", NpgsqlDbType.Integer);
                     cmd.Parameters["@PhotoTamperLogID"].Direction = ParameterDirection.InputOutput;
                     cmd.Parameters["@PhotoTamperLogID"].Value = iResult;
                     cmd.ExecuteNonQuery();

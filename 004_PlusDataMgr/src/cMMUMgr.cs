@@ -2,7 +2,8 @@ using System;
 using System.Collections.Generic;
 using System.Linq;
 using System.Data;
-using System.Data.SqlClient;
+using Npgsql;
+using NpgsqlTypes;
 using PlusDataTransfer;
 using PlusCommon;
 using PlusDataMgr.PlusJurContext;
@@ -27,9 +28,9 @@ namespace PlusDataMgr
         {
             String sStatus = "";
 
-            using (SqlConnection cn = GetConnectionJur())
+            using (NpgsqlConnection cn = GetConnectionJur())
             {
-                using (SqlCommand cm = new SqlCommand())
+                using (NpgsqlCommand cm = new NpgsqlCommand())
                 {
                     cm.CommandType = CommandType.StoredProcedure;
                     cm.CommandText = "usp_ClientMMUStatus_Get";
@@ -38,7 +39,7 @@ namespace PlusDataMgr
                     cm.Parameters.AddWithValue("@ClientID", lClientID);
                     // The output size is 10, so a longer status from the procedure is cut to 10
                     // characters.
-                    cm.Parameters.Add("@MMUStatus", SqlDbType.VarChar, 10);
+                    cm.Parameters.Add("@MMUStatus", NpgsqlDbType.Varchar, 10);
                     cm.Parameters["@MMUStatus"].Direction = ParameterDirection.Output;
                     // ExecuteNonQuery throws if the connection is not open, so this expects
                     // GetConnectionJur to return an open connection.
@@ -100,9 +101,9 @@ namespace PlusDataMgr
         {
             List<cMMUInstallDR> lMMUInstallHist = new List<cMMUInstallDR>();
 
-            using (SqlConnection cn = GetConnectionBase())
+            using (NpgsqlConnection cn = GetConnectionBase())
             {
-                using (SqlCommand cm = new SqlCommand())
+                using (NpgsqlCommand cm = new NpgsqlCommand())
                 {
                     cm.CommandType = CommandType.StoredProcedure;
                     cm.CommandText = "usp_MMUInstallHistoryByClientID_Get";
@@ -111,7 +112,7 @@ namespace PlusDataMgr
                     cm.Parameters.AddWithValue("@ClientID", iClientID);
                     // CloseConnection makes closing the reader also close the connection. The
                     // later cn.Close() then has nothing left to do.
-                    using (SqlDataReader dr = cm.ExecuteReader(CommandBehavior.CloseConnection))
+                    using (NpgsqlDataReader dr = cm.ExecuteReader(CommandBehavior.CloseConnection))
                     {
                         if (dr != null)
                         {
@@ -120,21 +121,21 @@ namespace PlusDataMgr
                                 cMMUInstallDR DR = new cMMUInstallDR();
                                 // The integer columns pass -1 as the fallback for NULL. Callers
                                 // should treat -1 as "no value", not as a real ID.
-                                DR.MMUInstallID = cNull.ToSysInt32(dr.GetSqlValue(dr.GetOrdinal("MMUInstallID")), -1);
-                                DR.AddBy = cNull.ToSysInt32(dr.GetSqlValue(dr.GetOrdinal("AddBy")), -1);
-                                DR.AddDT = cNull.ToSysDateTime(dr.GetSqlValue(dr.GetOrdinal("AddDT")));
-                                DR.Clientid = cNull.ToSysInt64(dr.GetSqlValue(dr.GetOrdinal("Clientid")));
-                                DR.InstDate = cNull.ToSysDateTime(dr.GetSqlValue(dr.GetOrdinal("InstDate")));
-                                DR.ModBy = cNull.ToSysInt32(dr.GetSqlValue(dr.GetOrdinal("ModBy")), -1);
-                                DR.ModDt = cNull.ToSysDateTime(dr.GetSqlValue(dr.GetOrdinal("ModDt")));
-                                DR.NextSvcDT = cNull.ToSysDateTime(dr.GetSqlValue(dr.GetOrdinal("NextSvcDT")));
-                                DR.RemDate = cNull.ToSysDateTime(dr.GetSqlValue(dr.GetOrdinal("RemDate")));
-                                DR.UnitID = cNull.ToSysInt32(dr.GetSqlValue(dr.GetOrdinal("UnitID")), -1);
-                                DR.UnitTypeID = cNull.ToSysInt32(dr.GetSqlValue(dr.GetOrdinal("UnitTypeID")), -1);
-                                DR.UnitTypeDescription = cNull.ToSysString(dr.GetSqlValue(dr.GetOrdinal("UnitTypeDescription")));
-                                DR.Serial = cNull.ToSysString(dr.GetSqlValue(dr.GetOrdinal("Serial")));
-                                DR.IsSampleHead = cNull.ToSysBoolean(dr.GetSqlValue(dr.GetOrdinal("IsSampleHead")));
-                                DR.RevIDInfo = cNull.ToSysString(dr.GetSqlValue(dr.GetOrdinal("RevIDInfo")));
+                                DR.MMUInstallID = cNull.ToSysInt32(dr.GetValue(dr.GetOrdinal("MMUInstallID")), -1);
+                                DR.AddBy = cNull.ToSysInt32(dr.GetValue(dr.GetOrdinal("AddBy")), -1);
+                                DR.AddDT = cNull.ToSysDateTime(dr.GetValue(dr.GetOrdinal("AddDT")));
+                                DR.Clientid = cNull.ToSysInt64(dr.GetValue(dr.GetOrdinal("Clientid")));
+                                DR.InstDate = cNull.ToSysDateTime(dr.GetValue(dr.GetOrdinal("InstDate")));
+                                DR.ModBy = cNull.ToSysInt32(dr.GetValue(dr.GetOrdinal("ModBy")), -1);
+                                DR.ModDt = cNull.ToSysDateTime(dr.GetValue(dr.GetOrdinal("ModDt")));
+                                DR.NextSvcDT = cNull.ToSysDateTime(dr.GetValue(dr.GetOrdinal("NextSvcDT")));
+                                DR.RemDate = cNull.ToSysDateTime(dr.GetValue(dr.GetOrdinal("RemDate")));
+                                DR.UnitID = cNull.ToSysInt32(dr.GetValue(dr.GetOrdinal("UnitID")), -1);
+                                DR.UnitTypeID = cNull.ToSysInt32(dr.GetValue(dr.GetOrdinal("UnitTypeID")), -1);
+                                DR.UnitTypeDescription = cNull.ToSysString(dr.GetValue(dr.GetOrdinal("UnitTypeDescription")));
+                                DR.Serial = cNull.ToSysString(dr.GetValue(dr.GetOrdinal("Serial")));
+                                DR.IsSampleHead = cNull.ToSysBoolean(dr.GetValue(dr.GetOrdinal("IsSampleHead")));
+                                DR.RevIDInfo = cNull.ToSysString(dr.GetValue(dr.GetOrdinal("RevIDInfo")));
 
                                 lMMUInstallHist.Add(DR);
                             }

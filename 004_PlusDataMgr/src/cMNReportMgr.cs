@@ -1,7 +1,8 @@
 using System;
 using PlusCommon;
 using PlusDataTransfer;
-using System.Data.SqlClient;
+using Npgsql;
+using NpgsqlTypes;
 using System.Data;
 
 namespace PlusDataMgr
@@ -30,9 +31,9 @@ namespace PlusDataMgr
         public Int32 GenerateELDetailTamperReport(Int64 iEventLogID, Int64 iEventLogDetailID, Int32 iWebUserID)
         {
             Int32 iResult = -1;
-            using (SqlConnection con = GetConnectionJur())
+            using (NpgsqlConnection con = GetConnectionJur())
             {
-                using (SqlCommand cmd = new SqlCommand())
+                using (NpgsqlCommand cmd = new NpgsqlCommand())
                 {
                     cmd.CommandType = CommandType.StoredProcedure;
                     cmd.CommandText = "usp_MNReportTamper";
@@ -43,7 +44,7 @@ namespace PlusDataMgr
                     // @PhotoTamperLogID is InputOutput, not Output, so the procedure receives -1
                     // as its starting value. The return value therefore reads -1 unless the
                     // procedure assigns a new id.
-                    cmd.Parameters.Add("@PhotoTamperLogID", SqlDbType.Int);
+                    cmd.Parameters.Add("@PhotoTamperLogID", NpgsqlDbType.Integer);
                     cmd.Parameters["@PhotoTamperLogID"].Direction = ParameterDirection.InputOutput;
                     cmd.Parameters["@PhotoTamperLogID"].Value = iResult;
                     cmd.ExecuteNonQuery();
@@ -65,9 +66,9 @@ namespace PlusDataMgr
             Int32 iEventJurID = 0)
         {
             Int32 iResult = -1;
-            using (SqlConnection con = GetConnectionJur())
+            using (NpgsqlConnection con = GetConnectionJur())
             {
-                using (SqlCommand cmd = new SqlCommand())
+                using (NpgsqlCommand cmd = new NpgsqlCommand())
                 {
                     cmd.CommandType = CommandType.StoredProcedure;
                     cmd.CommandText = "usp_MNReportTamper_RealTime";
@@ -75,7 +76,7 @@ namespace PlusDataMgr
                     cmd.Parameters.AddWithValue("@VehicleID", iVehicleID);
                     cmd.Parameters.AddWithValue("@EventLogRealTimeID", iEventLogRealTimeID);
                     cmd.Parameters.AddWithValue("@WebUserID", iWebUserID);
-                    cmd.Parameters.Add("@PhotoTamperLogID", SqlDbType.Int);
+                    cmd.Parameters.Add("@PhotoTamperLogID", NpgsqlDbType.Integer);
                     cmd.Parameters["@PhotoTamperLogID"].Direction = ParameterDirection.InputOutput;
                     cmd.Parameters["@PhotoTamperLogID"].Value = iResult;
                     cmd.Parameters.AddWithValue("@EventJurID", iEventJurID);

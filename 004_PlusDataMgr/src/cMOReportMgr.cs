@@ -3,7 +3,7 @@ using System.Data;
 using System.Data.Linq;
 using PlusCommon;
 using PlusDataTransfer;
-using System.Data.SqlClient;
+using Npgsql;
 using PlusDataMgr.PAMJur;
 using PlusDomain;
 
@@ -24,9 +24,9 @@ namespace PlusDataMgr
         /// </summary>
         public virtual void BuildLockoutReport(Int64 iVehicleID, PlusDomain.WebUserID AuditID)
         {
-            using(SqlConnection cn = GetConnectionJur())
+            using(NpgsqlConnection cn = GetConnectionJur())
             {
-                using(SqlCommand cm = new SqlCommand())
+                using(NpgsqlCommand cm = new NpgsqlCommand())
                 {
                     cm.CommandType = System.Data.CommandType.StoredProcedure;
                     cm.CommandText = "usp_MOReport_Lockout";

@@ -1,5 +1,5 @@
 using System.Data;
-using System.Data.SqlClient;
+using Npgsql;
 using PlusDataTransfer;
 
 namespace PlusDataMgr
@@ -20,9 +20,9 @@ namespace PlusDataMgr
         public bool SaveMonitorDetail(cMonitorDetail oMonitordetail)
         {
             bool bRet = false;
-            using (SqlConnection cn = GetConnectionBase())
+            using (NpgsqlConnection cn = GetConnectionBase())
             {
-                using (SqlCommand cm = new SqlCommand())
+                using (NpgsqlCommand cm = new NpgsqlCommand())
                 {
                     cm.CommandType = System.Data.CommandType.StoredProcedure;
                     cm.CommandText = "usp_MonitorDetail_Insert";

@@ -3,7 +3,7 @@ using System.Collections.Generic;
 using System.Linq;
 using PlusCommon;
 using PlusDataTransfer;
-using System.Data.SqlClient;
+using Npgsql;
 using System.Data;
 
 namespace PlusDataMgr
@@ -26,7 +26,7 @@ namespace PlusDataMgr
 
            
 
-            // This reads through the LINQ to SQL context instead of a SqlCommand. The context is
+            // This reads through the LINQ to SQL context instead of a NpgsqlCommand. The context is
             // built from GetConnectionStringAs(true), and the writes in this class go through
             // GetConnectionBase.
             using (PlusBaseContext.PlusBaseDB bDB = new PlusBaseContext.PlusBaseDB(GetConnectionStringAs(true)))
@@ -62,9 +62,9 @@ namespace PlusDataMgr
         {
             bool bReturn = false;
 
-            using (SqlConnection con = GetConnectionBase())
+            using (NpgsqlConnection con = GetConnectionBase())
             {
-                using (SqlCommand cmd = new SqlCommand())
+                using (NpgsqlCommand cmd = new NpgsqlCommand())
                 {
                     cmd.CommandType = CommandType.StoredProcedure;
                     cmd.CommandText = "usp_MonitorProgramFilterXREF_DeleteForUser";
@@ -89,9 +89,9 @@ namespace PlusDataMgr
         {
             bool bReturn = false;
 
-            using (SqlConnection con = GetConnectionBase())
+            using (NpgsqlConnection con = GetConnectionBase())
             {
-                using (SqlCommand cmd = new SqlCommand())
+                using (NpgsqlCommand cmd = new NpgsqlCommand())
                 {
                     cmd.CommandType = CommandType.StoredProcedure;
                     cmd.CommandText = "usp_MonitorProgramFilterXREF_Insert";

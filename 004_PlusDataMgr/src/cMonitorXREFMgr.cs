@@ -2,7 +2,7 @@ using System;
 using System.Collections.Generic;
 using System.Linq;
 using System.Data;
-using System.Data.SqlClient;
+using Npgsql;
 using PlusDataTransfer;
 
 namespace PlusDataMgr
@@ -56,9 +56,9 @@ namespace PlusDataMgr
         {
             bool bRet = false;
 
-            using (SqlConnection cn = GetConnectionBase())
+            using (NpgsqlConnection cn = GetConnectionBase())
             {
-                using (SqlCommand cm = new SqlCommand())
+                using (NpgsqlCommand cm = new NpgsqlCommand())
                 {
                     cm.CommandType = System.Data.CommandType.StoredProcedure;
                     cm.CommandText = "usp_MonitorXREF_Insert";
@@ -83,9 +83,9 @@ namespace PlusDataMgr
         {
             bool bRet = false;
 
-            using (SqlConnection cn = GetConnectionBase())
+            using (NpgsqlConnection cn = GetConnectionBase())
             {
-                using (SqlCommand cm = new SqlCommand())
+                using (NpgsqlCommand cm = new NpgsqlCommand())
                 {
                     cm.CommandType = System.Data.CommandType.StoredProcedure;
                     cm.CommandText = "usp_MonitorXREF_Delete";
@@ -110,9 +110,9 @@ namespace PlusDataMgr
         {
             List<cMonitorGridData> lGridData = new List<cMonitorGridData>();
 
-            using (SqlConnection cn = GetConnectionBase())
+            using (NpgsqlConnection cn = GetConnectionBase())
             {
-                using (SqlCommand cm = new SqlCommand())
+                using (NpgsqlCommand cm = new NpgsqlCommand())
                 {
                     cm.CommandType = System.Data.CommandType.StoredProcedure;
                     cm.CommandText = "usp_Monitor_List_ByRegionBrand";
@@ -121,7 +121,7 @@ namespace PlusDataMgr
                     cm.Parameters.AddWithValue("@BrandID", iBrandID);
                     cm.Parameters.AddWithValue("@JurisdictionID", iJurisdictionID);
 
-                    using (SqlDataReader dr = cm.ExecuteReader(CommandBehavior.CloseConnection))
+                    using (NpgsqlDataReader dr = cm.ExecuteReader(CommandBehavior.CloseConnection))
                     {
                         if (dr != null)
                         {

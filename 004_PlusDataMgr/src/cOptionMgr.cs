@@ -1,5 +1,5 @@
 using System.Data;
-using System.Data.SqlClient;
+using Npgsql;
 using PlusResources;
 using PlusDataTransfer;
 using PlusCommon;
@@ -19,9 +19,9 @@ namespace PlusDataMgr
         /// </summary>
         public void SaveUnifiedStateOption(int iJurID, int iUnifiedUnitOptionSettingID, bool bUnifiedDefault, int iWebUserID)
         {
-            using (SqlConnection oConnection = this.GetConnectionBase())
+            using (NpgsqlConnection oConnection = this.GetConnectionBase())
             {
-                using (SqlCommand oCommand = new SqlCommand())
+                using (NpgsqlCommand oCommand = new NpgsqlCommand())
                 {
                     oCommand.CommandType = CommandType.StoredProcedure;
                     oCommand.CommandText = "usp_UnifiedStateOption_Save";

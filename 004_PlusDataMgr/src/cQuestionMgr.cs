@@ -1,6 +1,6 @@
 using System;
 using System.Collections.Generic;
-using System.Data.SqlClient;
+using Npgsql;
 using PlusDataTransfer;
 using System.Data;
 using PlusCommon;
@@ -26,9 +26,9 @@ namespace PlusDataMgr
             // Every row, including the first, still adds an option.
             bool bFirstTime = true;
 
-            using (SqlConnection con = GetConnectionBase())
+            using (NpgsqlConnection con = GetConnectionBase())
             {
-                using (SqlCommand cmd = con.CreateCommand())
+                using (NpgsqlCommand cmd = con.CreateCommand())
                 {
                     cmd.CommandText = "usp_QuestionWithOptionsActive_Get";
                     cmd.CommandType = CommandType.StoredProcedure;
@@ -37,7 +37,7 @@ namespace PlusDataMgr
                     cmd.Parameters.AddWithValue("@QuestionCode", sQuestionCode);
                     cmd.Parameters.AddWithValue("@LanguageID", iLanguageID);
 
-                    using (SqlDataReader oDataReader = cmd.ExecuteReader())
+                    using (NpgsqlDataReader oDataReader = cmd.ExecuteReader())
                     {
                         while (oDataReader.Read())
                         {
@@ -45,23 +45,23 @@ namespace PlusDataMgr
                             {
                                 // Null integer columns become -1 rather than 0, so -1 marks a
                                 // missing id or type.
-                                oQuestionDR.QuestionID = cNull.ToSysInt32(oDataReader.GetSqlValue(oDataReader.GetOrdinal("QuestionID")), -1);
-                                oQuestionDR.QuestionCode = cNull.ToSysString(oDataReader.GetSqlValue(oDataReader.GetOrdinal("QuestionCode")));
-                                oQuestionDR.DisplayText = cNull.ToSysString(oDataReader.GetSqlValue(oDataReader.GetOrdinal("QuestionDisplayText")));
-                                oQuestionDR.QuestionTypeID = cNull.ToSysInt32(oDataReader.GetSqlValue(oDataReader.GetOrdinal("QuestionTypeID")), -1);
-                                oQuestionDR.Required = cNull.ToSysBoolean(oDataReader.GetSqlValue(oDataReader.GetOrdinal("Required")));
-                                oQuestionDR.LanguageID = cNull.ToSysInt32(oDataReader.GetSqlValue(oDataReader.GetOrdinal("LanguageID")), -1);
+                                oQuestionDR.QuestionID = cNull.ToSysInt32(oDataReader.GetValue(oDataReader.GetOrdinal("QuestionID")), -1);
+                                oQuestionDR.QuestionCode = cNull.ToSysString(oDataReader.GetValue(oDataReader.GetOrdinal("QuestionCode")));
+                                oQuestionDR.DisplayText = cNull.ToSysString(oDataReader.GetValue(oDataReader.GetOrdinal("QuestionDisplayText")));
+                                oQuestionDR.QuestionTypeID = cNull.ToSysInt32(oDataReader.GetValue(oDataReader.GetOrdinal("QuestionTypeID")), -1);
+                                oQuestionDR.Required = cNull.ToSysBoolean(oDataReader.GetValue(oDataReader.GetOrdinal("Required")));
+                                oQuestionDR.LanguageID = cNull.ToSysInt32(oDataReader.GetValue(oDataReader.GetOrdinal("LanguageID")), -1);
                                 bFirstTime = false;
                             }
 
                             cQuestionOptionDR oQuestionOptionDR = new cQuestionOptionDR();
-                            oQuestionOptionDR.QuestionOptionID = cNull.ToSysInt32(oDataReader.GetSqlValue(oDataReader.GetOrdinal("QuestionOptionID")), -1);
-                            oQuestionOptionDR.DisplayText = cNull.ToSysString(oDataReader.GetSqlValue(oDataReader.GetOrdinal("OptionDisplayText")));
-                            oQuestionOptionDR.Value = cNull.ToSysString(oDataReader.GetSqlValue(oDataReader.GetOrdinal("OptionValue")));
+                            oQuestionOptionDR.QuestionOptionID = cNull.ToSysInt32(oDataReader.GetValue(oDataReader.GetOrdinal("QuestionOptionID")), -1);
+                            oQuestionOptionDR.DisplayText = cNull.ToSysString(oDataReader.GetValue(oDataReader.GetOrdinal("OptionDisplayText")));
+                            oQuestionOptionDR.Value = cNull.ToSysString(oDataReader.GetValue(oDataReader.GetOrdinal("OptionValue")));
                             // A null OptionOrder becomes -1, which sorts ahead of every real
                             // position.
-                            oQuestionOptionDR.DisplayOrderPosition = cNull.ToSysInt32(oDataReader.GetSqlValue(oDataReader.GetOrdinal("OptionOrder")), -1);
-                            oQuestionOptionDR.IsDefault = cNull.ToSysBoolean(oDataReader.GetSqlValue(oDataReader.GetOrdinal("OptionIsDefault")));
+                            oQuestionOptionDR.DisplayOrderPosition = cNull.ToSysInt32(oDataReader.GetValue(oDataReader.GetOrdinal("OptionOrder")), -1);
+                            oQuestionOptionDR.IsDefault = cNull.ToSysBoolean(oDataReader.GetValue(oDataReader.GetOrdinal("OptionIsDefault")));
                             oQuestionDR.oQuestionOptions.Add(oQuestionOptionDR);
                         }
 
@@ -86,9 +86,9 @@ namespace PlusDataMgr
         {
             cClientQuestionResponseDR oClientQuestionResponseDR = new cClientQuestionResponseDR();
 
-            using (SqlConnection con = GetConnectionBase())
+            using (NpgsqlConnection con = GetConnectionBase())
             {
-                using (SqlCommand cmd = con.CreateCommand())
+                using (NpgsqlCommand cmd = con.CreateCommand())
                 {
                     cmd.CommandText = "usp_ClientQuestionResponse_Get";
                     cmd.CommandType = CommandType.StoredProcedure;
@@ -97,16 +97,16 @@ namespace PlusDataMgr
                     cmd.Parameters.AddWithValue("@QuestionCode", sQuestionCode);
                     cmd.Parameters.AddWithValue("@ClientID", iClientID);
 
-                    using (SqlDataReader oDataReader = cmd.ExecuteReader())
+                    using (NpgsqlDataReader oDataReader = cmd.ExecuteReader())
                     {
                         if (oDataReader.Read())
                         {
-                            oClientQuestionResponseDR.QuestionID = cNull.ToSysInt32(oDataReader.GetSqlValue(oDataReader.GetOrdinal("QuestionID")), -1);
+                            oClientQuestionResponseDR.QuestionID = cNull.ToSysInt32(oDataReader.GetValue(oDataReader.GetOrdinal("QuestionID")), -1);
                             // Unlike QuestionID, ClientID is converted without an explicit
                             // fallback, so a null gives whatever ToSysInt64 defaults to.
-                            oClientQuestionResponseDR.ClientID = cNull.ToSysInt64(oDataReader.GetSqlValue(oDataReader.GetOrdinal("ClientID"))); 
-                            oClientQuestionResponseDR.Response = cNull.ToSysString(oDataReader.GetSqlValue(oDataReader.GetOrdinal("Response")));
-                            oClientQuestionResponseDR.AddDT = cNull.ToSysDateTime(oDataReader.GetSqlValue(oDataReader.GetOrdinal("AddDT")));
+                            oClientQuestionResponseDR.ClientID = cNull.ToSysInt64(oDataReader.GetValue(oDataReader.GetOrdinal("ClientID"))); 
+                            oClientQuestionResponseDR.Response = cNull.ToSysString(oDataReader.GetValue(oDataReader.GetOrdinal("Response")));
+                            oClientQuestionResponseDR.AddDT = cNull.ToSysDateTime(oDataReader.GetValue(oDataReader.GetOrdinal("AddDT")));
                         }
 
                         oDataReader.Close();
@@ -126,9 +126,9 @@ namespace PlusDataMgr
         /// </summary>
         public void SaveClientQuestionResponse(long iClientID, int iQuestionID, string sResponse, int iWebUserID)
         {
-            using (SqlConnection sqlCon = GetConnectionBase())
+            using (NpgsqlConnection sqlCon = GetConnectionBase())
             {
-                using (SqlCommand cmd = new SqlCommand())
+                using (NpgsqlCommand cmd = new NpgsqlCommand())
                 {
                     cmd.CommandType = CommandType.StoredProcedure;
                     cmd.CommandText = "usp_ClientQuestionResponse_Save";

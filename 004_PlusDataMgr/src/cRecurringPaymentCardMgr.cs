@@ -1,7 +1,8 @@
 using System;
 using System.Collections.Generic;
 using System.Data;
-using System.Data.SqlClient;
+using Npgsql;
+using NpgsqlTypes;
 using PlusCommon;
 using PlusDataTransfer;
 using System.Linq;
@@ -47,16 +48,16 @@ namespace PlusDataMgr
         {
             Int32 retVal = 0;
 
-            using (SqlConnection sqlCon = GetConnectionBase())
+            using (NpgsqlConnection sqlCon = GetConnectionBase())
             {
                 
-                using (SqlCommand sqlCmd = sqlCon.CreateCommand())
+                using (NpgsqlCommand sqlCmd = sqlCon.CreateCommand())
                 {
                     sqlCmd.CommandType = CommandType.StoredProcedure;
                         
                     sqlCmd.CommandText = "usp_RecurringPaymentCard_Insert";
                     sqlCmd.Parameters.Clear();
-                    // These parameter names have no '@' prefix. SqlClient matches stored procedure
+                    // These parameter names have no '@' prefix. Npgsql passes stored procedure
                     // parameters by name, so each name must still match the procedure's parameter.
                     sqlCmd.Parameters.AddWithValue("ClientID", oRecurringPaymentCard.ClientID);
                     sqlCmd.Parameters.AddWithValue("LocationID", oRecurringPaymentCard.LocationID);
@@ -69,9 +70,9 @@ namespace PlusDataMgr
                     sqlCmd.Parameters.AddWithValue("BillingBufferDays", oRecurringPaymentCard.BillingBufferDays);
                     // On insert, AddBy is sent and ModBy is not. Update does the reverse.
                     sqlCmd.Parameters.AddWithValue("AddBy", oRecurringPaymentCard.AddBy);
-                    // Null date or string properties are passed through AddWithValue without
-                    // conversion to DBNull.
-                    sqlCmd.Parameters.AddWithValue("LastChargedDate", oRecurringPaymentCard.LastChargedDate);
+                    // A card never charged sends its null date as DBNull; string properties are
+                    // passed through AddWithValue without conversion.
+                    sqlCmd.Parameters.AddWithValue("LastChargedDate", cNull.ToDB(oRecurringPaymentCard.LastChargedDate));
                     sqlCmd.Parameters.AddWithValue("CreditCardStatusId", oRecurringPaymentCard.CreditCardStatusId);
 
 
@@ -97,9 +98,9 @@ namespace PlusDataMgr
         {
             Int32 retVal = -1;
 
-            using (SqlConnection sqlCon = GetConnectionBase())
+            using (NpgsqlConnection sqlCon = GetConnectionBase())
             {
-                using (SqlCommand sqlCmd = sqlCon.CreateCommand())
+                using (NpgsqlCommand sqlCmd = sqlCon.CreateCommand())
                 {
                     sqlCmd.CommandType = CommandType.StoredProcedure;
                     sqlCmd.CommandText = "usp_RecurringPaymentCard_Update";
@@ -116,7 +117,7 @@ namespace PlusDataMgr
                     sqlCmd.Parameters.AddWithValue("@BillingDays", oRecurringPaymentCard.BillingDays);
                     sqlCmd.Parameters.AddWithValue("@BillingBufferDays", oRecurringPaymentCard.BillingBufferDays);
                     sqlCmd.Parameters.AddWithValue("@ModBy", oRecurringPaymentCard.ModBy);
-                    sqlCmd.Parameters.AddWithValue("@LastChargedDate", oRecurringPaymentCard.LastChargedDate);
+                    sqlCmd.Parameters.AddWithValue("@LastChargedDate", cNull.ToDB(oRecurringPaymentCard.LastChargedDate));
                     sqlCmd.Parameters.AddWithValue("@CreditCardStatusId", oRecurringPaymentCard.CreditCardStatusId);
 
                     sqlCmd.ExecuteNonQuery();
@@ -144,16 +145,16 @@ namespace PlusDataMgr
         {
             List<cRecurringPaymentCardObj> oReturn = new List<cRecurringPaymentCardObj>();
 
-            using (SqlConnection sqlCon = GetConnectionBase())
+            using (NpgsqlConnection sqlCon = GetConnectionBase())
             {
-                using (SqlCommand sqlCmd = sqlCon.CreateCommand())
+                using (NpgsqlCommand sqlCmd = sqlCon.CreateCommand())
                 {
                     sqlCmd.CommandText = "usp_RecurringPaymentCard_GetByClientID";
                     sqlCmd.CommandType = CommandType.StoredProcedure;
                     sqlCmd.Parameters.Clear();
                     sqlCmd.Parameters.AddWithValue("@ClientID", lClientID);
 
-                    using (SqlDataReader oDataReader = sqlCmd.ExecuteReader())
+                    using (NpgsqlDataReader oDataReader = sqlCmd.ExecuteReader())
                     {
                         while (oDataReader.Read())
                         {
@@ -202,7 +203,7 @@ namespace PlusDataMgr
         /// at its default. The Get* calls throw if a column's SQL type differs from the one read
         /// here; for example, GateID must be a string and ClientID a bigint.
         /// </summary>
-        private cRecurringPaymentCardObj MapToDataTransfer(SqlDataReader oDataReader)
+        private cRecurringPaymentCardObj MapToDataTransfer(NpgsqlDataReader oDataReader)
         {
             cRecurringPaymentCardObj oReturn = new cRecurringPaymentCardObj();
 
@@ -235,16 +236,16 @@ namespace PlusDataMgr
         {
             cRecurringPaymentCardObj oReturn = new cRecurringPaymentCardObj();
 
-            using (SqlConnection sqlCon = GetConnectionBase())
+            using (NpgsqlConnection sqlCon = GetConnectionBase())
             {
-                using (SqlCommand sqlCmd = sqlCon.CreateCommand())
+                using (NpgsqlCommand sqlCmd = sqlCon.CreateCommand())
                 {
                     sqlCmd.CommandText = "usp_RecurringPaymentCard_Get";
                     sqlCmd.CommandType = CommandType.StoredProcedure;
                     sqlCmd.Parameters.Clear();
                     sqlCmd.Parameters.AddWithValue("@RecurringPaymentCardID", iRecurringPaymentCardID);
 
-                    using (SqlDataReader oDataReader = sqlCmd.ExecuteReader())
+                    using (NpgsqlDataReader oDataReader = sqlCmd.ExecuteReader())
                     {
                         while (oDataReader.Read())
                         {
@@ -265,9 +266,9 @@ namespace PlusDataMgr
 
         public void InsertIntoUnInvoiced(Int64 lClientID, Int64 lVehicleID, Int32 iFeeID, Boolean bBillSeparately, Int32 iWebUserID)
         {
-            using (SqlConnection sqlCon = GetConnectionBase())
+            using (NpgsqlConnection sqlCon = GetConnectionBase())
             {
-                using (SqlCommand sqlCmd = sqlCon.CreateCommand())
+                using (NpgsqlCommand sqlCmd = sqlCon.CreateCommand())
                 {
                     sqlCmd.CommandText = "usp_UnInvoicedInsert_Client";
                     sqlCmd.CommandType = CommandType.StoredProcedure;
@@ -276,23 +277,23 @@ namespace PlusDataMgr
 
                     // The parameters are typed explicitly as BigInt, Int and Bit to match the
                     // procedure, instead of letting AddWithValue infer the type.
-                    sqlCmd.Parameters.Add("@ClientID", SqlDbType.BigInt);
+                    sqlCmd.Parameters.Add("@ClientID", NpgsqlDbType.Bigint);
                     sqlCmd.Parameters["@ClientID"].Direction = ParameterDirection.Input;
                     sqlCmd.Parameters["@ClientID"].Value = cNull.ToDB(lClientID);
 
-                    sqlCmd.Parameters.Add("@VehicleID", SqlDbType.BigInt);
+                    sqlCmd.Parameters.Add("@VehicleID", NpgsqlDbType.Bigint);
                     sqlCmd.Parameters["@VehicleID"].Direction = ParameterDirection.Input;
                     sqlCmd.Parameters["@VehicleID"].Value = cNull.ToDB(lVehicleID);
 
-                    sqlCmd.Parameters.Add("@FeeID", SqlDbType.Int);
+                    sqlCmd.Parameters.Add("@FeeID", NpgsqlDbType.Integer);
                     sqlCmd.Parameters["@FeeID"].Direction = ParameterDirection.Input;
                     sqlCmd.Parameters["@FeeID"].Value = cNull.ToDB(iFeeID);
 
-                    sqlCmd.Parameters.Add("@BillSeparately", SqlDbType.Bit);
+                    sqlCmd.Parameters.Add("@BillSeparately", NpgsqlDbType.Boolean);
                     sqlCmd.Parameters["@BillSeparately"].Direction = ParameterDirection.Input;
                     sqlCmd.Parameters["@BillSeparately"].Value = cNull.ToDB(bBillSeparately);
 
-                    sqlCmd.Parameters.Add("@AddBy", SqlDbType.Int);
+                    sqlCmd.Parameters.Add("@AddBy", NpgsqlDbType.Integer);
                     sqlCmd.Parameters["@AddBy"].Direction = ParameterDirection.Input;
                     sqlCmd.Parameters["@AddBy"].Value = cNull.ToDB(iWebUserID);
 
@@ -315,27 +316,27 @@ namespace PlusDataMgr
         {
             //Default value
             int iReturn = 30;
-            using (SqlConnection con = GetConnectionBase())
+            using (NpgsqlConnection con = GetConnectionBase())
             {
-                using (SqlCommand cmd = new SqlCommand())
+                using (NpgsqlCommand cmd = new NpgsqlCommand())
                 {
                     cmd.CommandType = CommandType.StoredProcedure;
                     cmd.CommandText = "usp_LocationDefaultMonitorDays_Get";
                     cmd.Connection = con;
-                    cmd.Parameters.Add("@LocationID", SqlDbType.Int);
+                    cmd.Parameters.Add("@LocationID", NpgsqlDbType.Integer);
                     cmd.Parameters["@LocationID"].Direction = ParameterDirection.Input;
                     // Passing an int through ToSysInt32 keeps the value as it is.
                     cmd.Parameters["@LocationID"].Value = PlusCommon.cNull.ToSysInt32(iLocationID, -1);
                     // CloseConnection closes the connection when the reader closes, so the later
                     // con.Close() has no further effect.
-                    using (SqlDataReader rdr = cmd.ExecuteReader(CommandBehavior.CloseConnection))
+                    using (NpgsqlDataReader rdr = cmd.ExecuteReader(CommandBehavior.CloseConnection))
                     {
                         if (rdr != null)
                         {
                             while (rdr.Read())
                             {
 
-                                iReturn = PlusCommon.cNull.ToSysInt32(rdr.GetSqlValue(rdr.GetOrdinal("DefaultMonitorDays")), -1);
+                                iReturn = PlusCommon.cNull.ToSysInt32(rdr.GetValue(rdr.GetOrdinal("DefaultMonitorDays")), -1);
                             }
 
                         }
@@ -356,24 +357,24 @@ namespace PlusDataMgr
         public int PAM_GetLocationDefaultMonitoringDays(int iLocationID)
         {
             int iReturn = 30;
-            using (SqlConnection con = GetConnectionBase())
+            using (NpgsqlConnection con = GetConnectionBase())
             {
-                using (SqlCommand cmd = new SqlCommand())
+                using (NpgsqlCommand cmd = new NpgsqlCommand())
                 {
                     cmd.CommandType = CommandType.StoredProcedure;
                     cmd.CommandText = "usp_LocationPAMDefaultMonitorDays_Get";
                     cmd.Connection = con;
-                    cmd.Parameters.Add("@LocationID", SqlDbType.Int);
+                    cmd.Parameters.Add("@LocationID", NpgsqlDbType.Integer);
                     cmd.Parameters["@LocationID"].Direction = ParameterDirection.Input;
                     cmd.Parameters["@LocationID"].Value = PlusCommon.cNull.ToSysInt32(iLocationID, -1);
-                    using (SqlDataReader rdr = cmd.ExecuteReader(CommandBehavior.CloseConnection))
+                    using (NpgsqlDataReader rdr = cmd.ExecuteReader(CommandBehavior.CloseConnection))
                     {
                         if (rdr != null)
                         {
                             while (rdr.Read())
                             {
 
-                                iReturn = PlusCommon.cNull.ToSysInt32((rdr.GetSqlValue(rdr.GetOrdinal("PAMDefaultMonitorDays"))), -1);
+                                iReturn = PlusCommon.cNull.ToSysInt32((rdr.GetValue(rdr.GetOrdinal("PAMDefaultMonitorDays"))), -1);
                             }
 
                         }

@@ -1,7 +1,7 @@
 using System;
 using System.Collections.Generic;
 using System.Text;
-using System.Data.SqlClient;
+using Npgsql;
 using System.Data;
 using PlusDataTransfer;
 using PlusDataMgr.PlusAdminContext;
@@ -25,9 +25,9 @@ namespace PlusDataMgr
         {
             cByPassEligibility oByPass = new cByPassEligibility();
 
-            using (SqlConnection oConn = GetConnectionJur())
+            using (NpgsqlConnection oConn = GetConnectionJur())
             {
-                using (SqlCommand oCmd = new SqlCommand())
+                using (NpgsqlCommand oCmd = new NpgsqlCommand())
                 {
                     oCmd.CommandType = CommandType.StoredProcedure;
                     oCmd.CommandText = "usp_BypassCodeEligibility_Get";
@@ -35,7 +35,7 @@ namespace PlusDataMgr
                     oCmd.Parameters.AddWithValue("@ClientID", iClientID);
                     oCmd.Parameters.AddWithValue("@SerialNum", sSerialNum);
 
-                    using (SqlDataReader oDR = oCmd.ExecuteReader(CommandBehavior.CloseConnection))
+                    using (NpgsqlDataReader oDR = oCmd.ExecuteReader(CommandBehavior.CloseConnection))
                     {
                         if (oDR != null)
                         {
@@ -43,16 +43,16 @@ namespace PlusDataMgr
                             // fields, so the values from the last row are the ones returned.
                             while (oDR.Read())
                             {
-                                oByPass.IsAllowed = cNull.ToSysBoolean(oDR.GetSqlValue(oDR.GetOrdinal("IsAllowed")));
+                                oByPass.IsAllowed = cNull.ToSysBoolean(oDR.GetValue(oDR.GetOrdinal("IsAllowed")));
 
                                 // -1 means the column was NULL. A NULL here cannot be told apart
                                 // from a stored -1.
-                                oByPass.Interval = cNull.ToSysInt32(oDR.GetSqlValue(oDR.GetOrdinal("Interval")), -1);
-                                oByPass.IntervalText = cNull.ToSysString(oDR.GetSqlValue(oDR.GetOrdinal("IntervalText")));
+                                oByPass.Interval = cNull.ToSysInt32(oDR.GetValue(oDR.GetOrdinal("Interval")), -1);
+                                oByPass.IntervalText = cNull.ToSysString(oDR.GetValue(oDR.GetOrdinal("IntervalText")));
 
-                                oByPass.NumAllowed = cNull.ToSysInt32(oDR.GetSqlValue(oDR.GetOrdinal("NumAllowed")), -1);
-                                oByPass.NumUsed = cNull.ToSysInt32(oDR.GetSqlValue(oDR.GetOrdinal("NumUsed")), -1);
-                                oByPass.ConvictionState = cNull.ToSysString(oDR.GetSqlValue(oDR.GetOrdinal("ConvictionState")));
+                                oByPass.NumAllowed = cNull.ToSysInt32(oDR.GetValue(oDR.GetOrdinal("NumAllowed")), -1);
+                                oByPass.NumUsed = cNull.ToSysInt32(oDR.GetValue(oDR.GetOrdinal("NumUsed")), -1);
+                                oByPass.ConvictionState = cNull.ToSysString(oDR.GetValue(oDR.GetOrdinal("ConvictionState")));
                             }
                         }
 
@@ -76,15 +76,15 @@ namespace PlusDataMgr
         {
             List<RegionRuleDetailDR> oList = new List<RegionRuleDetailDR>();
 
-            using (SqlConnection oConn = GetConnectionBase())
+            using (NpgsqlConnection oConn = GetConnectionBase())
             {
-                using (SqlCommand oCmd = new SqlCommand())
+                using (NpgsqlCommand oCmd = new NpgsqlCommand())
                 {
                     oCmd.CommandType = CommandType.StoredProcedure;
                     oCmd.CommandText = "usp_RegionRuleDetails_Get";
                     oCmd.Connection = oConn;
 
-                    using (SqlDataReader oDR = oCmd.ExecuteReader(CommandBehavior.CloseConnection))
+                    using (NpgsqlDataReader oDR = oCmd.ExecuteReader(CommandBehavior.CloseConnection))
                     {
                         if (oDR != null)
                         {
@@ -92,26 +92,26 @@ namespace PlusDataMgr
                             {
                                 RegionRuleDetailDR oDetail = new RegionRuleDetailDR();
 
-                                oDetail.RegionID = cNull.ToSysInt32(oDR.GetSqlValue(oDR.GetOrdinal("RegionID")), -1);
-                                oDetail.RegionRuleDetailID = cNull.ToSysInt32(oDR.GetSqlValue(oDR.GetOrdinal("RegionRuleDetailID")), -1);
-                                oDetail.RegionRuleID = cNull.ToSysInt32(oDR.GetSqlValue(oDR.GetOrdinal("RegionRuleID")), -1);
+                                oDetail.RegionID = cNull.ToSysInt32(oDR.GetValue(oDR.GetOrdinal("RegionID")), -1);
+                                oDetail.RegionRuleDetailID = cNull.ToSysInt32(oDR.GetValue(oDR.GetOrdinal("RegionRuleDetailID")), -1);
+                                oDetail.RegionRuleID = cNull.ToSysInt32(oDR.GetValue(oDR.GetOrdinal("RegionRuleID")), -1);
 
                                 try
                                 {
                                     // If reading the column throws, Value becomes the string "-1".
                                     // Callers therefore have to treat "-1" as "unreadable", not as
                                     // a rule value.
-                                    oDetail.Value = Convert.ToString(cNull.ToSysString(oDR.GetSqlValue(oDR.GetOrdinal("Value"))));
+                                    oDetail.Value = Convert.ToString(cNull.ToSysString(oDR.GetValue(oDR.GetOrdinal("Value"))));
                                 }
                                 catch
                                 {
                                     oDetail.Value = "-1"; 
                                 }
-                                oDetail.RegionTypeID = cNull.ToSysInt32(oDR.GetSqlValue(oDR.GetOrdinal("RegionTypeID")), -1);
+                                oDetail.RegionTypeID = cNull.ToSysInt32(oDR.GetValue(oDR.GetOrdinal("RegionTypeID")), -1);
 
                                 try
                                 {
-                                    oDetail.DefaultValue = Convert.ToString(cNull.ToSysString(oDR.GetSqlValue(oDR.GetOrdinal("DefaultValue"))));
+                                    oDetail.DefaultValue = Convert.ToString(cNull.ToSysString(oDR.GetValue(oDR.GetOrdinal("DefaultValue"))));
                                 }
                                 catch
                                 {
@@ -166,22 +166,22 @@ namespace PlusDataMgr
         {
             bool bReq = false;
 
-            using (SqlConnection oConn = GetConnectionJur())
+            using (NpgsqlConnection oConn = GetConnectionJur())
             {
-                using (SqlCommand oCmd = new SqlCommand())
+                using (NpgsqlCommand oCmd = new NpgsqlCommand())
                 {
                     oCmd.CommandType = CommandType.StoredProcedure;
                     oCmd.CommandText = "usp_DLStatusType_Required_Get";
                     oCmd.Connection = oConn;
                     oCmd.Parameters.AddWithValue("@RegionID", iRegionID);
 
-                    using (SqlDataReader oDR = oCmd.ExecuteReader(CommandBehavior.CloseConnection))
+                    using (NpgsqlDataReader oDR = oCmd.ExecuteReader(CommandBehavior.CloseConnection))
                     {
                         if (oDR != null)
                         {
                             while (oDR.Read())
                             {
-                                bReq = cNull.ToSysBoolean(oDR.GetSqlValue(0));
+                                bReq = cNull.ToSysBoolean(oDR.GetValue(0));
                             }
                         }
 
@@ -203,18 +203,18 @@ namespace PlusDataMgr
         {
             List<RegionRuleDetailDR> oList = new List<RegionRuleDetailDR>();
 
-            using (SqlConnection oConn = GetConnectionBase())
+            using (NpgsqlConnection oConn = GetConnectionBase())
             {
                 // CreateCommand binds the command to oConn, so no separate Connection assignment
                 // is needed.
-                using (SqlCommand oCmd = oConn.CreateCommand())
+                using (NpgsqlCommand oCmd = oConn.CreateCommand())
                 {
                     oCmd.CommandType = CommandType.StoredProcedure;
                     oCmd.CommandText = "usp_RegionRuleDetails_GetByRegionIDRuleID";
                     oCmd.Parameters.AddWithValue("@RegionID", iRegionID);
                     oCmd.Parameters.AddWithValue("@RegionRuleID", iRegionRuleID);
 
-                    using (SqlDataReader oDR = oCmd.ExecuteReader(CommandBehavior.CloseConnection))
+                    using (NpgsqlDataReader oDR = oCmd.ExecuteReader(CommandBehavior.CloseConnection))
                     {
                         if (oDR != null)
                         {
@@ -245,16 +245,16 @@ namespace PlusDataMgr
         {
             List<RegionRuleDetailDR> oList = new List<RegionRuleDetailDR>();
 
-            using (SqlConnection oConn = GetConnectionBase())
+            using (NpgsqlConnection oConn = GetConnectionBase())
             {
-                using (SqlCommand oCmd = oConn.CreateCommand())
+                using (NpgsqlCommand oCmd = oConn.CreateCommand())
                 {
                     oCmd.CommandType = CommandType.StoredProcedure;
                     oCmd.CommandText = "usp_RegionRuleDetails_GetByLocationIDRuleID";
                     oCmd.Parameters.AddWithValue("@LocationID", iLocationID);
                     oCmd.Parameters.AddWithValue("@RegionRuleID", iRegionRuleID);
 
-                    using (SqlDataReader oDR = oCmd.ExecuteReader(CommandBehavior.CloseConnection))
+                    using (NpgsqlDataReader oDR = oCmd.ExecuteReader(CommandBehavior.CloseConnection))
                     {
                         if (oDR != null)
                         {
@@ -284,16 +284,16 @@ namespace PlusDataMgr
         {
             List<RegionRuleDetailDR> oList = new List<RegionRuleDetailDR>();
 
-            using (SqlConnection oConn = GetConnectionBase())
+            using (NpgsqlConnection oConn = GetConnectionBase())
             {
-                using (SqlCommand oCmd = oConn.CreateCommand())
+                using (NpgsqlCommand oCmd = oConn.CreateCommand())
                 {
                     oCmd.CommandType = CommandType.StoredProcedure;
                     oCmd.CommandText = "usp_RegionRuleDetails_GetByJurisdictionIDRuleID";
                     oCmd.Parameters.AddWithValue("@JurisdictionID", iJurisdictionID);
                     oCmd.Parameters.AddWithValue("@RegionRuleID", iRegionRuleID);
 
-                    using (SqlDataReader oDR = oCmd.ExecuteReader(CommandBehavior.CloseConnection))
+                    using (NpgsqlDataReader oDR = oCmd.ExecuteReader(CommandBehavior.CloseConnection))
                     {
                         if (oDR != null)
                         {
@@ -320,7 +320,7 @@ namespace PlusDataMgr
         /// Maps one reader row. A NULL int column leaves the property at its default instead of -1,
         /// which differs from GetRegionRuleDetails().
         /// </summary>
-        private RegionRuleDetailDR MapDBObjToDataTransfer(SqlDataReader oDR)
+        private RegionRuleDetailDR MapDBObjToDataTransfer(NpgsqlDataReader oDR)
         {
             RegionRuleDetailDR oItem = new RegionRuleDetailDR();
 
@@ -379,15 +379,15 @@ namespace PlusDataMgr
         {
             string sValue = "";
 
-            using (SqlConnection oConn = GetConnectionBase())
+            using (NpgsqlConnection oConn = GetConnectionBase())
             {
-                using (SqlCommand oCmd = oConn.CreateCommand())
+                using (NpgsqlCommand oCmd = oConn.CreateCommand())
                 {
                     oCmd.CommandType = CommandType.StoredProcedure;
                     oCmd.CommandText = "usp_RegionRule_GetDefaultValue";
                     oCmd.Parameters.AddWithValue("@RegionRuleID", iRegionRuleID);
 
-                    using (SqlDataReader oDR = oCmd.ExecuteReader(CommandBehavior.CloseConnection))
+                    using (NpgsqlDataReader oDR = oCmd.ExecuteReader(CommandBehavior.CloseConnection))
                     {
                         if (oDR != null)
                         {

@@ -3,7 +3,7 @@ using PlusCommon;
 using PlusDataMgr.PlusAdminContext;
 using PlusDataTransfer;
 using PlusDataMgr.PlusBaseContext;
-using System.Data.SqlClient;
+using Npgsql;
 using System.Data;
 
 namespace PlusDataMgr
@@ -27,9 +27,9 @@ namespace PlusDataMgr
         {
             List<cDocument_GetListByApptDR> oList = new List<cDocument_GetListByApptDR>();
 
-            using (SqlConnection oConn = GetConnectionJur())
+            using (NpgsqlConnection oConn = GetConnectionJur())
             {
-                using (SqlCommand oCmd = new SqlCommand())
+                using (NpgsqlCommand oCmd = new NpgsqlCommand())
                 {
                     oCmd.CommandType = CommandType.StoredProcedure;
                     oCmd.CommandText = "usp_Report_GetListByAppt";
@@ -37,7 +37,7 @@ namespace PlusDataMgr
                     oCmd.Parameters.AddWithValue("@LanguageID", languageID);
                     oCmd.Parameters.AddWithValue("@AppointmentID", iAppointmentID);
 
-                    using (SqlDataReader oDR = oCmd.ExecuteReader(CommandBehavior.CloseConnection))
+                    using (NpgsqlDataReader oDR = oCmd.ExecuteReader(CommandBehavior.CloseConnection))
                     {
                         if (oDR != null)
                         {
@@ -45,18 +45,18 @@ namespace PlusDataMgr
                             {
                                 cDocument_GetListByApptDR oItem = new cDocument_GetListByApptDR();
 
-                                oItem.ReportID = cNull.ToSysInt32(oDR.GetSqlValue(oDR.GetOrdinal("ReportID")), -1);
-                                oItem.RptName = cNull.ToSysString(oDR.GetSqlValue(oDR.GetOrdinal("RptName")));                               
+                                oItem.ReportID = cNull.ToSysInt32(oDR.GetValue(oDR.GetOrdinal("ReportID")), -1);
+                                oItem.RptName = cNull.ToSysString(oDR.GetValue(oDR.GetOrdinal("RptName")));                               
                                 // Copies is read as a byte, so the stored value must fit in 0-255.
-                                oItem.Copies = cNull.ToSysByte(oDR.GetSqlValue(oDR.GetOrdinal("Copies")));
-                                oItem.ForcePrint = cNull.ToSysBoolean(oDR.GetSqlValue(oDR.GetOrdinal("ForcePrint")));
+                                oItem.Copies = cNull.ToSysByte(oDR.GetValue(oDR.GetOrdinal("Copies")));
+                                oItem.ForcePrint = cNull.ToSysBoolean(oDR.GetValue(oDR.GetOrdinal("ForcePrint")));
 
-                                oItem.ClientSignature = cNull.ToSysBoolean(oDR.GetSqlValue(oDR.GetOrdinal("ClientSignature")));
-                                oItem.ClientCompleted = cNull.ToSysBoolean(oDR.GetSqlValue(oDR.GetOrdinal("ClientCompleted")));
-                                oItem.ClientCompletedDate = cNull.ToSysDateTime(oDR.GetSqlValue(oDR.GetOrdinal("ClientCompletedDate")));
-                                oItem.TechSignature = cNull.ToSysBoolean(oDR.GetSqlValue(oDR.GetOrdinal("TechSignature")));
-                                oItem.TechCompleted = cNull.ToSysBoolean(oDR.GetSqlValue(oDR.GetOrdinal("TechCompleted")));
-                                oItem.TechCompletedDate = cNull.ToSysDateTime(oDR.GetSqlValue(oDR.GetOrdinal("TechCompletedDate")));
+                                oItem.ClientSignature = cNull.ToSysBoolean(oDR.GetValue(oDR.GetOrdinal("ClientSignature")));
+                                oItem.ClientCompleted = cNull.ToSysBoolean(oDR.GetValue(oDR.GetOrdinal("ClientCompleted")));
+                                oItem.ClientCompletedDate = cNull.ToSysDateTime(oDR.GetValue(oDR.GetOrdinal("ClientCompletedDate")));
+                                oItem.TechSignature = cNull.ToSysBoolean(oDR.GetValue(oDR.GetOrdinal("TechSignature")));
+                                oItem.TechCompleted = cNull.ToSysBoolean(oDR.GetValue(oDR.GetOrdinal("TechCompleted")));
+                                oItem.TechCompletedDate = cNull.ToSysDateTime(oDR.GetValue(oDR.GetOrdinal("TechCompletedDate")));
 
                                 oList.Add(oItem);
                             }
@@ -81,9 +81,9 @@ namespace PlusDataMgr
         {
             List<cDocument_GetListByServiceDR> oList = new List<cDocument_GetListByServiceDR>();
 
-            using (SqlConnection oConn = GetConnectionJur())
+            using (NpgsqlConnection oConn = GetConnectionJur())
             {
-                using (SqlCommand oCmd = new SqlCommand())
+                using (NpgsqlCommand oCmd = new NpgsqlCommand())
                 {
                     oCmd.CommandType = CommandType.StoredProcedure;
                     oCmd.CommandText = "usp_Report_GetListByService";
@@ -93,7 +93,7 @@ namespace PlusDataMgr
                     oCmd.Parameters.AddWithValue("@LocationID", iLocationID);
                     oCmd.Parameters.AddWithValue("@LanguageID", languageID);
 
-                    using (SqlDataReader oDR = oCmd.ExecuteReader(CommandBehavior.CloseConnection))
+                    using (NpgsqlDataReader oDR = oCmd.ExecuteReader(CommandBehavior.CloseConnection))
                     {
                         if (oDR != null)
                         {
@@ -101,9 +101,9 @@ namespace PlusDataMgr
                             {
                                 cDocument_GetListByServiceDR oItem = new cDocument_GetListByServiceDR();
 
-                                oItem.ReportID = cNull.ToSysInt32(oDR.GetSqlValue(oDR.GetOrdinal("ReportID")), -1);
-                                oItem.RptName = cNull.ToSysString(oDR.GetSqlValue(oDR.GetOrdinal("RptName")));
-                                oItem.Copies = cNull.ToSysByte(oDR.GetSqlValue(oDR.GetOrdinal("Copies")));
+                                oItem.ReportID = cNull.ToSysInt32(oDR.GetValue(oDR.GetOrdinal("ReportID")), -1);
+                                oItem.RptName = cNull.ToSysString(oDR.GetValue(oDR.GetOrdinal("RptName")));
+                                oItem.Copies = cNull.ToSysByte(oDR.GetValue(oDR.GetOrdinal("Copies")));
 
                                 oList.Add(oItem);
                             }
@@ -126,9 +126,9 @@ namespace PlusDataMgr
         {
             List<cReport_ListDR> oList = new List<cReport_ListDR>();
 
-            using (SqlConnection oConn = GetConnectionBase())
+            using (NpgsqlConnection oConn = GetConnectionBase())
             {
-                using (SqlCommand oCmd = new SqlCommand())
+                using (NpgsqlCommand oCmd = new NpgsqlCommand())
                 {
                     oCmd.CommandType = CommandType.StoredProcedure;
                     oCmd.CommandText = "usp_Document_GetList_ByServiceLocation";
@@ -137,7 +137,7 @@ namespace PlusDataMgr
                     oCmd.Parameters.AddWithValue("@LocationID", locationID);
                     oCmd.Parameters.AddWithValue("@LanguageID", languageID);
 
-                    using (SqlDataReader oDR = oCmd.ExecuteReader(CommandBehavior.CloseConnection))
+                    using (NpgsqlDataReader oDR = oCmd.ExecuteReader(CommandBehavior.CloseConnection))
                     {
                         if (oDR != null)
                         {
@@ -148,10 +148,10 @@ namespace PlusDataMgr
                                 // cReport_ListDR for this to compile.
                                 cDocument_GetListByApptDR oItem = new cDocument_GetListByApptDR();
 
-                                oItem.ReportID = cNull.ToSysInt32(oDR.GetSqlValue(oDR.GetOrdinal("ReportID")), -1);
-                                oItem.RptName = cNull.ToSysString(oDR.GetSqlValue(oDR.GetOrdinal("RptName")));
-                                oItem.ClientSignature = cNull.ToSysBoolean(oDR.GetSqlValue(oDR.GetOrdinal("ClientSignature")));
-                                oItem.TechSignature = cNull.ToSysBoolean(oDR.GetSqlValue(oDR.GetOrdinal("TechSignature")));
+                                oItem.ReportID = cNull.ToSysInt32(oDR.GetValue(oDR.GetOrdinal("ReportID")), -1);
+                                oItem.RptName = cNull.ToSysString(oDR.GetValue(oDR.GetOrdinal("RptName")));
+                                oItem.ClientSignature = cNull.ToSysBoolean(oDR.GetValue(oDR.GetOrdinal("ClientSignature")));
+                                oItem.TechSignature = cNull.ToSysBoolean(oDR.GetValue(oDR.GetOrdinal("TechSignature")));
 
                                 oList.Add(oItem);
                             }
@@ -171,9 +171,9 @@ namespace PlusDataMgr
         {
             List<cReport_ListDR> oList = new List<cReport_ListDR>();
 
-            using (SqlConnection oConn = GetConnectionBase())
+            using (NpgsqlConnection oConn = GetConnectionBase())
             {
-                using (SqlCommand oCmd = new SqlCommand())
+                using (NpgsqlCommand oCmd = new NpgsqlCommand())
                 {
                     oCmd.CommandType = CommandType.StoredProcedure;
                     // The procedure name is qualified with its database, so the call resolves to
@@ -185,7 +185,7 @@ namespace PlusDataMgr
                     oCmd.Parameters.AddWithValue("@LocationID", locationID);
                     oCmd.Parameters.AddWithValue("@LanguageID", languageID);
 
-                    using (SqlDataReader oDR = oCmd.ExecuteReader(CommandBehavior.CloseConnection))
+                    using (NpgsqlDataReader oDR = oCmd.ExecuteReader(CommandBehavior.CloseConnection))
                     {
                         if (oDR != null)
                         {
@@ -193,10 +193,10 @@ namespace PlusDataMgr
                             {
                                 cReport_ListDR oItem = new cReport_ListDR();
 
-                                oItem.ReportID = cNull.ToSysInt32(oDR.GetSqlValue(oDR.GetOrdinal("ReportID")), -1);
-                                oItem.RptName = cNull.ToSysString(oDR.GetSqlValue(oDR.GetOrdinal("RptName")));
-                                oItem.RptFile = cNull.ToSysString(oDR.GetSqlValue(oDR.GetOrdinal("RptFile")));
-                                oItem.FileType = cNull.ToSysString(oDR.GetSqlValue(oDR.GetOrdinal("FileType")));
+                                oItem.ReportID = cNull.ToSysInt32(oDR.GetValue(oDR.GetOrdinal("ReportID")), -1);
+                                oItem.RptName = cNull.ToSysString(oDR.GetValue(oDR.GetOrdinal("RptName")));
+                                oItem.RptFile = cNull.ToSysString(oDR.GetValue(oDR.GetOrdinal("RptFile")));
+                                oItem.FileType = cNull.ToSysString(oDR.GetValue(oDR.GetOrdinal("FileType")));
 
                                 oList.Add(oItem);
                             }
@@ -223,9 +223,9 @@ namespace PlusDataMgr
         {
             List<cReport_ListDR> oList = new List<cReport_ListDR>();
 
-            using (SqlConnection oConn = GetConnectionBase())
+            using (NpgsqlConnection oConn = GetConnectionBase())
             {
-                using (SqlCommand oCmd = new SqlCommand())
+                using (NpgsqlCommand oCmd = new NpgsqlCommand())
                 {
                     oCmd.CommandType = CommandType.StoredProcedure;
                     oCmd.CommandText = "usp_ReportsByRegionService_Get";
@@ -241,7 +241,7 @@ namespace PlusDataMgr
                     oCmd.Parameters.AddWithValue("@ClientID", iClientID);
                     oCmd.Parameters.AddWithValue("@VehicleID", iVehicleID);
 
-                    using (SqlDataReader oDR = oCmd.ExecuteReader(CommandBehavior.CloseConnection))
+                    using (NpgsqlDataReader oDR = oCmd.ExecuteReader(CommandBehavior.CloseConnection))
                     {
                         if (oDR != null)
                         {
@@ -249,15 +249,15 @@ namespace PlusDataMgr
                             {
                                 cReport_ListDR oItem = new cReport_ListDR();
 
-                                oItem.ReportID = cNull.ToSysInt32(oDR.GetSqlValue(oDR.GetOrdinal("ReportID")), -1);
-                                oItem.RptName = cNull.ToSysString(oDR.GetSqlValue(oDR.GetOrdinal("RptName")));
-                                oItem.RptFile = cNull.ToSysString(oDR.GetSqlValue(oDR.GetOrdinal("RptFile")));
-                                oItem.FileType = cNull.ToSysString(oDR.GetSqlValue(oDR.GetOrdinal("FileType")));
+                                oItem.ReportID = cNull.ToSysInt32(oDR.GetValue(oDR.GetOrdinal("ReportID")), -1);
+                                oItem.RptName = cNull.ToSysString(oDR.GetValue(oDR.GetOrdinal("RptName")));
+                                oItem.RptFile = cNull.ToSysString(oDR.GetValue(oDR.GetOrdinal("RptFile")));
+                                oItem.FileType = cNull.ToSysString(oDR.GetValue(oDR.GetOrdinal("FileType")));
 
-                                oItem.FileType = cNull.ToSysString(oDR.GetSqlValue(oDR.GetOrdinal("FileType")));
+                                oItem.FileType = cNull.ToSysString(oDR.GetValue(oDR.GetOrdinal("FileType")));
 
-                                oItem.ClientSignature = cNull.ToSysBoolean(oDR.GetSqlValue(oDR.GetOrdinal("ClientSignature")));
-                                oItem.TechSignature = cNull.ToSysBoolean(oDR.GetSqlValue(oDR.GetOrdinal("TechSignature")));
+                                oItem.ClientSignature = cNull.ToSysBoolean(oDR.GetValue(oDR.GetOrdinal("ClientSignature")));
+                                oItem.TechSignature = cNull.ToSysBoolean(oDR.GetValue(oDR.GetOrdinal("TechSignature")));
 
                                 oList.Add(oItem);
                             }
@@ -282,9 +282,9 @@ namespace PlusDataMgr
         {
             cCompletableReportDR oItem = null;
 
-            using (SqlConnection conn = GetConnectionBase())
+            using (NpgsqlConnection conn = GetConnectionBase())
             {
-                using (SqlCommand cmd = conn.CreateCommand())
+                using (NpgsqlCommand cmd = conn.CreateCommand())
                 {
                     cmd.CommandText = "usp_CompletableReport_Get";
                     cmd.CommandType = CommandType.StoredProcedure;
@@ -300,29 +300,29 @@ namespace PlusDataMgr
 
                     // This reader is opened without CloseConnection, so the connection is closed
                     // explicitly below.
-                    using (SqlDataReader dr = cmd.ExecuteReader())
+                    using (NpgsqlDataReader dr = cmd.ExecuteReader())
                     {
                         if (dr.Read())
                         {                         
                             oItem = new cCompletableReportDR();
-                            oItem.ClientSignature = cNull.ToSysBoolean(dr.GetSqlValue(dr.GetOrdinal("ClientSignature")));
+                            oItem.ClientSignature = cNull.ToSysBoolean(dr.GetValue(dr.GetOrdinal("ClientSignature")));
                             // The completion flags are converted via ToString(), while the
                             // signature flags pass the SQL value directly. Both end up in
                             // cNull.ToSysBoolean.
-                            oItem.ClientCompleted = cNull.ToSysBoolean(dr.GetSqlValue(dr.GetOrdinal("ClientCompleted")).ToString());
-                            oItem.ClientCompletedDate = cNull.ToSysDateTime(dr.GetSqlValue(dr.GetOrdinal("ClientCompletedDate")));
+                            oItem.ClientCompleted = cNull.ToSysBoolean(dr.GetValue(dr.GetOrdinal("ClientCompleted")).ToString());
+                            oItem.ClientCompletedDate = cNull.ToSysDateTime(dr.GetValue(dr.GetOrdinal("ClientCompletedDate")));
 
-                            oItem.TechSignature = cNull.ToSysBoolean(dr.GetSqlValue(dr.GetOrdinal("TechSignature")));
-                            oItem.TechCompleted = cNull.ToSysBoolean(dr.GetSqlValue(dr.GetOrdinal("TechCompleted")).ToString());
-                            oItem.TechCompletedDate = cNull.ToSysDateTime(dr.GetSqlValue(dr.GetOrdinal("TechCompletedDate")));
-                            oItem.TechID = cNull.ToSysInt32(dr.GetSqlValue(dr.GetOrdinal("TechID")), -1);
+                            oItem.TechSignature = cNull.ToSysBoolean(dr.GetValue(dr.GetOrdinal("TechSignature")));
+                            oItem.TechCompleted = cNull.ToSysBoolean(dr.GetValue(dr.GetOrdinal("TechCompleted")).ToString());
+                            oItem.TechCompletedDate = cNull.ToSysDateTime(dr.GetValue(dr.GetOrdinal("TechCompletedDate")));
+                            oItem.TechID = cNull.ToSysInt32(dr.GetValue(dr.GetOrdinal("TechID")), -1);
 
                             // ClientID and ReportID are taken from the arguments, not from the
                             // row.
                             oItem.ClientID = iClientID;
                             oItem.ReportID = iReportID;
 
-                            oItem.FilePath = cNull.ToSysString(dr.GetSqlValue(dr.GetOrdinal("FilePath")));
+                            oItem.FilePath = cNull.ToSysString(dr.GetValue(dr.GetOrdinal("FilePath")));
                         }
 
                         dr.Close();
@@ -346,9 +346,9 @@ namespace PlusDataMgr
         {
             cCompletableReportDR oItem = new cCompletableReportDR();
 
-            using (SqlConnection conn = GetConnectionBase())
+            using (NpgsqlConnection conn = GetConnectionBase())
             {
-                using (SqlCommand cmd = conn.CreateCommand())
+                using (NpgsqlCommand cmd = conn.CreateCommand())
                 {
                     cmd.CommandText = "usp_ClientCompletedReport_Get";
                     cmd.CommandType = CommandType.StoredProcedure;
@@ -357,7 +357,7 @@ namespace PlusDataMgr
                     cmd.Parameters.AddWithValue("@ClientID", iClientID);
                     cmd.Parameters.AddWithValue("@ReportID", iReportID);
 
-                    using (SqlDataReader dr = cmd.ExecuteReader())
+                    using (NpgsqlDataReader dr = cmd.ExecuteReader())
                     {
                         if (dr.Read())
                         {

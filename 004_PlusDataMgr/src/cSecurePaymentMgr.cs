@@ -3,7 +3,7 @@ using PlusCommon;
 using PlusDataMgr.PlusAdminContext;
 using PlusDataTransfer;
 using PlusDataMgr.PlusBaseContext;
-using System.Data.SqlClient;
+using Npgsql;
 using System.Data;
 
 namespace PlusDataMgr

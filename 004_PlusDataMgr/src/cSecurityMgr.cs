@@ -1,5 +1,5 @@
 using System;
-using System.Data.SqlClient;
+using Npgsql;
 using System.Net;
 using PlusResources;
 using PlusDataTransfer;
@@ -29,9 +29,9 @@ namespace PlusDataMgr
             string oLinkId = "";
             try
             {
-                using (SqlConnection oConnection = GetConnectionBase())
+                using (NpgsqlConnection oConnection = GetConnectionBase())
                 {
-                    using (SqlCommand oCommand = new SqlCommand())
+                    using (NpgsqlCommand oCommand = new NpgsqlCommand())
                     {
                         oCommand.Connection = oConnection;
                         oCommand.CommandType = System.Data.CommandType.StoredProcedure;
@@ -42,7 +42,7 @@ namespace PlusDataMgr
                         // and the catch turns that into the error text.
                         oCommand.Parameters.AddWithValue("@RequestIP", oRequestIP.ToString());
                         oCommand.Parameters.AddWithValue("@RequestApp", "PlusWebsite");
-                        using (SqlDataReader dr = oCommand.ExecuteReader(System.Data.CommandBehavior.CloseConnection))
+                        using (NpgsqlDataReader dr = oCommand.ExecuteReader(System.Data.CommandBehavior.CloseConnection))
                         {
                             if (dr != null)
                             {

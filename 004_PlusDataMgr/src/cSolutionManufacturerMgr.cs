@@ -1,6 +1,6 @@
 using System.Collections.Generic;
 using System.Data;
-using System.Data.SqlClient;
+using Npgsql;
 using PlusResources;
 using PlusDataTransfer;
 using PlusCommon;
@@ -20,9 +20,9 @@ namespace PlusDataMgr
         public List<cSolutionManufacturerDR> GetSolutionManufacturers()
         {
             List<cSolutionManufacturerDR> outList = new List<cSolutionManufacturerDR>();
-            using (SqlConnection oConnection = this.GetConnectionBase())
+            using (NpgsqlConnection oConnection = this.GetConnectionBase())
             {
-                using (SqlCommand oCommand = new SqlCommand())
+                using (NpgsqlCommand oCommand = new NpgsqlCommand())
                 {
                     oCommand.CommandType = CommandType.StoredProcedure;
                     oCommand.CommandText = "usp_SolutionManufacturers_Get";
@@ -33,7 +33,7 @@ namespace PlusDataMgr
                     
                     // CloseConnection closes the connection when the reader closes, so the later
                     // Close is redundant but harmless.
-                    using (SqlDataReader dr = oCommand.ExecuteReader(System.Data.CommandBehavior.CloseConnection))
+                    using (NpgsqlDataReader dr = oCommand.ExecuteReader(System.Data.CommandBehavior.CloseConnection))
                     {
                         if (dr != null)
                         {
@@ -43,15 +43,15 @@ namespace PlusDataMgr
 
                                 // Null ids and user ids map to -1 so callers can tell a missing
                                 // value from a real key.
-                                oSolutionManufacturer.SolutionManufacturerID = cNull.ToSysInt32(dr.GetSqlValue(dr.GetOrdinal("SolutionManufacturerID")), -1);
-                                oSolutionManufacturer.ManufacturerName = cNull.ToSysString(dr.GetSqlValue(dr.GetOrdinal("ManufacturerName")));
-                                oSolutionManufacturer.DryGas = cNull.ToSysBoolean(dr.GetSqlValue(dr.GetOrdinal("DryGas")));
-                                oSolutionManufacturer.WetBath = cNull.ToSysBoolean(dr.GetSqlValue(dr.GetOrdinal("WetBath")));
-                                oSolutionManufacturer.AddBy = cNull.ToSysInt32(dr.GetSqlValue(dr.GetOrdinal("AddBy")), -1);
-                                oSolutionManufacturer.AddDT = cNull.ToSysDateTime(dr.GetSqlValue(dr.GetOrdinal("AddDT")));
-                                oSolutionManufacturer.ModBy = cNull.ToSysInt32(dr.GetSqlValue(dr.GetOrdinal("ModBy")), -1);
-                                oSolutionManufacturer.ModDT = cNull.ToSysDateTime(dr.GetSqlValue(dr.GetOrdinal("ModDT")));
-                                oSolutionManufacturer.Active = cNull.ToSysBoolean(dr.GetSqlValue(dr.GetOrdinal("Active")));
+                                oSolutionManufacturer.SolutionManufacturerID = cNull.ToSysInt32(dr.GetValue(dr.GetOrdinal("SolutionManufacturerID")), -1);
+                                oSolutionManufacturer.ManufacturerName = cNull.ToSysString(dr.GetValue(dr.GetOrdinal("ManufacturerName")));
+                                oSolutionManufacturer.DryGas = cNull.ToSysBoolean(dr.GetValue(dr.GetOrdinal("DryGas")));
+                                oSolutionManufacturer.WetBath = cNull.ToSysBoolean(dr.GetValue(dr.GetOrdinal("WetBath")));
+                                oSolutionManufacturer.AddBy = cNull.ToSysInt32(dr.GetValue(dr.GetOrdinal("AddBy")), -1);
+                                oSolutionManufacturer.AddDT = cNull.ToSysDateTime(dr.GetValue(dr.GetOrdinal("AddDT")));
+                                oSolutionManufacturer.ModBy = cNull.ToSysInt32(dr.GetValue(dr.GetOrdinal("ModBy")), -1);
+                                oSolutionManufacturer.ModDT = cNull.ToSysDateTime(dr.GetValue(dr.GetOrdinal("ModDT")));
+                                oSolutionManufacturer.Active = cNull.ToSysBoolean(dr.GetValue(dr.GetOrdinal("Active")));
      
                                 outList.Add(oSolutionManufacturer);
                             }

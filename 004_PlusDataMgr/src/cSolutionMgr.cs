@@ -1,7 +1,7 @@
 using PlusResources;
 using PlusDataTransfer;
 using PlusCommon;
-using System.Data.SqlClient;
+using Npgsql;
 using System.Data;
 
 namespace PlusDataMgr
@@ -20,9 +20,9 @@ namespace PlusDataMgr
         public int GetActiveSolutionByLocationID_PCID(int iLocationID, int iPCID)
         {
             int iSolutionID = -1;
-            using (SqlConnection cn = GetConnectionBase())
+            using (NpgsqlConnection cn = GetConnectionBase())
             {
-                using (SqlCommand cm = cn.CreateCommand())
+                using (NpgsqlCommand cm = cn.CreateCommand())
                 {
                     cm.CommandText = "usp_GetActiveSolutionByLocationID_PCID";
                     cm.CommandType = CommandType.StoredProcedure;
@@ -30,11 +30,11 @@ namespace PlusDataMgr
                     cm.Parameters.AddWithValue("@LocationID", iLocationID);
                     cm.Parameters.AddWithValue("@PCID", iPCID);
 
-                    using (SqlDataReader dr = cm.ExecuteReader())
+                    using (NpgsqlDataReader dr = cm.ExecuteReader())
                     {
                         if (dr.Read())
                         {
-                            iSolutionID = cNull.ToSysInt32(dr.GetSqlValue(dr.GetOrdinal("SolutionID")), -1);
+                            iSolutionID = cNull.ToSysInt32(dr.GetValue(dr.GetOrdinal("SolutionID")), -1);
                         }
                         dr.Close();
                     }

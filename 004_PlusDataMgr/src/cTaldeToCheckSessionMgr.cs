@@ -1,5 +1,5 @@
 using System;
-using System.Data.SqlClient;
+using Npgsql;
 using System.Data;
 using PlusResources;
 using PlusDataTransfer;
@@ -41,9 +41,9 @@ namespace PlusDataMgr
         {
             int outInt = -1;
 
-            using (SqlConnection cn = this.GetConnectionBase())
+            using (NpgsqlConnection cn = this.GetConnectionBase())
             {
-                using (SqlCommand cm = cn.CreateCommand())
+                using (NpgsqlCommand cm = cn.CreateCommand())
                 {
                     cm.CommandType = CommandType.StoredProcedure;
 

@@ -1,4 +1,4 @@
-using System.Data.SqlClient;
+using Npgsql;
 using System.Data;
 using PlusResources;
 using PlusDataTransfer;
@@ -21,9 +21,9 @@ namespace PlusDataMgr
         {
             bool outbool = false;
 
-            using (SqlConnection cn = this.GetConnectionBase())
+            using (NpgsqlConnection cn = this.GetConnectionBase())
             {
-                using (SqlCommand cm = cn.CreateCommand())
+                using (NpgsqlCommand cm = cn.CreateCommand())
                 {
                     cm.CommandType = CommandType.StoredProcedure;
 

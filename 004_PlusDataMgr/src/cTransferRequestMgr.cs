@@ -1,5 +1,6 @@
 using System;
-using System.Data.SqlClient;
+using Npgsql;
+using NpgsqlTypes;
 using System.Data;
 
 using PlusResources;
@@ -21,37 +22,37 @@ namespace PlusDataMgr
         /// </summary>
         public virtual void SaveTransferRequest(TransferRequestDO oItem, WebUserID iAuditID)
         {
-            using (SqlConnection oConnection = this.GetConnectionBase())
+            using (NpgsqlConnection oConnection = this.GetConnectionBase())
             {
-                using (SqlCommand oCommand = new SqlCommand())
+                using (NpgsqlCommand oCommand = new NpgsqlCommand())
                 {
                     oCommand.CommandType = System.Data.CommandType.StoredProcedure;
                     oCommand.CommandText = "usp_TransferRequest_Save";
                     oCommand.Connection = oConnection;
 
-                    oCommand.Parameters.Add("@TransferRequestID", System.Data.SqlDbType.Int);
+                    oCommand.Parameters.Add("@TransferRequestID", NpgsqlDbType.Integer);
                     // InputOutput lets the procedure return the new key through the same parameter
                     // used to pass an existing one.
                     oCommand.Parameters["@TransferRequestID"].Direction = ParameterDirection.InputOutput;
                     oCommand.Parameters["@TransferRequestID"].Value = cNull.ToDB(oItem.TransferRequestID);
 
-                    oCommand.Parameters.Add("@ClientID", System.Data.SqlDbType.BigInt);
+                    oCommand.Parameters.Add("@ClientID", NpgsqlDbType.Bigint);
                     oCommand.Parameters["@ClientID"].Direction = ParameterDirection.Input;
                     oCommand.Parameters["@ClientID"].Value = cNull.ToDB(oItem.ClientID);
 
-                    oCommand.Parameters.Add("@LocationIDFrom", System.Data.SqlDbType.Int);
+                    oCommand.Parameters.Add("@LocationIDFrom", NpgsqlDbType.Integer);
                     oCommand.Parameters["@LocationIDFrom"].Direction = ParameterDirection.Input;
                     oCommand.Parameters["@LocationIDFrom"].Value = cNull.ToDB(oItem.LocationIDFrom);
 
-                    oCommand.Parameters.Add("@LocationIDTo", System.Data.SqlDbType.Int);
+                    oCommand.Parameters.Add("@LocationIDTo", NpgsqlDbType.Integer);
                     oCommand.Parameters["@LocationIDTo"].Direction = ParameterDirection.Input;
                     oCommand.Parameters["@LocationIDTo"].Value = cNull.ToDB(oItem.LocationIDTo);
 
-                    oCommand.Parameters.Add("@Closed", System.Data.SqlDbType.Bit);
+                    oCommand.Parameters.Add("@Closed", NpgsqlDbType.Boolean);
                     oCommand.Parameters["@Closed"].Direction = ParameterDirection.Input;
                     oCommand.Parameters["@Closed"].Value = cNull.ToDB(oItem.Closed);
 
-                    oCommand.Parameters.Add("@ClosedDt", System.Data.SqlDbType.SmallDateTime);
+                    oCommand.Parameters.Add("@ClosedDt", NpgsqlDbType.Timestamp);
                     oCommand.Parameters["@ClosedDt"].Direction = ParameterDirection.Input;
                     oCommand.Parameters["@ClosedDt"].Value = cNull.ToDB(oItem.ClosedDt);
 

@@ -1,6 +1,6 @@
 using PlusCommon;
 using PlusDataTransfer;
-using System.Data.SqlClient;
+using Npgsql;
 using PAMDataTransfer.TwoWay;
 using PAMDataTransfer;
 

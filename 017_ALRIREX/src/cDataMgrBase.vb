@@ -1,5 +1,5 @@
 Imports PlusCommon
-Imports System.Data.SqlClient
+Imports Npgsql
 ''' <summary>
 ''' Base for data managers using either the common base database or the secondary one given at
 ''' construction.
@@ -72,15 +72,15 @@ Public Class cDataMgrBase
 
     Public Function GetConnectionAs(
     ByVal isInBase As Boolean
-    ) As SqlConnection
+    ) As NpgsqlConnection
         Return SQLHelper.GetConnectionFrom(GetConnectionStringAs(isInBase))
     End Function
 
-    Public Function GetConnectionBase() As SqlConnection
+    Public Function GetConnectionBase() As NpgsqlConnection
         Return GetConnectionAs(isInBase:=True)
     End Function
 
-    Public Function GetConnectionJur() As SqlConnection
+    Public Function GetConnectionJur() As NpgsqlConnection
         Return GetConnectionAs(isInBase:=False)
     End Function
 

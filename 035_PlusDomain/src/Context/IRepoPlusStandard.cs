@@ -5,7 +5,7 @@ namespace PlusDomain
 {
     /// <summary>
     /// What every repository offers its callers: saving the tracked changes, the database behind it and the
-    /// sets read through the plain interface. Implemented by the EF Core contexts in PlusRepository.
+    /// sets read through the plain interface. Implemented by the EF Core contexts BaseContext and JurContext.
     /// </summary>
     public interface IRepoPlusStandard
     {
