@@ -7,7 +7,7 @@ using PlusBusi;
 namespace BRIROZO {
     [Serializable]
     [XmlType("BRIROZO.cClient")]
-    public class cClient : PlusBusi.cClient {
+    public partial class cClient : PlusBusi.cClient {
 
         #region constructors
         public cClient() : base() {

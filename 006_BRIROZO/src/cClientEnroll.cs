@@ -7,7 +7,7 @@ using PlusBusi;
 namespace BRIROZO {
     [Serializable]
     [XmlType("BRIROZO.cClientEnroll")]
-    public class cClientEnroll : PlusBusi.cClientEnroll {
+    public partial class cClientEnroll : PlusBusi.cClientEnroll {
         #region constructors
 
         public cClientEnroll() : base() {

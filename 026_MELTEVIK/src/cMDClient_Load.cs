@@ -21,7 +21,6 @@ using PlusBusi;
 
 namespace MELTEVIK
 {
-  [Serializable()]
   public partial class cMDClient : cPlusBusiBase
   {
     #region Public Methods

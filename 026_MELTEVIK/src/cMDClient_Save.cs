@@ -23,7 +23,6 @@ using PlusBusi;
 
 namespace MELTEVIK
 {
-  [Serializable()]
   public partial class cMDClient : cPlusBusiBase
   {
     #region Public Methods
@@ -73,7 +72,7 @@ namespace MELTEVIK
           if (this.m_arrDirtyFields.Contains("TitleNum") || this.m_arrDirtyFields.Contains("LicensePlate") || 
                   this.m_arrDirtyFields.Contains("IssuingState") || this.m_arrDirtyFields.Contains("Odometer"))
           {
-            oVehicle = cPlusBusiBase.Create<PlusBusi.cVehicle>(this.JurInfo(), null);
+            oVehicle = cPlusBusiBase.Create<cVehicle>(this.JurInfo(), null);
             oVehicle.LoadVehicle(dr.VehicleID);
             if (this.m_arrDirtyFields.Contains("TitleNum")) { oVehicle.TitleNum = this.TitleNum; }
             if (this.m_arrDirtyFields.Contains("IssuingState")) { oVehicle.IssuingState = this.IssuingState; }

@@ -2,7 +2,7 @@ using System;
 using System.Collections.Generic;
 using System.Linq;
 using System.Data.Common;
-using System.Data.Entity;
+using Microsoft.EntityFrameworkCore;
 using System.Data.SqlClient;
 using System.Text.RegularExpressions;
 
@@ -401,7 +401,7 @@ namespace PlusBusi
 
         public virtual void SaveBypassCode(string sBypassCodeMessage, DateTime LocalTime)
         {
-            IDbSet<Vehicle> oDbVehicle = RepoJur().Vehicles;
+            DbSet<Vehicle> oDbVehicle = RepoJur().Vehicles;
             Vehicle oExistVehicle;
             BypassCodeTypeID iCodeType;
 
