@@ -57,7 +57,14 @@ namespace LSA_DeviceCommon
         public DateTime WarmTime2 { get; set; }
         public DateTime WarmTime3 { get; set; }
         public List<cProgramTestTime> ProgramTestTimes { get; set; } = new List<cProgramTestTime>();
-        public List<cProgramTestTime> RandomTestTimes { get; set; } = new List<cProgramTestTime>();
+        /// <summary>Random test windows; the option forms put PlusDomain.RandomTestTimeDO items in it.</summary>
+        public List<PlusDomain.RandomTestTimeDO> RandomTestTimes { get; set; } = new List<PlusDomain.RandomTestTimeDO>();
+        /// <summary>Show the BrAC reading on the handset after a pass, a warn or a fail (older unit family).</summary>
+        public bool DisplayPassBrac { get; set; }
+        public bool DisplayWarnBrac { get; set; }
+        public bool DisplayFailBrac { get; set; }
+        /// <summary>Jurisdiction the options were saved for (stamped before a manifest write).</summary>
+        public PlusDomain.JurisdictionID JurisdictionID { get; set; }
 
         /// <summary>Every option to its empty value: false, 0, DateTime.MinValue, no test time lists.</summary>
         public void SetToNull()

@@ -10,6 +10,8 @@ namespace LSA_DeviceCommon
         public int EngineRun { get; set; }
         public decimal RunLevel { get; set; }
         public decimal RunRise { get; set; }
+        /// <summary>Highest engine-run voltage level (older unit family).</summary>
+        public decimal MaxRunLevel { get; set; }
         public int MinTachFreq { get; set; }
         public int OverrideSeed { get; set; }
         public cDeviceSettingsDR Settings { get; set; } = new cDeviceSettingsDR();

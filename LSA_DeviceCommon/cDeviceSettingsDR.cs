@@ -5,8 +5,10 @@ namespace LSA_DeviceCommon
     /// <summary>
     /// The device option set of a unit (levels, times, recall and violation rules) as the option forms and option
     /// files hold it; cDeviceOptionDR.Settings. Times are in the units of the option file.
+    /// It is a PlusDomain.OptionSettingDO (the option forms cast Settings to it); OptionSettingID, LocationID,
+    /// Description, DefaultSetting and Grace_Period_Before/After_Serv come from there.
     /// </summary>
-    public class cDeviceSettingsDR
+    public class cDeviceSettingsDR : PlusDomain.OptionSettingDO
     {
         public int Blow_Wait_Time { get; set; }
         public bool BrAC_Fail_Horn_Enable { get; set; }
@@ -37,9 +39,7 @@ namespace LSA_DeviceCommon
         public int First_Retest_Low { get; set; }
         public int Grace_Period_After_Device_Mal { get; set; }
         public int Grace_Period_After_Event_Log_Full { get; set; }
-        public int Grace_Period_After_Serv { get; set; }
         public int Grace_Period_After_Vio { get; set; }
-        public int Grace_Period_Before_Serv { get; set; }
         public int HighBracCountIL { get; set; }
         public int HighBracTimeIL { get; set; }
         public bool High_BrAC_Violation { get; set; }
@@ -88,7 +88,6 @@ namespace LSA_DeviceCommon
         public bool Max_Subsequent_Lockouts_OnOff { get; set; }
         public int Min_Tach_Freq { get; set; }
         public bool No_ReAttempts_Until_Retest { get; set; }
-        public int OptionSettingID { get; set; }
         public bool Refused_Program_Test_Applied { get; set; }
         public int Refused_Program_Test_Grace { get; set; }
         public int Refused_Program_Test_Vio { get; set; }

@@ -21,6 +21,7 @@ namespace LSA_DeviceCommon
         public int JurisdictionID { get; set; }
         public long ClientID { get; set; }
         public string ClientFirstName { get; set; }
+        public string ClientMiddleName { get; set; }
         public string ClientLastName { get; set; }
         public byte[] ClientImage { get; set; }
         public long VehicleID { get; set; }
@@ -34,7 +35,25 @@ namespace LSA_DeviceCommon
         public string ClientComments { get; set; }
         public bool Tampering { get; set; }
         public string TamperComments { get; set; }
+        /// <summary>True for a log of a PAM (MMU) unit; its controller and sampler serials are then set.</summary>
+        public bool isPamLog { get; set; }
+        public string PAMV3ControllerSerialNumber { get; set; }
+        public string PAMV3SamplerSerialNumber { get; set; }
         public List<SerializableEventLogDetailItem> Events { get; set; } = new List<SerializableEventLogDetailItem>();
+
+        /// <summary>
+        /// A copy of oEventLog's header: every field but the events and the client image (what a manifest keeps).
+        /// ArgumentNullException (an ArgumentException) when oEventLog is null.
+        /// </summary>
+        public cEventLogSerializable GetEventlogHeader(cEventLogSerializable oEventLog)
+        {
+            if (oEventLog == null)
+                throw new ArgumentNullException(nameof(oEventLog));
+            cEventLogSerializable header = (cEventLogSerializable)oEventLog.MemberwiseClone();
+            header.Events = new List<SerializableEventLogDetailItem>();
+            header.ClientImage = null;
+            return header;
+        }
 
         /// <summary>Writes the log to the file, encrypted.</summary>
         public static void EncryptEventlog(cEventLogSerializable oEventLog, string sPath)

@@ -25,6 +25,8 @@ namespace LSA_DeviceCommon
         public int EventLogServiceID { get; set; }
         public int ReportType { get; set; }
         public DateTime LogDownloadDT { get; set; }
+        /// <summary>Next service date written into the log file (the file's NextServiceDate).</summary>
+        public DateTime ServiceDT { get; set; }
         public string TechName { get; set; }
         public string TechNum { get; set; }
         public string TechComments { get; set; }
@@ -37,6 +39,26 @@ namespace LSA_DeviceCommon
 
         private cEventLogSerializable m_oLog;
 
+        /// <summary>A new, empty event of the detail class this log holds (a derived log holds its own derived class).</summary>
+        public virtual cEventlogFileDetailDR NewDetail()
+        {
+            return new cEventlogFileDetailDR();
+        }
+
+        /// <summary>A new event of this log's detail class with the fields of oFrom.</summary>
+        public cEventlogFileDetailDR NewDetail(cEventlogFileDetailDR oFrom)
+        {
+            cEventlogFileDetailDR d = NewDetail();
+            d.EventCode = oFrom.EventCode;
+            d.EventType = oFrom.EventType;
+            d.EventValue = oFrom.EventValue;
+            d.EventTime = oFrom.EventTime;
+            d.EventDate = oFrom.EventDate;
+            d.EventDt = oFrom.EventDt;
+            d.PhotoFile = oFrom.PhotoFile;
+            return d;
+        }
+
         public void InitEventlog()
         {
             foreach (var p in GetType().GetProperties())
@@ -47,10 +69,11 @@ namespace LSA_DeviceCommon
         }
 
         /// <summary>
-        /// Reads the file; the client photo and the event photos are written into sPhotoDir as .bmp files.
-        /// progress (may be null) gets the number of events read so far. False when the file cannot be read.
+        /// Reads the file; the event photos are written into sPhotoDir and the client photo into sClientPhotoDir
+        /// (null or empty: sPhotoDir) as .bmp files. progress (may be null) gets the number of events read so far.
+        /// False when the file cannot be read.
         /// </summary>
-        public bool Read_EventLog(string sPath, string sPhotoDir, Action<int> progress = null)
+        public bool Read_EventLog(string sPath, string sPhotoDir, string sClientPhotoDir = null, Action<int> progress = null)
         {
             InitEventlog();
             try
@@ -68,11 +91,13 @@ namespace LSA_DeviceCommon
             FirmwareVersion = m_oLog.HandsetFirmwareVersion;
             ClientID = m_oLog.ClientID;
             FirstName = m_oLog.ClientFirstName;
+            MiddleName = m_oLog.ClientMiddleName;
             LastName = m_oLog.ClientLastName;
             VehicleID = m_oLog.VehicleID;
             Odometer = m_oLog.Odometer;
             EventLogServiceID = (int)m_oLog.ServiceType;
             LogDownloadDT = m_oLog.ServiceDate.DateTime;
+            ServiceDT = m_oLog.NextServiceDate.DateTime;
             TechName = m_oLog.TechnicianName;
             TechNum = m_oLog.TechnicianNumber;
             TechComments = m_oLog.TechnicianComments;
@@ -81,22 +106,22 @@ namespace LSA_DeviceCommon
             TamperComments = m_oLog.TamperComments;
             if (!string.IsNullOrEmpty(sPhotoDir))
                 Directory.CreateDirectory(sPhotoDir);
-            if (m_oLog.ClientImage != null && !string.IsNullOrEmpty(sPhotoDir))
+            string sClientDir = string.IsNullOrEmpty(sClientPhotoDir) ? sPhotoDir : sClientPhotoDir;
+            if (m_oLog.ClientImage != null && !string.IsNullOrEmpty(sClientDir))
             {
-                ClientPhotoFile = Path.Combine(sPhotoDir, ClientID + "_ClientImage.bmp");
+                Directory.CreateDirectory(sClientDir);
+                ClientPhotoFile = Path.Combine(sClientDir, ClientID + "_ClientImage.bmp");
                 File.WriteAllBytes(ClientPhotoFile, m_oLog.ClientImage);
             }
             foreach (SerializableEventLogDetailItem item in m_oLog.Events ?? new List<SerializableEventLogDetailItem>())
             {
-                cEventlogFileDetailDR detail = new cEventlogFileDetailDR
-                {
-                    EventCode = item.EventCode,
-                    EventType = item.EventCode,
-                    EventValue = item.EventValue,
-                    EventTime = item.EventDate.DateTime,
-                    EventDate = item.EventDate.DateTime,
-                    EventDt = item.EventDate.DateTime
-                };
+                cEventlogFileDetailDR detail = NewDetail();
+                detail.EventCode = item.EventCode;
+                detail.EventType = item.EventCode;
+                detail.EventValue = item.EventValue;
+                detail.EventTime = item.EventDate.DateTime;
+                detail.EventDate = item.EventDate.DateTime;
+                detail.EventDt = item.EventDate.DateTime;
                 if (item.HasImage && !string.IsNullOrEmpty(sPhotoDir))
                 {
                     detail.PhotoFile = Path.Combine(sPhotoDir, ClientID + "_" + EventLogDetails.Count + ".bmp");
@@ -118,10 +143,13 @@ namespace LSA_DeviceCommon
             log.HandsetFirmwareVersion = FirmwareVersion;
             log.ClientID = ClientID;
             log.ClientFirstName = FirstName;
+            log.ClientMiddleName = MiddleName;
             log.ClientLastName = LastName;
             log.VehicleID = VehicleID;
             log.Odometer = Odometer;
             log.ServiceType = (PlusDomain.EventLogServiceID)EventLogServiceID;
+            if (ServiceDT != DateTime.MinValue)
+                log.NextServiceDate = ServiceDT;
             log.TechnicianName = TechName;
             log.TechnicianNumber = TechNum;
             log.TechnicianComments = TechComments;

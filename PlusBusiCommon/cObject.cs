@@ -19,6 +19,12 @@ namespace PlusBusiCommon
             return JsonConvert.SerializeObject(oValue);
         }
 
+        /// <summary>This object as JSON.</summary>
+        public string ToJSON()
+        {
+            return ToJSON(this);
+        }
+
         /// <summary>The object a ToJSON text (or the service's JSON answer) holds.</summary>
         public static T FromSerial<T>(string sSerial)
         {
@@ -29,6 +35,12 @@ namespace PlusBusiCommon
         public static List<T> FromSerialList<T>(string sSerial)
         {
             return JsonConvert.DeserializeObject<List<T>>(sSerial);
+        }
+
+        /// <summary>The list of the items a service answered as an array (null stays null).</summary>
+        public static List<T> FromSerialList<T>(T[] aItems)
+        {
+            return aItems == null ? null : new List<T>(aItems);
         }
 
         /// <summary>Writes the object (or list) as XML to the file, replacing it; reports read the file as their data.</summary>

@@ -68,6 +68,13 @@ namespace PlusCommon
                 oMail.IsBodyHtml = oMessage.IsBodyHtml;
                 if (!string.IsNullOrEmpty(m_sUser))
                     oSmtp.Credentials = new NetworkCredential(m_sUser, m_sPassword);
+                // The config's system.net/mailSettings pickup folder, set here since Mono's SmtpClient ignores the section.
+                var oSection = ConfigurationManager.GetSection("system.net/mailSettings/smtp") as System.Net.Configuration.SmtpSection;
+                if (oSection != null && oSection.DeliveryMethod == SmtpDeliveryMethod.SpecifiedPickupDirectory)
+                {
+                    oSmtp.DeliveryMethod = SmtpDeliveryMethod.SpecifiedPickupDirectory;
+                    oSmtp.PickupDirectoryLocation = oSection.SpecifiedPickupDirectory.PickupDirectoryLocation;
+                }
                 try
                 {
                     oSmtp.Send(oMail);

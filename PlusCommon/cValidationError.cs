@@ -40,6 +40,12 @@ namespace PlusCommon
         {
             return ErrorMessage;
         }
+
+        /// <summary>The field and its message.</summary>
+        public string ToString2()
+        {
+            return FieldName + ": " + ErrorMessage;
+        }
     }
 
     /// <summary>A validation error with a level and a second text (e.g. what the user can do about it).</summary>

@@ -45,6 +45,7 @@ namespace PlusDomain
         protected override void OnModelCreating(ModelBuilder oModelBuilder)
         {
             cContextNaming.KeepNavigations(oModelBuilder, this, KeptNavigations);
+            oModelBuilder.Entity<FirmwareRevisionJurisdictionXREF>().HasKey(x => new { x.FirmwareRevisionID, x.JurisdictionID });
             cContextNaming.DefaultKeys(oModelBuilder);
             Relationships(oModelBuilder);
             cContextNaming.LowerCaseNames(oModelBuilder);

@@ -40,6 +40,8 @@ namespace PlusDomain
         public DbSet<OntarioClient> OntarioClients { get; set; }
         public DbSet<MDClient> MDClients { get; set; }
         public DbSet<MDEvent> MDEvents { get; set; }
+        public DbSet<Unit> Units { get; set; }
+        public DbSet<SCUnitType> SCUnitTypes { get; set; }
 
         protected override void Relationships(ModelBuilder oModelBuilder)
         {

@@ -6,6 +6,7 @@ using System.Drawing;
 using System.Linq;
 using System.Windows.Forms;
 using BRIDEVEL_DeviceCommon;
+using LSA_DeviceCommon;
 using PlusClientData;
 using PlusCommon;
 using Microsoft.Reporting.WinForms;
@@ -83,7 +84,7 @@ namespace MelmeVan
             }
         }
 
-        public fSSRS_ReportViewer(bool bEventlog, bool bDownloadPhotos)
+        public fSSRS_ReportViewer(bool bEventlog, bool bDownloadPhotos = false)
         {
             InitializeComponent();
             if (bEventlog)
@@ -98,6 +99,16 @@ namespace MelmeVan
                 if (cbEventLogSelect.Items.Contains("Photo"))
                     cbEventLogSelect.Items.Remove("Photo");
             }
+        }
+
+        /// <summary>
+        /// The event-log report on its own (e.g. of a log file opened from the debug menu); in print mode the report
+        /// shows as its printed pages.
+        /// </summary>
+        public fSSRS_ReportViewer(bool IsReportOnly, bool bPrintMode, bool bDownloadPhotos = true) : this(IsReportOnly, bDownloadPhotos)
+        {
+            if (bPrintMode)
+                rptViewer.SetDisplayMode(DisplayMode.PrintLayout);
         }
 
         private void fSSRS_ReportViewer_Load(object sender, EventArgs e)

@@ -37,14 +37,16 @@ namespace PlusDataMgr
             return cProcCall.Rows<cMDReportClientIDVehicleIDDR>(GetConnectionJur(), "usp_MDReport_ClientIDVehicleID", new { MDClientRecordID = iMDClientRecordID }).Find(x => true);
         }
 
+        /// <summary>Saves the record; the ID it is stored under is given back to it.</summary>
         public void SaveMDClient(cMDClientDR oMDClient, WebUserID AuditID)
         {
-            cProcCall.Execute(GetConnectionJur(), "usp_MDClient_Save", oMDClient, new { AuditID = (int)AuditID });
+            oMDClient.MDClientRecordID = cNull.ToSysInt32(cProcCall.Execute(GetConnectionJur(), "usp_MDClient_Save", oMDClient, new { AuditID = (int)AuditID }), -1);
         }
 
         public void SaveMDEvent(cMDEventDR oMDEvent, int iReplacesMDEventRecordID, WebUserID AuditID)
         {
-            cProcCall.Execute(GetConnectionJur(), "usp_MDEvent_Save", oMDEvent, new { ReplacesMDEventRecordID = iReplacesMDEventRecordID, AuditID = (int)AuditID });
+            oMDEvent.MDEventRecordID = cNull.ToSysInt32(cProcCall.Execute(GetConnectionJur(), "usp_MDEvent_Save", oMDEvent,
+                new { ReplacesMDEventRecordID = iReplacesMDEventRecordID, AuditID = (int)AuditID }), -1);
         }
     }
 }

@@ -15,6 +15,7 @@ namespace PlusDataMgr
             return cProcCall.Rows<T>(GetConnectionJur(), sProc, oParams);
         }
 
+        /// <summary>Saves the record; its new or kept ID is given back to the record.</summary>
         private int Save(string sProc, object oRecord)
         {
             return cNull.ToSysInt32(cProcCall.Execute(GetConnectionJur(), sProc, oRecord), -1);
@@ -25,11 +26,11 @@ namespace PlusDataMgr
             return cNull.ToSysBoolean(cProcCall.Execute(GetConnectionJur(), "usp_NM_IsAnniversary", new { VehicleID = iVehicleID }));
         }
 
-        public int SaveNMClient(cNMClientGridData oRecord) { return Save("usp_NMClient_Save", oRecord); }
-        public int SaveNMDevice(cNMDeviceGridData oRecord) { return Save("usp_NMDevice_Save", oRecord); }
-        public int SaveNMEvent(cNMEventGridData oRecord) { return Save("usp_NMEvent_Save", oRecord); }
-        public int SaveNMService(cNMServiceGridData oRecord) { return Save("usp_NMService_Save", oRecord); }
-        public int SaveNMVehicle(cNMVehicleGridData oRecord) { return Save("usp_NMVehicle_Save", oRecord); }
+        public int SaveNMClient(cNMClientGridData oRecord) { return oRecord.NMClientID = Save("usp_NMClient_Save", oRecord); }
+        public int SaveNMDevice(cNMDeviceGridData oRecord) { return oRecord.NMDeviceID = Save("usp_NMDevice_Save", oRecord); }
+        public int SaveNMEvent(cNMEventGridData oRecord) { return oRecord.NMEventID = Save("usp_NMEvent_Save", oRecord); }
+        public int SaveNMService(cNMServiceGridData oRecord) { return oRecord.NMServiceID = Save("usp_NMService_Save", oRecord); }
+        public int SaveNMVehicle(cNMVehicleGridData oRecord) { return oRecord.NMVehicleID = Save("usp_NMVehicle_Save", oRecord); }
 
         public cNMDeviceGridData GetNMDevice(int iNMDeviceID)
         {

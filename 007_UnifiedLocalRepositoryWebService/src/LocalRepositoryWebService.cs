@@ -5,18 +5,18 @@ using System.ServiceModel.Activation;
 using System.ServiceModel.Web;
 using UnifiedDomain;
 using System.Data.SqlClient;
-using System.Data.Entity.Infrastructure;
+using Microsoft.EntityFrameworkCore.Infrastructure;
 using UnifiedBusiness;
 using Newtonsoft.Json;
-using UnifiedRepository;
 
 
 namespace UnifiedLocalRepositoryWebService
 {
-    [ServiceContract(Namespace = "")]
+    [ServiceContract(Namespace = "", Name = "UnifiedLocalRepositoryWebService")]
     [AspNetCompatibilityRequirements(RequirementsMode = AspNetCompatibilityRequirementsMode.Allowed)]
     public class LocalRepositoryWebService
     {
+        [OperationContract]
         [WebGet(UriTemplate = "/BaseLocalRepository")]
         public string BaseLocalRepository()
         {
@@ -43,6 +43,7 @@ namespace UnifiedLocalRepositoryWebService
             return JsonConvert.SerializeObject(baseLocalRepository);
         }  
 
+        [OperationContract]
         [WebGet(UriTemplate = "/LocationLocalRepository/{locationId_Plus_String}")]
         public string LocationLocalRepository(string locationId_Plus_String)
         {
@@ -60,6 +61,7 @@ namespace UnifiedLocalRepositoryWebService
         /// WebGet carries no body and the template has no query variable, so the array parameter is
         /// bound only if the request supplies it another way.
         /// </summary>
+        [OperationContract]
         [WebGet(UriTemplate = "/LoadOptionsRepository", RequestFormat = WebMessageFormat.Json, ResponseFormat = WebMessageFormat.Json)]
         public string LoadOptionsRepository(int[] unitOptionSetIds)
         {
@@ -68,12 +70,14 @@ namespace UnifiedLocalRepositoryWebService
             return JsonConvert.SerializeObject(new UnifiedBusiness.Options().GetUnitOptionSets(unitOptionSetIds));
         }
 
+        [OperationContract]
         [WebGet(UriTemplate = "/LoadFirmwareRevisionRepository", RequestFormat = WebMessageFormat.Json, ResponseFormat = WebMessageFormat.Json)]
         public string LoadFirmwareRevisions(Int32 JurisdictionID)
         {
             return JsonConvert.SerializeObject(new UnifiedBusiness.FirmwareRevision().GetFirmwareRevisions(JurisdictionID));
         }
 
+        [OperationContract]
         [WebGet(UriTemplate = "/LoadJurisdictions", RequestFormat = WebMessageFormat.Json, ResponseFormat = WebMessageFormat.Json)]
         public string LoadJurisdictions()
         {

@@ -1,6 +1,6 @@
 using System;
 using System.Collections.Generic;
-using UnifiedBusiness.OfflineJurisdiction;
+using static UnifiedBusiness.OfflineJurisdiction;
 
 namespace UnifiedLocalRepositoryWebService
 {

@@ -1,6 +1,6 @@
 using Newtonsoft.Json;
 using System.Linq;
-using UnifiedBusiness.Options;
+using static UnifiedBusiness.Options;
 using UnifiedLocalRepositoryWebService;
 
 namespace UnifiedLocalRepository

@@ -2,7 +2,7 @@ using Newtonsoft.Json;
 using System;
 using System.Collections.Generic;
 using System.Linq;
-using UnifiedBusiness.Options;
+using UnitOptionsRepository = UnifiedBusiness.Options.UnitOptionsRepository;
 using UnifiedLocalRepositoryWebService;
 
 namespace UnifiedLocalRepository

@@ -2,8 +2,8 @@ using Newtonsoft.Json;
 using System;
 using System.Linq;
 using System.Text;
-using UnifiedBusiness.FirmwareRevision;
-using UnifiedBusiness.OfflineJurisdiction;
+using static UnifiedBusiness.FirmwareRevision;
+using static UnifiedBusiness.OfflineJurisdiction;
 using UnifiedLocalRepositoryWebService;
 
 namespace UnifiedLocalRepository

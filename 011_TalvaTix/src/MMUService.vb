@@ -474,7 +474,7 @@ startService:
                                                                'if last attempt and fail occurred, do NOT allow user to proceed with other service elements!
                                                                If attemptsLeft > 0 Then
                                                                    ' The retry text appears only while attempts remain.
-                                                                   m_view.SetDeviceStateText(textCalibrationFail & ". " & textRetryingDeviceAction)
+                                                                   m_view.SetDeviceStateText(m_oClientData.LangResource.GetTextC(PlusResource.ResTextClient.textCalibrationFail) & ". " & m_oClientData.LangResource.GetTextC(PlusResource.ResTextClient.textRetryingDeviceAction))
                                                                End If
                                                                Return False
                                                        End Select
@@ -506,6 +506,32 @@ startService:
             MessageBox.Show(m_oClientData.LangResource.GetTextC(PlusResource.ResTextClient.textMMUServiceDeviceFailureException))
         End Try
 
+    End Sub
+
+    ''' <summary>
+    ''' Records each calibration result the device reports, as QSService does it.
+    ''' </summary>
+    Private Sub m_oDevice_CalibrateResult(sender As Object, e As PlusDeviceHandler.Device.CalibrateResultArgs)
+        Dim oCalibration As New PlusDataTransfer.cCalibrationDR
+        Try
+            oCalibration.VehicleID = m_oDevice.VehicleID
+            oCalibration.LocationID = m_oClientData.SettingsGeneral.LocationID
+            oCalibration.CalibrationTypeID = e.iTestType
+            oCalibration.Base = m_oDevice.Baseline
+            oCalibration.Rise = m_oDevice.Rise
+            oCalibration.Result = e.dBrValue * 1000 'must be in milli BR for the web service
+            oCalibration.Serial = m_oDevice.HandsetSerialNumber
+            oCalibration.CalibrationDT = DateTime.Now
+            oCalibration.SolutionValue = e.dSolutionValue * 1000
+            oCalibration.Temperature = e.dTestTemp
+            oCalibration.GainFC = e.GainFC
+            oCalibration.IsPass = e.IsPass
+            oCalibration.SolutionID = m_oClientData.SettingsGeneral.SolutionID
+            m_oClientData.LSWebService.RecordCalibration(m_oClientData.DataWebSession, m_oClientData.GetJurisdictionID(), oCalibration, m_oClientData.LoginDR.WebUserID)
+        Catch ex As Exception
+            m_oClientData.WriteLLF("Failed to record the calibration result.")
+            m_oClientData.WriteLLF(ex.Message)
+        End Try
     End Sub
 
     Private Sub m_oDevice_UpdateProgress(sender As Object, e As ProgressChangedEventArgs)
@@ -898,13 +924,13 @@ startService:
                 sftp.BufferSize = 4 * 1024    ' set buffer size
                 ' The file is uploaded to the server's working directory under its local file
                 ' name.
-                sftp.UploadFile(fs, Path.GetFileName(sEventLogPath), Nothing)
+                sftp.UploadFile(fs, Path.GetFileName(sEventLogPath))
             End Using
 
             sftp.Disconnect()
             sftp.Dispose()
 
-            LogHash = FileUtil.GetFileHash(GetFileHash(sEventLogPath))
+            LogHash = GetFileHash(sEventLogPath)
 
         Catch ex As Exception
             Dim qsLogItem As New PlusBusi.cQuickService.QuickServiceLogItem

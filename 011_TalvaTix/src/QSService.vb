@@ -921,13 +921,13 @@ Public Class QSService
                 sftp.BufferSize = 4096 'Set this value to optimize the upload
                 ' The file goes up under its bare file name, into whatever directory the SFTP
                 ' login starts in.
-                sftp.UploadFile(fsStreamFromFile, System.IO.Path.GetFileName(sEventLogPath), Nothing)
+                sftp.UploadFile(fsStreamFromFile, System.IO.Path.GetFileName(sEventLogPath))
             End Using
 
 
             sftp.Disconnect()
             sftp.Dispose()
-            Dim md5 As String = PlusCommon.FileUtil.GetFileHash(GetFileHash(sEventLogPath))
+            Dim md5 As String = GetFileHash(sEventLogPath)
 
         Catch ex As Exception
             Dim sLogMessage = New PlusBusi.cQuickService.QuickServiceLogItem

@@ -720,6 +720,20 @@ Partial Public Class cLSAXR
         Return (True)
     End Function
 
+    ''' <summary>
+    ''' Downloads the event log for the service eServiceID into m_oEventLogFile and saves it as an
+    ''' ".evt" file in the event log folder; the log is cleared from the device when asked.
+    ''' </summary>
+    Private Function DownloadEventLog(ByVal eServiceID As PlusDomain.EventLogServiceID, ByVal bClearFromDevice As Boolean, ByVal bPreview As Boolean, ByVal bShowLastImage As Boolean) As Boolean
+        If Not GetEventLog(m_oEventLogFile, bPreview) Then Return False
+        m_oEventLogFile.EventLogServiceID = eServiceID
+        m_oEventLogFile.LocationID = m_oClientData.GetLocationIDCur()
+        Dim sFile As String = IO.Path.Combine(m_sEventLogDir, m_oEventLogFile.SerialNumber & "_" & Now.ToString("yyyyMMddHHmmss") & ".evt")
+        If Not m_oEventLogFile.Write_EventLog(sFile) Then Return False
+        If bClearFromDevice And Not bPreview Then m_oDevice.ClearEventLog()
+        Return True
+    End Function
+
     Public Sub ResetMemory()
         m_oDevice.ResetMemory()
     End Sub

@@ -5,7 +5,6 @@ Partial Public Class cLSAXR
 
 #Region "constants"
 
-    Public Const k_Max_Log_Size As Integer = 2000 'PlusCommon v2
 
     Private ReadOnly m_oClientData As PlusClientData.IClientData
 

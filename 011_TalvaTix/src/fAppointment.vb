@@ -170,7 +170,7 @@ Public Class fAppointment
                 startTime = CDate(mcSelectDate.SelectionStart.Date & " 00:00:00")
                 For Each dr As cBayNormalHourDR In qOrderDR
 
-                    Dim oClosedApt As New Appointment
+                    Dim oClosedApt As New ComponentGo.Calendars.Appointment
                     oClosedApt.BackColor = dcSelTime.FreeHourColor
                     oClosedApt.Text = m_oClientData.LangResource.GetTextC(ResTextClient.ciISP2_StaticARIClosedIconFree)
 
@@ -188,7 +188,7 @@ Public Class fAppointment
                     startTime = CDate(mcSelectDate.SelectionStart.Date & " " & dr.EndTime.TimeOfDay.ToString)
                 Next
 
-                Dim tomApt As New Appointment
+                Dim tomApt As New ComponentGo.Calendars.Appointment
                 tomApt.BackColor = dcSelTime.FreeHourColor
                 tomApt.Text = m_oClientData.LangResource.GetTextC(ResTextClient.ciISP2_StaticARIClosedIconFree)
                 tomApt.Start = startTime
@@ -243,7 +243,7 @@ Public Class fAppointment
             ' Only bookings in this bay on the date selected in mcSelectDate are drawn. Cancelled
             ' bookings are left out.
             For Each dr As cOfflineAppointmentSnapshotDR In q
-                Dim appt As New Appointment
+                Dim appt As New ComponentGo.Calendars.Appointment
                 appt.Text = dr.ServiceDesc
                 appt.Start = dr.BeginDT
                 appt.End = dr.EndDT
@@ -266,7 +266,7 @@ Public Class fAppointment
                 Dim q As List(Of BayClosingDO) = (From x In retList Where _
                                       x.BayID = iBayID).ToList
                 For Each dr As BayClosingDO In q
-                    Dim appt As New Appointment
+                    Dim appt As New ComponentGo.Calendars.Appointment
                     appt.BackColor = dcSelTime.FreeHourColor
                     appt.Text = m_oClientData.LangResource.GetTextC(ResTextClient.ciISP2_StaticARIClosedIconFree)
                     appt.Start = CDate(dr.StartDT)
@@ -784,8 +784,8 @@ Public Class fAppointment
 
     Private Sub AddCurrentAppointment()
         If Not m_oAppointment Is Nothing Then
-            Dim apt As Appointment = Nothing
-            For Each appt As Appointment In dcSelTime.Appointments
+            Dim apt As ComponentGo.Calendars.Appointment = Nothing
+            For Each appt As ComponentGo.Calendars.Appointment In dcSelTime.Appointments
                 ' Matching on Tag finds the calendar entry of the appointment being edited, so it
                 ' is moved rather than drawn twice. Closed blocks carry no Tag.
                 If appt.Tag = m_iAppointmentID Then
@@ -807,7 +807,7 @@ Public Class fAppointment
                 Next
 
                 If apt Is Nothing Then
-                    apt = New Appointment
+                    apt = New ComponentGo.Calendars.Appointment
                     apt.Text = dr.Description
 
                     apt.Start = CDate(m_oAppointment.BeginDT)

@@ -29,7 +29,7 @@ Partial Public Class fDebug
     ''' SynchronizingObject is set, so its handler must marshal any control access onto the UI
     ''' thread.
     ''' </summary>
-    Private WithEvents printdocs_timer As System.Timers.Timer
+    Private WithEvents printdocs_timer As System.Timers.Timer = New System.Timers.Timer(120000)
 
 #End Region
 

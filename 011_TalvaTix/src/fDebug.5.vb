@@ -193,15 +193,15 @@ Partial Public Class fDebug
     End Sub
 
     ''' <summary>
-    ''' Wraps the plain string from StatusMessage in event args so both paths share one handler.
+    ''' Wraps a plain string in event args so both paths share one handler.
     ''' </summary>
-    Private Sub InterlockStatus(ByVal sMessage As String) Handles m_oInterlock.StatusMessage
+    Private Sub InterlockStatus(ByVal sMessage As String)
         Dim args As New PlusDeviceHandler.Device.StatusMessageEventArgs
         args.sMessage = sMessage
         Call InterlockStatus(Me, args)
     End Sub
 
-    Private Sub InterlockStatus(ByVal sender As Object, ByVal ea As PlusDeviceHandler.Device.StatusMessageEventArgs)
+    Private Sub InterlockStatus(ByVal sender As Object, ByVal ea As PlusDeviceHandler.Device.StatusMessageEventArgs) Handles m_oInterlock.StatusMessage
 
         ' The locals are what the lambda captures for the call that may run later on the UI
         ' thread.
@@ -446,6 +446,27 @@ Partial Public Class fDebug
         tbutCommandWindow.Text = m_oClientData.LangResource.GetTextC(ResTextClient.CommandWindow)
         ' The L250 switch is enabled only for users holding the SwitchToL250 token.
         tbutL250.Enabled = m_oClientData.HasToken(SecTokID.SwitchToL250)
+    End Sub
+
+    ''' <summary>
+    ''' Saves each calibration result the device reports, filled as QSService does it.
+    ''' </summary>
+    Private Sub m_oInterlock_CalibrateResult(ByVal sender As Object, ByVal ea As Device.CalibrateResultArgs) Handles m_oInterlock.CalibrateResult
+        Dim oCalibration As New cCalibrationDR
+        oCalibration.VehicleID = m_oInterlock.VehicleID
+        oCalibration.LocationID = m_oClientData.SettingsGeneral.LocationID
+        oCalibration.CalibrationTypeID = ea.iTestType
+        oCalibration.Base = m_oInterlock.Baseline
+        oCalibration.Rise = m_oInterlock.Rise
+        oCalibration.Result = ea.dBrValue * 1000 'must be in milli BR for the web service
+        oCalibration.Serial = m_oInterlock.HandsetSerialNumber
+        oCalibration.CalibrationDT = DateTime.Now
+        oCalibration.SolutionValue = ea.dSolutionValue * 1000
+        oCalibration.Temperature = ea.dTestTemp
+        oCalibration.GainFC = ea.GainFC
+        oCalibration.IsPass = ea.IsPass
+        oCalibration.SolutionID = m_oClientData.SettingsGeneral.SolutionID
+        SaveCalibrationInfo(oCalibration)
     End Sub
 
     Private Sub SaveCalibrationInfo(ByVal oCalibrationDR As cCalibrationDR)

@@ -19,24 +19,6 @@ Imports UnifiedLocalRepository
 Partial Public Class fDebug
     Inherits Form
 
-    Public Property ClientID As Long
-        Get
-            Return m_iClientID
-        End Get
-        Set(value As Long)
-            m_iClientID = value
-        End Set
-    End Property
-
-    Public Property DLNum As String
-        Get
-            Return m_sDLNUm
-        End Get
-        Set(value As String)
-            m_sDLNUm = value
-        End Set
-    End Property
-
     Private Sub tbutCameraUpdateSettings_Click(sender As Object, e As EventArgs) Handles tbutCameraUpdateSettings.Click
         ' Only an FC100 takes this. Its camera is given the handset's serial number.
         If TypeOf m_oInterlock Is FC100 Then
@@ -130,7 +112,7 @@ Partial Public Class fDebug
         Showhourglass(Me, True)
         DisableAllButtons()
 
-        Dim frrRepo As FirmwareRevision.FirmwareRevisionRepository = Nothing
+        Dim frrRepo As UnifiedBusiness.FirmwareRevision.FirmwareRevisionRepository = Nothing
         If UnifiedLocalRepositoryManager.GetFirmwareRevisionsFromRepository(frrRepo) Then
             m_oInterlock.CheckForFirmwareUpdateFromRepository(frrRepo)
         Else

@@ -581,10 +581,6 @@ Partial Public Class fDebug
 
 #Region "Class Variables"
     Private WithEvents m_fInvoice As fInvoiceVoidLabor = Nothing
-    ''' <summary>
-    ''' 120000 ms is a two minute interval.
-    ''' </summary>
-    Dim printdocs_timer As System.Timers.Timer = New System.Timers.Timer(120000)
     Dim m_bPrintDocsTimerElapsed As Boolean = False
 
     'Array to store relay and camera serial numbers for reload after printing invoices in-case the

@@ -61,16 +61,6 @@ Partial Public Class fDebug
 
     'Form variables
 
-    ''' <summary>
-    ''' The single As clause applies to every name in this list, so all five flags are Boolean and
-    ''' start False. Giving one name its own As clause changes the type only for the names before
-    ''' it, back to the previous one.
-    ''' </summary>
-    Private m_bHandsetSerialExistsOnServer,
-            m_bRelaySerialExistsOnServer,
-            m_bCameraSerialExistsOnServer,
-            m_bSamplerSerialExistsOnServer,
-            m_bControllerSerialExistsOnServer As Boolean
     Private m_sSerialNumber As String
     Private m_sSamplerSerialNumber As String
     'Download Date Variables

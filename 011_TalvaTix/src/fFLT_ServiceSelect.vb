@@ -1825,7 +1825,7 @@ Public Class fFLT_ServiceSelect
     ''' CStr of an enum value gives its number as text, so sEvent must carry the numeric event code.
     ''' </summary>
     Private Sub Handle_ServerEvent(ByVal sEvent As String, ByVal sEventArgs As System.Array, oSendingBrowser As fWebBrowser)
-        If sEvent = CStr(PlusDomain.WebBrowserEvent.BrowserCloseFromUser) Then
+        If sEvent = CStr(PlusDataTransfer.WebBrowserEvent.BrowserCloseFromUser) Then
             oSendingBrowser.Hide()
             oSendingBrowser.Close()
         End If

@@ -199,8 +199,8 @@ Public Class fHmuAppointment
                 Dim tim As DateTime = CStr(mcSelectDate.SelectionStart.Date) & " " & "00:00:00"
                 For Each oBayNormalhour As cBayNormalHourDR In arOneBayNormalHoursList
 
-                    Dim oAppoint As Appointment
-                    oAppoint = New Appointment
+                    Dim oAppoint As ComponentGo.Calendars.Appointment
+                    oAppoint = New ComponentGo.Calendars.Appointment
                     oAppoint.BackColor = dcSelTime.FreeHourColor
                     oAppoint.Text = m_oClientData.LangResource.GetTextC(ResTextClient.AppoitnmentCreateClosedText)
                     oAppoint.Start = tim
@@ -210,8 +210,8 @@ Public Class fHmuAppointment
                     tim = CStr(mcSelectDate.SelectionStart.Date) & " " & oBayNormalhour.EndTime.TimeOfDay.ToString
                 Next
 
-                Dim oAppointEnd As Appointment
-                oAppointEnd = New Appointment
+                Dim oAppointEnd As ComponentGo.Calendars.Appointment
+                oAppointEnd = New ComponentGo.Calendars.Appointment
                 oAppointEnd.BackColor = dcSelTime.FreeHourColor
                 oAppointEnd.Text = m_oClientData.LangResource.GetTextC(ResTextClient.AppoitnmentCreateClosedText)
                 oAppointEnd.Start = tim
@@ -243,8 +243,8 @@ Public Class fHmuAppointment
                 Function(x) arBaysID1 = x.BayID AndAlso x.AppointmentStatusID <> AppointmentStatusID.CancelOK AndAlso mcSelectionStartDate = x.BeginDT.Date)
 
             For Each appt As cApptByLocationDR In apptList
-                Dim oAppoint As Appointment
-                oAppoint = New Appointment
+                Dim oAppoint As ComponentGo.Calendars.Appointment
+                oAppoint = New ComponentGo.Calendars.Appointment
 
                 oAppoint.Text = appt.ServiceDesc
                 oAppoint.Start = appt.BeginDT
@@ -273,8 +273,8 @@ Public Class fHmuAppointment
 
                 For Each closingDT In arClosingHours
 
-                    Dim oAppoint As Appointment
-                    oAppoint = New Appointment
+                    Dim oAppoint As ComponentGo.Calendars.Appointment
+                    oAppoint = New ComponentGo.Calendars.Appointment
                     oAppoint.BackColor = dcSelTime.FreeHourColor
                     oAppoint.Text = m_oClientData.LangResource.GetTextC(ResTextClient.AppoitnmentCreateClosedText)
                     oAppoint.Start = closingDT.StartDT
@@ -286,7 +286,7 @@ Public Class fHmuAppointment
                     ' before BindAppointments, the entries it touches are the closed-hour blocks
                     ' from SetupBays.
                     If oAppoint.Start <= oAppoint.End Then
-                        For Each appt As Appointment In dcSelTime.Appointments
+                        For Each appt As ComponentGo.Calendars.Appointment In dcSelTime.Appointments
 
                             If appt.Start.Date = oAppoint.Start.Date Then
 
@@ -643,11 +643,11 @@ Public Class fHmuAppointment
         '   minutes to the calendar object so that it shows automatically
         '   when the calendar object is made visible
         If Not m_oAppointment Is Nothing Then
-            Dim letter As Appointment = Nothing
+            Dim letter As ComponentGo.Calendars.Appointment = Nothing
             Dim iResourceID As Integer
             Dim oService As cFeeListLocClientDR
 
-            For Each appt As Appointment In dcSelTime.Appointments
+            For Each appt As ComponentGo.Calendars.Appointment In dcSelTime.Appointments
                 ' Reusing the entry whose Tag matches keeps the calendar from showing the booking
                 ' being edited twice.
                 If appt.Tag = m_iAppointmentID Then
@@ -671,7 +671,7 @@ Public Class fHmuAppointment
                 Next
 
                 If letter Is Nothing Then
-                    letter = New Appointment
+                    letter = New ComponentGo.Calendars.Appointment
                     letter.Text = oService.Description
                     letter.Start = CDate(m_oAppointment.BeginDT)
                     letter.End = CDate(m_oAppointment.EndDT)

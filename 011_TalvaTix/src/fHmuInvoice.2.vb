@@ -21,6 +21,15 @@ Partial Public Class fHmuInvoice
 
 #Region "Fields\Properties"
 
+    Public Property ServiceID() As ServiceID
+        Get
+            Return m_iServiceID
+        End Get
+        Set(ByVal value As ServiceID)
+            m_iServiceID = value
+        End Set
+    End Property
+
 #End Region
 
 
@@ -251,7 +260,7 @@ Partial Public Class fHmuInvoice
 
 #Region "Button Actions"
 
-    Private Sub dgvDetail_CellContentClick(ByVal sender As System.Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs)
+    Private Sub dgvDetail_CellContentClick(ByVal sender As System.Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles dgvDetail.CellContentClick
 #Region "Invoice Detail"
         Try
             'This is to handle the removal of records from the DataGridView
@@ -274,7 +283,7 @@ Partial Public Class fHmuInvoice
     End Sub
 
 
-    Private Sub dgvAdjustment_CellContentClick(ByVal sender As System.Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs)
+    Private Sub dgvAdjustment_CellContentClick(ByVal sender As System.Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles dgvAdjustment.CellContentClick
         Try
             'This is to handle the removal of records from the DataGridView
             If dgvAdjustment.Columns(e.ColumnIndex).Name = "Remove" AndAlso e.RowIndex >= 0 Then
@@ -292,7 +301,7 @@ Partial Public Class fHmuInvoice
         End Try
     End Sub
 
-    Private Sub dgvPayment_CellContentClick(ByVal sender As System.Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs)
+    Private Sub dgvPayment_CellContentClick(ByVal sender As System.Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles dgvPayment.CellContentClick
         Try
             'This is to handle the removal of records from the DataGridView
             If dgvPayment.Columns(e.ColumnIndex).Name = "Remove" AndAlso e.RowIndex >= 0 Then
@@ -328,7 +337,7 @@ Partial Public Class fHmuInvoice
         End Try
     End Sub
 
-    Private Sub butAddService_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub butAddService_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles butAddService.Click
         Try
 
             ' SelectedItem is late bound. If nothing is selected this throws, and the exception is
@@ -368,7 +377,7 @@ Partial Public Class fHmuInvoice
         End Try
     End Sub
 
-    Private Sub butAddAdjustment_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub butAddAdjustment_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles butAddAdjustment.Click
         lblAdjustmentError.Text = ""
         Try
             Dim oAdjustment As New cAdjustment

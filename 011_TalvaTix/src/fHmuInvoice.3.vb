@@ -50,7 +50,7 @@ Partial Public Class fHmuInvoice
 
     End Sub
 
-    Private Sub butAddPayment_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub butAddPayment_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles butAddPayment.Click
         Try
             AddPayment()
         Catch Ex As Exception
@@ -72,7 +72,7 @@ Partial Public Class fHmuInvoice
         m_oCreditCardSwipe.Show()
     End Sub
 
-    Private Sub butTaldeToPayment_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub butTaldeToPayment_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles butTaldeToPayment.Click
         Try
             AddTaldeToPayment()
         Catch Ex As Exception
@@ -80,7 +80,7 @@ Partial Public Class fHmuInvoice
         End Try
     End Sub
 
-    Private Sub m_oMgr_AdjustmentUpdated(ByVal sender As Object, ByVal e As EventArgs)
+    Private Sub m_oMgr_AdjustmentUpdated(ByVal sender As Object, ByVal e As EventArgs) Handles m_oBusi.AdjustmentUpdated
         Try
             UpdateTotals()
         Catch Ex As Exception
@@ -88,7 +88,7 @@ Partial Public Class fHmuInvoice
         End Try
     End Sub
 
-    Private Sub m_oMgr_PaymentUpdated(ByVal sender As Object, ByVal e As EventArgs)
+    Private Sub m_oMgr_PaymentUpdated(ByVal sender As Object, ByVal e As EventArgs) Handles m_oBusi.PaymentUpdated
         Try
             UpdateTotals()
         Catch Ex As Exception
@@ -96,7 +96,7 @@ Partial Public Class fHmuInvoice
         End Try
     End Sub
 
-    Private Sub m_oMgr_TotalsUpdated(ByVal sender As Object, ByVal e As EventArgs)
+    Private Sub m_oMgr_TotalsUpdated(ByVal sender As Object, ByVal e As EventArgs) Handles m_oBusi.TotalsUpdated
         Try
             UpdateTotals()
         Catch Ex As Exception
@@ -235,7 +235,7 @@ Partial Public Class fHmuInvoice
 
     End Sub
 
-    Private Sub dgvDetail_CellValidating(sender As Object, e As DataGridViewCellValidatingEventArgs)
+    Private Sub dgvDetail_CellValidating(sender As Object, e As DataGridViewCellValidatingEventArgs) Handles dgvDetail.CellValidating
         Try
             If e.ColumnIndex = 1 Then
                 If e.FormattedValue Is "" Then
@@ -265,7 +265,7 @@ Partial Public Class fHmuInvoice
         End Try
     End Sub
 
-    Private Sub dgvDetail_CellValueChanged(ByVal sender As Object, ByVal e As DataGridViewCellEventArgs)
+    Private Sub dgvDetail_CellValueChanged(ByVal sender As Object, ByVal e As DataGridViewCellEventArgs) Handles dgvDetail.CellValueChanged
         RefreshGrid()
     End Sub
 
@@ -308,7 +308,7 @@ Partial Public Class fHmuInvoice
             m_oClientData.LogException(Ex, False)
         End Try
     End Sub
-    Private Sub dgvPayment_CellEnter(sender As Object, e As DataGridViewCellEventArgs)
+    Private Sub dgvPayment_CellEnter(sender As Object, e As DataGridViewCellEventArgs) Handles dgvPayment.CellEnter
         Dim oPayment As cPayment = CType(dgvPayment.Rows(e.RowIndex).DataBoundItem, cPayment)
         If TypeOf m_oBusi Is SELTEZA.cInvoice Then
             Dim oMN As SELTEZA.cInvoice = CType(m_oBusi, SELTEZA.cInvoice)
@@ -354,7 +354,7 @@ Partial Public Class fHmuInvoice
         butSave.Enabled = True
     End Sub
 
-    Private Sub butSave_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
+    Private Sub butSave_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles butSave.Click
         Try
             If CheckSaveWarnings() = False Then Exit Sub
 

@@ -127,7 +127,7 @@ Partial Public Class fHmuInvoice
 #Enable Warning BC42105 ' Function doesn't return a value on all code paths
 #Enable Warning BC42105 ' Function doesn't return a value on all code paths
 
-    Private Sub butShowAdjustment_Click(sender As Object, e As EventArgs)
+    Private Sub butShowAdjustment_Click(sender As Object, e As EventArgs) Handles butShowAdjustment.Click
         lblAdjustmentError.Text = ""
         If grpAdjustment.Visible = True Then
             grpAdjustment.Visible = False
@@ -138,7 +138,7 @@ Partial Public Class fHmuInvoice
         End If
     End Sub
 
-    Private Sub butCalculateDays_Click(sender As Object, e As EventArgs)
+    Private Sub butCalculateDays_Click(sender As Object, e As EventArgs) Handles butCalculateDays.Click
         If Not IsNumeric(txtCalculateDay.Text) Then
             MsgBox(m_oClientData.LangResource.GetTextC(ResTextClient.InvalidInput), MsgBoxStyle.Exclamation, m_oClientData.LangResource.GetTextC(ResTextClient.InfoNext)) 'Invalid Input, Info
             Return
@@ -168,13 +168,13 @@ Partial Public Class fHmuInvoice
 
     End Sub
 
-    Private Sub cbService_Enter(sender As Object, e As EventArgs)
+    Private Sub cbService_Enter(sender As Object, e As EventArgs) Handles cbService.Enter
         ' Remembers the service shown when the box gained focus, so cbService_SelectedValueChanged
         ' can revert a rejected choice. Assumes an item is selected.
         m_iPrevServiceID = cbService.SelectedItem.ServiceID
     End Sub
 
-    Private Sub cbService_SelectedValueChanged(sender As Object, e As EventArgs)
+    Private Sub cbService_SelectedValueChanged(sender As Object, e As EventArgs) Handles cbService.SelectedValueChanged
         If m_isLoading = True Then
             Return
         End If
@@ -257,7 +257,7 @@ Partial Public Class fHmuInvoice
 
     End Sub
 
-    Private Sub butCalendar_Click(sender As Object, e As EventArgs)
+    Private Sub butCalendar_Click(sender As Object, e As EventArgs) Handles butCalendar.Click
 
         Dim oInvoiceCalendar As New fCalendar(m_oClientData)
 
@@ -272,7 +272,7 @@ Partial Public Class fHmuInvoice
 
     End Sub
 
-    Private Sub dtNextServiceDate_ValueChanged(sender As Object, e As EventArgs)
+    Private Sub dtNextServiceDate_ValueChanged(sender As Object, e As EventArgs) Handles dtNextServiceDate.ValueChanged
         ' Ignores changes made while loading and before m_oBusi exists.
         If Not m_bAutoLoading And Not IsNothing(m_oBusi) Then
             m_oBusi.ManualServiceDate = dtNextServiceDate.Visible
@@ -357,6 +357,23 @@ Partial Public Class fHmuInvoice
         m_oServiceItems = ServiceArgs
     End Sub
 
+    Private Sub fHmuInvoice_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
+        Try
+            ' Set for the whole load, as fInvoice does, so handlers fired by the setup steps can
+            ' tell automatic changes from user edits.
+            m_bAutoLoading = True
+            ProcessSecurity()
+            SetupDisplay()
+            SetupInvoice()
+            DisplayNextAppointmentDT()
+            m_iOriginalServiceID = m_iServiceID
+            m_bAutoLoading = False
+            InvoiceDoneLoading()
+        Catch ex As Exception
+            m_oClientData.LogException(ex, False)
+        End Try
+    End Sub
+
     ''' <summary>
     ''' Returns Nothing after logging any exception. The dialog receives the decrypted login
     ''' password, and a blank page leaves RequestedPage unset.
@@ -398,7 +415,7 @@ Partial Public Class fHmuInvoice
 
 #Enable Warning BC42105 ' Function doesn't return a value on all code paths
 
-    Private Sub cbPaymentType_SelectedIndexChanged(sender As Object, e As EventArgs)
+    Private Sub cbPaymentType_SelectedIndexChanged(sender As Object, e As EventArgs) Handles cbPaymentType.SelectedIndexChanged
 
         ' The path is chosen by the item's description text, so renaming that entry changes which
         ' path runs.
@@ -494,7 +511,7 @@ Partial Public Class fHmuInvoice
 
 #Enable Warning BC42105 ' Function doesn't return a value on all code paths
 
-    Private Sub butNextAppt_Click(sender As Object, e As EventArgs)
+    Private Sub butNextAppt_Click(sender As Object, e As EventArgs) Handles butNextAppt.Click
         CreateNextAppointment()
         DisplayNextAppointmentDT()
         ' Set even when the dialog was cancelled, so SaveForm still saves the current appointment.
@@ -505,7 +522,7 @@ Partial Public Class fHmuInvoice
     ''' This can be raised off the UI thread. Invoke runs it again on the UI thread and waits for
     ''' it, so controls are only touched there.
     ''' </summary>
-    Private Sub Handle_CreditCardPaymentApproved(sender As Object, sReferenceNumber As String, oReturn As cTaldeToReturn)
+    Private Sub Handle_CreditCardPaymentApproved(sender As Object, sReferenceNumber As String, oReturn As cTaldeToReturn) Handles m_oCreditCardSwipe.CreditCardPaymentApproved
         If InvokeRequired Then
             Dim d As New CreditCardPaymentApproved_Handler_Callback(AddressOf Handle_CreditCardPaymentApproved)
             Invoke(d, New Object() {sender, sReferenceNumber, oReturn})
@@ -567,7 +584,7 @@ Partial Public Class fHmuInvoice
         End If
     End Sub
 
-    Private Sub txtMonInt_TextChanged(sender As Object, e As EventArgs)
+    Private Sub txtMonInt_TextChanged(sender As Object, e As EventArgs) Handles txtMonInt.LostFocus
         Dim iMonitoringIntvl As Integer
 
         If (m_oBusi.ProgramTypeID = ProgramTypeID.LTM) Then

@@ -6,11 +6,8 @@ Imports PlusCommon
 Partial Public Class fInvoice
     Inherits System.Windows.Forms.Form
 
-    Private Property m_oBusi As PlusBusi.cInvoice
 
-    Public Property ServiceID As PlusDomain.ServiceID
 
-    Public Property LockServiceType As Boolean
 
     Private Sub BindDropDowns()
         'Fee list

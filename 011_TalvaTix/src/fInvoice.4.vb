@@ -259,7 +259,7 @@ Partial Public Class fInvoice
         ' The billable days run from PaidToDT to the invoice date. If paid to 12 days before the
         ' invoice date, 12 days are billed. A paid-to date in the future gives 0. -1 means this is
         ' not a monthly monitor, and the fee quantity is left alone.
-        If eEventLogServiceXREF = EventLogServiceID.MonthlyMonitor Then
+        If eEventLogServiceXREF = PlusDomain.EventLogServiceID.MonthlyMonitor Then
             'LSFY-2880
 
             iDaysToAdd = DateDiff(DateInterval.Day, m_oVehicleSnapshot.PaidToDT, CDate(m_dDefaultDate))

@@ -107,13 +107,13 @@ Public Class fMain
         End Set
     End Property
 
-    Private Sub GeneralUnhandledErrorHandler(ByVal sender As Object, ByVal e As System.UnhandledExceptionEventArgs)
+    Friend Sub GeneralUnhandledErrorHandler(ByVal sender As Object, ByVal e As System.UnhandledExceptionEventArgs)
         If Not (m_oClientData Is Nothing) Then
             m_oClientData.LogException(e.ExceptionObject)
         End If
     End Sub
 
-    Private Sub GeneralThreadUnhandledErrorHandler(ByVal sender As Object, ByVal e As System.Threading.ThreadExceptionEventArgs)
+    Friend Sub GeneralThreadUnhandledErrorHandler(ByVal sender As Object, ByVal e As System.Threading.ThreadExceptionEventArgs)
         If Not (m_oClientData Is Nothing) Then
             m_oClientData.LogException(e.Exception)
         End If
@@ -1061,7 +1061,7 @@ Public Class fMain
         Try
             Dim oBrowser As fWebBrowser = CreateWebBrowserDlg()
             AddHandler oBrowser.ServerEvent, AddressOf HandleServerEvent
-            oBrowser.ShowSite()
+            oBrowser.ShowSite(False)
             oBrowser.WindowState = FormWindowState.Maximized
         Catch ex As Exception
             If Not (m_oClientData Is Nothing) Then

@@ -66,6 +66,12 @@ Partial Public Class fQSInvoice
 
     Public NextServiceDate As Date       'Used to store the next service date via external program call
 
+    Public Delegate Sub CreditCardChargeOnFileApproved_Handler_Callback(ByVal sender As Object, ByVal sReferenceNumber As String)
+    Public Delegate Sub CreditCardChargeOnFileFailed_Handler_Callback(ByVal sender As Object)
+    Public Delegate Sub CreditCardChargeOnFileCancelled_Handler_Callback(ByVal sender As Object)
+    Public Delegate Sub CreditCardPaymentApproved_Handler_Callback(ByVal sender As Object, ByVal sReferenceNumber As String, ByVal oReturn As PlusDataTransfer.cTaldeToReturn)
+    Public Delegate Sub DebugPrintEventHandler(ByVal msg As String)
+    Public Delegate Sub InvoiceCompleteEventHandler(ByVal frmInvoice As fQSInvoice)
     Public Event DebugPrint As DebugPrintEventHandler
     Public Event InvoiceComplete As InvoiceCompleteEventHandler
 

@@ -30,7 +30,6 @@ Partial Public Class fQS_ServiceSelect
 
 #Region "Class Level Variables"
 
-  Private Property m_oDevice As FC250
 #End Region
 
 

@@ -10,7 +10,6 @@ Imports PlusBusiCommon
 Partial Public Class fQS_ServiceSelect
     Inherits System.Windows.Forms.Form
 
-    Private Property m_oDevice As PlusDeviceHandler.FC250
 
     ''' <summary>
     ''' Returns False when the lookup fails, the tech rejects the installed vehicle, no open install

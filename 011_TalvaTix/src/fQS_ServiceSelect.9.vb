@@ -268,15 +268,15 @@ Partial Public Class fQS_ServiceSelect
                 Dim bCanSvcOptions As Boolean = False
                 ' Colorado_DRIVES needs a second confirmation before client options are processed.
                 ' Every other region goes ahead on the first Yes.
-                If m_oServiceItems.StateOfConvictionID = RegionID.Colorado_DRIVES Then
+                If m_oServiceItems.StateOfConvictionID = PlusDomain.RegionID.Colorado_DRIVES Then
                     bCanSvcOptions = System.Windows.Forms.MessageBox.Show(
                         m_oClientData.LangResource.GetTextC(ResTextClient.ClientOptionServiceModification),
                         m_oClientData.LangResource.GetTextC(ResTextClient.ColoradoModificationBeforeChanges),
                         MessageBoxButtons.YesNo) = Windows.Forms.DialogResult.Yes
                 End If
 
-                If (m_oServiceItems.StateOfConvictionID = RegionID.Colorado_DRIVES AndAlso bCanSvcOptions) OrElse
-                            m_oServiceItems.StateOfConvictionID <> RegionID.Colorado_DRIVES Then
+                If (m_oServiceItems.StateOfConvictionID = PlusDomain.RegionID.Colorado_DRIVES AndAlso bCanSvcOptions) OrElse
+                            m_oServiceItems.StateOfConvictionID <> PlusDomain.RegionID.Colorado_DRIVES Then
                     ' Accepting client options turns this deinstall into a Final Download.
                     ' ServiceID and EventLogServiceID change together, and the change is logged.
                     m_oServiceItems.IsVehicleSwap = False

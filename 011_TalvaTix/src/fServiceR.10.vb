@@ -23,7 +23,6 @@ Partial Public Class fServiceR
 
     'Support File-level modification of m_fMainForm (and so we can Set once in begin sub and use in diff subs/funcs)
 
-    Property ClientID As Long
 
     ''' <summary>
     ''' Runs the swap-in as a chain of guards, and each failed guard exits early. On success it

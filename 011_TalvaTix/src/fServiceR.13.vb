@@ -100,9 +100,9 @@ Partial Public Class fServiceR
           ' date followed by " 14:05".
           .ServiceDate = DateTime.Now.Date & " " & Now.ToString("HH:mm")
           Select Case .EventlogServiceID
-            Case cUIGEventLogPurpose.eServiceID.NoCommDeinst
+            Case EventLogServiceID.NoCommDeInstall
               .TransactionType = "No Comm Deinstall"
-            Case cUIGEventLogPurpose.eServiceID.NoCommSwapout
+            Case EventLogServiceID.NoCommSwapOut
               .TransactionType = "No Comm Swap Out"
             Case Else
               .TransactionType = "No Comm"

@@ -104,16 +104,16 @@ Partial Public Class fServiceR
     End Sub
 
     ''' <summary>
-    ''' The StatusMessage event carries only a string. It is wrapped in StatusMessageEventArgs so
-    ''' both overloads share one thread-aware update.
+    ''' A plain string is wrapped in StatusMessageEventArgs so both overloads share one
+    ''' thread-aware update.
     ''' </summary>
-    Private Sub InterlockStatus(ByVal sMessage As String) Handles m_oInterlock.StatusMessage
+    Private Sub InterlockStatus(ByVal sMessage As String)
         Dim ea As New Device.StatusMessageEventArgs
         ea.sMessage = sMessage
         InterlockStatus(Me, ea)
     End Sub
 
-    Private Sub InterlockStatus(ByVal sender As Object, ByVal ea As Device.StatusMessageEventArgs)
+    Private Sub InterlockStatus(ByVal sender As Object, ByVal ea As Device.StatusMessageEventArgs) Handles m_oInterlock.StatusMessage
         Dim myDelegate As New Action(
             Sub()
                 Dim sMessage As String = ea.sMessage
@@ -627,6 +627,27 @@ Partial Public Class fServiceR
                 End If
             End If
         End If
+    End Sub
+
+    ''' <summary>
+    ''' Saves each calibration result the device reports, filled as QSService does it.
+    ''' </summary>
+    Private Sub m_oInterlock_CalibrateResult(ByVal sender As Object, ByVal ea As Device.CalibrateResultArgs) Handles m_oInterlock.CalibrateResult
+        Dim oCalibration As New PlusDataTransfer.cCalibrationDR
+        oCalibration.VehicleID = m_oInterlock.VehicleID
+        oCalibration.LocationID = m_oClientData.SettingsGeneral.LocationID
+        oCalibration.CalibrationTypeID = ea.iTestType
+        oCalibration.Base = m_oInterlock.Baseline
+        oCalibration.Rise = m_oInterlock.Rise
+        oCalibration.Result = ea.dBrValue * 1000 'must be in milli BR for the web service
+        oCalibration.Serial = m_oInterlock.HandsetSerialNumber
+        oCalibration.CalibrationDT = DateTime.Now
+        oCalibration.SolutionValue = ea.dSolutionValue * 1000
+        oCalibration.Temperature = ea.dTestTemp
+        oCalibration.GainFC = ea.GainFC
+        oCalibration.IsPass = ea.IsPass
+        oCalibration.SolutionID = m_oClientData.SettingsGeneral.SolutionID
+        SaveCalibrationInfo(oCalibration)
     End Sub
 
     Private Sub SaveCalibrationInfo(ByVal oCalibrationDR As PlusDataTransfer.cCalibrationDR)

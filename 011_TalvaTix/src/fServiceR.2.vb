@@ -88,7 +88,7 @@ Partial Public Class fServiceR
                 End If
 
                 m_oInterlock.Simulate = m_oClientData.IsConfigDeviceDebugMode
-                Showhourglass(Me.m_fMainForm)
+                Showhourglass(Me.m_fMainForm, True)
                 ' Cleared on every pass so a retry never reports serials left from an earlier
                 ' attempt.
                 m_sSerialNumber = ""
@@ -319,7 +319,7 @@ Partial Public Class fServiceR
     ''' </summary>
     Private Sub Disconnect(Optional ByVal closeForm As Boolean = True)
         Try
-            Showhourglass(Me)
+            Showhourglass(Me, True)
             m_oInterlock.Disconnect()
             m_bConnected = False
             ToggleToolbarButtons()

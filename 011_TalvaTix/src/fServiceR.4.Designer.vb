@@ -5,6 +5,7 @@ Partial Class fServiceR
     Friend WithEvents lblLastCalibration As System.Windows.Forms.Label
     Friend WithEvents grpMonitors As System.Windows.Forms.GroupBox
     Friend WithEvents lblMonitorList As System.Windows.Forms.Label
+    Friend WithEvents lblUnitStatus As System.Windows.Forms.Label
     Friend WithEvents lstMonitor As System.Windows.Forms.ListBox
     Friend WithEvents tbutEventlog As System.Windows.Forms.ToolStripDropDownButton
     Friend WithEvents tbutOpenEventlog As System.Windows.Forms.ToolStripMenuItem

@@ -103,7 +103,7 @@ Partial Public Class fServiceR
         ' For ServiceID 28 the NewVehicleID is taken from the matching appointment, local copies
         ' first.
         If oInvoice.ServiceID = 28 Then
-            Dim oAppointment As cAppointment = Nothing
+            Dim oAppointment As PlusBusi.cAppointment = Nothing
             Dim bFoundAppointment As Boolean = False
             Dim oManifestItems As List(Of cManifestItemDR) = CType(m_oClientData.GetManifestWork(), cManifestDir).LoadManifestIndex(False)
 
@@ -114,7 +114,7 @@ Partial Public Class fServiceR
             ' The loop does not stop at a match, so the last matching appointment in TransactionDT
             ' order wins.
             For Each oItemDR As cManifestItemDR In lstManifestItemDRs
-                oAppointment = CType(m_oClientData.GetManifestWork(), cManifestDir).LoadTransactionObject(Of cAppointment)(oItemDR)
+                oAppointment = CType(m_oClientData.GetManifestWork(), cManifestDir).LoadTransactionObject(Of PlusBusi.cAppointment)(oItemDR)
                 If oAppointment IsNot Nothing Then
                     If oAppointment.AppointmentID = m_oInvServiceItem.AppointmentID Then
                         m_iNewVehicleID = oAppointment.NewVehicleID
@@ -167,7 +167,7 @@ Partial Public Class fServiceR
                               Order By x.TransactionDT).ToList
 
         For Each oItemDR As cManifestItemDR In lstManifestItemDRs
-            Dim oInvoice = CType(m_oClientData.GetManifestWork(), cManifestDir).LoadTransactionObject(Of cInvoice)(oItemDR)
+            Dim oInvoice = CType(m_oClientData.GetManifestWork(), cManifestDir).LoadTransactionObject(Of PlusBusi.cInvoice)(oItemDR)
             If oInvoice Is Nothing Then Continue For
             If Not oInvoice.Completed AndAlso oInvoice.VehicleID = iVehicleID Then
                 Dim oIncompleteInvoice = New cInvoice_ListIncompleteDR
@@ -261,7 +261,7 @@ Partial Public Class fServiceR
         Dim lstTransactions As List(Of cManifestItemDR) = lstDR.OrderBy(Function(x) x.TransactionDT).ToList
         For Each oItemDR As cManifestItemDR In lstTransactions
             If oItemDR.TransactionType = ManifestItemType.INVOICE Then
-                Dim oItem As cInvoice = CType(oManifestWork, cManifestDir).LoadTransactionObject(Of cInvoice)(oItemDR)
+                Dim oItem As PlusBusi.cInvoice = CType(oManifestWork, cManifestDir).LoadTransactionObject(Of PlusBusi.cInvoice)(oItemDR)
                 If oItem IsNot Nothing Then
                     ' There is no Exit For, so every local invoice with this vehicle and number is
                     ' completed and receives the adjustments.
@@ -286,7 +286,7 @@ Partial Public Class fServiceR
         If bInvoiceFound = False Then
             For Each oItemDR As cManifestItemDR In lstTransactions
                 If oItemDR.TransactionType = ManifestItemType.CASE_INVOICE Then
-                    Dim oItem As cInvoice = CType(oManifestWork, cManifestDir).LoadTransactionObject(Of cInvoice)(oItemDR)
+                    Dim oItem As PlusBusi.cInvoice = CType(oManifestWork, cManifestDir).LoadTransactionObject(Of PlusBusi.cInvoice)(oItemDR)
                     If oItem IsNot Nothing Then
                         If oItem.InvoiceID = m_oInvServiceItem.InvoiceID Then
                             oItem.JurReportGeneric = m_oReport
@@ -304,7 +304,7 @@ Partial Public Class fServiceR
             ' When nothing matches, a new completed CASE_INVOICE is saved so the report and
             ' location are still recorded.
             If bInvoiceFound = False Then
-                Dim oInvoice = cPlusBusiBase.Create(Of cInvoice)(m_oClientData.GetJurInfo, Nothing)
+                Dim oInvoice = cPlusBusiBase.Create(Of PlusBusi.cInvoice)(m_oClientData.GetJurInfo, Nothing)
                 oInvoice.InvoiceID = m_oInvServiceItem.InvoiceID
                 oInvoice.VehicleID = m_iVehicleID
                 oInvoice.InvoiceNumber = m_oInvServiceItem.InvoiceNumber
@@ -322,7 +322,7 @@ Partial Public Class fServiceR
         If lstTransactions.Count > 0 AndAlso aAppointmentIDs.Count > 0 Then
             For Each oItemDR As cManifestItemDR In lstTransactions
                 If oItemDR.TransactionType = ManifestItemType.APPOINTMENT Then
-                    Dim oAppointment As cAppointment = CType(oManifestWork, cManifestDir).LoadTransactionObject(Of cAppointment)(oItemDR)
+                    Dim oAppointment As PlusBusi.cAppointment = CType(oManifestWork, cManifestDir).LoadTransactionObject(Of PlusBusi.cAppointment)(oItemDR)
                     If oAppointment IsNot Nothing Then
                         If aAppointmentIDs.Contains(oAppointment.AppointmentID) Then
                             oAppointment.AppointmentStatusID = AppointmentStatusID.COMPLETED

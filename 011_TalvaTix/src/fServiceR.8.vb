@@ -12,7 +12,6 @@ Imports System.IO
 Partial Public Class fServiceR
     Inherits System.Windows.Forms.Form
 
-    Public Property ClientID As Long
 
 
     ''' <summary>

@@ -124,6 +124,7 @@ Partial Class fServiceR
         Me.lblCurrentBlows = New System.Windows.Forms.Label()
         Me.lblCurrentBlowsLabel = New System.Windows.Forms.Label()
         Me.lblLogCount = New System.Windows.Forms.Label()
+        Me.lblUnitStatus = New System.Windows.Forms.Label()
         Me.lblTimeTillBlow = New System.Windows.Forms.Label()
         Me.lblCountDown = New System.Windows.Forms.Label()
         Me.txtDeviceMessage = New System.Windows.Forms.TextBox()
@@ -1005,6 +1006,7 @@ Partial Class fServiceR
         Me.grpDeviceMsg.Controls.Add(Me.lblCurrentBlows)
         Me.grpDeviceMsg.Controls.Add(Me.lblCurrentBlowsLabel)
         Me.grpDeviceMsg.Controls.Add(Me.lblLogCount)
+        Me.grpDeviceMsg.Controls.Add(Me.lblUnitStatus)
         Me.grpDeviceMsg.Controls.Add(Me.lblTimeTillBlow)
         Me.grpDeviceMsg.Controls.Add(Me.lblCountDown)
         Me.grpDeviceMsg.Controls.Add(Me.txtDeviceMessage)
@@ -1044,6 +1046,15 @@ Partial Class fServiceR
         Me.lblLogCount.Name = "lblLogCount"
         Me.lblLogCount.Size = New System.Drawing.Size(0, 13)
         Me.lblLogCount.TabIndex = 12
+        '
+        'lblUnitStatus
+        '
+        Me.lblUnitStatus.Anchor = CType((System.Windows.Forms.AnchorStyles.Bottom Or System.Windows.Forms.AnchorStyles.Left), System.Windows.Forms.AnchorStyles)
+        Me.lblUnitStatus.AutoSize = True
+        Me.lblUnitStatus.Location = New System.Drawing.Point(182, 538)
+        Me.lblUnitStatus.Name = "lblUnitStatus"
+        Me.lblUnitStatus.Size = New System.Drawing.Size(0, 13)
+        Me.lblUnitStatus.TabIndex = 15
         '
         'lblTimeTillBlow
         '

@@ -121,10 +121,10 @@ Public Class fWarmup
                 If chkEnable1.Checked = False OrElse chkEnable2.Checked = False Then
                     MsgBox(m_oClientData.LangResource.GetTextC(2815), MsgBoxStyle.Exclamation, m_oClientData.LangResource.GetTextC(2611))
                     bError = True
-                ElseIf DateDiff(DateInterval.Hour, "1/1/1900 " & cboTime1.Text, "1/1/1900 " & cboTime2.Text) < 4 Then
+                ElseIf DateDiff(DateInterval.Hour, CDate("1/1/1900 " & cboTime1.Text), CDate("1/1/1900 " & cboTime2.Text)) < 4 Then
                     MsgBox(m_oClientData.LangResource.GetTextC(2816), MsgBoxStyle.Exclamation, m_oClientData.LangResource.GetTextC(2611))
                     bError = True
-                ElseIf DateDiff(DateInterval.Hour, "1/1/1900 " & cboTime2.Text, "1/1/1900 " & cboTime3.Text) < 4 Then
+                ElseIf DateDiff(DateInterval.Hour, CDate("1/1/1900 " & cboTime2.Text), CDate("1/1/1900 " & cboTime3.Text)) < 4 Then
                     MsgBox(m_oClientData.LangResource.GetTextC(2817), MsgBoxStyle.Exclamation, m_oClientData.LangResource.GetTextC(2611))
                     bError = True
                 End If
@@ -132,7 +132,7 @@ Public Class fWarmup
                 If chkEnable1.Checked = False Then
                     MsgBox(m_oClientData.LangResource.GetTextC(2818), MsgBoxStyle.Exclamation, m_oClientData.LangResource.GetTextC(2611))
                     bError = True
-                ElseIf DateDiff(DateInterval.Hour, "1/1/1900 " & cboTime1.Text, "1/1/1900 " & cboTime2.Text) < 4 Then
+                ElseIf DateDiff(DateInterval.Hour, CDate("1/1/1900 " & cboTime1.Text), CDate("1/1/1900 " & cboTime2.Text)) < 4 Then
                     MsgBox(m_oClientData.LangResource.GetTextC(2816), MsgBoxStyle.Exclamation, m_oClientData.LangResource.GetTextC(2611))
                     bError = True
                 End If

@@ -1,4 +1,3 @@
-using UnifiedRepository;
 using System.Data.SqlClient;
 using System;
 using UnifiedDomain;
@@ -6,7 +5,7 @@ using PlusDomain;
 
 using Scheduler = UnifiedDomain.Scheduler;
 using Version = UnifiedDomain.Version;
-using System.Data.Entity;
+using Microsoft.EntityFrameworkCore;
 
 namespace UnifiedBusiness
 {

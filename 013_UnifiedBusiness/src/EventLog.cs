@@ -1,4 +1,3 @@
-using UnifiedRepository;
 using System.Data.SqlClient;
 using UnifiedDomain;
 

@@ -1,10 +1,9 @@
 using System.Linq;
-using UnifiedRepository;
 using System.Collections.Generic;
 using System.Data.SqlClient;
 using System;
 using PlusDomain;
-using System.Data.Entity;
+using Microsoft.EntityFrameworkCore;
 
 namespace UnifiedBusiness
 {

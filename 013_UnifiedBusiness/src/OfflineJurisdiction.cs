@@ -1,12 +1,13 @@
-using UnifiedRepository;
 using System.Data.SqlClient;
 using System;
+using System.Collections.Generic;
+using System.Linq;
 using UnifiedDomain;
 using PlusDomain;
 
 using Scheduler = UnifiedDomain.Scheduler;
 using Version = UnifiedDomain.Version;
-using System.Data.Entity;
+using Microsoft.EntityFrameworkCore;
 
 namespace UnifiedBusiness
 {
@@ -24,5 +25,25 @@ namespace UnifiedBusiness
             public int StateRegionID;
             public bool CameraRequired;
         }     
+
+        /// <summary>
+        /// The offline settings of this company's jurisdictions (CompanyId 2, as GetLocationLocalRepository reads
+        /// locations), keyed by the Plus jurisdiction id.
+        /// </summary>
+        public List<OfflineJurisdictionDR> GetJurisdictionds()
+        {
+            using (UnifiedContext uctx = new UnifiedContext("UnifiedContext"))
+            {
+                return uctx.Jurisdictions.Where(j => j.CompanyId == (int)Enums.Company.Provision).ToList()
+                    .Select(j => new OfflineJurisdictionDR()
+                    {
+                        JurisdictionID = int.Parse(j.JurisdictionExtended.OrgDatabaseId),
+                        JurisdictionName = j.Name,
+                        OnlineRequired = j.OnlineRequired,
+                        StateRegionID = j.StateRegionId,
+                        CameraRequired = j.CameraRequired
+                    }).ToList();
+            }
+        }
     }
 }

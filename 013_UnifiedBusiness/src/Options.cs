@@ -9,6 +9,10 @@ using System.Data;
 using System.Data.SqlClient;
 using System.Linq;
 
+using Location = UnifiedDomain.Location;
+using WebUser = UnifiedDomain.WebUser;
+using Jurisdiction = UnifiedDomain.Jurisdiction;
+
 
 namespace UnifiedBusiness
 {

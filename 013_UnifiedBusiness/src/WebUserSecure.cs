@@ -1,7 +1,6 @@
 using System.Linq;
-using UnifiedRepository;
 using System.Data;
-using System.Data.SqlClient;
+using Npgsql;
 using System;
 using System.Configuration;
 using UnifiedDomain;
@@ -62,9 +61,9 @@ namespace UnifiedBusiness
 
             try
             {
-                using (SqlConnection conn = SQLHelper.GetConnectionFrom(ConfigurationManager.ConnectionStrings["UnifiedContext"].ConnectionString))
+                using (NpgsqlConnection conn = SQLHelper.GetConnectionFrom(ConfigurationManager.ConnectionStrings["UnifiedContext"].ConnectionString))
                 {
-                    using (SqlCommand comm = new SqlCommand())
+                    using (NpgsqlCommand comm = new NpgsqlCommand())
                     {
                         comm.Connection = conn;
                         comm.CommandType = CommandType.StoredProcedure;
@@ -80,7 +79,7 @@ namespace UnifiedBusiness
 
                         // CloseConnection means that disposing the reader also closes the
                         // connection.
-                        using (SqlDataReader reader = comm.ExecuteReader(CommandBehavior.CloseConnection))
+                        using (NpgsqlDataReader reader = comm.ExecuteReader(CommandBehavior.CloseConnection))
                         {
                             if (reader != null)
                             {

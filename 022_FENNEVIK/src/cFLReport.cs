@@ -54,8 +54,8 @@ namespace FENNEVIK
             // Status labels always come from the "USA" language resource.
             return new List<cTupleID>()
             {
-                new cTupleID(DHSMVReportStatusID.Pending, LangResource("USA").GetTextC(PlusResource.ResTextClient.DHSMVReportStatusIDPending)),
-                new cTupleID(DHSMVReportStatusID.Approved, LangResource("USA").GetTextC(PlusResource.ResTextClient.DHSMVReportStatusIDApproved)),
+                new cTupleID(DHSMVReportStatusID.PENDING, LangResource("USA").GetTextC(PlusResource.ResTextClient.DHSMVReportStatusIDPending)),
+                new cTupleID(DHSMVReportStatusID.APPROVED, LangResource("USA").GetTextC(PlusResource.ResTextClient.DHSMVReportStatusIDApproved)),
                 new cTupleID(DHSMVReportStatusID.Apr_Sent,LangResource("USA").GetTextC(PlusResource.ResTextClient.DHSMVReportStatusIDApprSent)),
                 new cTupleID(DHSMVReportStatusID.Sent_Failed, LangResource("USA").GetTextC(PlusResource.ResTextClient.DHSMVReportStatusIDSentFailure))
             };

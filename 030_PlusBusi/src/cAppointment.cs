@@ -30,7 +30,7 @@ namespace PlusBusi
         public int? ReplacementCodeID { get; set; }
 
         /// <summary>An appointment is for a vehicle and a service at a bay, and ends after it begins.</summary>
-        public virtual List<cValidationError> ValidateAppointment(List<string> SkipFields, bool bInInvoiceProcess, bool bFirstMonitorAfterVehicleSwap, bool isProcessor = false)
+        public virtual List<cValidationError> ValidateAppointment(List<string> SkipFields, bool bInInvoiceProcess, bool bFirstMonitorAfterVehicleSwap = false, bool isProcessor = false)
         {
             List<cValidationError> oValErrCol = new List<cValidationError>();
             SkipFields = SkipFields ?? new List<string>();
@@ -43,6 +43,13 @@ namespace PlusBusi
             if (!SkipFields.Contains("EndDT") && EndDT != null && EndDT < BeginDT)
                 ValidateFail(oValErrCol, "EndDT", "The appointment ends before it begins");
             return oValErrCol;
+        }
+
+        /// <summary>The name suffix of the list with a leading space ("" when none), to follow a last name.</summary>
+        public string GetNameSuffixWithSpace(int iNameSuffixID, List<cTupleID> colNameSuffix)
+        {
+            cTupleID oSuffix = colNameSuffix == null ? null : colNameSuffix.FirstOrDefault(x => x.ID == iNameSuffixID);
+            return oSuffix == null || string.IsNullOrEmpty(oSuffix.Description) ? "" : " " + oSuffix.Description;
         }
 
         /// <summary>Checks and, without errors, saves the appointment (a new one when AppointmentID is 0) and keeps its ID.</summary>

@@ -1,11 +1,14 @@
 using System;
 using System.Collections.Generic;
+using System.Configuration;
+using System.IO;
 using System.Linq;
 using System.Reflection;
 using System.Text.RegularExpressions;
 using System.Xml.Serialization;
 using PlusBusiCommon;
 using PlusCommon;
+using PlusDataMgr;
 using PlusDataTransfer;
 using PlusDomain;
 
@@ -90,7 +93,7 @@ namespace PlusBusi
         public object ProgSuspendDT { get; set; }
         public object ConvictedDT { get; set; }
         public object InstByDt { get; set; }
-        public object ConvictionStateID { get; set; }
+        public RegionID? ConvictionStateID { get; set; }
         public object ConvictionCountyID { get; set; }
         public object ReportingAgencyID { get; set; }
         public object ClientTypeID { get; set; }
@@ -249,9 +252,38 @@ namespace PlusBusi
             return oValErrCol;
         }
 
-        public virtual cClientHeaderInfo GetClientHeaderInfo(long iClientID, bool bGetAdditionalInfo = false, int iWebUserID = 1)
+        public virtual cClientHeaderInfo GetClientHeaderInfo(long iClientID, bool bGetAdditionalInfo = false, int iCallingWebUserID = 1)
         {
             return new cClientHeaderInfo();
+        }
+
+        /// <summary>The other jurisdictions that keep a client with this client's licence (number and state).</summary>
+        public List<cTupleID> GetClientJurisdictions(long iClientID, JurisdictionID iJurisdictionID)
+        {
+            return ALRIREX.cProcCall.Rows<cTupleID>(SQLHelper.GetConnectionFrom(GetConnectionStringJur()), "usp_Client_GetJurisdictions",
+                new { ClientID = iClientID, JurisdictionID = (int)iJurisdictionID });
+        }
+
+        /// <summary>The client's photo as the event log reading stores it (setting ClientPhotoDir, file (ClientID)_ClientImage.bmp); "" without one.</summary>
+        public string GetClientImageFilePath(long iClientID)
+        {
+            KeyValueConfigurationElement oDir = ConfigInfo().Config.AppSettings.Settings["ClientPhotoDir"];
+            string sPath = oDir == null || string.IsNullOrEmpty(oDir.Value) ? "" : Path.Combine(oDir.Value, iClientID + "_ClientImage.bmp");
+            return File.Exists(sPath) ? sPath : "";
+        }
+
+        /// <summary>The days the client's vehicles have had a unit installed, over all installs (an open one counts to today).</summary>
+        public int GetTotalInstallDayByClientID(long iClientID)
+        {
+            return RepoJur().Vehicles.Where(v => v.ClientID == iClientID).SelectMany(v => v.Installs).Where(i => i.InstDate != null).ToList()
+                .Sum(i => ((i.RemDate ?? DateTime.Now) - i.InstDate.Value).Days);
+        }
+
+        /// <summary>When the client last logged in to the client portal, as the client header shows it.</summary>
+        public string GetCPClientLastLoginDateMessageByClientID(long iClientID, int iJurisdictionID, int iWebUserID)
+        {
+            DateTime? dLast = new cClientPortalMgr().GetCPClientsByClientID(iClientID, iJurisdictionID).Max(x => x.LastLoginDate);
+            return dLast == null ? "No portal login yet" : "Last portal login: " + dLast.Value.ToString("g");
         }
 
         /// <summary>The licence status from the jurisdiction's licence service; null where it has none.</summary>

@@ -44,6 +44,14 @@ namespace PlusBusi
         itmUnit = Unit,
     }
 
+    /// <summary>The manifest kinds (cManifestItemDR.TransactionType) of clients, vehicles and appointments, by their older names.</summary>
+    public enum ManifestItemEnum
+    {
+        KA_MANIFEST_Client = ManifestItemType.Client,
+        KA_MANIFEST_Vehicle = ManifestItemType.Vehicle,
+        KA_MANIFEST_Appointment = ManifestItemType.Appointment,
+    }
+
     /// <summary>
     /// The offline manifest: work done without the back end, kept as one JSON file per item in
     /// the offline folder's manifest folder and listed in its index, until it is sent.

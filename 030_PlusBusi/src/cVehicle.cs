@@ -34,6 +34,16 @@ namespace PlusBusi
         public object VoltRunRise { get; set; }
         public object PaidToDt { get; set; }
         public string PaidToDtChangeReason { get; set; }
+        public object LocationID { get; set; }
+        public string Identifier { get; set; }
+        public string Address1 { get; set; }
+        public string Address2 { get; set; }
+        public string City { get; set; }
+        public string State { get; set; }
+        public string Zip { get; set; }
+        public object CountryID { get; set; }
+        public string Phone { get; set; }
+        public object RemoteStart { get; set; }
 
         private static readonly string[] k_aVehicleFields = { "VehicleMakeID", "Model", "VehYear", "Color", "LicensePlate", "IssuingState",
             "VIN", "Owner", "TitleNum", "Odometer", "Engine_Run" };

@@ -32,7 +32,11 @@ namespace PlusClientHelper
         /// </summary>
         public static void ShowPDFFile(string sFilePath)
         {
-            System.Diagnostics.Process.Start(sFilePath);
+            // Mono runs a document as a program; on Unix the desktop's opener opens it.
+            if (Environment.OSVersion.Platform == PlatformID.Unix)
+                System.Diagnostics.Process.Start("xdg-open", "\"" + sFilePath + "\"");
+            else
+                System.Diagnostics.Process.Start(sFilePath);
         }
 
         /// <summary>
@@ -153,7 +157,7 @@ namespace PlusClientHelper
             LocationID iLocationID,
             string sSerialNum)
         {
-            cDataLocation oDL = m_oClientData.GetDataLocation(iLocationID, JurisdictionID.None);
+            cDataLocation oDL = m_oClientData.GetDataLocation(iLocationID, JurisdictionID.NONE);
             cOfflineSnapshotDR oSnapshotDR = oDL.GetSnapshotForVehicle(oInvServiceItem.VehicleID, null);
 
             cLocationDR oLocationDR = m_oClientData.GetLocationDR(iLocationID);

@@ -452,6 +452,10 @@ namespace PlusCommonSecure
             return (System.IO.Path.Combine( GetWebServerRootFileDir(), "reports" + Path.DirectorySeparatorChar));
         }
 
+        // SMTP account of the web site's mails (appSettings SmtpUser / SmtpPassword)
+        public string GetSMTPUserPlusWeb() { return m_sSmtpUser; }
+        public string GetSMTPPswdPlusWeb() { return m_sSmtpPassword; }
+
         cEmailGateway m_oEmailGateway;
         /// <summary>
         /// The gateway is created on first use with the SMTP values held at that moment. Changes

@@ -15,6 +15,7 @@ namespace PlusDataTransfer
         LoadClients,
         FileTransferDownload,
         FileTransferUpload,
-        SetOpenPrintJobs
+        SetOpenPrintJobs,
+        SuccessfulSave
     }
 }

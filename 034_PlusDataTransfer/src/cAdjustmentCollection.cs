@@ -4,7 +4,7 @@ using System.Collections.Generic;
 namespace PlusDataTransfer
 {
     [Serializable]
-    public class cAdjustmentCollection : List<cAdjustment>
+    public class cAdjustmentCollection : System.ComponentModel.BindingList<cAdjustment>
     {
     }
 }

@@ -8,8 +8,8 @@ namespace PlusDataTransfer
         public int AppointmentID { get; set; }
         public int AppointmentStatusID { get; set; }
         public int BayID { get; set; }
-        public long ClientID { get; set; }
-        public long VehicleID { get; set; }
+        public long? ClientID { get; set; }
+        public long? VehicleID { get; set; }
         public long NewVehicleID { get; set; }
         public int ServiceID { get; set; }
         public DateTime BeginDT { get; set; }

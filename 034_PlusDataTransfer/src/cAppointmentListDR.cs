@@ -11,5 +11,6 @@ namespace PlusDataTransfer
         public int ServiceID { get; set; }
         public DateTime BeginDT { get; set; }
         public string Note { get; set; }
+        public string DeviceSerialCur { get; set; }
     }
 }

@@ -8,8 +8,8 @@ namespace PlusDataTransfer
         public bool WarmEnable1 { get; set; }
         public bool WarmEnable2 { get; set; }
         public bool WarmEnable3 { get; set; }
-        public int WarmTime1 { get; set; }
-        public int WarmTime2 { get; set; }
-        public int WarmTime3 { get; set; }
+        public DateTime WarmTime1 { get; set; }
+        public DateTime WarmTime2 { get; set; }
+        public DateTime WarmTime3 { get; set; }
     }
 }

@@ -7,5 +7,6 @@ namespace PlusDataTransfer
     {
         public string VIN { get; set; }
         public string Rectype { get; set; }
+        public string Comments { get; set; }
     }
 }

@@ -10,5 +10,8 @@ namespace PlusDataTransfer
         public string FileName { get; set; }
         public string FileUrl { get; set; }
         public bool ForceRecall { get; set; }
+        public bool ForceUpdate { get; set; }
+        public string ANN { get; set; }
+        public string Description { get; set; }
     }
 }

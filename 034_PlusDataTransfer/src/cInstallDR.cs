@@ -10,5 +10,6 @@ namespace PlusDataTransfer
         public int InstallTypeID { get; set; }
         public int UnitID { get; set; }
         public DateTime? RemDate { get; set; }
+        public DateTime InstDate { get; set; }
     }
 }

@@ -27,7 +27,7 @@ namespace PlusDataTransfer
         public int MinServiceDays { get; set; }
         public int EarlyServiceDays { get; set; }
         public int CalibrationDays { get; set; }
-        public decimal CalTolerance { get; set; }
+        public decimal? CalTolerance { get; set; }
         public bool CalibrateDuringViolationReset { get; set; }
         public int SolutionValue { get; set; }
         public int Elevation { get; set; }

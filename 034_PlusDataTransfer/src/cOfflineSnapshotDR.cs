@@ -52,7 +52,7 @@ namespace PlusDataTransfer
         public DateTime ProgEndDate { get; set; }
         public DateTime ProgEOPEligibleDate { get; set; }
         public DateTime ProgSuspendDate { get; set; }
-        public int ConvictionStateID { get; set; }
+        public PlusDomain.RegionID ConvictionStateID { get; set; }
         public int ConvictionCountyID { get; set; }
         public int FeeGroupID { get; set; }
         public int FeeGroupTypeID { get; set; }

@@ -4,7 +4,7 @@ using System.Collections.Generic;
 namespace PlusDataTransfer
 {
     [Serializable]
-    public class cPaymentCollection : List<cPayment>
+    public class cPaymentCollection : System.ComponentModel.BindingList<cPayment>
     {
     }
 }

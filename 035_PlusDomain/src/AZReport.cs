@@ -6,7 +6,7 @@ namespace PlusDomain
     public class AZReportDO
     {
         public int AZReportID { get; set; }
-        public int EventLogID { get; set; }
+        public int? EventLogID { get; set; }
         public long? ClientID { get; set; }
         public DateTime? SendDT { get; set; }
         public string RptFile { get; set; }
@@ -33,7 +33,7 @@ namespace PlusDomain
         public int? ReportType { get; set; }
         public bool Processed { get; set; }
         public bool Hold { get; set; }
-        public DateTime AddDT { get; set; }
+        public DateTime? AddDT { get; set; }
         public DateTime? BracViolationDate1 { get; set; }
         public DateTime? BracViolationDate2 { get; set; }
         public DateTime? BracViolationDate3 { get; set; }

@@ -525,6 +525,7 @@ namespace PlusDomain
         [EnumMember] VehicleTracking = 121,
         [EnumMember] VideoMonitoring = 122,
         [EnumMember] WINTER_SERVICE_CALL = 123,
+        [EnumMember] FirstTimeInstall = 124,
     }
 
     [Serializable, DataContract]
@@ -575,6 +576,7 @@ namespace PlusDomain
         [EnumMember] Sampler = 21,
         [EnumMember] ServerUI = 22,
         [EnumMember] SL_500_70 = 23,
+        [EnumMember] CLIC = 24,
     }
 
     [Serializable, DataContract]
@@ -597,5 +599,17 @@ namespace PlusDomain
     public enum WebUserTypeID
     {
         [EnumMember] Technician = 1,
+    }
+
+    /// <summary>The kind of clients a location serves.</summary>
+    public enum LocationClientTypeID
+    {
+        Correctional = 1,
+    }
+
+    /// <summary>Conviction states with rules of their own (Oregon's install restriction).</summary>
+    public enum ConvictionStateID
+    {
+        ConvictionState_OregonRest = RegionID.OR_STATE,
     }
 }

@@ -7,6 +7,9 @@ namespace PlusDomain
     public class AdministrativeFeeDO
     {
         public int AdministrativeFeeID { get; set; }
+        /// <summary>The conviction state the fee applies in, and the service it is billed as.</summary>
+        public int RegionID { get; set; }
+        public int ServiceID { get; set; }
     }
 
     public class AdministrativeFee : AdministrativeFeeDO
@@ -677,6 +680,8 @@ namespace PlusDomain
     public class RegionDO
     {
         public int RegionID { get; set; }
+        public string Description { get; set; }
+        public int ParentRegionID { get; set; }
     }
 
     public class Region : RegionDO

@@ -56,22 +56,39 @@
 	[Serializable, DataContract]
 	public enum BrandID
 	{
+		[EnumMember]
 		CydeZo = 1,
+		[EnumMember]
 		Guardian = 2,
+		[EnumMember]
 		Alremex = 3,
+		[EnumMember]
 		AMS = 4,
+		[EnumMember]
 		Blueline = 5,
+		[EnumMember]
 		Breathalyzer = 6,
+		[EnumMember]
 		CydeZoAlcoholInterlock = 7,
+		[EnumMember]
 		iid = 8,
+		[EnumMember]
 		Lifesaver = 9,
+		[EnumMember]
 		Lion = 10,
+		[EnumMember]
 		Monitech = 11,
+		[EnumMember]
 		PLUS = 12,
+		[EnumMember]
 		QT2 = 13,
+		[EnumMember]
 		QT2000 = 14,
+		[EnumMember]
 		QuickStart = 15,
+		[EnumMember]
 		RenbeRo = 16,
+		[EnumMember]
 		SOS = 17,
 	}
 

@@ -556,6 +556,7 @@ namespace PlusDomain
         LTM = 43,
         REGISTRATION = 44,
         ReverseCourt = 45,
+        Monitoring = 46,
     }
 
     [Serializable]
@@ -840,6 +841,9 @@ namespace PlusDomain
         [Description(@"Search for No Jurisdiction")]
         [EnumMember]
         NONE = 0,
+
+        /// <summary>NONE as some callers spell it (not a member of the data contract).</summary>
+        None = NONE,
 
         [Description(@"Florida")]
         [EnumMember]

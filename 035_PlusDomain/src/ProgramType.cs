@@ -4,6 +4,9 @@ namespace PlusDomain
 {
     public partial class ProgramType : ProgramTypeDO
     {
+        /// <summary>The monitoring program, as the invoice forms compare ProgramTypeID with it.</summary>
+        public const PlusDomain.ProgramTypeID Monitoring = PlusDomain.ProgramTypeID.Monitoring;
+
         public ProgramType()
         {
             // All collections start empty, never null, so callers can add or enumerate without

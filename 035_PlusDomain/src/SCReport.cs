@@ -9,7 +9,7 @@ namespace PlusDomain
         public int SCReportID { get; set; }
         public int EventLogID { get; set; }
         public int EventlogServiceID { get; set; }
-        public long? ClientID { get; set; }
+        public long ClientID { get; set; }
         public long? VehicleID { get; set; }
         public DateTime? UploadDT { get; set; }
         public bool? Success { get; set; }
@@ -56,7 +56,7 @@ namespace PlusDomain
             Replaces = iReplaces;
             if (oVehicle != null)
             {
-                ClientID = oVehicle.ClientID;
+                ClientID = oVehicle.ClientID ?? 0;
                 VIN = oVehicle.VIN;
                 LicensePlate = oVehicle.LicensePlate;
                 Odometer = oVehicle.Odometer;

@@ -11,5 +11,7 @@ namespace PlusDomain
 
     public class UnitType : UnitTypeDO
     {
+        /// <summary>The unit type of CLIC units (a client moved between bases has their software removed).</summary>
+        public const int CLIC = (int)PlusDomain.UnitTypeID.CLIC;
     }
 }

@@ -5,10 +5,8 @@ using System.Reflection;
 
 namespace L250_DLL
 {
-    using Testing_Domain;
     using SerDeviceComm;
     using PlusDeviceHandler;
-    using DLL_RepeatedEvents;
 
     #region L250 HandSet Options
 

@@ -7,7 +7,7 @@ using System.IO.Ports;
 using System.Linq;
 
 using FTD2XX_NET;
-using Protocol;
+using static L250_DLL.Protocol;
 
 
 namespace L250_DLL

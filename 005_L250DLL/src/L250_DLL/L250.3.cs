@@ -355,7 +355,7 @@ namespace L250_DLL
             }
             else
             {
-                m_outBoundPackets.Enqueue(pkt);
+                lock (m_outBoundPackets) m_outBoundPackets.Enqueue(pkt);
                 if (IsIsaDevice(pkt.pktPreamble.destDevice))
                     m_vmsPacketQueuedEvent.Set();
                 Log(LogLevel.DETAILED, "Queued " + pkt.pktPreamble.pktType.ToString() + " for " + pkt.pktPreamble.destDevice.ToString() + " : " + pkt.pktPreamble.destSerial.ToString());

@@ -626,8 +626,8 @@ namespace L250_DLL
                     }
                     break;
                 case Protocol.ProtocolState.PRO_EXPECTING_PACKET_NUMBER:
-                    // The packet number is a single byte, although the field is 16 bits wide.
-                    m_buildPkt.pktPreamble.pktNumber = (UInt16)c;
+                    // The packet number is a single byte.
+                    m_buildPkt.pktPreamble.pktNumber = c;
                     expectedBytes = 2;
                     value = 0;
                     m_protocolState = Protocol.ProtocolState.PRO_EXPECTING_FIRMWARE_VERSION;

@@ -5,7 +5,7 @@ using System.Threading;
 using System.IO;
 using System.Diagnostics;
 using System.ComponentModel;
-using Protocol;
+using static L250_DLL.Protocol;
 namespace L250_DLL
 {
     public partial class L250
@@ -15,11 +15,6 @@ namespace L250_DLL
 
 
         #region FIRMWARE UPDATES
-        private System.ComponentModel.BackgroundWorker bwFwUpdate;
-        Protocol.DeviceType m_fwUpdateDevice;
-        private byte[] m_binaryImage;
-        private uint m_binaryStartAddress;
-        private int m_fwUpdateProgress;
         /// <summary>
         /// Result codes: -1 the bootloader sent no boot status, -3 no reply to a block after three
         /// sends, -2 a block check failed three times, 100 done. m_fwUpdateDevice, m_binaryImage
@@ -435,11 +430,6 @@ namespace L250_DLL
 
 
         #region BOOTLOADER UPDATES
-        private System.ComponentModel.BackgroundWorker bwBootUpdate;
-        Protocol.DeviceType m_bootUpdateDevice;
-        private byte[] m_bootBinaryImage;
-        private uint m_bootBinaryStartAddress;
-        private int m_bootUpdateProgress;
         /// <summary>
         /// Result codes: -1 no status packet before the transfer or after the bootloader copy, -3
         /// no reply to a block after three sends, -2 a block check failed three times or the
@@ -680,10 +670,6 @@ namespace L250_DLL
         /// <summary>
         /// Sends a firmware over the FLM to update the handset and unit
         /// </summary>
-        private System.ComponentModel.BackgroundWorker bwRemoteFwUpload;
-        private byte[] m_remoteBinaryImage;
-        private uint m_remoteBinaryStartAddress;
-        private int m_RemotefwUploadProgress;
 
         /// <summary>
         /// Sends the image to the handset addressed by handsetInfo.serial. Any missed reply or bad
@@ -863,11 +849,6 @@ namespace L250_DLL
 
         #region REMOTE WAVE FILE UPLOADS
 
-        private System.ComponentModel.BackgroundWorker bwWaveFileUpload;
-        private byte[] m_waveFile;
-        private int m_waveFileUploadProgress;
-        private string m_waveFileName;
-        private DeviceType m_waveFileUploadDevice;
         /// <summary>
         /// Streams m_waveFile to m_waveFileUploadDevice in numbered packets, each acknowledged by a
         /// command packet. The worker raises the upload result itself on its own thread, and
@@ -1034,7 +1015,6 @@ namespace L250_DLL
 
 
         #region LOG DOWNLOAD
-        private System.ComponentModel.BackgroundWorker bwLogDownloadMonitor;
         /// <summary>
         /// The worker is built once and reused. A call while it runs asks it to cancel;
         /// LogMonitorWorkerComplete then sees the cancellation and calls this again, which starts a
@@ -1085,30 +1065,13 @@ namespace L250_DLL
         }
         #endregion // LOG DOWNLOAD
 
-        /// <summary>
-        /// The firmware and boot workers check each block against these after a reply:
-        /// m_BinaryImage for echoed blocks, m_CommandIn.detail2 for summed ones.
-        /// </summary>
-        private BinaryImage m_BinaryImage;
-        private CommandPacket m_CommandIn;
         #region CONFIGURATION SYSTEM
 
-        /// <summary>
-        /// The firmware worker clears and polls firmwareVersion in these to see the device come
-        /// back after an update.
-        /// </summary>
-        public DeviceInfo handsetInfo;
-        public DeviceInfo relayInfo;
-        public DeviceInfo cameraInfo;
-        public DeviceInfo rtuInfo;
-        public DeviceInfo pamV3SamplerInfo;
-        public DeviceInfo pamV3ControllerInfo;
 
         #endregion
 
         #region DEBUG PRINT
        
-        private LogLevel m_logLevel = LogLevel.DEBUG;
         public void SetLogLevel(LogLevel level)
         {
             m_logLevel = level;

@@ -1139,7 +1139,10 @@ namespace L250_DLL
                 REMOTE_FIRMWARE_DEVICE_CAMERA_B,
                 REMOTE_FIRMWARE_DEVICE_RTU_A,
                 REMOTE_FIRMWARE_DEVICE_RTU_B, 
-                REMOTE_FIRMWARE_NUM_DEVICES
+                REMOTE_FIRMWARE_NUM_DEVICES,
+                // Bounds of the real slots: only values strictly between these two are devices.
+                REMOTE_FIRMWARE_DEVICE_INVALID = REMOTE_FIRMWARE_DEVICE_NONE,
+                REMOTE_FIRMWARE_DEVICE_UNINITIALIZED = REMOTE_FIRMWARE_NUM_DEVICES
             }
 
             public class FirmwareInfo

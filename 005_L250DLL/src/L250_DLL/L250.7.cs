@@ -80,7 +80,9 @@ namespace L250_DLL
             CONNECTING = 1,
             CONNECTED = 2,
             FAILED = 3,
-            NOT_APPLICABLE = 4
+            NOT_APPLICABLE = 4,
+            /// <summary>Connected and sending stored data.</summary>
+            UPLOADING = 5
         }
 
 

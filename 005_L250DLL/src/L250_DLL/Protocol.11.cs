@@ -197,11 +197,11 @@ namespace L250_DLL
 
                 storeGps = false;
 
-                jpegCompressionRatio = ImageCompression.STANDARD;
+                jpegCompressionRatio = PamV3Options.ImageCompression.STANDARD;
 
                 ledHeartbeatEnabled = true;
 
-                imageSize = ImageSize.MEDIUM;
+                imageSize = PamV3Options.ImageSize.MEDIUM;
                 imageFooterEnabled = true;
                 systemLogEnabled = false;
                 roamingEnabled = true;
@@ -865,7 +865,7 @@ namespace L250_DLL
             /// an ImageCompression member.
             /// </summary>
             [UnifiedOption("JPEG Compression Ratio", typeof(int))]
-            public ImageCompression jpegCompressionRatio
+            public PamV3Options.ImageCompression jpegCompressionRatio
             {
                 get;
                 set;
@@ -882,7 +882,7 @@ namespace L250_DLL
             /// The enum is exposed as an int, just like the compression ratio.
             /// </summary>
             [UnifiedOption("Image Resolution", typeof(int))]
-            public ImageSize imageSize
+            public PamV3Options.ImageSize imageSize
             {
                 get;
                 set;

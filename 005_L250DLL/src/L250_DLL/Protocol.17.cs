@@ -5,7 +5,6 @@ using System.Text;
 using PlusCommon;
 using PlusDeviceHandler;
 using PlusDomain;
-using DryGas_DLL_V2;
 using Newtonsoft.Json;
 
 namespace L250_DLL

@@ -96,6 +96,11 @@ namespace L250_DLL
                 isaTagReserved1 = 0; isaTagReserved2 = 0; isaTagReserved3 = 0; isaTagReserved4 = 0;
             }
 
+            public object Clone()
+            {
+                return new IsamConfiguration(this);
+            }
+
             // Compare configuration fields between two IsamConfiguration objects, depending on the layout
             public bool Equals(IsamConfiguration other)
             {

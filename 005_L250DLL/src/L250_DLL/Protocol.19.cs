@@ -45,6 +45,17 @@ namespace L250_DLL
                 this.tzHour = info.tzHour;
                 this.tzMinutes = info.tzMinutes;
             }
+            public object Clone()
+            {
+                return new IsamServiceInfo(this);
+            }
+            /// <summary>
+            /// Equal when both serialize to the same block.
+            /// </summary>
+            public bool Equals(IsamServiceInfo other)
+            {
+                return other != null && ToByteArray().SequenceEqual(other.ToByteArray());
+            }
             /// <summary>
             /// parse from byte array
             /// </summary>

@@ -195,6 +195,8 @@ namespace L250_DLL
 				STA_SAFE_DISCONNECT,
 				//Invalid State ID
 				STA_INVALID_STATE_ID,
+				// Other callers' name for the alcohol test results state.
+				LSA_ALCOHOL_TEST_RESULTS = BRIDEVEL_ALCOHOL_TEST_RESULTS,
 			};
 
 			/// <summary>

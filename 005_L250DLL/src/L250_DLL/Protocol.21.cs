@@ -4,7 +4,7 @@ namespace L250_DLL
     /// Holds only the nested enums below. Their numeric values are the codes themselves, so a
     /// member must never be renumbered.
     /// </summary>
-    public class Protocol
+    public partial class Protocol
     {
         /// <summary>
         /// Codes are grouped by number range. The general commands run from 0 to 92, and the
@@ -20,6 +20,8 @@ namespace L250_DLL
             /// </summary>
             PRO_CMD_NOP = 0,
             PRO_CMD_TAKE_IGN_ALC_TEST = 1,
+            /// <summary>Sent by a bootloader asking for an image; never acknowledged.</summary>
+            PRO_CMD_REQUEST_FIRMWARE = 2,
             PRO_CMD_SLEEP = 3,
             PRO_CMD_BEGIN_LOW_POWER = 4,
             PRO_CMD_BEGIN_WARMUP = 5,

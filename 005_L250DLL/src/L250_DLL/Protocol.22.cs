@@ -6,7 +6,7 @@ namespace L250_DLL
     /// <summary>
     /// Protocol holds only the Events enum, so callers name the codes as Protocol.Events.Member.
     /// </summary>
-    public class Protocol
+    public partial class Protocol
     {
 
 		/// <summary>

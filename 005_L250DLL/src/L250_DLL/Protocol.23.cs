@@ -8,7 +8,7 @@ namespace L250_DLL
     /// value here travels on the wire or in stored settings, so the numbers must not change and new
     /// members go at the end.
     /// </summary>
-    public class Protocol
+    public partial class Protocol
     {
         // Identifiers for the first two bytes of every packet.  aka magic numbers
         public enum MagicNumber : uint

@@ -221,6 +221,8 @@ namespace L250_DLL
                 IN_PROGRESS = 1,
                 SERVER_CONFIRMATION = 2,
                 FINISHED = 3,
+                e_Idle = FIND_NEXT_TEST,
+                e_Complete = FINISHED,
             };
             public enum eRandomTestState : int
             {
@@ -229,6 +231,8 @@ namespace L250_DLL
                 IN_PROGRESS = 2,
                 SERVER_CONFIRMATION = 3,
                 FINISH = 4,
+                e_Idle = FIND_NEXT_TEST,
+                e_Complete = FINISH,
             };
 
             // DIAGNOSTIC_STATS_BLOCK

@@ -5,7 +5,6 @@ using System.Text;
 using System.Runtime.CompilerServices;
 using System.Collections;
 using PlusCommon;
-using PlusCommon.ResourceHelpers;
 using PlusDeviceHandler;
 using PlusDomain;
 
@@ -687,8 +686,8 @@ namespace L250_DLL
 
             public byte[] unused = new byte[UNUSED_COUNT];
 
-            public HandsetState state { get; set; }
-            public HandsetBasicState basicState { get; set; }
+            public HandsetStatus.HandsetState state { get; set; }
+            public HandsetStatus.HandsetBasicState basicState { get; set; }
             public Boolean inLockout { get; set; }
 
             //used to build a status packet from bluetooth message
@@ -698,8 +697,8 @@ namespace L250_DLL
                 // preamble in this message.
                 int temp = 0;
 
-                state = (HandsetState)ParseByte(ref arr, ref temp); 
-                basicState = (HandsetBasicState)ParseByte(ref arr, ref temp);
+                state = (HandsetStatus.HandsetState)ParseByte(ref arr, ref temp); 
+                basicState = (HandsetStatus.HandsetBasicState)ParseByte(ref arr, ref temp);
                 inLockout = ParseBool(ref arr, ref temp);
 
                 // The padding bytes are read so the whole fixed-size message is consumed. The

@@ -15,6 +15,12 @@ namespace L250_DLL
         /// </summary>
         public const UInt32 LARGEST_BLOCK_SIZE = 1200;
 
+        /// <summary>Frame delimiters: STX, the magic number 0xC613 sent low byte first, and ETX.</summary>
+        public const byte STX = 0x02;
+        public const byte MAGIC_NUM_13 = 0x13;
+        public const byte MAGIC_NUM_C6 = 0xC6;
+        public const byte ETX = 0x03;
+
         public class GenericPkt
         {
             public PacketPreamble pktPreamble;

@@ -19,7 +19,7 @@ namespace L250_DLL
                 int index = 0;
                 // Buffer sized for the ICCID field; it is replaced with fresh 16-byte buffers for
                 // the IMEI and firmware strings below.
-                byte[] inS = new byte[Protocol.CELL_ICCID_MAX_LENGTH];
+                byte[] inS = new byte[CELL_ICCID_MAX_LENGTH];
                 preamble.Parse(ref pkt.block, ref index);
                 statsAddrMatch = Protocol.ParseUInt32(ref pkt.block, ref index);
                 statsErrorMagicNumber = Protocol.ParseUInt32(ref pkt.block, ref index);
@@ -82,7 +82,7 @@ namespace L250_DLL
 
                 // Fixed-width field of CELL_ICCID_MAX_LENGTH bytes; all of them are consumed even
                 // when the string is shorter.
-                for (int i = 0; i < Protocol.CELL_ICCID_MAX_LENGTH; i++)
+                for (int i = 0; i < CELL_ICCID_MAX_LENGTH; i++)
                     inS[i] = Protocol.ParseByte(ref pkt.block, ref index);
                 // Removing every NUL, not only trailing padding, so a zero byte in the middle
                 // joins the text on either side.

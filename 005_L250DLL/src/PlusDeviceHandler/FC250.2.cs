@@ -16,14 +16,14 @@ using PlusDomain;
 using LSA_DeviceCommon;
 
 using L250_DLL;
-using L250_DLL.Protocol;
+using static L250_DLL.Protocol;
+using RandomTestTime = L250_DLL.Protocol.RandomTestTime;
 using PlusCommon;
 using System.Dynamic;
-using DryGas_DLL;
 
 using Newtonsoft.Json;
 using System.Management;
-using UnifiedBusiness.FirmwareRevision;
+using static UnifiedBusiness.FirmwareRevision;
 
 namespace PlusDeviceHandler
 {
@@ -557,7 +557,7 @@ namespace PlusDeviceHandler
         /// "1.1234", minor gives "1.123", and the default gives trunc(11234/100)=112, then /100 =
         /// "1.12".
         /// </summary>
-        private string formatFwRevision(int fwRevision, bool displayMinorVersion, bool displayFullVersion = false)
+        private string formatFwRevision(int fwRevision, bool displayMinorVersion = false, bool displayFullVersion = false)
         {
             if (displayFullVersion)
             {

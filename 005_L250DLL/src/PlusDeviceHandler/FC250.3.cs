@@ -1,12 +1,12 @@
 using FTD2XX_NET;
 using L250_DLL;
-using L250_DLL.Protocol;
+using static L250_DLL.Protocol;
+using RandomTestTime = L250_DLL.Protocol.RandomTestTime;
 using LSA_DeviceCommon;
 using Newtonsoft.Json;
 using PlusClientData;
 using PlusDataTransfer;
 using PlusDomain;
-using PlusDomain.Utilities;
 using PlusResource;
 using SerDeviceComm;
 using System;
@@ -21,8 +21,7 @@ using System.Reflection;
 using System.Runtime.InteropServices;
 using System.Threading;
 using System.Windows.Forms;
-using UnifiedBusiness.FirmwareRevision;
-using Utils = PlusDomain.Utilities.General;
+using static UnifiedBusiness.FirmwareRevision;
 
 namespace PlusDeviceHandler
 {
@@ -126,7 +125,7 @@ namespace PlusDeviceHandler
             hsOptions.timeZone = tz;
 
             hsOptions.dstEnabled = m_oClientData.GetLocationDR(m_oClientData.GetLocationIDCur()).DaylightSavingsTime;
-            List<DateTime> trDates = getTransitionTimes();
+            List<DateTime> trDates = getTransitionTimes().ToList();
             // getTransitionTimes must return at least four dates in this order: current DST start,
             // current DST end, next start, next end. The year is stored as an offset from 2000 in
             // one byte, so a year before 2000 wraps around.
@@ -152,7 +151,7 @@ namespace PlusDeviceHandler
                     thisHum = (Fc250HumID)Enum.Parse(typeof(Fc250HumID), sConvert);
                 }
 
-                hsOptions.humEnabled = thisHum;
+                hsOptions.humEnabled = (HumMethod)thisHum;
                 hsOptions.hornEnabled = oldClientOptions.Horn;
                 hsOptions.runningRetestEnabled = oldClientOptions.RunningRetest;
                 hsOptions.immobilizationEnabled = oldClientOptions.ImmobileEnable;

@@ -18,7 +18,7 @@ using Newtonsoft.Json;
 using Newtonsoft.Json.Converters;
 using UnifiedLocalRepository;
 using UnifiedBusiness;
-using UnifiedBusiness.FirmwareRevision;
+using static UnifiedBusiness.FirmwareRevision;
 
 namespace PlusDeviceHandler
 {
@@ -644,7 +644,7 @@ namespace PlusDeviceHandler
             if (CellAppConnected)
             {
                 string macString = "";
-                byte[] mac = (m_oDevice.GetCellAppStatus(false, 7000ul)).macAddress;
+                byte[] mac = (m_oDevice.GetCellAppStatus(false, 7000)).macAddress;
 
                 // Each byte becomes two uppercase hex digits followed by a colon. The last colon
                 // is trimmed off, so {0x0A,0xB} becomes "0A:0B". An empty array gives "".
@@ -669,7 +669,7 @@ namespace PlusDeviceHandler
             // A 15 s poll is made only when neither the cell app nor the PAMv3 controller is
             // connected yet.
             if (!m_oDevice.cellAppInfo.isConnected && !m_oDevice.pamV3ControllerInfo.isConnected)
-                m_oDevice.GetCellAppStatus(true, 15000ul);
+                m_oDevice.GetCellAppStatus(true, 15000);
         }
 
         public void ForceNewCellAppStatus()
@@ -677,7 +677,7 @@ namespace PlusDeviceHandler
             // There are at most four polls (i = 0 to 3), and they stop as soon as the cell app
             // reports connected.
             for (int i = 0; !m_oDevice.cellAppInfo.isConnected && i <= 3; i++)
-                m_oDevice.GetCellAppStatus(true, 15000ul);
+                m_oDevice.GetCellAppStatus(true, 15000);
         }
 
         public bool StartPamV2OptionsTransfer()
@@ -691,7 +691,7 @@ namespace PlusDeviceHandler
             // showing a failure present.
             m_oDevice.Disconnect();
             m_oDevice.Connect("");
-            Protocol.HandsetStatus hsInf = m_oDevice.GetHandsetStatus(true, 5000ul);
+            Protocol.HandsetStatus hsInf = m_oDevice.GetHandsetStatus(true, 5000);
             if (HandsetConnected && hsInf != null && hsInf.failurePresent)
             {
                 ClearHandsetFailures();
@@ -705,7 +705,7 @@ namespace PlusDeviceHandler
             {
                 this.DeviceStatus("Please disconnect the charger from the device.");
 
-                Protocol.CellAppStatus soCAStatus = m_oDevice.GetCellAppStatus(true, 15000ul);
+                Protocol.CellAppStatus soCAStatus = m_oDevice.GetCellAppStatus(true, 15000);
                 // Each phase allows 12 polls 3 s apart, since the count runs to 11 before the
                 // timeout, which is roughly 36 s. It first waits for charging to stop, then for
                 // charging to start.
@@ -723,7 +723,7 @@ namespace PlusDeviceHandler
                     }
 
                     Thread.Sleep(3000);
-                    soCAStatus = m_oDevice.GetCellAppStatus(true, 7000ul);
+                    soCAStatus = m_oDevice.GetCellAppStatus(true, 7000);
                     startLoopCount++;
                 }
 
@@ -739,7 +739,7 @@ namespace PlusDeviceHandler
                     }
 
                     Thread.Sleep(3000);
-                    soCAStatus = m_oDevice.GetCellAppStatus(true, 7000ul);
+                    soCAStatus = m_oDevice.GetCellAppStatus(true, 7000);
                     startLoopCount++;
                 }
 
@@ -932,22 +932,24 @@ namespace PlusDeviceHandler
 
         public bool CreateEventlogFromJson(string sEventsJson, string sImagesJson)
         {
-            throw new NotSupportedException();
+            return RebuildEventLog(sEventsJson, sImagesJson);
         }
 
         public override bool UploadRelayOptionsFirmwareUpdate(cDeviceOptionDR oDeviceSettings, cClientOptionDR oClientSettings, string sRelaySerial)
         {
-            throw new NotSupportedException();
+            return UploadOptions(oClientSettings, oDeviceSettings);
         }
 
         public override bool UploadRelayOptions(cDeviceOptionDR oDeviceSettings, cClientOptionDR oClientSettings, string sRelaySerial)
         {
-            throw new NotSupportedException();
+            return UploadOptions(oClientSettings, oDeviceSettings);
         }
 
         public override bool DownloadRelayOptions(ref cDeviceOptionDR oDeviceOptions, ref cClientOptionDR oClientOptions)
         {
-            throw new NotSupportedException();
+            oDeviceOptions = DownloadDeviceOptions();
+            oClientOptions = DownloadClientOptions();
+            return oDeviceOptions != null && oClientOptions != null;
         }
 
         public override bool VerifyBlowWaitSettings(ref string sBlowWaitSetting)

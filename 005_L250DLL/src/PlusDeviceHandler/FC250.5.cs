@@ -20,7 +20,13 @@ namespace PlusDeviceHandler
             VOLT = 0, 
             TACH, 
             ALT, 
-            RISEVOLT 
+            RISEVOLT,
+            // The other names callers use for these run types.
+            Tachometer = TACH,
+            Rpm = TACH,
+            erMech = TACH,
+            AlternatorSwitch = ALT,
+            erElec = VOLT
         };
     }
 }

@@ -11,7 +11,7 @@ using PlusResource;
 using LSA_DeviceCommon;
 using PlusCommon;
 using L250_DLL;
-using L250_DLL.Protocol;
+using static L250_DLL.Protocol;
 using PlusDataTransfer;
 using Newtonsoft.Json;
 using PlusDeviceHandler;

@@ -2,7 +2,8 @@ using System;
 using System.Collections.Generic;
 using System.Linq;
 using SharedBusiCommon.COServicingCompliance;
-using SharedBusi.GARNORENWebServices;
+using PlusClientData.GARNORENWebServices;
+using GARNORENWebServices = PlusClientData.GARNORENWebServices;
 using Newtonsoft.Json.Linq;
 
 namespace SharedBusi.COServicingCompliance
@@ -73,7 +74,7 @@ namespace SharedBusi.COServicingCompliance
             };
             try {
                 JObject.FromObject(d).ToString();
-                Client.GetDriverEligibility(d, out r, out e);
+                Client.GetDriverEligibility(d, ref r, ref e);
                 JObject.FromObject(r).ToString();
             }
             catch (Exception)
@@ -115,7 +116,7 @@ namespace SharedBusi.COServicingCompliance
             try
             {
                 JObject.FromObject(d).ToString();
-                Client.GetDriverRemovalEligibility(d, out r, out e);
+                Client.GetDriverRemovalEligibility(d, ref r, ref e);
                 JObject.FromObject(r).ToString();
             }
             catch (Exception)
@@ -178,7 +179,7 @@ namespace SharedBusi.COServicingCompliance
                 }
 
                 JObject.FromObject(d).ToString();
-                Client.CheckInVehicle(d, out r, out e, m_VehicleId);
+                Client.CheckInVehicle(d, ref r, ref e, m_VehicleId);
                 var r2 = new SharedBusiCommon.COServicingCompliance.CheckInResult { EstimatedRemovalDate = r.EstimatedRemovalDate, FinancialAssistanceAmount = r.FinancialAssistanceAmount, Message = r.Message };
                 JObject.FromObject(r2).ToString();
 
@@ -246,7 +247,7 @@ namespace SharedBusi.COServicingCompliance
                     d.EndOfLeaseDate = d.InstallDate.AddYears(2).AddDays(30);
 
                 JObject.FromObject(d).ToString();
-                Client.InstallInterlock(d, out r, out errors, m_VehicleId);
+                Client.InstallInterlock(d, ref r, ref errors, m_VehicleId);
                 var rdo = new SharedBusiCommon.COServicingCompliance.InstallResult { AccountId = r.AccountId, EstimatedRemovalDate = r.EstimatedRemovalDate, FinancialAssistanceAmount = r.FinancialAssistanceAmount, Message = r.Message };
                 JObject.FromObject(rdo).ToString();
                 if (errors.Any())
@@ -314,7 +315,7 @@ namespace SharedBusi.COServicingCompliance
                 };
 
                 JObject.FromObject(d).ToString();
-                Client.RemoveInterlock(d, out r, out errors, m_VehicleId);
+                Client.RemoveInterlock(d, ref r, ref errors, m_VehicleId);
                 var r2 = new SharedBusiCommon.COServicingCompliance.RemovalResult { FinancialAssistanceAmount = r.FinancialAssistanceAmount, Message = r.Message };
                 JObject.FromObject(r2).ToString();
                 if (errors.Any())
@@ -369,7 +370,7 @@ namespace SharedBusi.COServicingCompliance
             try
             {
                 JObject.FromObject(d).ToString();
-                Client.UpdateLicensePlate(ref d, out e);
+                Client.UpdateLicensePlate(ref d, ref e);
                 // The service may rewrite d.Message through the ref parameter, so the transmit
                 // record is updated with the returned text and errors before they are checked.
                 UpdateXmitRecord(d.Message, e);
@@ -412,7 +413,7 @@ namespace SharedBusi.COServicingCompliance
             try
             {
                 JObject.FromObject(d).ToString();
-                Client.GetInterlockVehicles(d, out vr, out err);
+                Client.GetInterlockVehicles(d, ref vr, ref err);
             }
             catch (Exception)
             {

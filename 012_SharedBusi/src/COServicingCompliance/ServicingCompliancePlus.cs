@@ -1,4 +1,4 @@
-using SharedBusi.GARNORENWebServices;
+using PlusClientData.GARNORENWebServices;
 using SharedBusiCommon.COServicingCompliance;
 using System;
 using System.Linq;
@@ -83,11 +83,11 @@ namespace SharedBusi.COServicingCompliance
         /// Each read builds a new client with the stored credentials, so the caller owns it and
         /// must close it.
         /// </summary>
-        protected override SharedBusi.GARNORENWebServices.LMGWSWCFClient Client
+        protected override PlusClientData.GARNORENWebServices.LMGWSWCFClient Client
         {
             get
             {
-                SharedBusi.GARNORENWebServices.LMGWSWCFClient client = new SharedBusi.GARNORENWebServices.LMGWSWCFClient("wsHttpBinding", m_garnorenAddress);
+                PlusClientData.GARNORENWebServices.LMGWSWCFClient client = new PlusClientData.GARNORENWebServices.LMGWSWCFClient("wsHttpBinding", m_garnorenAddress);
                 client.ClientCredentials.UserName.UserName = m_Username;
                 client.ClientCredentials.UserName.Password = m_Password;
                 return client;
@@ -102,7 +102,7 @@ namespace SharedBusi.COServicingCompliance
                 {
                     // The service hands back the detail and log ids used later to update this
                     // transmission record.
-                    client.InsertColoradoXmitRecord(m_VehicleId, (int)recordType, data, out m_DetailId, out m_LogId);
+                    client.InsertColoradoXmitRecord(m_VehicleId, (int)recordType, data, ref m_DetailId, ref m_LogId);
                 }
             }
             catch (Exception) { }

@@ -1,4 +1,4 @@
-namespace SharedBusi.GARNORENWebServices
+namespace PlusClientData.GARNORENWebServices
 {
     using System.Runtime.Serialization;
 
@@ -17,7 +17,7 @@ namespace SharedBusi.GARNORENWebServices
 
         private System.DateTime DriversDateOfBirthField;
 
-        private SharedBusi.GARNORENWebServices.SubVendor SubVendorField;
+        private PlusClientData.GARNORENWebServices.SubVendor SubVendorField;
 
         [global::System.ComponentModel.BrowsableAttribute(false)]
         public System.Runtime.Serialization.ExtensionDataObject ExtensionData {
@@ -56,7 +56,7 @@ namespace SharedBusi.GARNORENWebServices
         }
         
         [System.Runtime.Serialization.DataMemberAttribute(IsRequired=true, Order=2)]
-        public SharedBusi.GARNORENWebServices.SubVendor SubVendor {
+        public PlusClientData.GARNORENWebServices.SubVendor SubVendor {
             get {
                 return this.SubVendorField;
             }
@@ -220,7 +220,7 @@ namespace SharedBusi.GARNORENWebServices
     [System.Diagnostics.DebuggerStepThroughAttribute()]
     [System.CodeDom.Compiler.GeneratedCodeAttribute("System.Runtime.Serialization", "4.0.0.0")]
     [System.Runtime.Serialization.CollectionDataContractAttribute(Name="Errors", Namespace="http://tempuri.org/", ItemName="ErrorCodes")]
-    public class Errors : System.Collections.Generic.List<SharedBusi.GARNORENWebServices.ErrorCodes> {
+    public class Errors : System.Collections.Generic.List<PlusClientData.GARNORENWebServices.ErrorCodes> {
     }
 
 
@@ -274,7 +274,7 @@ namespace SharedBusi.GARNORENWebServices
     [System.Diagnostics.DebuggerStepThroughAttribute()]
     [System.CodeDom.Compiler.GeneratedCodeAttribute("System.Runtime.Serialization", "4.0.0.0")]
     [System.Runtime.Serialization.CollectionDataContractAttribute(Name="VehiclesResult", Namespace="http://tempuri.org/", ItemName="InterlockVehicles")]
-    public class VehiclesResult : System.Collections.Generic.List<SharedBusi.GARNORENWebServices.InterlockVehicles> {
+    public class VehiclesResult : System.Collections.Generic.List<PlusClientData.GARNORENWebServices.InterlockVehicles> {
     }
 
 
@@ -378,7 +378,7 @@ namespace SharedBusi.GARNORENWebServices
         
         private string VehicleMakeField;
         
-        private SharedBusi.GARNORENWebServices.SubVendor SubVendorField;
+        private PlusClientData.GARNORENWebServices.SubVendor SubVendorField;
         
         private bool FinancialAssistApplyField;
         
@@ -499,7 +499,7 @@ namespace SharedBusi.GARNORENWebServices
         }
         
         [System.Runtime.Serialization.DataMemberAttribute(IsRequired=true, Order=8)]
-        public SharedBusi.GARNORENWebServices.SubVendor SubVendor {
+        public PlusClientData.GARNORENWebServices.SubVendor SubVendor {
             get {
                 return this.SubVendorField;
             }

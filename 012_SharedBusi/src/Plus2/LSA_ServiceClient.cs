@@ -109,7 +109,7 @@ namespace SharedBusi.Plus2 {
             return base.Channel.SaveSolution(sSessionToken, sObjectXML, nJurID);
         }
         
-        public int ProcessEventLogUploaded(string sSessionToken, SharedBusiCommon.cEventLogDR oLogHeaderData, bool bManualProcess, int nJurID, int nWebUserID) {
+        public int ProcessEventLogUploaded(string sSessionToken, PlusDataTransfer.cEventLogDR oLogHeaderData, bool bManualProcess, int nJurID, int nWebUserID) {
             return base.Channel.ProcessEventLogUploaded(sSessionToken, oLogHeaderData, bManualProcess, nJurID, nWebUserID);
         }
         
@@ -292,11 +292,11 @@ namespace SharedBusi.Plus2 {
             return base.Channel.getProcessingLogs(sFileName);
         }
         
-        public SharedBusiCommon.cEventLogDR GetLastServiceDateForVehicleBeforeDate(long vehicleID, System.DateTime dtStartDate, int JurisdictionID) {
+        public PlusDataTransfer.cEventLogDR GetLastServiceDateForVehicleBeforeDate(long vehicleID, System.DateTime dtStartDate, int JurisdictionID) {
             return base.Channel.GetLastServiceDateForVehicleBeforeDate(vehicleID, dtStartDate, JurisdictionID);
         }
         
-        public SharedBusiCommon.cTupleID[] GetJurisdictionList() {
+        public PlusCommon.cTupleID[] GetJurisdictionList() {
             return base.Channel.GetJurisdictionList();
         }
     }

@@ -1,6 +1,8 @@
 namespace SharedBusi.Plus2 {
     using System.Runtime.Serialization;
     using System.ServiceModel;
+    using PlusCommon;
+    using PlusDataTransfer;
     
     
     [System.CodeDom.Compiler.GeneratedCodeAttribute("System.Runtime.Serialization", "4.0.0.0")]

@@ -1,6 +1,6 @@
 using System;
 using System.Collections.Generic;
-using SharedProgramEligibilityHelper;
+using static SharedBusi.ProgramEligibility.SharedProgramEligibilityHelper;
 
 namespace SharedBusi.ProgramEligibility
 {

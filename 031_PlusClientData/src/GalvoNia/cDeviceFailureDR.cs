@@ -3,7 +3,7 @@ namespace PlusClientData.GalvoNia {
     [System.Diagnostics.DebuggerStepThroughAttribute()]
     [System.Runtime.Serialization.DataContractAttribute(Name="cDeviceFailureDR", Namespace="http://schemas.datacontract.org/2004/07/PlusBusi")]
     [System.SerializableAttribute()]
-    public class cDeviceFailureDR : PlusBusiCommon.cObject, System.Runtime.Serialization.IExtensibleDataObject, System.ComponentModel.INotifyPropertyChanged {
+    public partial class cDeviceFailureDR : PlusBusiCommon.cObject, System.Runtime.Serialization.IExtensibleDataObject, System.ComponentModel.INotifyPropertyChanged {
         
         [System.NonSerializedAttribute()]
         private System.Runtime.Serialization.ExtensionDataObject extensionDataField;

@@ -30,5 +30,7 @@ namespace PlusDomain
         DbSet<OntarioClient> OntarioClients { get; }
         DbSet<MDClient> MDClients { get; }
         DbSet<MDEvent> MDEvents { get; }
+        DbSet<Unit> Units { get; }
+        DbSet<SCUnitType> SCUnitTypes { get; }
     }
 }

@@ -5,7 +5,7 @@ using System.Collections.Generic;
 using System.Net;
 using System.Net.Sockets;
 
-using System.Data.Entity;
+using Microsoft.EntityFrameworkCore;
 using System.Configuration;
 
 using PlusCommon;
@@ -226,7 +226,8 @@ namespace PlusWebCommon
         public string LoadSecurityForWebUser(WebUserID nWebUserID)
         {
             var oDB = RepoBase();
-            List<string> data = (from x in oDB.vw_UserFunctionList where x.WebUserID == (int)nWebUserID select ((x.SecurityFunction.SecurityModule.ShortCode + "_" + x.SecurityFunction.ShortCode))).ToList();
+            int iWebUserID = (int)nWebUserID; // a plain int: Mono hands the cast enum to the provider as the enum
+            List<string> data = (from x in oDB.vw_UserFunctionList where x.WebUserID == iWebUserID select ((x.SecurityFunction.SecurityModule.ShortCode + "_" + x.SecurityFunction.ShortCode))).ToList();
             data.Sort();
 
             return string.Join("|", data.ToArray());
@@ -361,7 +362,7 @@ namespace PlusWebCommon
 
             try
             {
-                ipAddress = hostByName.AddressList.FirstOrDefault(ip => ip.AddressFamily == AddressFamily.InterNetworkV6);
+                ipAddress = hostByName.AddressList.First(ip => ip.AddressFamily == AddressFamily.InterNetworkV6);
             }
             catch
             {

@@ -1,0 +1,160 @@
+using System;
+using System.Collections.Generic;
+using System.Linq;
+using LSA_DeviceCommon;
+using PlusDomain;
+
+namespace PlusDeviceHandler
+{
+    /// <summary>The service visits run on any family, and the client data, serial checks and small tests the forms use.</summary>
+    public abstract partial class Device
+    {
+        #region Service visits
+        /// <summary>Install (and swap in): self test, clock, client and device options, service date, empty log, calibration.</summary>
+        public virtual eDeviceReturnValue Install(cIIDInstallObjs o) { return Setup(o); }
+        public virtual eDeviceReturnValue SwapIn(cIIDSwapInObjs o) { return Setup(o); }
+
+        /// <summary>Monitor (and send mail, early recall): the log is downloaded, then clock, calibration, service date.</summary>
+        public virtual eDeviceReturnValue Monitor(cIIDMonitorObjs o) { return Visit(o); }
+        public virtual eDeviceReturnValue SendMail(cIIDSendMailObjs o) { return Visit(o); }
+        public virtual eDeviceReturnValue EarlyRecall(cIIDEarlyRecallObjs o) { return Visit(o); }
+
+        /// <summary>Removal (uninstall, receive mail, swap out): final log download, optional stability test, client data cleared.</summary>
+        public virtual eDeviceReturnValue UnInstall(cIIDUninstallObjs o) { return Remove(o.oCal, o.bIncludeStabilityTest); }
+        public virtual eDeviceReturnValue ReceiveMail(cIIDReceiveMailObjs o) { return Remove(o.oCal, o.bIncludeStabilityTest); }
+        public virtual eDeviceReturnValue SwapOut(object oSwapOutInfo) { return Remove(null, false); }
+
+        private eDeviceReturnValue Setup(cIIDServiceObjs o)
+        {
+            if (!IsConnected && !HandsetConnected)
+                return eDeviceReturnValue.COMMAND_FAILED;
+            if (!SelfTest(true))
+                return eDeviceReturnValue.eCriticalError;
+            if (!SyncClock())
+                return eDeviceReturnValue.COMMAND_FAILED;
+            SetClientInfo(new SerDeviceComm.cClientInfoDR { ClientID = o.iClientID, VehicleID = o.iVehicleID, Odometer = o.iOdometer, FirstName = o.sFirstName, MiddleName = o.sMiddleName, LastName = o.sLastName, Suffix = o.sSuffixName ?? o.sNameSuffix });
+            if ((o.oClientOptions != null && !UploadClientOptions(o.oClientOptions)) || (o.oDeviceOptions != null && !UploadDeviceOptions(o.oDeviceOptions)))
+                return eDeviceReturnValue.eDataError;
+            if (o.dtNextServiceDate != DateTime.MinValue && !SetServiceDate(o.dtNextServiceDate))
+                return eDeviceReturnValue.COMMAND_FAILED;
+            ClearEventLog();
+            return Calibration(o);
+        }
+
+        private eDeviceReturnValue Visit(cIIDServiceObjs o)
+        {
+            string file = null;
+            if (DownloadEventLog(EventLogServiceID.Service, true, ref file, false, true, true, false, null, o.bHasCameraInstalled, o.bDownloadPhotos, false).result != eEventLogDownloadResult.Success)
+                return eDeviceReturnValue.eDataError;
+            if (!SyncClock())
+                return eDeviceReturnValue.COMMAND_FAILED;
+            eDeviceReturnValue cal = Calibration(o);
+            if (cal != eDeviceReturnValue.Success)
+                return cal;
+            if (o.dtNextServiceDate != DateTime.MinValue && !SetServiceDate(o.dtNextServiceDate))
+                return eDeviceReturnValue.COMMAND_FAILED;
+            return eDeviceReturnValue.Success;
+        }
+
+        private eDeviceReturnValue Calibration(cIIDServiceObjs o)
+        {
+            if (!o.bIncludeCalibration || o.oCal == null)
+                return eDeviceReturnValue.Success;
+            if (Calibrate(o.oCal) == eCalibrationResult.Success)
+                return eDeviceReturnValue.Success;
+            if (o.FailedStabilityCausesSwap)
+                return eDeviceReturnValue.SwapDevice;
+            return eDeviceReturnValue.eDataError;
+        }
+
+        private eDeviceReturnValue Remove(SerDeviceComm.cCalibrationProperties oCal, bool bStability)
+        {
+            string file = null;
+            if (DownloadEventLog(EventLogServiceID.FinalDownload, false, ref file, false, true, true, false, null, CameraConnected, false, false).result != eEventLogDownloadResult.Success)
+                return eDeviceReturnValue.eDataError;
+            if (bStability && oCal != null && StabilityTest(oCal) != eCalibrationResult.Success)
+                return eDeviceReturnValue.eCriticalError;
+            return ClearClientInfo() ? eDeviceReturnValue.Success : eDeviceReturnValue.COMMAND_FAILED;
+        }
+        #endregion
+
+        #region Client data and serials
+        public virtual SerDeviceComm.cClientInfoDR GetClientInfo()
+        {
+            return new SerDeviceComm.cClientInfoDR
+            {
+                ClientID = ClientID, VehicleID = VehicleID, FirstName = FirstName, LastName = LastName, Odometer = Odometer,
+                LocationID = LocationID, FirmwareRevisionID = GetHandsetFirmwareRevisionID(), SerialNumberRelay = RelaySerialNumber, SerialNumberCamera = CameraSerialNumber
+            };
+        }
+
+        public virtual bool SetClientInfo(SerDeviceComm.cClientInfoDR oInfo)
+        {
+            if (oInfo == null)
+                return false;
+            ClientID = oInfo.ClientID;
+            VehicleID = oInfo.VehicleID;
+            FirstName = oInfo.FirstName;
+            LastName = oInfo.LastName;
+            Odometer = oInfo.Odometer;
+            return true;
+        }
+
+        private static bool SameSerial(string a, string b)
+        {
+            return !string.IsNullOrWhiteSpace(a) && !string.IsNullOrWhiteSpace(b) && string.Equals(a.Trim().TrimStart('0'), b.Trim().TrimStart('0'), StringComparison.OrdinalIgnoreCase);
+        }
+
+        /// <summary>True when the serial is the one the connected part reports.</summary>
+        public bool ValidateHandsetSerial(string sSerial) { return SameSerial(sSerial, HandsetSerialNumber) || SameSerial(sSerial, PAMV3SamplerBoardSerialNumber); }
+        public bool ValidateRelaySerial(string sSerial) { return SameSerial(sSerial, RelaySerialNumber) || SameSerial(sSerial, MMUBaseSerialNumber); }
+        public bool ValidateCameraSerial(string sSerial) { return SameSerial(sSerial, CameraSerialNumber); }
+
+        public void DisplaySerialNumbers()
+        {
+            DeviceStatusMessage("Handset: " + HandsetSerialNumber + (RelayConnected ? "  Relay: " + RelaySerialNumber : "") + (CameraConnected ? "  Camera: " + CameraSerialNumber : ""));
+        }
+
+        public void DisplayFirmwareVersions()
+        {
+            DeviceStatusMessage("Handset: " + HandsetVersion + (RelayConnected ? "  Relay: " + RelayVersion : "") + (CameraConnected ? "  Camera: " + CameraVersion : ""));
+        }
+
+        public void PrintCameraInfo()
+        {
+            DeviceStatusMessage(CameraConnected ? "Camera: " + CameraSerialNumber + " v" + CameraVersion : "No camera connected.");
+        }
+
+        public bool QSHandsetInfo() { DeviceStatusMessage("Handset: " + HandsetSerialNumber + " v" + HandsetVersion); return HandsetConnected || SamplerBoardConnected; }
+        public bool QSRelayInfo() { DeviceStatusMessage("Relay: " + RelaySerialNumber + " v" + RelayVersion); return RelayConnected; }
+        public bool QSCameraInfo() { PrintCameraInfo(); return CameraConnected; }
+        public void QSClientInformation() { DeviceStatusMessage("Client: " + ClientID + " " + FirstName + " " + LastName + "  Vehicle: " + VehicleID); }
+
+        /// <summary>Marks the unit to be recalled at its next service.</summary>
+        public void SetDeviceToRecall() { ForceRecall = true; }
+        public void CheckHandsetRecall(ref bool bRecalled) { bRecalled = ForceRecall; }
+        public void CheckRelayRecall(ref bool bRecalled) { bRecalled = ForceRecall && RelayConnected; }
+        public void CheckCameraRecall(ref bool bRecalled) { bRecalled = (ForceRecall || CameraMustBeSwapped) && CameraConnected; }
+        #endregion
+
+        #region Small tests and camera
+        public virtual bool DryGasDetect() { return false; }
+        public virtual bool DryGasPurge() { return false; }
+        /// <summary>True when the dry gas supply answers (the retry callers poll this).</summary>
+        public bool GetDryGas() { return SupportsDryGas && DryGasDetect(); }
+        public virtual bool PumpTest() { return false; }
+        public virtual bool CheckIgnitionHookup() { return IgnitionSwitch; }
+        public virtual void ChangeAlternatorSwitchMode() { }
+        public virtual void ChangeIgnitionSwitchMode() { }
+        public virtual bool ClearRelayTimer() { return false; }
+        public virtual bool StoreClientImage() { return false; }
+        public bool SaveClientImage() { return StoreClientImage(); }
+        public virtual bool ClearClientImage() { return false; }
+        public virtual bool CameraGPSTest(UnitTypeID unitType) { return false; }
+        public virtual bool CameraHasIpAddress { get { return false; } }
+        public virtual bool SetCameraSerialNumber(string sSerial) { return false; }
+        public virtual bool SetServiceProvider(L250_DLL.Protocol.ServiceProvider oProvider) { return false; }
+        public virtual eFirmwareUpdateResult CheckForFirmwareUpdate(cDeviceOptionDR oDeviceOptions, cClientOptionDR oClientOptions, string sFile) { return eFirmwareUpdateResult.NotApplicable; }
+        #endregion
+    }
+}

@@ -1,0 +1,147 @@
+using System;
+using System.Collections.Generic;
+using System.Drawing;
+using System.IO;
+using System.Linq;
+using Newtonsoft.Json;
+using L250_DLL;
+using PlusDomain;
+
+namespace PlusDeviceHandler
+{
+    /// <summary>FC250 camera, cell unit, PAMv3 and relay members the service forms use.</summary>
+    public partial class FC250 : Device
+    {
+        public override bool CameraHasIpAddress { get { return m_oDevice.GetWirelessConnectionState() == L250.WirelessConnectionState.CONNECTED; } }
+
+        /// <summary>The camera (or RTU) reports a GPS fix.</summary>
+        public override bool CameraGPSTest(UnitTypeID unitType)
+        {
+            if (unitType == UnitTypeID.RTU)
+            {
+                Protocol.RtuStatus rtu = m_oDevice.GetRtuStatus(true);
+                return rtu != null && rtu.gpsData != null && rtu.gpsData.fix != 0;
+            }
+            Protocol.CameraStatus cam = m_oDevice.GetCameraStatus(true);
+            return cam != null && cam.gpsData != null && cam.gpsData.fix != 0;
+        }
+
+        private Protocol.CellAppStatus CellStatus { get { return m_oDevice.GetCellAppStatus(false); } }
+        public string CellAppVersion { get { return formatFwRevision(m_oDevice.cellAppInfo.firmwareVersion); } }
+        public DateTime CellAppDateTime { get { return CellStatus?.currentTime.ToSystemDateTime() ?? DateTime.MinValue; } }
+        public int CellBatteryLevel { get { return CellStatus?.batteryLevel ?? 0; } }
+        public bool CellCharging { get { return CellStatus?.charging ?? false; } }
+
+        /// <summary>The flex field the unit holds, as names and values.</summary>
+        public override SortedDictionary<string, object> ViewFlexField()
+        {
+            RefreshFlexField();
+            return JsonConvert.DeserializeObject<SortedDictionary<string, object>>(JsonConvert.SerializeObject(m_oFlexFieldCache));
+        }
+
+        public bool SetHybridRelay(bool bClosed)
+        {
+            return RelayConnected && m_oDevice.SetHybridRelay(bClosed) > 0;
+        }
+
+        /// <summary>Clears the relay and camera serials the handset remembers as its last mates.</summary>
+        public bool ClearLastKnownInfo()
+        {
+            return m_oDevice.ClearLastKnownDevices() > 0;
+        }
+
+        public override bool TakePicture()
+        {
+            return CameraConnected && m_oDevice.CameraAcquireImage() > 0;
+        }
+
+        /// <summary>A photo from the PAMv3 controller's camera.</summary>
+        public bool PAM_TakePicture()
+        {
+            return HmbConnected && m_oDevice.CameraAcquireImage(Protocol.DeviceType.PRO_MMU_BASE_DEVICE) > 0;
+        }
+
+        /// <summary>The newest photo the handset holds.</summary>
+        public override Image GetPicture()
+        {
+            L250.Image250 last = GetImages().LastOrDefault();
+            if (last == null || last.imageData == null || last.imageData.Length == 0)
+                return null;
+            try
+            {
+                return Image.FromStream(new MemoryStream(last.imageData));
+            }
+            catch (ArgumentException)
+            {
+                return null;
+            }
+        }
+
+        public override bool StoreClientImage() { return CameraConnected && m_oDevice.CameraStoreClientImage() > 0; }
+        public override bool ClearClientImage() { return CameraConnected && m_oDevice.CameraClearClientImage() > 0; }
+
+        public void MMU_SetServerPort()
+        {
+            ushort port;
+            if (ushort.TryParse(m_oClientData.getWirelessPort(), out port))
+                m_oDevice.WdmsSetPort(port);
+        }
+
+        public void MMU_StartWdmsConnection()
+        {
+            m_oDevice.WdmsStart();
+        }
+
+        /// <summary>The PAMv3 controller and sampler hold the same options.</summary>
+        public bool PAMVerifyOptions()
+        {
+            Protocol.PamV3Options controller = m_oDevice.GetPAMV3Options(Protocol.DeviceType.PRO_MMU_BASE_DEVICE);
+            Protocol.PamV3Options sampler = m_oDevice.GetPAMV3Options(Protocol.DeviceType.PRO_PAMV3_SAMPLER_DEVICE);
+            return controller != null && sampler != null && controller.ToByteArray().SequenceEqual(sampler.ToByteArray());
+        }
+
+        public override bool SetServiceProvider(Protocol.ServiceProvider oProvider)
+        {
+            return oProvider != null && m_oDevice.SetServiceProvider(ref oProvider) > 0;
+        }
+
+        /// <summary>
+        /// Writes an event log file from events (and their photos, in event order) recovered as JSON from the
+        /// link logs; it becomes the cached log.
+        /// </summary>
+        private bool RebuildEventLog(string sEventsJson, string sImagesJson)
+        {
+            List<LSA_DeviceCommon.SerializableEventLogDetailItem> events;
+            List<LSA_DeviceCommon.SerializableEventLogDetailImage> images;
+            try
+            {
+                events = JsonConvert.DeserializeObject<List<LSA_DeviceCommon.SerializableEventLogDetailItem>>(sEventsJson) ?? new List<LSA_DeviceCommon.SerializableEventLogDetailItem>();
+                images = string.IsNullOrWhiteSpace(sImagesJson) ? new List<LSA_DeviceCommon.SerializableEventLogDetailImage>()
+                    : JsonConvert.DeserializeObject<List<LSA_DeviceCommon.SerializableEventLogDetailImage>>(sImagesJson);
+            }
+            catch (JsonException ex)
+            {
+                DeviceStatus("The event log text could not be read: " + ex.Message);
+                return false;
+            }
+            int next = 0;
+            foreach (LSA_DeviceCommon.SerializableEventLogDetailItem e in events.Where(e => e.EventImage == null))
+                if (next < images.Count)
+                    e.EventImage = images[next++];
+            LSA_DeviceCommon.cEventLogSerializable log = new LSA_DeviceCommon.cEventLogSerializable { Events = events, ServiceDate = DateTimeOffset.Now };
+            string dir = LSA_DeviceCommon.cLSAX.EventLogDirectory ?? Path.GetTempPath();
+            Directory.CreateDirectory(dir);
+            string file = Path.Combine(dir, "Rebuilt_" + DateTime.Now.ToString("yyyyMMddHHmmss") + ".ev2");
+            log.FileName = Path.GetFileName(file);
+            LSA_DeviceCommon.cEventLogSerializable.EncryptEventlog(log, file);
+            m_oEventLogCache = log;
+            DeviceStatus("Event log rebuilt: " + file);
+            return true;
+        }
+
+        public override eFirmwareUpdateResult CheckForFirmwareUpdate(LSA_DeviceCommon.cDeviceOptionDR oDeviceOptions, LSA_DeviceCommon.cClientOptionDR oClientOptions, string sFile)
+        {
+            return CheckForFirmwareUpdateFromRepository(m_oFirmwareRepository);
+        }
+    }
+}

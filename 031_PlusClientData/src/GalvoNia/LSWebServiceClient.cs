@@ -1,0 +1,141 @@
+using System;
+using System.Collections.Generic;
+using PlusDataTransfer;
+
+namespace PlusClientData.GalvoNia {
+    /// <summary>Client proxy of ILSWebService; the endpoint comes from the config name or from a binding and address.</summary>
+    [System.Diagnostics.DebuggerStepThroughAttribute()]
+    public class LSWebServiceClient : System.ServiceModel.ClientBase<PlusClientData.GalvoNia.ILSWebService>, PlusClientData.GalvoNia.ILSWebService {
+        public LSWebServiceClient(string endpointConfigurationName, string remoteAddress) : base(endpointConfigurationName, remoteAddress) { }
+        public LSWebServiceClient(System.ServiceModel.Channels.Binding binding, System.ServiceModel.EndpointAddress remoteAddress) : base(binding, remoteAddress) { }
+        public void OnlineCheck() { base.Channel.OnlineCheck(); }
+        public PlusClientData.cSecurityLocalLoginDR IID_Login(string userName, string password) { return base.Channel.IID_Login(userName, password); }
+        public string IID_GetStaticDataLocation(DataWebSession session, int staticDataGroup, int locationID, int jurisdictionID) { return base.Channel.IID_GetStaticDataLocation(session, staticDataGroup, locationID, jurisdictionID); }
+        public cTerminalInfoDR IID_VerifyTerminal(DataWebSession session, int locationID, string machineName, int pcID) { return base.Channel.IID_VerifyTerminal(session, locationID, machineName, pcID); }
+        public string IID_SyncManifest(DataWebSession session, string manifestJSON, int jurisdictionID) { return base.Channel.IID_SyncManifest(session, manifestJSON, jurisdictionID); }
+        public DateTime IID_GetServerDateTime(DataWebSession session, int locationID) { return base.Channel.IID_GetServerDateTime(session, locationID); }
+        public string IID_GetLocationListWebUser(DataWebSession session) { return base.Channel.IID_GetLocationListWebUser(session); }
+        public string IID_GetJurisdiction_ByLocation(DataWebSession session, int locationID) { return base.Channel.IID_GetJurisdiction_ByLocation(session, locationID); }
+        public string IID_GetClientListByLocation(DataWebSession session, int locationID, int jurisdictionID) { return base.Channel.IID_GetClientListByLocation(session, locationID, jurisdictionID); }
+        public string IID_GetSystemMessageList(DataWebSession session, long recipientID, int messageType, bool viewed, int jurisdictionID, bool sent) { return base.Channel.IID_GetSystemMessageList(session, recipientID, messageType, viewed, jurisdictionID, sent); }
+        public void IID_SetSystemMessageViewed(DataWebSession session, int systemMessageID, int jurisdictionID) { base.Channel.IID_SetSystemMessageViewed(session, systemMessageID, jurisdictionID); }
+        public string IID_GetFileDownloadList(DataWebSession session, DateTime lastDownloadDT, int terminalId, int locationID, int jurisdictionID) { return base.Channel.IID_GetFileDownloadList(session, lastDownloadDT, terminalId, locationID, jurisdictionID); }
+        public string IID_GetFileUploadList(DataWebSession session, int terminalId, int jurisdictionID) { return base.Channel.IID_GetFileUploadList(session, terminalId, jurisdictionID); }
+        public void IID_MarkFileUploadComplete(DataWebSession session, int fileUploadID, int jurisdictionID) { base.Channel.IID_MarkFileUploadComplete(session, fileUploadID, jurisdictionID); }
+        public bool IID_VerifyUnit_Exists(DataWebSession session, string serialNumber, int jurisdictionID) { return base.Channel.IID_VerifyUnit_Exists(session, serialNumber, jurisdictionID); }
+        public int IID_GetUnitType(string serialNumber, int jurisdictionID) { return base.Channel.IID_GetUnitType(serialNumber, jurisdictionID); }
+        public string IID_GetInstallActiveDetail_BySerial(DataWebSession session, string serialNumber, int jurisdictionID) { return base.Channel.IID_GetInstallActiveDetail_BySerial(session, serialNumber, jurisdictionID); }
+        public string IID_GetServiceVerifyInstall(DataWebSession session, long clientID, string handsetSerial, List<string> skipSerials, int jurisdictionID) { return base.Channel.IID_GetServiceVerifyInstall(session, clientID, handsetSerial, skipSerials, jurisdictionID); }
+        public string IID_GetAppointmentList(DataWebSession session, long vehicleID, int jurisdictionID) { return base.Channel.IID_GetAppointmentList(session, vehicleID, jurisdictionID); }
+        public string IID_GetInvoiceIncompleteList(DataWebSession session, long vehicleID, int jurisdictionID, bool noComm) { return base.Channel.IID_GetInvoiceIncompleteList(session, vehicleID, jurisdictionID, noComm); }
+        public string IID_GetInvoiceServiceInfo(DataWebSession session, int invoiceID, int jurisdictionID) { return base.Channel.IID_GetInvoiceServiceInfo(session, invoiceID, jurisdictionID); }
+        public string IID_LoadInvoice(DataWebSession session, int invoiceID, int appointmentID, int clientLocationID, long vehicleID, int serviceID, long clientID, int jurisdictionID) { return base.Channel.IID_LoadInvoice(session, invoiceID, appointmentID, clientLocationID, vehicleID, serviceID, clientID, jurisdictionID); }
+        public string IID_GetNextInvoiceNumber(DataWebSession session, int locationID, int jurisdictionID) { return base.Channel.IID_GetNextInvoiceNumber(session, locationID, jurisdictionID); }
+        public void IID_UpdateInvoiceSnapshotSerial(DataWebSession session, string serialRemark, int clientSnapshotID, int clientLocationID, int jurisdictionID, int invoiceID) { base.Channel.IID_UpdateInvoiceSnapshotSerial(session, serialRemark, clientSnapshotID, clientLocationID, jurisdictionID, invoiceID); }
+        public string IID_SaveSolution(DataWebSession session, string solutionJSON, int jurisdictionID) { return base.Channel.IID_SaveSolution(session, solutionJSON, jurisdictionID); }
+        public string IID_SaveUnitLocation(DataWebSession session, string unitLocationJSON, int jurisdictionID) { return base.Channel.IID_SaveUnitLocation(session, unitLocationJSON, jurisdictionID); }
+        public void AddClientComment(DataWebSession session, long clientID, int jurisdictionID, int webUserID, string comment) { base.Channel.AddClientComment(session, clientID, jurisdictionID, webUserID, comment); }
+        public bool CheckDirectPayEnabled(DataWebSession session, int feeGroupID, int locationID, int jurisdictionID, long clientID, int serviceID) { return base.Channel.CheckDirectPayEnabled(session, feeGroupID, locationID, jurisdictionID, clientID, serviceID); }
+        public bool CheckDuplicateVINforClient(DataWebSession session, string vin, long clientID, int jurisdictionID, long vehicleID) { return base.Channel.CheckDuplicateVINforClient(session, vin, clientID, jurisdictionID, vehicleID); }
+        public bool CheckForActiveOrOnFileCards(DataWebSession session, long clientID, int jurisdictionID, int webUserID) { return base.Channel.CheckForActiveOrOnFileCards(session, clientID, jurisdictionID, webUserID); }
+        public bool CheckForInvoiceDirectPay(DataWebSession session, long clientID, int jurisdictionID, int webUserID) { return base.Channel.CheckForInvoiceDirectPay(session, clientID, jurisdictionID, webUserID); }
+        public bool CheckForRecurringBillingSave(int jurisdictionID, int webUserID) { return base.Channel.CheckForRecurringBillingSave(jurisdictionID, webUserID); }
+        public string CheckForUnInvoicedItems(DataWebSession session, long clientID, int serviceID, int jurisdictionID, int webUserID) { return base.Channel.CheckForUnInvoicedItems(session, clientID, serviceID, jurisdictionID, webUserID); }
+        public decimal CheckForUnInvoicedItemsWithActiveCard(DataWebSession session, long clientID, int jurisdictionID, int webUserID) { return base.Channel.CheckForUnInvoicedItemsWithActiveCard(session, clientID, jurisdictionID, webUserID); }
+        public bool CheckForWirelessData(DataWebSession session, int jurisdictionID, string serialNumber, int days, string deviceKind) { return base.Channel.CheckForWirelessData(session, jurisdictionID, serialNumber, days, deviceKind); }
+        public bool CheckInstalledCameraForRecall(DataWebSession session, long vehicleID) { return base.Channel.CheckInstalledCameraForRecall(session, vehicleID); }
+        public bool CheckInstalledRelayForRecall(DataWebSession session, long vehicleID) { return base.Channel.CheckInstalledRelayForRecall(session, vehicleID); }
+        public bool CheckRandomIAL(DataWebSession session, int jurisdictionID, int regionID, int productID) { return base.Channel.CheckRandomIAL(session, jurisdictionID, regionID, productID); }
+        public bool ClientHasInterpreterInstall(DataWebSession session, long clientID, int jurisdictionID) { return base.Channel.ClientHasInterpreterInstall(session, clientID, jurisdictionID); }
+        public bool ClientHasUnremovedInstallsAtVehicle(DataWebSession session, int jurisdictionID, long clientID, long vehicleID) { return base.Channel.ClientHasUnremovedInstallsAtVehicle(session, jurisdictionID, clientID, vehicleID); }
+        public string ClientServiceCheck(DataWebSession session, long vehicleID, int jurisdictionID) { return base.Channel.ClientServiceCheck(session, vehicleID, jurisdictionID); }
+        public int CreateAppointment(DataWebSession session, int jurisdictionID, cAppointmentDR appointment, int webUserID) { return base.Channel.CreateAppointment(session, jurisdictionID, appointment, webUserID); }
+        public int FailedStabilitiesInLastSixMonths(DataWebSession session, string handsetSerialNumber, int jurisdictionID) { return base.Channel.FailedStabilitiesInLastSixMonths(session, handsetSerialNumber, jurisdictionID); }
+        public int GetActiveSolutionByLocationID_PCID(DataWebSession session, int locationID, int pcID, int webUserID) { return base.Channel.GetActiveSolutionByLocationID_PCID(session, locationID, pcID, webUserID); }
+        public List<PlusDomain.AdjustmentTypeDO> GetAdjustmentTypes(int jurisdictionID) { return base.Channel.GetAdjustmentTypes(jurisdictionID); }
+        public string GetAppointmentCreationInfo(DataWebSession session, int jurisdictionID, int webUserID, int clientLocationID, long clientID) { return base.Channel.GetAppointmentCreationInfo(session, jurisdictionID, webUserID, clientLocationID, clientID); }
+        public List<cAppointmentDR> GetClientAppointments(DataWebSession session, int jurisdictionID, long clientID, int webUserID) { return base.Channel.GetClientAppointments(session, jurisdictionID, clientID, webUserID); }
+        public double? GetClientDailyRate(DataWebSession session, long clientID, int jurisdictionID, int webUserID) { return base.Channel.GetClientDailyRate(session, clientID, jurisdictionID, webUserID); }
+        public cClientInfoDR GetClientInfo(DataWebSession session, int jurisdictionID, long clientID) { return base.Channel.GetClientInfo(session, jurisdictionID, clientID); }
+        public int GetClientMonitoringIntvl_fleet(DataWebSession session, long clientID, int jurisdictionID) { return base.Channel.GetClientMonitoringIntvl_fleet(session, clientID, jurisdictionID); }
+        public string GetClientPaymentHistoryLast3Days(DataWebSession session, long clientID, int jurisdictionID) { return base.Channel.GetClientPaymentHistoryLast3Days(session, clientID, jurisdictionID); }
+        public bool GetEnableWirelessCheckMMU(DataWebSession session, int locationID, int jurisdictionID) { return base.Channel.GetEnableWirelessCheckMMU(session, locationID, jurisdictionID); }
+        public List<cFeeListLocClientDR> GetFeeList(DataWebSession session, int jurisdictionID, int locationID) { return base.Channel.GetFeeList(session, jurisdictionID, locationID); }
+        public List<cInstallDR> GetInstallsByClientDeviceID(DataWebSession session, long clientID, int deviceTypeID) { return base.Channel.GetInstallsByClientDeviceID(session, clientID, deviceTypeID); }
+        public string GetInternationalLocationDateTime(DataWebSession session, int locationID, string timeZoneID) { return base.Channel.GetInternationalLocationDateTime(session, locationID, timeZoneID); }
+        public List<cInvoiceTaxDR> GetInvoiceTaxRates(int locationID, int jurisdictionID) { return base.Channel.GetInvoiceTaxRates(locationID, jurisdictionID); }
+        public int GetLocationDefaultMonitoringDays(DataWebSession session, int locationID, int jurisdictionID, int webUserID) { return base.Channel.GetLocationDefaultMonitoringDays(session, locationID, jurisdictionID, webUserID); }
+        public int GetLocationMonitorInterval(int jurisdictionID, int locationID, int webUserID) { return base.Channel.GetLocationMonitorInterval(jurisdictionID, locationID, webUserID); }
+        public DateTime GetMaxNextCheckInDate(DataWebSession session, long vehicleID, int jurisdictionID, int webUserID) { return base.Channel.GetMaxNextCheckInDate(session, vehicleID, jurisdictionID, webUserID); }
+        public ClientMMUInstallDR GetMMUInstallStatus(DataWebSession session, int jurisdictionID, string handsetSerialNumber, string mmuBaseSerialNumber, string pamSerialNumber) { return base.Channel.GetMMUInstallStatus(session, jurisdictionID, handsetSerialNumber, mmuBaseSerialNumber, pamSerialNumber); }
+        public string GetMMUInstallableClients(DataWebSession session, int jurisdictionID, int locationID, bool all) { return base.Channel.GetMMUInstallableClients(session, jurisdictionID, locationID, all); }
+        public string GetNextAppointment(DataWebSession session, int locationID, string fromDT, long clientID) { return base.Channel.GetNextAppointment(session, locationID, fromDT, clientID); }
+        public int GetPAMLocationDefaultMonitoringDays(DataWebSession session, int locationID, int jurisdictionID, int webUserID) { return base.Channel.GetPAMLocationDefaultMonitoringDays(session, locationID, jurisdictionID, webUserID); }
+        public List<cPaymentTypeListDR> GetPaymentTypeList(int jurisdictionID) { return base.Channel.GetPaymentTypeList(jurisdictionID); }
+        public List<cServiceFeeListLocationDR> GetServiceFeeList(DataWebSession session, int jurisdictionID, int locationID) { return base.Channel.GetServiceFeeList(session, jurisdictionID, locationID); }
+        public string GetSolutionManufacturers() { return base.Channel.GetSolutionManufacturers(); }
+        public string GetUnifiedLocationInformation(DataWebSession session, int locationID, int jurisdictionID, int webUserID) { return base.Channel.GetUnifiedLocationInformation(session, locationID, jurisdictionID, webUserID); }
+        public string GetUnifiedOptionFileForClientAndServiceType(DataWebSession session, long clientID, int serviceID, int jurisdictionID, int unifiedOptionID) { return base.Channel.GetUnifiedOptionFileForClientAndServiceType(session, clientID, serviceID, jurisdictionID, unifiedOptionID); }
+        public string GetUnitTypesForJurisdiction(DataWebSession session, int jurisdictionID) { return base.Channel.GetUnitTypesForJurisdiction(session, jurisdictionID); }
+        public List<cInstallDR> GetVehicleInstalls(DataWebSession session, long vehicleID) { return base.Channel.GetVehicleInstalls(session, vehicleID); }
+        public string GetVehiclePaidToDate(DataWebSession session, long vehicleID, int locationID, int jurisdictionID) { return base.Channel.GetVehiclePaidToDate(session, vehicleID, locationID, jurisdictionID); }
+        public bool GetVinVerificationEnabled(int locationID) { return base.Channel.GetVinVerificationEnabled(locationID); }
+        public void InsertIntoUnInvoiced(DataWebSession session, long clientID, long vehicleID, int feeID, bool charge, int webUserID, int jurisdictionID) { base.Channel.InsertIntoUnInvoiced(session, clientID, vehicleID, feeID, charge, webUserID, jurisdictionID); }
+        public bool IsCameraInstalled(DataWebSession session, long vehicleID) { return base.Channel.IsCameraInstalled(session, vehicleID); }
+        public bool IsFranchiseLocation(int locationID, int jurisdictionID, int webUserID) { return base.Channel.IsFranchiseLocation(locationID, jurisdictionID, webUserID); }
+        public string LoadInvoiceDetails(DataWebSession session, int jurisdictionID, int invoiceID) { return base.Channel.LoadInvoiceDetails(session, jurisdictionID, invoiceID); }
+        public bool LocationGetAllowInstantDeinstall(int locationID, int jurisdictionID) { return base.Channel.LocationGetAllowInstantDeinstall(locationID, jurisdictionID); }
+        public decimal LocationGetMinimumPayment(int locationID, int jurisdictionID) { return base.Channel.LocationGetMinimumPayment(locationID, jurisdictionID); }
+        public void MarkAppointmentsKeptForDate(DataWebSession session, int jurisdictionID, string by, long id, List<int> apptTypes, DateTime keptDT) { base.Channel.MarkAppointmentsKeptForDate(session, jurisdictionID, by, id, apptTypes, keptDT); }
+        public void MarkAppointmentsKeptForDate2(DataWebSession session, int jurisdictionID, string by, long id, List<int> apptTypes, int appointmentID) { base.Channel.MarkAppointmentsKeptForDate2(session, jurisdictionID, by, id, apptTypes, appointmentID); }
+        public void MoveAppointmentsToNewVehicle(DataWebSession session, long vehicleID, long newVehicleID, int locationID, int jurisdictionID, DateTime fromDT) { base.Channel.MoveAppointmentsToNewVehicle(session, vehicleID, newVehicleID, locationID, jurisdictionID, fromDT); }
+        public string PAM_CheckIfReferencePhotoExists(long clientID) { return base.Channel.PAM_CheckIfReferencePhotoExists(clientID); }
+        public bool QS_CheckForCameraFeeGroup(DataWebSession session, long clientID, int webUserID, int jurisdictionID) { return base.Channel.QS_CheckForCameraFeeGroup(session, clientID, webUserID, jurisdictionID); }
+        public bool QS_CheckForRecall(DataWebSession session, int jurisdictionID, string serialNumber) { return base.Channel.QS_CheckForRecall(session, jurisdictionID, serialNumber); }
+        public bool QS_CheckForUnitInstalls(DataWebSession session, string unitListJSON, int jurisdictionID) { return base.Channel.QS_CheckForUnitInstalls(session, unitListJSON, jurisdictionID); }
+        public string QS_CheckInstallStatus(DataWebSession session, int jurisdictionID, string serialNumber, int webUserID) { return base.Channel.QS_CheckInstallStatus(session, jurisdictionID, serialNumber, webUserID); }
+        public bool QS_ClientIDInThisJur(DataWebSession session, long clientID, int jurisdictionID) { return base.Channel.QS_ClientIDInThisJur(session, clientID, jurisdictionID); }
+        public int QS_CreateApp(long vehicleID, int serviceType, DataWebSession session) { return base.Channel.QS_CreateApp(vehicleID, serviceType, session); }
+        public int QS_CreateInstantAppointment(DataWebSession session, int jurisdictionID, long vehicleID, DateTime? beginDT, int serviceType, int locationID, int webUserID) { return base.Channel.QS_CreateInstantAppointment(session, jurisdictionID, vehicleID, beginDT, serviceType, locationID, webUserID); }
+        public string QS_GetAppointmentsForLocation(DataWebSession session, int locationID, int jurisdictionID) { return base.Channel.QS_GetAppointmentsForLocation(session, locationID, jurisdictionID); }
+        public int QS_GetClientBrandID(DataWebSession session, long clientID, int jurisdictionID) { return base.Channel.QS_GetClientBrandID(session, clientID, jurisdictionID); }
+        public string QS_GetClientNSD(long vehicleID, int jurisdictionID, DataWebSession session) { return base.Channel.QS_GetClientNSD(vehicleID, jurisdictionID, session); }
+        public string QS_GetClientOptionsForInstall(DataWebSession session, long clientID, int jurisdictionID, int webUserID) { return base.Channel.QS_GetClientOptionsForInstall(session, clientID, jurisdictionID, webUserID); }
+        public bool QS_GetDisallowServicePayments(int locationID, int jurisdictionID, int webUserID) { return base.Channel.QS_GetDisallowServicePayments(locationID, jurisdictionID, webUserID); }
+        public string QS_GetFirmwareRepository(int webUserID, int jurisdictionID) { return base.Channel.QS_GetFirmwareRepository(webUserID, jurisdictionID); }
+        public string QS_GetInstallableClients(int jurisdictionID, int locationID, DataWebSession session, bool all) { return base.Channel.QS_GetInstallableClients(jurisdictionID, locationID, session, all); }
+        public string QS_GetInstallableClientsWithProgramType(int jurisdictionID, int locationID, DataWebSession session, bool all, string programTypesJSON) { return base.Channel.QS_GetInstallableClientsWithProgramType(jurisdictionID, locationID, session, all, programTypesJSON); }
+        public string QS_GetInstallsForVehicle(DataWebSession session, long vehicleID, int jurisdictionID) { return base.Channel.QS_GetInstallsForVehicle(session, vehicleID, jurisdictionID); }
+        public string QS_GetRegionRules(long clientID, int jurisdictionID, int webUserID) { return base.Channel.QS_GetRegionRules(clientID, jurisdictionID, webUserID); }
+        public string QS_GetServiceStart(DataWebSession session, string startDataJSON) { return base.Channel.QS_GetServiceStart(session, startDataJSON); }
+        public string QS_GetStepsForService(DataWebSession session, int serviceTypeID, int jurisdictionID, int locationID) { return base.Channel.QS_GetStepsForService(session, serviceTypeID, jurisdictionID, locationID); }
+        public string QS_GetUnifiedOptionFileForClient(DataWebSession session, long clientID, int jurisdictionID) { return base.Channel.QS_GetUnifiedOptionFileForClient(session, clientID, jurisdictionID); }
+        public string QS_GetVehicleForVehicleEdit(DataWebSession session, long vehicleID, int jurisdictionID) { return base.Channel.QS_GetVehicleForVehicleEdit(session, vehicleID, jurisdictionID); }
+        public int QS_GetlientMonitoringIntvl(DataWebSession session, long clientID, int jurisdictionID) { return base.Channel.QS_GetlientMonitoringIntvl(session, clientID, jurisdictionID); }
+        public void QS_IsClientPhoneNumberNull(long clientID, int jurisdictionID, ref bool noPhoneNumber) { base.Channel.QS_IsClientPhoneNumberNull(clientID, jurisdictionID, ref noPhoneNumber); }
+        public bool QS_IsValidInvoiceItems(long vehicleID, int serviceID, DataWebSession session) { return base.Channel.QS_IsValidInvoiceItems(vehicleID, serviceID, session); }
+        public void QS_LogEvent(DataWebSession session, string eventName) { base.Channel.QS_LogEvent(session, eventName); }
+        public void QS_LogMessage(DataWebSession session, string logItemJSON) { base.Channel.QS_LogMessage(session, logItemJSON); }
+        public List<cAppointmentDR> QS_OpenAppointments(int jurisdictionID, string handsetSerial, DateTime? fromDT, int hours, DataWebSession session) { return base.Channel.QS_OpenAppointments(jurisdictionID, handsetSerial, fromDT, hours, session); }
+        public bool QS_ProcessInstallChanges(DataWebSession session, string installChangesJSON, int jurisdictionID) { return base.Channel.QS_ProcessInstallChanges(session, installChangesJSON, jurisdictionID); }
+        public PlusBusi.cQuickService.QuickServiceStartResponse QS_QuickServiceStart(DataWebSession session, string serialNumber) { return base.Channel.QS_QuickServiceStart(session, serialNumber); }
+        public void QS_SaveClientMonitoringIntvl(DataWebSession session, long clientID, byte monitoringIntvl, int jurisdictionID) { base.Channel.QS_SaveClientMonitoringIntvl(session, clientID, monitoringIntvl, jurisdictionID); }
+        public void QS_StartRequest(DataWebSession session, PlusBusi.cQuickService.QuickServiceStartResponse response, PlusBusi.cQuickService.QuickServiceStartRequest request) { base.Channel.QS_StartRequest(session, response, request); }
+        public void QS_UpdateFirmwareForUnit(DataWebSession session, int jurisdictionID, string serialNumber, int deviceType, string firmwareVersion, int webUserID) { base.Channel.QS_UpdateFirmwareForUnit(session, jurisdictionID, serialNumber, deviceType, firmwareVersion, webUserID); }
+        public void QS_UpdateHSOnlyInterlockExchangeRecords(DataWebSession session, long vehicleID, string handsetSerialNumber, int jurisdictionID, long swapToVehicleID, DateTime nextServiceDT, int webUserID) { base.Channel.QS_UpdateHSOnlyInterlockExchangeRecords(session, vehicleID, handsetSerialNumber, jurisdictionID, swapToVehicleID, nextServiceDT, webUserID); }
+        public void RecordCalibration(DataWebSession session, int jurisdictionID, cCalibrationDR calibration, int webUserID) { base.Channel.RecordCalibration(session, jurisdictionID, calibration, webUserID); }
+        public void RecordDeviceFailure(DataWebSession session, int jurisdictionID, cDeviceFailureDR deviceFailure, int webUserID) { base.Channel.RecordDeviceFailure(session, jurisdictionID, deviceFailure, webUserID); }
+        public bool RecordInstallChange(DataWebSession session, int jurisdictionID, cInstallChangeDR installChange) { return base.Channel.RecordInstallChange(session, jurisdictionID, installChange); }
+        public int SaveContractorInvoice(DataWebSession session, long clientID, long vehicleID, int locationID, DateTime serviceDT, int serviceID, int webUserID, int jurisdictionID) { return base.Channel.SaveContractorInvoice(session, clientID, vehicleID, locationID, serviceDT, serviceID, webUserID, jurisdictionID); }
+        public void SaveEngineRunType(DataWebSession session, long vehicleID, int engineRunType, int jurisdictionID) { base.Channel.SaveEngineRunType(session, vehicleID, engineRunType, jurisdictionID); }
+        public string SaveInvoice(DataWebSession session, string invoiceJSON, int jurisdictionID, int webUserID) { return base.Channel.SaveInvoice(session, invoiceJSON, jurisdictionID, webUserID); }
+        public void SetClientIndigentStatus(DataWebSession session, long clientID, int jurisdictionID, int webUserID, bool indigent) { base.Channel.SetClientIndigentStatus(session, clientID, jurisdictionID, webUserID, indigent); }
+        public void StoreRecurringBillingFromClient(DataWebSession session, int gateID, string ccLastFour, string cardType, string webUserID, string vehicleID, string storedDT, int locationID, int jurisdictionID, string clientID) { base.Channel.StoreRecurringBillingFromClient(session, gateID, ccLastFour, cardType, webUserID, vehicleID, storedDT, locationID, jurisdictionID, clientID); }
+        public bool UnInvoicedChargeInLastTwoHours(DataWebSession session, long clientID, int jurisdictionID, int webUserID) { return base.Channel.UnInvoicedChargeInLastTwoHours(session, clientID, jurisdictionID, webUserID); }
+        public void UpdateClientContractEndDate(DataWebSession session, long clientID, int jurisdictionID, int webUserID) { base.Channel.UpdateClientContractEndDate(session, clientID, jurisdictionID, webUserID); }
+        public void UpdateFirmwareVersion(DataWebSession session, int jurisdictionID, string serialNumber, int deviceType, string firmwareVersion) { base.Channel.UpdateFirmwareVersion(session, jurisdictionID, serialNumber, deviceType, firmwareVersion); }
+        public void UpdateIMEINumber(DataWebSession session, string imeiNumber, string cameraSerialNumber, bool goodIMEI, int webUserID, int locationID, int jurisdictionID) { base.Channel.UpdateIMEINumber(session, imeiNumber, cameraSerialNumber, goodIMEI, webUserID, locationID, jurisdictionID); }
+        public void UpdateVehicleLastServiceComplete(DataWebSession session, long vehicleID, DateTime serviceDT, int locationID, int serviceID, int webUserID, int jurisdictionID) { base.Channel.UpdateVehicleLastServiceComplete(session, vehicleID, serviceDT, locationID, serviceID, webUserID, jurisdictionID); }
+        public PlusDomain.MMUReferenceImageUploadResult UploadReferenceImage(DataWebSession session, int jurisdictionID, long clientID, byte[] image) { return base.Channel.UploadReferenceImage(session, jurisdictionID, clientID, image); }
+    }
+}

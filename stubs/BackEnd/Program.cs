@@ -1,0 +1,56 @@
+// Stands in for the back end the client talks to: the web service ILSWebService, the legacy Plus2
+// service, the update server and the file areas, all in one process on 127.0.0.1; beside them the
+// partner and payment stand-ins and 007's service (Partners/PartnerHosts.cs).
+// Usage: mono BackEnd.exe [--port N] [--data DIR]   (port also from the app setting Port; data:
+// DIR/state.json, first filled from seed.json beside the program).
+using System;
+using System.Collections.Generic;
+using System.Configuration;
+using System.IO;
+using System.ServiceModel;
+using System.ServiceModel.Description;
+using System.Threading;
+
+namespace BackEnd {
+    public static class Program {
+        public static int Main(string[] args) {
+            string sPort = Arg(args, "--port") ?? ConfigurationManager.AppSettings["Port"] ?? "8090";
+            string sDataDir = Arg(args, "--data") ?? Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "data");
+            Directory.CreateDirectory(sDataDir);
+            string sBase = "http://127.0.0.1:" + sPort + "/";
+            var oStore = new Store(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "seed.json"), Path.Combine(sDataDir, "state.json"));
+
+            var colHosts = new List<ServiceHost> {
+                Host(new LSWebService(oStore), typeof(PlusClientData.GalvoNia.ILSWebService), sBase + "LSWebService.svc"),
+                Partners.PartnerHosts.Plus2Host(oStore, sBase + "Plus2/LSA_Service.asmx"),
+            };
+            foreach (ServiceHost oHost in colHosts) oHost.Open();
+            new FileServer(oStore, sBase + "files/").Start();
+            Partners.PartnerHosts.Open(oStore, sBase);
+
+            Console.WriteLine("BackEnd listening on " + sBase);
+            Thread.Sleep(Timeout.Infinite);
+            return 0;
+        }
+
+        /// <summary>
+        /// A host for the service object on BasicHttpBinding at the address (with ?wsdl). Exact host name: Mono then listens
+        /// on 127.0.0.1 only, beside the other listeners on the same port (a wildcard listener would take the port).
+        /// </summary>
+        public static ServiceHost Host(object oService, Type tContract, string sAddress) {
+            var oHost = new ServiceHost(oService, new Uri(sAddress));
+            var oBinding = new BasicHttpBinding { MaxReceivedMessageSize = int.MaxValue, HostNameComparisonMode = HostNameComparisonMode.Exact };
+            oBinding.ReaderQuotas.MaxArrayLength = int.MaxValue;
+            oBinding.ReaderQuotas.MaxStringContentLength = int.MaxValue;
+            oHost.AddServiceEndpoint(tContract, oBinding, "");
+            oHost.Description.Behaviors.Add(new ServiceMetadataBehavior { HttpGetEnabled = true });
+            oHost.Description.Behaviors.Find<ServiceDebugBehavior>().IncludeExceptionDetailInFaults = true;
+            return oHost;
+        }
+
+        private static string Arg(string[] args, string sName) {
+            int i = Array.IndexOf(args, sName);
+            return i >= 0 && i + 1 < args.Length ? args[i + 1] : null;
+        }
+    }
+}

@@ -1,0 +1,72 @@
+// Stand-in for the back end's database: the seed data (seed.json) and everything the services
+// store since, kept as one JSON state file.
+using System;
+using System.Collections.Generic;
+using System.IO;
+using System.Linq;
+using Newtonsoft.Json;
+using Newtonsoft.Json.Linq;
+
+namespace BackEnd {
+    public class Store {
+        private readonly string m_sStatePath;
+        private readonly JObject m_oData;
+        public readonly object Lock = new object();
+
+        /// <summary>The state file's data, or the seed's when there is no state file yet.</summary>
+        public Store(string sSeedPath, string sStatePath) {
+            m_sStatePath = sStatePath;
+            m_oData = JObject.Parse(File.ReadAllText(File.Exists(sStatePath) ? sStatePath : sSeedPath));
+        }
+
+        public string DataDir { get { return Path.GetDirectoryName(Path.GetFullPath(m_sStatePath)); } }
+
+        public JToken Item(string sName) {
+            return m_oData[sName];
+        }
+
+        /// <summary>The table's rows (a new empty table when it has none yet).</summary>
+        public JArray Table(string sName) {
+            if (!(m_oData[sName] is JArray oTable)) m_oData[sName] = oTable = new JArray();
+            return oTable;
+        }
+
+        public IEnumerable<JObject> Rows(string sName) {
+            return Table(sName).OfType<JObject>();
+        }
+
+        public IEnumerable<JObject> Rows(string sName, string sField, object oValue) {
+            string sValue = Convert.ToString(oValue);
+            return Rows(sName).Where(r => string.Equals((string)r[sField], sValue, StringComparison.OrdinalIgnoreCase));
+        }
+
+        public JObject Find(string sName, string sField, object oValue) {
+            return Rows(sName, sField, oValue).FirstOrDefault();
+        }
+
+        /// <summary>One more than the highest ID in the table's field.</summary>
+        public long NextID(string sName, string sField, long lFirst = 1) {
+            return Math.Max(lFirst, Rows(sName).Select(r => (long?)r[sField] ?? 0).DefaultIfEmpty(0).Max() + 1);
+        }
+
+        public JObject Add(string sName, object oRow) {
+            JObject oObj = oRow as JObject ?? JObject.FromObject(oRow);
+            Table(sName).Add(oObj);
+            return oObj;
+        }
+
+        public void Save() {
+            File.WriteAllText(m_sStatePath, m_oData.ToString(Formatting.Indented));
+        }
+
+        /// <summary>The row as an object of T (same-named members; values that do not fit are left out).</summary>
+        public static T As<T>(JToken oRow) {
+            var oSerializer = JsonSerializer.Create(new JsonSerializerSettings { Error = (s, e) => e.ErrorContext.Handled = true });
+            return oRow == null ? default(T) : oRow.ToObject<T>(oSerializer);
+        }
+
+        public static List<T> AsList<T>(IEnumerable<JToken> colRows) {
+            return colRows.Select(As<T>).ToList();
+        }
+    }
+}

@@ -1,0 +1,27 @@
+// Stand-in for IIS hosting the project's own WCF service 007 (UnifiedLocalRepositoryWebService.svc in the web app
+// "PlusMVC"): a ServiceHost with a SOAP BasicHttpBinding endpoint, as 009's service reference calls it. The service
+// code is 007's own and reads the database through 013.
+using System;
+using System.ServiceModel;
+using UnifiedLocalRepositoryWebService;
+
+namespace BackEnd.Unified
+{
+    public static class UnifiedHost
+    {
+        /// <summary>Opens the service at sBaseUrl + PlusMVC/UnifiedLocalRepositoryWebService.svc (and TestService.svc).</summary>
+        public static ServiceHost[] Open(string sBaseUrl)
+        {
+            Uri oBase = new Uri(sBaseUrl.TrimEnd('/') + "/PlusMVC/");
+            // Exact host name: Mono then listens on 127.0.0.1 only and the back end's other listeners share the port.
+            var oBinding = new BasicHttpBinding { HostNameComparisonMode = HostNameComparisonMode.Exact };
+            var oRepo = new ServiceHost(typeof(LocalRepositoryWebService), new Uri(oBase, "UnifiedLocalRepositoryWebService.svc"));
+            oRepo.AddServiceEndpoint(typeof(LocalRepositoryWebService), oBinding, "");
+            var oTest = new ServiceHost(typeof(TestService), new Uri(oBase, "TestService.svc"));
+            oTest.AddServiceEndpoint(typeof(TestService), oBinding, "");
+            oRepo.Open();
+            oTest.Open();
+            return new[] { oRepo, oTest };
+        }
+    }
+}

@@ -1,0 +1,186 @@
+// Stand-in for the L250 units (handset, relay, camera) behind the FTDI link: see Simulator.cs.
+using System;
+using System.Collections.Generic;
+using System.Threading;
+using L250_DLL;
+
+namespace DeviceSimulator
+{
+    /// <summary>
+    /// A unit on the bus: answers SLAVE_SPEAK with its status, acks commands (firmware 1070 and later),
+    /// answers read commands with the stored block of that type and stores every block written to it.
+    /// </summary>
+    public class SimUnit
+    {
+        protected const int STATUS_LENGTH = 600;
+        protected readonly Simulator Sim;
+        protected readonly object Sync = new object();
+        protected readonly Dictionary<Protocol.PacketType, byte[]> Blocks = new Dictionary<Protocol.PacketType, byte[]>();
+        protected readonly Dictionary<Protocol.Commands, Protocol.PacketType> Reads = new Dictionary<Protocol.Commands, Protocol.PacketType>();
+        protected Protocol.DeviceType Type;
+        /// <summary>The unit's serial; a factory block written to it sets it.</summary>
+        protected uint Serial;
+        protected ushort Firmware;
+        protected Protocol.PacketType StatusType;
+        /// <summary>Wave files taken by name.</summary>
+        public readonly Dictionary<string, byte[]> WaveFiles = new Dictionary<string, byte[]>();
+
+        public SimUnit(Simulator sim, Protocol.DeviceType type, uint serial, ushort firmware)
+        {
+            Sim = sim;
+            Type = type;
+            Serial = serial;
+            Firmware = firmware;
+            if (type == Protocol.DeviceType.PRO_FC250_RELAY_DEVICE)
+            {
+                StatusType = Protocol.PacketType.PRO_PKT_TYPE_RELAY_STATUS;
+                Reads[Protocol.Commands.PRO_REL_CMD_READ_RELAY_STATUS_PKT] = StatusType;
+                Reads[Protocol.Commands.PRO_REL_CMD_READ_DATES_PKT] = Protocol.PacketType.PRO_PKT_TYPE_DATES;
+                Blocks[StatusType] = Preamble(Protocol.MagicNumber.PRO_MAGIC_NUMBER_RELAY_STATUS, 0, STATUS_LENGTH);
+            }
+            else if (type == Protocol.DeviceType.PRO_FC250_CAMERA_DEVICE)
+            {
+                StatusType = Protocol.PacketType.PRO_PKT_TYPE_CAMERA_250_STATUS;
+                Reads[Protocol.Commands.PRO_CAM_CMD_READ_CAMERA_STATUS_PKT] = StatusType;
+                Blocks[StatusType] = Preamble(Protocol.MagicNumber.PRO_MAGIC_NUMBER_CAMERA_STATUS, 0, STATUS_LENGTH);
+                Protocol.CameraOptions cam = new Protocol.CameraOptions();
+                cam.preamble.layout = 11;
+                cam.preamble.length = 321;
+                Blocks[Protocol.PacketType.PRO_PKT_TYPE_CAMERA_DEVICE_OPTIONS] = Fit(cam.ToByteArray(), 321);
+                Reads[Protocol.Commands.PRO_CAM_CMD_READ_OPTIONS_PKT] = Protocol.PacketType.PRO_PKT_TYPE_CAMERA_DEVICE_OPTIONS;
+            }
+            Protocol.Factory factory = new Protocol.Factory();
+            factory.serialNumber = serial;
+            Blocks[Protocol.PacketType.PRO_PKT_TYPE_FACTORY] = factory.ToByteArray();
+            Reads[type == Protocol.DeviceType.PRO_FC250_RELAY_DEVICE ? Protocol.Commands.PRO_REL_CMD_READ_FACTORY_PKT
+                : type == Protocol.DeviceType.PRO_FC250_CAMERA_DEVICE ? Protocol.Commands.PRO_CAM_CMD_READ_FACTORY_PKT
+                : Protocol.Commands.PRO_CMD_READ_FACTORY_PKT] = Protocol.PacketType.PRO_PKT_TYPE_FACTORY;
+            Protocol.Dates dates = new Protocol.Dates();
+            dates.preamble.layout = 4;
+            dates.preamble.length = 26;
+            Blocks[Protocol.PacketType.PRO_PKT_TYPE_DATES] = Fit(dates.ToByteArray(), 26);
+        }
+
+        protected static byte[] Preamble(Protocol.MagicNumber magic, byte layout, int length)
+        {
+            byte[] block = new byte[length];
+            Protocol.BlockPreamble p = new Protocol.BlockPreamble { magicNumber = magic, layout = layout, length = (ushort)length };
+            Array.Copy(p.ToByteArray(), block, 7);
+            return block;
+        }
+
+        protected static byte[] Fit(byte[] bytes, int length)
+        {
+            Array.Resize(ref bytes, length);
+            return bytes;
+        }
+
+        public virtual bool Accepts(Protocol.DeviceType dest)
+        {
+            return dest == Type || dest == Protocol.DeviceType.PRO_BROADCAST_DEVICE;
+        }
+
+        public void Handle(Protocol.GenericPkt pkt)
+        {
+            lock (Sync)
+            {
+                if (pkt.pktPreamble.pktType == Protocol.PacketType.PRO_PKT_TYPE_SLAVE_SPEAK)
+                {
+                    SendStatus();
+                }
+                else if (pkt.pktPreamble.pktType == Protocol.PacketType.PRO_PKT_TYPE_COMMAND)
+                {
+                    Protocol.CommandPacket cp = new Protocol.CommandPacket();
+                    cp.ParseBlock(ref pkt);
+                    if (Firmware >= 1070)
+                        Ack(Protocol.PacketType.PRO_PKT_TYPE_COMMAND, (uint)cp.command, 0);
+                    OnCommand(cp);
+                }
+                else
+                {
+                    OnData(pkt);
+                }
+            }
+        }
+
+        protected virtual void SendStatus()
+        {
+            Reply(StatusType, Blocks[StatusType]);
+        }
+
+        protected virtual void OnCommand(Protocol.CommandPacket cp)
+        {
+            Protocol.PacketType type;
+            if (Reads.TryGetValue(cp.command, out type))
+                Reply(type, type == StatusType ? StatusBlock() : ReadBlock(type));
+        }
+
+        protected virtual byte[] StatusBlock()
+        {
+            return Blocks[StatusType];
+        }
+
+        protected virtual byte[] ReadBlock(Protocol.PacketType type)
+        {
+            return Blocks[type];
+        }
+
+        /// <summary>A written block replaces the stored one of its type; wave files are collected packet by packet.</summary>
+        protected virtual void OnData(Protocol.GenericPkt pkt)
+        {
+            Protocol.PacketType type = pkt.pktPreamble.pktType;
+            if (type == Protocol.PacketType.PRO_PKT_TYPE_WAVE_TRANSFER)
+            {
+                Protocol.WaveFileData wave = new Protocol.WaveFileData();
+                wave.ParseBlock(ref pkt);
+                string name = System.Text.Encoding.ASCII.GetString(wave.fileName).TrimEnd('\0');
+                byte[] file;
+                WaveFiles.TryGetValue(name, out file);
+                int at = wave.packetNumber == 0 || file == null ? 0 : file.Length;
+                Array.Resize(ref file, at + wave.dataCount);
+                Array.Copy(wave.waveData, 0, file, at, wave.dataCount);
+                WaveFiles[name] = file;
+                Ack(Protocol.PacketType.PRO_PKT_TYPE_COMMAND, (uint)type, 0);
+            }
+            else if (Blocks.ContainsKey(type) && type != StatusType)
+            {
+                byte[] block = new byte[pkt.pktPreamble.blockLength];
+                Array.Copy(pkt.block, block, block.Length);
+                Blocks[type] = block;
+                if (type == Protocol.PacketType.PRO_PKT_TYPE_FACTORY && block.Length >= 11)
+                    Serial = BitConverter.ToUInt32(block, 7);
+                OnStored(type, block);
+            }
+        }
+
+        protected virtual void OnStored(Protocol.PacketType type, byte[] block) { }
+
+        protected void Ack(Protocol.PacketType type, uint detail1, uint detail2)
+        {
+            Protocol.CommandPacket ack = new Protocol.CommandPacket();
+            ack.command = Protocol.Commands.PRO_CMD_ACK_PC_COMMAND;
+            ack.detail1 = detail1;
+            ack.detail2 = detail2;
+            // The PC arms its wait for the ack only once its write is done.
+            Thread.Sleep(15);
+            Reply(type, ack.ToByteArray());
+        }
+
+        protected void Reply(Protocol.PacketType type, byte[] block)
+        {
+            Protocol.GenericPkt pkt = new Protocol.GenericPkt();
+            Protocol.PacketPreamble p = pkt.pktPreamble;
+            p.stx = Protocol.STX;
+            p.magicNumber = 0xC613;
+            p.pktType = type;
+            p.sourceDevice = Type;
+            p.sourceSerial = Serial;
+            p.destDevice = Protocol.DeviceType.PRO_PC_DEVICE;
+            p.destSerial = 789;
+            p.fwVersion = Firmware;
+            p.blockLength = (ushort)block.Length;
+            pkt.block = block;
+            Sim.Send(pkt);
+        }
+    }
+}

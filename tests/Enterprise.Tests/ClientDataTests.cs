@@ -1,0 +1,133 @@
+using System;
+using System.Configuration;
+using System.Diagnostics;
+using System.IO;
+using System.Linq;
+using System.Net;
+using System.Net.Sockets;
+using System.Threading;
+using PlusClientData;
+using PlusDomain;
+using Xunit;
+
+namespace Enterprise.Tests
+{
+    /// <summary>Starts stubs/BackEnd on a free loopback port and points the client's settings at it.</summary>
+    public class BackEndFixture : IDisposable
+    {
+        private readonly Process m_oProcess;
+        public string DataDir { get; } = Path.Combine(Path.GetTempPath(), "backend_" + Guid.NewGuid().ToString("N"));
+        public string ClientDir { get; } = Path.Combine(Path.GetTempPath(), "client_" + Guid.NewGuid().ToString("N"));
+
+        public BackEndFixture()
+        {
+            var oPort = new TcpListener(IPAddress.Loopback, 0);
+            oPort.Start();
+            int iPort = ((IPEndPoint)oPort.LocalEndpoint).Port;
+            oPort.Stop();
+            m_oProcess = Process.Start(new ProcessStartInfo("mono", $"BackEnd.exe --port {iPort} --data \"{DataDir}\"")
+            {
+                WorkingDirectory = AppDomain.CurrentDomain.BaseDirectory, UseShellExecute = false, RedirectStandardOutput = true,
+            });
+            Assert.StartsWith("BackEnd listening", m_oProcess.StandardOutput.ReadLine());
+
+            string sBase = $"http://127.0.0.1:{iPort}/";
+            for (int iTry = 0; ; iTry++)
+            {
+                try
+                {
+                    // Settings other fixtures share (mode, key, folder) keep a value already there; the addresses are this back end's.
+                    Configuration oConfig = ConfigurationManager.OpenExeConfiguration(ConfigurationUserLevel.None);
+                    foreach (var oSetting in new[] { ("ConfigMode", "TEST", true), ("CryptKey", "test-key", true), ("ClientDataDirectory", ClientDir, true),
+                        ("WebServicesURL", sBase + "LSWebService.svc", false), ("Plus2WebServicesURL", sBase + "Plus2/LSA_Service.asmx", false), ("FileTransferURL", sBase + "files", false) })
+                    {
+                        string sValue = (oSetting.Item3 ? oConfig.AppSettings.Settings[oSetting.Item1]?.Value : null) ?? oSetting.Item2;
+                        oConfig.AppSettings.Settings.Remove(oSetting.Item1);
+                        oConfig.AppSettings.Settings.Add(oSetting.Item1, sValue);
+                    }
+                    oConfig.Save(ConfigurationSaveMode.Modified);
+                    break;
+                }
+                catch (IOException) when (iTry < 5)
+                {
+                    Thread.Sleep(200); // another fixture is saving the same file
+                }
+            }
+            ConfigurationManager.RefreshSection("appSettings");
+        }
+
+        /// <summary>A client logged in as the seeded technician.</summary>
+        public cClientData LoggedInClient()
+        {
+            var oClientData = new cClientData("1.0");
+            Assert.Null(oClientData.SetLogin(oClientData.Login("tech", "tech123")));
+            return oClientData;
+        }
+
+        public void Dispose()
+        {
+            m_oProcess.Kill();
+        }
+    }
+
+    public class ClientDataTests : IClassFixture<BackEndFixture>
+    {
+        private const LocationID k_Location = (LocationID)12;
+        private readonly BackEndFixture m_oBackEnd;
+
+        public ClientDataTests(BackEndFixture oBackEnd)
+        {
+            m_oBackEnd = oBackEnd;
+        }
+
+        [Fact]
+        public void Login_TakesTheSeededPasswordAndRefusesAWrongOne()
+        {
+            var oClientData = new cClientData("1.0");
+            Assert.True(oClientData.OnlineCheck());
+            cSecurityLocalLoginDR oLogin = oClientData.Login("tech", "tech123");
+            Assert.Equal(101, oLogin.WebUserID);
+            Assert.Contains(oLogin.LocationList, x => x.LocationID == (int)k_Location);
+            Assert.Null(oClientData.Login("tech", "wrong"));
+        }
+
+        [Fact]
+        public void StaticData_IsDownloadedAndReadBack()
+        {
+            cClientData oClientData = m_oBackEnd.LoggedInClient();
+            oClientData.GetDataStatic().UpdateStaticData(k_Location, true);
+            Assert.Equal(new[] { 1, 2, 3, 4 }, oClientData.GetDataStatic().GetFeeList(k_Location).Select(x => x.FeeID).OrderBy(x => x));
+            Assert.Equal(EventLogServiceID.MonitoringCheck, oClientData.GetDataStatic().GetEventLogServiceXREF(ServiceID.Monitoring));
+            Assert.Equal(JurisdictionID.FL, oClientData.GetJurisdictionID());
+        }
+
+        [Fact]
+        public void Snapshot_IsWrittenAndReadBackOffline()
+        {
+            m_oBackEnd.LoggedInClient().GetDataLocation(k_Location).UpdateSnapshot();
+
+            var oOffline = new cClientData("1.0");
+            oOffline.SetOnlineStateOff();
+            var colVehicles = oOffline.GetDataLocation(k_Location).GetSnapshotsForClient(5001);
+            Assert.Equal(new long[] { 500101, 500102 }, colVehicles.Select(x => x.VehicleID).OrderBy(x => x));
+            Assert.Equal("H100001", colVehicles.Single(x => x.VehicleID == 500101).Serial);
+        }
+
+        [Fact]
+        public void QueuedFile_IsUploadedToTheBackEnd()
+        {
+            cClientData oClientData = m_oBackEnd.LoggedInClient();
+            string sFile = Path.Combine(oClientData.GetPath("ClientDiagnostics\\"), "cd_test.zip");
+            File.WriteAllText(sFile, "diagnostics");
+            var oQueue = new cFileTransferQueue(oClientData);
+            var oDone = new ManualResetEventSlim();
+            oQueue.RunWorkerCompleted += (s, e) => oDone.Set();
+
+            Assert.True(oQueue.UploadFile(sFile, FileArea.ClientDiagnostics, "12", true, ""));
+            Assert.True(oDone.Wait(30000));
+
+            Assert.Equal("diagnostics", File.ReadAllText(Path.Combine(m_oBackEnd.DataDir, "files", "ClientDiagnostics", "12", "cd_test.zip")));
+            Assert.False(File.Exists(sFile));
+        }
+    }
+}

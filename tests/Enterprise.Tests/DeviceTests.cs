@@ -1,0 +1,189 @@
+using System;
+using System.Configuration;
+using System.IO;
+using System.Linq;
+using System.Net;
+using System.Net.Sockets;
+using System.Reflection;
+using System.Threading;
+using DeviceSimulator;
+using L250_DLL;
+using LSA_DeviceCommon;
+using PlusDeviceHandler;
+using Xunit;
+
+namespace Enterprise.Tests
+{
+    /// <summary>The device simulator on a free loopback port, and an FC250 handler from the factory connected to it.</summary>
+    public class DeviceSimulatorFixture : IDisposable
+    {
+        public readonly Simulator Sim;
+        public readonly FC250 Device;
+        public readonly string ClientDir = Path.Combine(Path.GetTempPath(), "devclient_" + Guid.NewGuid().ToString("N"));
+
+        public DeviceSimulatorFixture()
+        {
+            Sim = new Simulator(0, 250777, 1115, false, false, 0.080f);
+            Sim.Start();
+            Environment.SetEnvironmentVariable("DEVICE_SIMULATOR", "127.0.0.1:" + Sim.Port);
+            // The client data the handler logs through and takes its settings from; event logs are encrypted with CryptKey.
+            Configuration oConfig = ConfigurationManager.OpenExeConfiguration(ConfigurationUserLevel.None);
+            foreach (var oSetting in new[] { ("ConfigMode", "TEST"), ("CryptKey", "test-key"), ("ClientDataDirectory", ClientDir) })
+            {
+                // A value already there (another fixture's) is kept; each is written again so the section is saved.
+                string sValue = oConfig.AppSettings.Settings[oSetting.Item1]?.Value ?? oSetting.Item2;
+                oConfig.AppSettings.Settings.Remove(oSetting.Item1);
+                oConfig.AppSettings.Settings.Add(oSetting.Item1, sValue);
+            }
+            oConfig.Save(ConfigurationSaveMode.Modified);
+            ConfigurationManager.RefreshSection("appSettings");
+            if (ConfigurationManager.AppSettings["CryptKey"] == null)
+            {
+                // Mono's RefreshSection reloads nothing once the settings were read: drop its cached configuration.
+                object oSystem = typeof(ConfigurationManager).GetField("configSystem", BindingFlags.Static | BindingFlags.NonPublic)?.GetValue(null);
+                oSystem?.GetType().GetField("cfg", BindingFlags.Instance | BindingFlags.NonPublic)?.SetValue(oSystem, null);
+            }
+            Device = (FC250)cDeviceFactory.GetFC250(new PlusClientData.cClientData("1.0"), false);
+            Device.Connect("", "", false, true, true, false);
+        }
+
+        public void Dispose()
+        {
+            Device.Disconnect();
+            Device.StopLLFWriter();
+            Sim.Stop();
+        }
+    }
+
+    public class DeviceTests : IClassFixture<DeviceSimulatorFixture>
+    {
+        private readonly DeviceSimulatorFixture m_f;
+
+        public DeviceTests(DeviceSimulatorFixture f)
+        {
+            m_f = f;
+        }
+
+        [Fact]
+        public void Frame_carries_sum_checksum_and_a_bad_checksum_is_dropped()
+        {
+            Protocol.GenericPkt status = new Protocol.GenericPkt();
+            Protocol.PacketPreamble p = status.pktPreamble;
+            p.stx = Protocol.STX;
+            p.magicNumber = 0xC613;
+            p.pktType = Protocol.PacketType.PRO_PKT_TYPE_HANDSET_STATUS;
+            p.sourceDevice = Protocol.DeviceType.PRO_FC250_HANDSET_DEVICE;
+            p.sourceSerial = 4242;
+            p.destDevice = Protocol.DeviceType.PRO_PC_DEVICE;
+            p.fwVersion = 1000;
+            p.blockLength = 40;
+            byte[] good = L250.BuildFrame(status);
+            int n = good.Length;
+            Assert.Equal(new byte[] { 0x02, 0x13, 0xC6 }, good.Take(3));
+            Assert.Equal(Protocol.ETX, good[n - 1]);
+            Assert.Equal((ushort)good.Skip(1).Take(n - 4).Sum(b => b), BitConverter.ToUInt16(good, n - 3));
+
+            byte[] bad = (byte[])good.Clone();
+            bad[n - 3] ^= 0xFF;
+            TcpListener device = new TcpListener(IPAddress.Loopback, 0);
+            device.Start();
+            string saved = Environment.GetEnvironmentVariable("DEVICE_SIMULATOR");
+            Environment.SetEnvironmentVariable("DEVICE_SIMULATOR", "127.0.0.1:" + ((IPEndPoint)device.LocalEndpoint).Port);
+            L250 link = new L250();
+            link.SetLogLevel(L250.LogLevel.OFF);
+            try
+            {
+                Thread answer = new Thread(() =>
+                {
+                    device.AcceptTcpClient().Close();   // the adapter count probe
+                    using (TcpClient c = device.AcceptTcpClient())
+                    {
+                        c.GetStream().Read(new byte[16], 0, 16);   // the PC's wake-up bytes
+                        c.GetStream().Write(bad, 0, n);
+                        c.GetStream().Write(good, 0, n);
+                        Thread.Sleep(4000);
+                    }
+                });
+                answer.Start();
+                Assert.Equal(1, link.Connect(""));
+                Assert.Equal(4242, link.handsetInfo.serial);
+                Assert.Equal(1u, link.packetStats.errorCrc);
+            }
+            finally
+            {
+                link.Disconnect();
+                device.Stop();
+                Environment.SetEnvironmentVariable("DEVICE_SIMULATOR", saved);
+            }
+        }
+
+        [Fact]
+        public void Factory_FC250_connects_and_reads_the_handset_serial()
+        {
+            Assert.True(m_f.Device.HandsetConnected);
+            Assert.Equal("0250777", m_f.Device.HandsetSerialNumber);
+            Assert.Equal(1115, m_f.Device.HandsetFirmwareVersion);
+        }
+
+        [Fact]
+        public void Options_written_are_read_back_from_the_unit()
+        {
+            m_f.Device.EngineRunType = FC250.eEngineRunType.TACH;
+            Assert.Equal(FC250.eEngineRunType.TACH, m_f.Device.EngineRunType);
+            m_f.Device.EngineRunType = FC250.eEngineRunType.ALT;
+            Assert.Equal(FC250.eEngineRunType.ALT, m_f.Device.EngineRunType);
+        }
+
+        [Fact]
+        public void Event_log_download_writes_the_units_events()
+        {
+            string file = Path.Combine(Path.GetTempPath(), "devtest_" + Guid.NewGuid().ToString("N") + ".ev2");
+            try
+            {
+                var result = m_f.Device.DownloadEventLog(PlusDomain.EventLogServiceID.Calibration, false, ref file, false, true, true, false, null, false, false, false);
+                Assert.Equal(PlusDeviceHandler.Device.eEventLogDownloadResult.Success, result.result);
+                cEventLogSerializable log = cEventLogSerializable.DecryptEventlog(file);
+                var expected = m_f.Sim.Handset.EventLog;
+                Assert.Equal(expected.Count, log.Events.Count);
+                Assert.Equal(expected.Select(e => (int)e.eventId), log.Events.Select(e => e.EventCode));
+                Assert.Equal("0250777", log.HandsetSerialNumber);
+            }
+            finally
+            {
+                File.Delete(file);
+            }
+        }
+
+        [Fact]
+        public void Clock_sync_sets_the_units_clock()
+        {
+            Assert.True(m_f.Device.m_oDevice.SetCurrentTime(new DateTime(2030, 1, 2, 3, 4, 5)) > 0);
+            Assert.Equal(2030, m_f.Device.DeviceTime.Year);
+            Assert.True(m_f.Device.SyncClock());
+            Assert.InRange((m_f.Device.DeviceTime - DateTime.Now).TotalSeconds, -10, 10);
+        }
+
+        [Fact]
+        public void Calibration_passes_within_tolerance_and_fails_outside()
+        {
+            PlusDeviceHandler.Device.CalibrateResultArgs reported = null;
+            EventHandler<PlusDeviceHandler.Device.CalibrateResultArgs> h = (s, e) => reported = e;
+            m_f.Device.CalibrateResult += h;
+            try
+            {
+                var props = new SerDeviceComm.cCalibrationProperties { Solution = 0.080m, Tolerance = 0.005m, DryGasEnable = true };
+                Assert.Equal(PlusDeviceHandler.Device.eCalibrationResult.Success, m_f.Device.Calibrate(props));
+                Assert.Equal(0.080m, reported.dBrValue);
+                Assert.True(reported.IsPass);
+
+                props.Solution = 0.100m;
+                Assert.Equal(PlusDeviceHandler.Device.eCalibrationResult.Failure, m_f.Device.Calibrate(props));
+                Assert.False(reported.IsPass);
+            }
+            finally
+            {
+                m_f.Device.CalibrateResult -= h;
+            }
+        }
+    }
+}

@@ -1,0 +1,122 @@
+''' <summary>
+''' The service-step framework run by MMUService's own runner (started by the view's
+''' ServiceStarted, as fHMU_Service starts it), on an FC250 connected to the device simulator.
+''' </summary>
+Public Class ServiceStepTests
+    Implements IDisposable
+
+    Private ReadOnly m_oSim As DeviceSimulator.Simulator
+    Private ReadOnly m_oClientData As PlusClientData.cClientData
+    Private ReadOnly m_oDevice As PlusDeviceHandler.FC250
+
+    Public Sub New()
+        m_oSim = New DeviceSimulator.Simulator(0, 250778, 1115, False, False, 0.08F)
+        m_oSim.Start()
+        Environment.SetEnvironmentVariable("DEVICE_SIMULATOR", "127.0.0.1:" & m_oSim.Port)
+        Dim oConfig As Configuration.Configuration = Configuration.ConfigurationManager.OpenExeConfiguration(Configuration.ConfigurationUserLevel.None)
+        For Each oSetting In {Tuple.Create("ConfigMode", "TEST"), Tuple.Create("CryptKey", "test-key"), Tuple.Create("ClientDataDirectory", IO.Path.Combine(IO.Path.GetTempPath(), "stepclient_" & Guid.NewGuid().ToString("N")))}
+            If oConfig.AppSettings.Settings(oSetting.Item1) Is Nothing Then oConfig.AppSettings.Settings.Add(oSetting.Item1, oSetting.Item2)
+        Next
+        oConfig.Save(Configuration.ConfigurationSaveMode.Modified)
+        Configuration.ConfigurationManager.RefreshSection("appSettings")
+        m_oClientData = New PlusClientData.cClientData("test")
+        m_oDevice = CType(PlusDeviceHandler.cDeviceFactory.GetFC250(m_oClientData, False), PlusDeviceHandler.FC250)
+        m_oDevice.Connect("", "", False, True, True, False)
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        m_oDevice.Disconnect()
+        m_oDevice.StopLLFWriter()
+        m_oSim.Stop()
+    End Sub
+
+    ''' <summary>The view a service reports to; Start does what fHMU_Service does when shown.</summary>
+    Private Class TestView
+        Implements TalvaTix.IMMUServiceView
+        Public ReadOnly Messages As New List(Of String)
+        Public Event ServiceStarted As EventHandler Implements TalvaTix.IMMUServiceView.ServiceStarted
+        Public Sub Start()
+            RaiseEvent ServiceStarted(Me, EventArgs.Empty)
+        End Sub
+        Public Sub ShowMessageBox(message As String) Implements TalvaTix.IMMUServiceView.ShowMessageBox
+            Messages.Add(message)
+        End Sub
+        Public Sub UpdateProgress(progress As Integer, name As String, result As TalvaTix.eServiceStepResult) Implements TalvaTix.IMMUServiceView.UpdateProgress
+        End Sub
+        Public Sub SetDeviceStateText(text As String) Implements TalvaTix.IMMUServiceView.SetDeviceStateText
+        End Sub
+        Public Sub BindSteps(steps As List(Of String)) Implements TalvaTix.IMMUServiceView.BindSteps
+        End Sub
+        Public Sub SetupDisplay(text As String) Implements TalvaTix.IMMUServiceView.SetupDisplay
+        End Sub
+    End Class
+
+    ''' <summary>An MMU service whose steps the test gives.</summary>
+    Private Class TestService
+        Inherits TalvaTix.MMUService
+        Private m_rSteps As List(Of TalvaTix.ServiceStep)
+        Public FailureActionsRan As Boolean
+        Public Sub New(oDevice As PlusDeviceHandler.FC250, oView As TestView, oClientData As PlusClientData.IClientData, rSteps As List(Of TalvaTix.ServiceStep))
+            MyBase.New(oDevice, oView, oClientData, New PlusDeviceHandler.Device.MMUServiceArgs(), Nothing)
+            m_rSteps = rSteps
+        End Sub
+        Public Overrides ReadOnly Property Steps As List(Of TalvaTix.ServiceStep)
+            Get
+                ' The base constructor reads the step names before the list is set.
+                Return If(m_rSteps, New List(Of TalvaTix.ServiceStep))
+            End Get
+        End Property
+        Public Overrides ReadOnly Property Name As String
+            Get
+                Return "Test service"
+            End Get
+        End Property
+        Protected Overrides Sub ServiceFailureActions()
+            FailureActionsRan = True
+        End Sub
+    End Class
+
+    Private Shared Function RunStep(ByVal rRun As List(Of String), ByVal sName As String, ByVal oResult As TalvaTix.ServiceStepResult) As TalvaTix.ServiceStep
+        Return New TalvaTix.ServiceStep(sName, Function()
+                                                   rRun.Add(sName)
+                                                   Return oResult
+                                               End Function)
+    End Function
+
+    <Fact>
+    Public Sub StepsRunInOrderAndAFailedStepEndsTheService()
+        Dim rRun As New List(Of String)
+        Dim rSteps As New List(Of TalvaTix.ServiceStep) From {
+            RunStep(rRun, "one", New TalvaTix.ServiceStepResult(True)),
+            RunStep(rRun, "two", New TalvaTix.ServiceStepResult(TalvaTix.eServiceStepResult.FailWithContinue)),
+            RunStep(rRun, "three", New TalvaTix.ServiceStepResult(TalvaTix.eServiceStepResult.Fail, New List(Of String) From {"no signal"})),
+            RunStep(rRun, "four", New TalvaTix.ServiceStepResult(True))}
+        Dim oView As New TestView()
+        Dim oService As New TestService(m_oDevice, oView, m_oClientData, rSteps)
+
+        oView.Start()
+
+        Assert.Equal({"one", "two", "three"}, rRun)
+        Assert.True(oService.FailureActionsRan)
+        Assert.False(oService.serviceSuccess)
+        Assert.Contains("no signal", oView.Messages.Single())
+    End Sub
+
+    <Fact>
+    Public Sub AStepThatThrowsFailsWithTheExceptionAsItsDetail()
+        Dim rRun As New List(Of String)
+        Dim rSteps As New List(Of TalvaTix.ServiceStep) From {
+            New TalvaTix.ServiceStep("broken", Function() As TalvaTix.ServiceStepResult
+                                                   Throw New InvalidOperationException("unit did not answer")
+                                               End Function),
+            RunStep(rRun, "after", New TalvaTix.ServiceStepResult(True))}
+        Dim oView As New TestView()
+        Dim oService As New TestService(m_oDevice, oView, m_oClientData, rSteps)
+
+        oView.Start()
+
+        Assert.Empty(rRun)
+        Assert.Contains("unit did not answer", oView.Messages.Single())
+    End Sub
+
+End Class
