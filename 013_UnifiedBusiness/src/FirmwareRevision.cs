@@ -25,6 +25,12 @@ namespace UnifiedBusiness
             }
         }
 
+        /// <summary>What a repository entry is; the repository holds firmware files.</summary>
+        public enum FirmwareCategory
+        {
+            File
+        }
+
         public class FirmwareRevisionItem
         {
             public int FirmwareRevisionID;
@@ -35,6 +41,24 @@ namespace UnifiedBusiness
             public bool ForceRecall;
             public string FileName;
             public string FirmwareBank;
+            /// <summary>0: the file stands alone, not one part of a multi-file load (every revision read here is one file).</summary>
+            public int LoadID = 0;
+            public FirmwareCategory Category = FirmwareCategory.File;
+
+            /// <summary>The unit part the file is for: the FC250's part types and the firmware types name their part.</summary>
+            public UnitTypeID UnitType
+            {
+                get
+                {
+                    switch ((UnitTypeID)UnitTypeID)
+                    {
+                        case PlusDomain.UnitTypeID.SL_500_70: case PlusDomain.UnitTypeID.HandsetFW: return PlusDomain.UnitTypeID.Handset;
+                        case PlusDomain.UnitTypeID.Relay2: case PlusDomain.UnitTypeID.RelayFW: return PlusDomain.UnitTypeID.Relay;
+                        case PlusDomain.UnitTypeID.CM500_70: case PlusDomain.UnitTypeID.CameraFW: return PlusDomain.UnitTypeID.Camera;
+                        default: return (UnitTypeID)UnitTypeID;
+                    }
+                }
+            }
 
             /// <summary>
             /// These defaults only apply to items built outside the queries below, because the

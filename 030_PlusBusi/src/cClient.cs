@@ -127,6 +127,14 @@ namespace PlusBusi
             "ConvictionStateID", "ConvictionCountyID", "ClientTypeID", "LanguageID", "FeeGroupID", "Indigent", "ProtPlan",
             "MonitorDiscount", "MonIntvl", "MonIntvlUnit", "PreferredContactID" };
 
+        private static readonly PlusDomain.ProgramTypeID[] sm_aNoConvictionPrograms = { PlusDomain.ProgramTypeID.Voluntary, PlusDomain.ProgramTypeID.Commercial, PlusDomain.ProgramTypeID.Other };
+
+        /// <summary>A program a court or an agency orders names the conviction's state and county; voluntary, commercial and other programs do not.</summary>
+        public static bool IsConvictionCountyRequired(PlusDomain.ProgramTypeID iProgramTypeID)
+        {
+            return !sm_aNoConvictionPrograms.Contains(iProgramTypeID);
+        }
+
         /// <summary>Fields a client can't be saved without, where the jurisdiction adds none.</summary>
         protected static readonly string[] k_aRequiredFields = { "FirstName", "LastName", "DOB", "HomeAddr1", "City", "State", "Zip", "DLNum" };
 

@@ -1,6 +1,5 @@
 using System;
 using System.Collections.Generic;
-using System.ComponentModel;
 using System.Linq;
 using System.Text;
 using PlusBusiCommon;
@@ -28,10 +27,10 @@ namespace PlusBusi
         /// <summary>Raised when UpdateTotals has worked the totals out anew.</summary>
         [field: NonSerialized]
         public event EventHandler TotalsUpdated;
-        /// <summary>Raised when a payment row is added, removed or changed (TotalPayment is summed anew first).</summary>
+        /// <summary>Raised when a payment row is added or removed (TotalPayment is summed anew first).</summary>
         [field: NonSerialized]
         public event EventHandler PaymentUpdated;
-        /// <summary>Raised when an adjustment row is added, removed or changed (TotalAdjustment is summed anew first).</summary>
+        /// <summary>Raised when an adjustment row is added or removed (TotalAdjustment is summed anew first).</summary>
         [field: NonSerialized]
         public event EventHandler AdjustmentUpdated;
 
@@ -105,13 +104,23 @@ namespace PlusBusi
         public cPaymentCollection Payments
         {
             get { return m_colPayments; }
-            set { m_colPayments = value; OnListChanged(value, () => { TotalPayment = PaymentTotal(); PaymentUpdated?.Invoke(this, EventArgs.Empty); }); }
+            set
+            {
+                m_colPayments = value;
+                if (value != null)
+                    value.ListChanged += (s, e) => { TotalPayment = PaymentTotal(); PaymentUpdated?.Invoke(this, EventArgs.Empty); };
+            }
         }
 
         public cAdjustmentCollection Adjustments
         {
             get { return m_colAdjustments; }
-            set { m_colAdjustments = value; OnListChanged(value, () => { TotalAdjustment = AdjustmentTotal(); AdjustmentUpdated?.Invoke(this, EventArgs.Empty); }); }
+            set
+            {
+                m_colAdjustments = value;
+                if (value != null)
+                    value.ListChanged += (s, e) => { TotalAdjustment = AdjustmentTotal(); AdjustmentUpdated?.Invoke(this, EventArgs.Empty); };
+            }
         }
         /// <summary>The location's tax rates (percent); each keeps the tax it gives on this invoice.</summary>
         public List<cInvoiceTaxDR> TaxRates { get; set; } = new List<cInvoiceTaxDR>();
@@ -122,13 +131,6 @@ namespace PlusBusi
         {
             Payments = new cPaymentCollection();
             Adjustments = new cAdjustmentCollection();
-        }
-
-        /// <summary>Runs aDone whenever the rows of a list that tells of its changes change.</summary>
-        private static void OnListChanged(object oList, Action aDone)
-        {
-            if (oList is IBindingList oBinding)
-                oBinding.ListChanged += (s, e) => aDone();
         }
 
         private decimal PaymentTotal()

@@ -267,9 +267,9 @@ namespace PlusClientHelper
 
             foreach (cDynaField x in oDynaRec)
             {
-                // Placeholders take the form "||Name||". Every field's Value must be non-null,
-                // because ToString is called on it.
-                sFile = sFile.Replace("||" + x.Name + "||", PlusCommon.cFormatter.StripNullable(x.Value.ToString()));
+                // Placeholders take the form "||Name||". A null value (e.g. of the empty location
+                // record) fills in as "".
+                sFile = sFile.Replace("||" + x.Name + "||", PlusCommon.cFormatter.StripNullable(x.Value?.ToString()));
             }
 
             return sFile;

@@ -55,7 +55,15 @@ namespace Enterprise.Tests
         }
     }
 
-    public class DeviceTests : IClassFixture<DeviceSimulatorFixture>
+    /// <summary>
+    /// The device tests share one simulator and run alone: the fixture writes the program's app settings and the
+    /// DEVICE_SIMULATOR variable, which other tests running at the same time would race with.
+    /// </summary>
+    [CollectionDefinition("Device simulator", DisableParallelization = true)]
+    public class DeviceSimulatorCollection : ICollectionFixture<DeviceSimulatorFixture> { }
+
+    [Collection("Device simulator")]
+    public class DeviceTests
     {
         private readonly DeviceSimulatorFixture m_f;
 

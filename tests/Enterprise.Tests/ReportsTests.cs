@@ -1,32 +1,133 @@
 using System;
+using System.Collections.Generic;
+using System.Configuration;
 using System.Drawing;
+using System.IO;
+using System.Linq;
 using System.Windows.Forms;
 using ComponentGo.Calendars;
+using LSA_DeviceCommon;
+using MelmeVan;
+using Newtonsoft.Json;
+using PlusClientData;
+using PlusClientHelper;
+using PlusDataTransfer;
+using PlusDomain;
+using UglyToad.PdfPig;
 using Xunit;
 
 namespace Enterprise.Tests
 {
     public class ReportsTests
     {
-        class ClickableCalendar : DailyCalendar
+        private readonly string m_sDir = Path.Combine(Path.GetTempPath(), "reports_" + Guid.NewGuid().ToString("N"));
+
+        /// <summary>A client whose data folder is a new temp folder, with no offline data in it.</summary>
+        private cClientData NewClientData()
+        {
+            Configuration oConfig = ConfigurationManager.OpenExeConfiguration(ConfigurationUserLevel.None);
+            foreach (var oSetting in new[] { ("ConfigMode", "TEST"), ("CryptKey", "test-key"), ("ClientDataDirectory", m_sDir) })
+            {
+                oConfig.AppSettings.Settings.Remove(oSetting.Item1);
+                oConfig.AppSettings.Settings.Add(oSetting.Item1, oSetting.Item2);
+            }
+            oConfig.Save(ConfigurationSaveMode.Modified);
+            ConfigurationManager.RefreshSection("appSettings");
+            return new cClientData("1.0");
+        }
+
+        private static T Find<T>(Control oParent, Func<T, bool> fMatch) where T : Control
+        {
+            foreach (Control c in oParent.Controls)
+            {
+                T oFound = c as T != null && fMatch((T)c) ? (T)c : Find(c, fMatch);
+                if (oFound != null)
+                    return oFound;
+            }
+            return null;
+        }
+
+        private static DataGridView ReportGrid(Form f, string sDataSet) =>
+            Find<DataGridView>(Find<TabPage>(f, p => p.Text == sDataSet), g => true);
+
+        [Fact]
+        public void EventLogSummary_ListsTheWarningsAndViolationsAndCountsTheStarts()
+        {
+            var oLog = new cEventLogSerializable { HandsetSerialNumber = "FC1001", RelaySerialNumber = "R7", HandsetFirmwareVersion = "2.1", ServiceDate = DateTimeOffset.Now };
+            var dt = new DateTimeOffset(2024, 5, 6, 8, 0, 0, TimeSpan.Zero);
+            oLog.Events.Add(new SerializableEventLogDetailItem { EventCode = (int)EventLogCodeID.PwrOn, EventDate = dt });
+            oLog.Events.Add(new SerializableEventLogDetailItem { EventCode = (int)EventLogCodeID.BreathTestWarn, EventValue = 0.025, EventDate = dt.AddMinutes(1) });
+            oLog.Events.Add(new SerializableEventLogDetailItem { EventCode = (int)EventLogCodeID.StartFail, EventDate = dt.AddMinutes(2) });
+
+            using (var f = new fSSRS_ReportViewer(true, false) { client = NewClientData(), eventlog = oLog, odometer = 1234 })
+            {
+                f.Show();
+                Application.DoEvents();
+
+                DataGridView oRows = ReportGrid(f, "usp_Rpt_VA_Summary_Details");
+                Assert.Equal(new[] { "BrAC tests above warn, below fail", "Start violations" }, oRows.Rows.Cast<DataGridViewRow>().Select(r => r.Cells["summarydesc"].Value));
+                Assert.Equal("0.025", oRows.Rows[0].Cells["evtval"].Value);
+                DataGridViewRow oHeader = ReportGrid(f, "usp_Rpt_EvtLogDetail_Client").Rows[0];
+                Assert.Equal("1", oHeader.Cells["EngineStarts"].Value);
+                Assert.Equal("1", oHeader.Cells["TotalViolations"].Value);
+                Assert.Equal("3", oHeader.Cells["TotalEvents"].Value);
+            }
+        }
+
+        [Fact]
+        public void MergeDocs_WritesOneFileWithEachCopyOfTheServiceTemplates()
+        {
+            cClientData oClientData = NewClientData();
+            oClientData.SettingsGeneral.LocationID = (LocationID)12;
+            string sStatic = oClientData.GetOfflinePath("12\\static\\");
+            int iInstall = (int)ReportTypeID.Installation;
+            File.WriteAllText(Path.Combine(sStatic, "OfflineReports.json"), JsonConvert.SerializeObject(new[] {
+                new cReportXREF_OfflineListDR { ReportID = 5, ReportTypeID = iInstall, ServiceID = (int)ServiceID.Installation, Copies = 2 },
+                new cReportXREF_OfflineListDR { ReportID = 5, ReportTypeID = iInstall, ServiceID = (int)ServiceID.Installation, Copies = 1 },
+                new cReportXREF_OfflineListDR { ReportID = 6, ReportTypeID = iInstall, ServiceID = (int)ServiceID.Installation + 1, Copies = 1 } }));
+            File.WriteAllText(Path.Combine(sStatic, "Reports.json"), JsonConvert.SerializeObject(new[] {
+                new cReport_OfflineListDR { ReportID = 5, RptName = "Agreement", RptFile = "agreement.rtf" },
+                new cReport_OfflineListDR { ReportID = 6, RptName = "Removal", RptFile = "removal.rtf" } }));
+            File.WriteAllText(oClientData.GetOfflinePath("reports\\") + "agreement.rtf", @"{\rtf1\ansi{\fonttbl{\f0 Arial;}}Unit ||dSerialNum|| at ||spName||\par ||cFirstName||end}");
+            // the merged file is opened with the desktop's opener: a stand-in that does nothing
+            string sBin = Directory.CreateDirectory(Path.Combine(m_sDir, "bin")).FullName;
+            File.WriteAllText(Path.Combine(sBin, "xdg-open"), "#!/bin/sh\n");
+            System.Diagnostics.Process.Start("chmod", "+x " + Path.Combine(sBin, "xdg-open")).WaitForExit();
+            Environment.SetEnvironmentVariable("PATH", sBin + ":" + Environment.GetEnvironmentVariable("PATH"));
+
+            var oMerge = new cMergeDocs(oClientData);
+            List<cReportXREF_OfflineListDR> colDocs = oMerge.GetServiceDocuments(ServiceID.Installation);
+            var oService = new cInvoiceServiceInfoDR { ClientID = 3, VehicleID = 4, NextMonitorDate = DateTime.Today };
+            oMerge.BuildDocumentFromService(ref oService, "FC1001", colDocs);
+
+            Assert.Equal("Agreement", colDocs.Single().Description);
+            string sFile = Directory.GetFiles(oClientData.GetPath("general_reports\\"), "*.pdf").Single();
+            using (PdfDocument oPdf = PdfDocument.Open(sFile))
+            {
+                Assert.Equal(2, oPdf.NumberOfPages);
+                Assert.Equal("Unit FC1001 at end", string.Join(" ", oPdf.GetPage(2).GetWords().Select(w => w.Text)));
+            }
+        }
+
+        private class ClickableCalendar : DailyCalendar
         {
             public void Click(Point p) => OnMouseClick(new MouseEventArgs(MouseButtons.Left, 1, p.X, p.Y, 0));
         }
 
         [Fact]
-        public void CalendarRaisesDateTimeClickForTheClickedSlot()
+        public void Calendar_RaisesDateTimeClickForTheClickedSlot()
         {
-            var cal = new ClickableCalendar { Size = new Size(250, 600), FirstDate = new DateTime(2024, 5, 6), WorkHourBegin = TimeSpan.Zero, WorkHourEnd = TimeSpan.FromHours(24) };
-            cal.Resources.Add(new Resource { Text = "Bay 1" });
-            cal.Resources.Add(new Resource { Text = "Bay 2" });
-            DateTimeClickEventArgs got = null;
-            cal.DateTimeClick += (s, e) => got = e;
+            var oCalendar = new ClickableCalendar { Size = new Size(250, 600), FirstDate = new DateTime(2024, 5, 6), WorkHourBegin = TimeSpan.Zero, WorkHourEnd = TimeSpan.FromHours(24) };
+            oCalendar.Resources.Add(new Resource { Text = "Bay 1" });
+            oCalendar.Resources.Add(new Resource { Text = "Bay 2" });
+            DateTimeClickEventArgs oClick = null;
+            oCalendar.DateTimeClick += (s, e) => oClick = e;
 
-            // 50 px time column, then two 100 px bay columns; a 20 px header, then one 20 px row per hour
-            cal.Click(new Point(50 + 100 + 10, 20 + 9 * 20 + 5));
+            // a 50 px time column, then two 100 px bay columns; a 20 px header, then one 20 px row per hour
+            oCalendar.Click(new Point(50 + 100 + 10, 20 + 9 * 20 + 5));
 
-            Assert.Equal(new DateTime(2024, 5, 6, 9, 0, 0), got.DateTime);
-            Assert.Equal(1, got.ResourceIndex);
+            Assert.Equal(new DateTime(2024, 5, 6, 9, 0, 0), oClick.DateTime);
+            Assert.Equal(1, oClick.ResourceIndex);
         }
     }
 }

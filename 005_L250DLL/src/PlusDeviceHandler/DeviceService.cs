@@ -79,6 +79,43 @@ namespace PlusDeviceHandler
         #endregion
 
         #region Client data and serials
+        /// <summary>
+        /// True when the serial repository holds the connected parts: the handset (or PAMv3 sampler), and the relay
+        /// and camera when they are on.
+        /// </summary>
+        public virtual bool CheckSerialAgainstLocalSerialRep(PlusClientData.Repositories.SerialRepository oRepository)
+        {
+            if (oRepository == null)
+                return false;
+            string handset = SamplerBoardConnected ? PAMV3SamplerBoardSerialNumber : HandsetSerialNumber;
+            if (string.IsNullOrWhiteSpace(handset) || !oRepository.Units.ContainsKey(handset.Trim()))
+            {
+                DeviceStatusMessage("Serial " + handset + " is not in the serial repository.");
+                return false;
+            }
+            foreach (string part in new[] { RelayConnected ? RelaySerialNumber : null, CameraConnected ? CameraSerialNumber : null })
+            {
+                if (!string.IsNullOrWhiteSpace(part) && !oRepository.Units.ContainsKey(part.Trim()))
+                {
+                    DeviceStatusMessage("Serial " + part + " is not in the serial repository.");
+                    return false;
+                }
+            }
+            return true;
+        }
+
+        /// <summary>
+        /// Loads RegionRules from the back end for the unit's client in the current jurisdiction (LSWebService
+        /// QS_GetRegionRules); a failing call throws, so callers wrap it in their retry.
+        /// </summary>
+        public virtual void GetRuleFileForCurrentRegion()
+        {
+            if (m_oClientData == null)
+                throw new InvalidOperationException("No client data to reach the back end with.");
+            string json = m_oClientData.LSWebService.QS_GetRegionRules(ClientID, (int)m_oClientData.GetJurisdictionID(), m_oClientData.LoginDR?.WebUserID ?? 0);
+            RegionRules = Newtonsoft.Json.JsonConvert.DeserializeObject<List<PlusDataTransfer.RegionRuleDetailDR>>(json ?? "") ?? new List<PlusDataTransfer.RegionRuleDetailDR>();
+        }
+
         public virtual SerDeviceComm.cClientInfoDR GetClientInfo()
         {
             return new SerDeviceComm.cClientInfoDR

@@ -27,6 +27,20 @@ namespace PlusDeviceHandler
             LSA250 = aFC250
         }
 
+        /// <summary>
+        /// The MMU (PAM) services a log is stamped with (cEventLogSerializable.ServiceType); each has the number of
+        /// the PlusDomain.EventLogServiceID it is reported as.
+        /// </summary>
+        public enum eSvcType
+        {
+            MMU = EventLogServiceID.Service,
+            MMUInstall = EventLogServiceID.Install,
+            MMUMonitor = EventLogServiceID.Monitor,
+            SecurityRecall = EventLogServiceID.Recall,
+            Interlock_Ex = EventLogServiceID.InterlockExchange,
+            MMUDeInstall = EventLogServiceID.Deinstall
+        }
+
         public enum eDeviceReturnValue
         {
             Success = 0,

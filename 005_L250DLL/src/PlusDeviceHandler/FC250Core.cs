@@ -350,6 +350,17 @@ namespace PlusDeviceHandler
         #endregion
 
         #region Calibration
+        private DateTime m_dtCalibrationInit = DateTime.MinValue;
+
+        /// <summary>
+        /// When the last calibration was started: by this handler in this session, otherwise the date of the
+        /// calibration the handset holds (it keeps no separate start date).
+        /// </summary>
+        public DateTime LastCalibrationInitDate
+        {
+            get { return m_dtCalibrationInit != DateTime.MinValue ? m_dtCalibrationInit : LastCalibrationDate; }
+        }
+
         public override eCalibrationResult Calibrate(SerDeviceComm.cCalibrationProperties oCal)
         {
             return RunTest(L250.TestType.CALIBRATION, oCal);
@@ -377,6 +388,8 @@ namespace PlusDeviceHandler
             try
             {
                 DeviceStatus(type == L250.TestType.CALIBRATION ? "Calibrating..." : "Stability test...");
+                if (type == L250.TestType.CALIBRATION)
+                    m_dtCalibrationInit = DateTime.Now;
                 if (m_oDevice.StartCalibration(type, oCal.DryGasEnable ? L250.AlcoholType.DRY_GAS : L250.AlcoholType.WET_BATH) <= 0)
                     return eCalibrationResult.CalibrationFail_CommunicationError;
                 if (!WaitFor(() => complete != null))
@@ -648,7 +661,20 @@ namespace PlusDeviceHandler
         private bool UpdatePart(UnitTypeID unit, FirmwareRevisionItem item)
         {
             string path = Path.Combine(m_oClientData?.SettingsGeneral?.FirmwareDirAppData ?? "", item.FileName ?? "");
-            if (!File.Exists(path))
+            bool ok = UpdatePartFromFile(unit, path, item.DeviceDisplayDescription);
+            if (ok)
+                OnFirmwareVersionRead(new FirmwareVersionReadArgs { UnitID = (int)unit, Serial = HandsetSerialNumber, FirmwareRevisionID = item.FirmwareRevisionID });
+            return ok;
+        }
+
+        public override bool UpdateHandsetFirmware(string sFile) { return HandsetConnected && UpdatePartFromFile(UnitTypeID.Handset, sFile, Path.GetFileName(sFile ?? "")); }
+        public override bool UpdateRelayFirmware(string sFile) { return RelayConnected && UpdatePartFromFile(UnitTypeID.Relay, sFile, Path.GetFileName(sFile ?? "")); }
+        public override bool UpdateCameraFirmware(string sFile) { return CameraConnected && UpdatePartFromFile(UnitTypeID.Camera, sFile, Path.GetFileName(sFile ?? "")); }
+
+        /// <summary>Sends the image file to the part (handset directly, relay and camera through the handset) and waits for its result.</summary>
+        private bool UpdatePartFromFile(UnitTypeID unit, string path, string sLabel)
+        {
+            if (string.IsNullOrEmpty(path) || !File.Exists(path))
             {
                 DeviceStatus("Firmware file not found: " + path);
                 return false;
@@ -657,8 +683,9 @@ namespace PlusDeviceHandler
             L250.FwUploadResults? result = null;
             L250.FwUploadResultHandler resultCB = (s, e) => result = e.result;
             L250.FwUpdateProgressUpdate progCB = (s, e) => OnFirmwareUpdateCount(new FirmwareUpdateArgs { iPercentComplete = e.ProgressPercentage });
+            L250.RemoteFwUploadResultHandler remoteCB = (s, e) => result = e.result;
             int started;
-            DeviceStatus("Updating " + unit + " firmware to " + item.DeviceDisplayDescription + "...");
+            DeviceStatus("Updating " + unit + " firmware to " + sLabel + "...");
             if (unit == UnitTypeID.Handset)
             {
                 m_oDevice.FwUploadResult += resultCB;
@@ -667,15 +694,14 @@ namespace PlusDeviceHandler
             }
             else
             {
-                m_oDevice.RemoteFwUploadResult += (s, e) => result = e.result;
+                m_oDevice.RemoteFwUploadResult += remoteCB;
                 started = m_oDevice.StartRemoteFirmwareUpload(unit == UnitTypeID.Relay ? L250_DLL.Protocol.DeviceType.PRO_FC250_RELAY_DEVICE : L250_DLL.Protocol.DeviceType.PRO_FC250_CAMERA_DEVICE, ref image);
             }
             bool ok = started > 0 && WaitFor(() => result.HasValue) && result == L250.FwUploadResults.SUCCESS;
             m_oDevice.FwUploadResult -= resultCB;
             m_oDevice.FwUpdateProgress -= progCB;
+            m_oDevice.RemoteFwUploadResult -= remoteCB;
             DeviceStatus(unit + " firmware update " + (ok ? "complete." : "failed."));
-            if (ok)
-                OnFirmwareVersionRead(new FirmwareVersionReadArgs { UnitID = (int)unit, Serial = HandsetSerialNumber, FirmwareRevisionID = item.FirmwareRevisionID });
             return ok;
         }
         #endregion

@@ -143,5 +143,93 @@ namespace PlusDeviceHandler
         {
             return CheckForFirmwareUpdateFromRepository(m_oFirmwareRepository);
         }
+
+        #region Debugging
+        /// <summary>The link log (LLF) records every packet from now on.</summary>
+        public void enableDLLDebugging()
+        {
+            m_oDevice.SetLogLevel(L250.LogLevel.VERBOSE);
+            WriteLLF("DBG - DLL debugging enabled", true);
+        }
+        #endregion
+
+        #region MMU (PAM) service steps
+        /// <summary>
+        /// Writes the client the MMU is serviced for into it: the vehicle and jurisdiction into the handset
+        /// options (and the PAMv3 options when a sampler board is on), the client's ID and names into the handler.
+        /// </summary>
+        public bool MMU_WriteClientInfo(MMUServiceArgs oArgs)
+        {
+            if (oArgs == null)
+                return false;
+            bool ok = true;
+            if (HandsetConnected)
+            {
+                Protocol.HandsetOptions hs = m_oDevice.GetHandsetOptions();
+                if (hs == null)
+                    return false;
+                hs.vehicleId = (ulong)Math.Max(0, oArgs.VehicleID);
+                hs.jurisdictionId = (ushort)Math.Max(0, oArgs.JurisdictionID);
+                ok = m_oDevice.SetHandsetOptions(ref hs) > 0;
+            }
+            if (ok && SamplerBoardConnected)
+            {
+                Protocol.PamV3Options pam = m_oDevice.GetPAMV3Options(Protocol.DeviceType.PRO_MMU_BASE_DEVICE);
+                if (pam == null)
+                    return false;
+                pam.vehicleId = (ulong)Math.Max(0, oArgs.VehicleID);
+                pam.jurisdictionId = (ushort)Math.Max(0, oArgs.JurisdictionID);
+                ok = m_oDevice.SetPAMV3Options(ref pam, Protocol.DeviceType.PRO_MMU_BASE_DEVICE) > 0;
+            }
+            if (!ok)
+            {
+                DeviceStatus("Failed to write the client information.");
+                return false;
+            }
+            m_bServiceWasRun = true;
+            ClientID = oArgs.ClientID;
+            VehicleID = oArgs.VehicleID;
+            FirstName = oArgs.ClientFirstName;
+            LastName = oArgs.ClientLastName;
+            return true;
+        }
+
+        /// <summary>
+        /// Builds the MMU's options (the unit's option set, the vehicle and jurisdiction of oArgs, the client's
+        /// programmed test times) and writes them to the handset, camera and PAM parts. bRemoval (deinstall, the
+        /// old unit of an exchange) writes no test plan.
+        /// </summary>
+        public bool MMU_SetOptions(MMUServiceArgs oArgs, bool bRemoval)
+        {
+            if (oArgs == null)
+                return false;
+            Protocol.HandsetOptions hs = m_oDevice.GetHandsetOptions();
+            Protocol.CameraOptions cam = m_oDevice.GetCameraOptions(Protocol.DeviceType.PRO_FC250_HANDSET_DEVICE);
+            Protocol.Engineering eng = m_oDevice.GetHandsetEngineering();
+            if (hs == null || eng == null)
+            {
+                DeviceStatus("No options returned from device.");
+                return false;
+            }
+            Protocol.PamV3Options pam = SamplerBoardConnected ? m_oDevice.GetPAMV3Options(Protocol.DeviceType.PRO_MMU_BASE_DEVICE) : null;
+            Protocol.MmuOptions mmu = new Protocol.MmuOptions();
+            List<LSA_DeviceCommon.cProgramTestTime> times = bRemoval ? new List<LSA_DeviceCommon.cProgramTestTime>()
+                : (oArgs.ProgramTestTimes ?? new List<LSA_DeviceCommon.cProgramTestTime>()).Where(x => x != null && x.Enable).ToList();
+            SortedDictionary<string, object> dict = GetOptionsDictionaryFromOptions(hs, cam, eng);
+            Protocol.SystemType sysType = SamplerBoardConnected || HmbConnected || CellAppConnected ? Protocol.SystemType.PAM_V2 : hs.L250_systemType;
+            OnOptionsUploadCount(new OptionsUploadArgs { iPercentComplete = 10 });
+            bool built = pam != null
+                ? buildOptions(ref hs, ref cam, ref eng, ref pam, sysType, oArgs.JurisdictionID, oArgs.VehicleID, null, null, times, dict)
+                : buildOptions(ref hs, ref cam, ref eng, ref mmu, sysType, oArgs.JurisdictionID, oArgs.VehicleID, null, null, times, dict);
+            if (!built)
+                return false;
+            OnOptionsUploadCount(new OptionsUploadArgs { iPercentComplete = 50 });
+            bool ok = SetAllOptions(ref hs, ref cam, ref eng, ref pam, pam == null ? mmu : null);
+            OnOptionsUploadCount(new OptionsUploadArgs { iPercentComplete = 100 });
+            if (!ok)
+                NotifyDeviceFailure("Failed to set the MMU options.");
+            return ok;
+        }
+        #endregion
     }
 }

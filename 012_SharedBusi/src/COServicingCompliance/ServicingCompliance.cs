@@ -26,7 +26,9 @@ namespace SharedBusi.COServicingCompliance
             /// the members changes the codes reported to the service.
             /// </summary>
             InterlockRequirementOver = 1, UnderRestraint, CustomerChangingVendor, CustomerDoesNotWishToContinueProgram, CustomerMovingOutOfState,
-            Deceased, CustomerNonCompliant, DivorceSeperation, VehicleChangeSold, VehicleInAccident
+            Deceased, CustomerNonCompliant, DivorceSeperation, VehicleChangeSold, VehicleInAccident,
+            // the callers' names for three of the reasons
+            END_OF_PROGRAM = InterlockRequirementOver, VehicleChange = VehicleChangeSold, ManufactureChangeOut = CustomerChangingVendor
         }
 
         /// <summary>

@@ -32,9 +32,11 @@ namespace SharedBusi.ProgramEligibility
             INELIGIBLE_TO_DEINSTALL_PROGDATE = 1,
             ProgramDurationUnknown = INELIGIBLE_TO_DEINSTALL_PROGDATE,
             NO_EVENT_LOG = INELIGIBLE_TO_DEINSTALL_PROGDATE,
+            NeedsOverride = INELIGIBLE_TO_DEINSTALL_PROGDATE,
             INELIGIBLE_TO_DEINSTALL_VIOLATIONS = 2,
             LocalEligible = INELIGIBLE_TO_DEINSTALL_VIOLATIONS,
-            PASSEDCLEANPROGRAM = INELIGIBLE_TO_DEINSTALL_VIOLATIONS
+            PASSEDCLEANPROGRAM = INELIGIBLE_TO_DEINSTALL_VIOLATIONS,
+            Ineligible = INELIGIBLE_TO_DEINSTALL_VIOLATIONS
         }
 
         /// <summary>One event of the handset's log: code, measured value (BrAC) and time.</summary>
