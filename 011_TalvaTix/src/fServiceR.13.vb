@@ -82,7 +82,7 @@ Partial Public Class fServiceR
           Me.m_oClientData.WriteLLF("Exception while saving EventLog. " + ex.Message)
         End Try
       End With
-      Me.DebugPrint(Me.m_oClientData.LangResource.GetTextC(ResTextClient.eClientText.aContent_x_TranComments) + oEventLog.FileName + Me.m_oClientData.LangResource.GetTextC(ResTextClient.eClientText.aContent_x_SerivceID) + CType(oEventLog.ServiceType, String))
+      Me.DebugPrint(Me.m_oClientData.LangResource.GetTextC(ResTextClient.aContent_x_TranComments) + oEventLog.FileName + Me.m_oClientData.LangResource.GetTextC(ResTextClient.aContent_x_SerivceID) + CType(oEventLog.ServiceType, String))
 
       Try
         ' Only the header from GetEventlogHeader goes to the manifest. An ArgumentException is
@@ -119,7 +119,7 @@ Partial Public Class fServiceR
         oEventLogHeader.NoComm = False
         oEventLogHeader.IncludeSwapOut = m_bSwapOutOnMonitor
       End If
-      Me.DebugPrint(Me.m_oClientData.LangResource.GetTextC(ResTextClient.eClientText.aContent_x_TranComments) + oEventLogHeader.FileName + Me.m_oClientData.LangResource.GetTextC(ResTextClient.eClientText.aContent_x_SerivceID) + CType(oEventLogHeader.EventlogServiceID, String))
+      Me.DebugPrint(Me.m_oClientData.LangResource.GetTextC(ResTextClient.aContent_x_TranComments) + oEventLogHeader.FileName + Me.m_oClientData.LangResource.GetTextC(ResTextClient.aContent_x_SerivceID) + CType(oEventLogHeader.EventlogServiceID, String))
       Me.m_oClientData.GetManifestWork().SaveManifestObject(PlusBusi.ManifestItemType.eventlog, oEventLogHeader, Me.m_oClientData.LoginDR.WebUserID)
     End If
   End Sub
@@ -130,7 +130,7 @@ Partial Public Class fServiceR
 
   Private Function ViewEventlog(ByVal bClearFromDevice As Boolean, ByVal bServicePreviewMode As Boolean, ByVal bDownloadPhotos As Boolean, ByVal bShowLastImage As Boolean) As Boolean
     If Not m_oClientData.HasToken(PlusDomain.SecTokID.ClientView) Then
-      Me.m_fMainForm.ShowStatus(Me.m_oClientData.LangResource.GetTextC(ResTextClient.eClientText.aContent_x_ViewErr))
+      Me.m_fMainForm.ShowStatus(Me.m_oClientData.LangResource.GetTextC(ResTextClient.aContent_x_ViewErr))
       Return False
     End If
 
@@ -208,14 +208,14 @@ Partial Public Class fServiceR
       End If
     ElseIf bServicePreviewMode Then
       ' Yes drops the log path and completes the install without a log. No disconnects instead.
-      If MsgBox(Me.m_oClientData.LangResource.GetTextC(ResTextClient.eClientText.aContent_x_BadInstallComplete), MsgBoxStyle.YesNo, Me.m_oClientData.LangResource.GetTextC(ResTextClient.eClientText.aContent_x_Invoice_InstallComplete)) = MsgBoxResult.Yes Then
+      If MsgBox(Me.m_oClientData.LangResource.GetTextC(ResTextClient.aContent_x_BadInstallComplete), MsgBoxStyle.YesNo, Me.m_oClientData.LangResource.GetTextC(ResTextClient.aContent_x_Invoice_InstallComplete)) = MsgBoxResult.Yes Then
         Me.m_sEventLogPath = ""
         OnEventlogViewComplete()
       Else
         Disconnect(True)
       End If
     Else
-      MessageBox.Show(m_oClientData.LangResource.GetTextC(ResTextClient.eClientText.aContent_x_NoDataAvailable), m_oClientData.LangResource.GetTextC(ResTextClient.eClientText.aContent_x_ViewErrAtt), MessageBoxButtons.OK)
+      MessageBox.Show(m_oClientData.LangResource.GetTextC(ResTextClient.aContent_x_NoDataAvailable), m_oClientData.LangResource.GetTextC(ResTextClient.aContent_x_ViewErrAtt), MessageBoxButtons.OK)
     End If
     ' True is returned even when no log could be shown, so the result reports only whether the
     ' ClientView token check passed.
@@ -274,7 +274,7 @@ Partial Public Class fServiceR
       ' Closing is refused while Continue is enabled and visible. The settings handler is removed
       ' even when the close is cancelled, so later setting changes no longer reach this form.
       If Me.butContinue.Enabled And Me.butContinue.Visible Then
-        MsgBox(Me.m_oClientData.LangResource.GetTextC(ResTextClient.eClientText.aContent_x_SUD))
+        MsgBox(Me.m_oClientData.LangResource.GetTextC(ResTextClient.aContent_x_SUD))
         e.Cancel = True
       End If
 
@@ -462,7 +462,7 @@ Partial Public Class fServiceR
           Me.txtTamperingComment.Text = ""
           Me.txtRelay.Enabled = True
           EnableShowButton(butSwapin, True)
-          MsgBox(Me.m_oClientData.LangResource.GetTextC(ResTextClient.eClientText.aContent_x_Mobile_PrepareBlow))
+          MsgBox(Me.m_oClientData.LangResource.GetTextC(ResTextClient.aContent_x_Mobile_PrepareBlow))
         Else
           SendServiceComplete()
         End If
@@ -481,13 +481,13 @@ Partial Public Class fServiceR
           Me.tbutNoCommSwapDeinstall.Enabled = Me.m_bConnected
           Me.txtRelay.Enabled = True
           EnableShowButton(butSwapin, False)
-          MsgBox(Me.m_oClientData.LangResource.GetTextC(ResTextClient.eClientText.aContent_x_Mobile_PrepareBlow))
+          MsgBox(Me.m_oClientData.LangResource.GetTextC(ResTextClient.aContent_x_Mobile_PrepareBlow))
           OnConnect(False)
         Else
           SendServiceComplete()
         End If
       Else
-        MsgBox(Me.m_oClientData.LangResource.GetTextC(ResTextClient.eClientText.aContent_x_NoEventLogData))
+        MsgBox(Me.m_oClientData.LangResource.GetTextC(ResTextClient.aContent_x_NoEventLogData))
         Me.m_fMainForm.ShowStatus("")
         Return
       End If
@@ -613,36 +613,36 @@ Partial Public Class fServiceR
       ' A result of 0 means no client was found for the handset serial. IDs up to 10000000000 are
       ' refused with a separate message, and only larger IDs continue.
       If iClientID = 0 Then
-        MsgBox(Me.m_oClientData.LangResource.GetTextC(ResTextClient.eClientText.aContent_x_UC))
+        MsgBox(Me.m_oClientData.LangResource.GetTextC(ResTextClient.aContent_x_UC))
         Return
       ElseIf iClientID <= 10000000000L Then
-        MsgBox(Me.m_oClientData.LangResource.GetTextC(ResTextClient.eClientText.aContent_x_CTVLC))
+        MsgBox(Me.m_oClientData.LangResource.GetTextC(ResTextClient.aContent_x_CTVLC))
         Return
       Else
         If Me.GetOptionFilePath(iClientID, Me.m_iVehicleID) = "" Then
-          MsgBox(Me.m_oClientData.LangResource.GetTextC(ResTextClient.eClientText.aContent_x_NoClientSettings))
+          MsgBox(Me.m_oClientData.LangResource.GetTextC(ResTextClient.aContent_x_NoClientSettings))
           Return
         End If
 
         ' Uploads run in the order device, client, then relay, and stop at the first failure.
         ' Uploads that already succeeded stay on the device.
         If Me.m_oInterlock.UploadDeviceOptions(Me.m_oDeviceSettings) = False Then
-          MsgBox(Me.m_oClientData.LangResource.GetTextC(ResTextClient.eClientText.aContent_x_UDF))
+          MsgBox(Me.m_oClientData.LangResource.GetTextC(ResTextClient.aContent_x_UDF))
           Return
         End If
         If Me.m_oInterlock.UploadClientOptions(Me.m_oClientOption) = False Then
-          MsgBox(Me.m_oClientData.LangResource.GetTextC(ResTextClient.eClientText.aContent_x_UDF))
+          MsgBox(Me.m_oClientData.LangResource.GetTextC(ResTextClient.aContent_x_UDF))
           Return
         End If
         If Me.m_oInterlock.DeviceType = LSA_DeviceCommon.eDeviceType.MN Or Me.m_oInterlock.DeviceType = LSA_DeviceCommon.eDeviceType.AZ Then
           Dim sOutput As String = ""
           If Me.m_oInterlock.UploadRelayOptions(Me.m_oDeviceSettings, Me.m_oClientOption, sOutput) = False Then
-            MsgBox(Me.m_oClientData.LangResource.GetTextC(ResTextClient.eClientText.aContent_x_UDF))
+            MsgBox(Me.m_oClientData.LangResource.GetTextC(ResTextClient.aContent_x_UDF))
             Return
           End If
         End If
 
-        MsgBox(Me.m_oClientData.LangResource.GetTextC(ResTextClient.eClientText.aContent_x_UpdateSet))
+        MsgBox(Me.m_oClientData.LangResource.GetTextC(ResTextClient.aContent_x_UpdateSet))
       End If
     End If
   End Sub

@@ -2241,6 +2241,23 @@ namespace PlusResource
         zw,
         zx,
         zy,
-        zz
+        zz,
+        aContent_x_BadInstallComplete,
+        aContent_x_CTVLC,
+        aContent_x_Invoice_InstallComplete,
+        aContent_x_Mobile_PrepareBlow,
+        aContent_x_NoClientSettings,
+        aContent_x_NoDataAvailable,
+        aContent_x_NoEventLogData,
+        aContent_x_SUD,
+        aContent_x_SerivceID,
+        aContent_x_TranComments,
+        aContent_x_UC,
+        aContent_x_UDF,
+        aContent_x_UpdateSet,
+        aContent_x_ViewErr,
+        aContent_x_ViewErrAtt,
+        textCalibrationFail,
+        textRetryingDeviceAction
     }
 }

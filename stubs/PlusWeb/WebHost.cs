@@ -24,7 +24,17 @@ namespace PlusWeb
         /// <summary>Makes the ASP.NET domain for the site folder (web.config, bin/ holding this assembly).</summary>
         public static Bridge Create(string sSiteDir)
         {
-            return (Bridge)ApplicationHost.CreateApplicationHost(typeof(Bridge), "/", Path.GetFullPath(sSiteDir).TrimEnd('/') + "/");
+            var oBridge = (Bridge)ApplicationHost.CreateApplicationHost(typeof(Bridge), "/", Path.GetFullPath(sSiteDir).TrimEnd('/') + "/");
+            oBridge.MakeMailFolder();
+            return oBridge;
+        }
+
+        /// <summary>Makes the pickup folder web.config sends mail to (SmtpClient does not make it).</summary>
+        public void MakeMailFolder()
+        {
+            var oSmtp = System.Configuration.ConfigurationManager.GetSection("system.net/mailSettings/smtp") as System.Net.Configuration.SmtpSection;
+            string sDir = oSmtp?.SpecifiedPickupDirectory?.PickupDirectoryLocation;
+            if (!string.IsNullOrEmpty(sDir)) Directory.CreateDirectory(sDir);
         }
 
         /// <summary>Runs "page?query" with the given Cookie header; gives the body, the status and any Set-Cookie.</summary>
