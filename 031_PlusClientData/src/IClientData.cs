@@ -73,7 +73,7 @@ namespace PlusClientData {
         cManifestWork GetManifestWork();
 
         cClient GetClientLocal(long lClientID, LocationID iLocationID);
-        cVehicle GetVehicleLocal(long lVehicleID);
+        cVehicleItemDR GetVehicleLocal(long lVehicleID);
         cVehicle GetVehicleLocal(long lVehicleID, LocationID iLocationID);
         LSA_DeviceCommon.cClientOptionDR GetClientOptionLocal(long lClientID, LocationID iLocationID);
         List<cTupleLong> LoadClientVehicles(long lClientID, LocationID iLocationID, bool bAllLocations);

@@ -412,8 +412,11 @@ namespace PlusClientData {
             return oSnap == null ? null : CopyInto(oSnap, cPlusBusiBase.Create<cClient>(GetJurInfo()));
         }
 
-        public cVehicle GetVehicleLocal(long lVehicleID) {
-            return GetVehicleLocal(lVehicleID, GetLocationIDCur());
+        /// <summary>The vehicle's item at the current location: its client's conviction state (0 when the vehicle or client is not kept offline).</summary>
+        public cVehicleItemDR GetVehicleLocal(long lVehicleID) {
+            cVehicle oVehicle = GetVehicleLocal(lVehicleID, GetLocationIDCur());
+            cClient oClient = oVehicle == null ? null : GetClientLocal(Convert.ToInt64(oVehicle.ClientID), GetLocationIDCur());
+            return new cVehicleItemDR { ConvictionStateID = (int?)oClient?.ConvictionStateID ?? 0 };
         }
 
         public cVehicle GetVehicleLocal(long lVehicleID, LocationID iLocationID) {
@@ -422,10 +425,11 @@ namespace PlusClientData {
             cOfflineSnapshotDR oSnap = GetDataLocation(iLocationID).LoadSnapshotsList().FirstOrDefault(x => x.VehicleID == lVehicleID);
             return oSnap == null ? null : CopyInto(oSnap, cPlusBusiBase.Create<cVehicle>(GetJurInfo()));
         }
+        /// <summary>The client's options as kept offline (the manifest's newest, else the location's), made as BRIDEVEL_DeviceCommon's class so callers of either name take them.</summary>
 
         public LSA_DeviceCommon.cClientOptionDR GetClientOptionLocal(long lClientID, LocationID iLocationID) {
-            return GetManifestWork().LoadLatest<LSA_DeviceCommon.cClientOptionDR>(ManifestItemType.ClientOption, x => x.ClientID == lClientID)
-                ?? GetDataStatic().ReadLocation<LSA_DeviceCommon.cClientOptionDR>(iLocationID, StaticDataGroup.ClientOption).FirstOrDefault(x => x.ClientID == lClientID);
+            return GetManifestWork().LoadLatest<BRIDEVEL_DeviceCommon.cClientOptionDR>(ManifestItemType.ClientOption, x => x.ClientID == lClientID)
+                ?? GetDataStatic().ReadLocation<BRIDEVEL_DeviceCommon.cClientOptionDR>(iLocationID, StaticDataGroup.ClientOption).FirstOrDefault(x => x.ClientID == lClientID);
         }
 
         /// <summary>The client's vehicles of the location's snapshot (bAllLocations: of every location kept offline) and of the manifest.</summary>

@@ -100,7 +100,7 @@ namespace PlusClientData {
         }
 
         /// <summary>The vehicle's snapshot, found by vehicle or else by the unit installed in it.</summary>
-        public cOfflineSnapshotDR GetSnapshotForVehicle(long lVehicleID, string sSerialNumber) {
+        public cOfflineSnapshotDR GetSnapshotForVehicle(long lVehicleID, string sSerialNumber = null) {
             List<cOfflineSnapshotDR> colList = LoadSnapshotsList();
             return colList.FirstOrDefault(x => x.VehicleID == lVehicleID)
                 ?? colList.FirstOrDefault(x => !string.IsNullOrEmpty(sSerialNumber) && string.Equals(x.Serial, sSerialNumber, StringComparison.OrdinalIgnoreCase));

@@ -31,11 +31,12 @@ namespace PlusClientData {
             m_oClientData = oClientData;
         }
 
-        /// <summary>Adds the object to the manifest; the web user who made it goes with it when sent.</summary>
-        public void SaveManifestObject(ManifestItemType eType, object oItem, int iWebUserID = 0) {
+        /// <summary>Adds the object to the manifest; the web user who made it goes with it when sent. The item's file name.</summary>
+        public string SaveManifestObject(ManifestItemType eType, object oItem, int iWebUserID = 0) {
             if (iWebUserID == 0 && m_oClientData.LoginDR != null) iWebUserID = m_oClientData.LoginDR.WebUserID;
             cManifestItemDR oDR = AddManifestItem(eType, oItem);
             File.WriteAllText(UserFile(oDR), iWebUserID.ToString());
+            return oDR.TransactionFile;
         }
 
         /// <summary>The item's object, of the class its type holds.</summary>
@@ -53,7 +54,7 @@ namespace PlusClientData {
                 case ManifestItemType.Calibration: return typeof(cCalibrationDR);
                 case ManifestItemType.DeviceFailure: return typeof(cDeviceFailureDR);
                 case ManifestItemType.InstallChange: return typeof(cInstallChangeDR);
-                case ManifestItemType.ClientOption: return typeof(LSA_DeviceCommon.cClientOptionDR);
+                case ManifestItemType.ClientOption: return typeof(BRIDEVEL_DeviceCommon.cClientOptionDR);
                 case ManifestItemType.Eventlog: return typeof(cEventLogDR);
                 case ManifestItemType.Unit: return typeof(cUnit);
                 case ManifestItemType.Solution: return typeof(cSolution);

@@ -531,17 +531,30 @@ namespace BackEnd {
         public bool UnInvoicedChargeInLastTwoHours(DataWebSession session, long clientID, int jurisdictionID, int webUserID) {
             return Read(() => UnInvoiced(clientID).Any(r => B(r["Charge"]) && (DateTime)r["UnInvoicedDate"] > DateTime.Now.AddHours(-2)));
         }
-        /// <summary>An invoice item is invalid when its fee is not one of the vehicle's location's fees.</summary>
+        /// <summary>The un-invoiced items of the vehicle's client whose fee is not one of the client's location's fees.</summary>
+        private List<JObject> InvalidItems(long vehicleID) {
+            long lClientID = (long?)Vehicle(vehicleID)?["ClientID"] ?? 0;
+            int iLocationID = (int?)Client(lClientID)?["LocationID"] ?? 0;
+            return UnInvoiced(lClientID).Where(r => S.Find("FeeList", "FeeID", (int)r["FeeID"]) is JObject f ? (int)f["LocationID"] != iLocationID : true).ToList();
+        }
+        /// <summary>True when the vehicle's client has invalid invoice items (InvalidItems).</summary>
         public bool QS_IsValidInvoiceItems(long vehicleID, int serviceID, DataWebSession session) {
-            return Read(() => {
-                long lClientID = (long?)Vehicle(vehicleID)?["ClientID"] ?? 0;
-                int iLocationID = (int?)Client(lClientID)?["LocationID"] ?? 0;
-                return UnInvoiced(lClientID).Any(r => S.Find("FeeList", "FeeID", (int)r["FeeID"]) is JObject f ? (int)f["LocationID"] != iLocationID : true);
+            return Read(() => InvalidItems(vehicleID).Any());
+        }
+        /// <summary>Puts the vehicle's paid-to date back to the earliest one an invalid item moved (its PaidToDTBefore).</summary>
+        public void QS_ResetInvoicePayDates(DataWebSession session, long vehicleID, int jurisdictionID) {
+            Write(() => {
+                DateTime? dtBefore = InvalidItems(vehicleID).Select(r => D(r["PaidToDTBefore"])).Where(d => d != null).Min();
+                if (dtBefore != null && Vehicle(vehicleID) is JObject v) v["PaidToDT"] = dtBefore;
             });
         }
-        public string GetClientPaymentHistoryLast3Days(DataWebSession session, long clientID, int jurisdictionID) {
-            return Read(() => J(Store.AsList<cInvoiceHistDR>(S.Rows("Invoices", "ClientID", clientID).Where(i => (DateTime?)i["InvoiceDate"] > DateTime.Now.AddDays(-3))
-                .Select(i => new JObject { ["TransDT"] = i["InvoiceDate"], ["Trans"] = "Invoice", ["InvoiceNumber"] = i["InvoiceNumber"], ["InvoiceID"] = i["InvoiceID"], ["InvoiceAmt"] = i["InvoiceAmt"], ["PmtAmt"] = i["TotalPayment"] }))));
+        /// <summary>Deletes the invalid items (InvalidItems) of the vehicle's client.</summary>
+        public void QS_DeleteBadInvoice(DataWebSession session, long vehicleID, int serviceID, int jurisdictionID) {
+            Write(() => InvalidItems(vehicleID).ForEach(r => r.Remove()));
+        }
+        public cInvoiceHistDR[] GetClientPaymentHistoryLast3Days(DataWebSession session, long clientID, int jurisdictionID) {
+            return Read(() => Store.AsList<cInvoiceHistDR>(S.Rows("Invoices", "ClientID", clientID).Where(i => (DateTime?)i["InvoiceDate"] > DateTime.Now.AddDays(-3))
+                .Select(i => new JObject { ["TransDT"] = i["InvoiceDate"], ["Trans"] = "Invoice", ["InvoiceNumber"] = i["InvoiceNumber"], ["InvoiceID"] = i["InvoiceID"], ["InvoiceAmt"] = i["InvoiceAmt"], ["PmtAmt"] = i["TotalPayment"] })).ToArray());
         }
 
         #endregion

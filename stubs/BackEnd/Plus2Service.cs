@@ -1,6 +1,7 @@
 // Stands in for the legacy Plus2 web service (cDataWebService): the unit check and the processing
 // of an event log the client uploaded to the file area.
 using System;
+using System.Collections.Generic;
 using System.IO;
 using System.Linq;
 using System.ServiceModel;
@@ -48,6 +49,11 @@ namespace BackEnd {
                 S.Save();
                 return (int)eResult;
             }
+        }
+
+        /// <summary>The client's appointments.</summary>
+        public List<cAppointmentDR> GetMonitorAppointments(string sSessionToken, long lClientID) {
+            lock (S.Lock) return Store.AsList<cAppointmentDR>(S.Rows("Appointments", "ClientID", lClientID));
         }
     }
 }

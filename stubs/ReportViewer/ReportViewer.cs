@@ -1,7 +1,7 @@
 // Stand-in for Microsoft.Reporting.WinForms (the ReportViewer control that renders local .rdl reports), which no
 // registry here serves: only the members the project calls. A local report is read from its .rdl file (the report
-// parameters and data sets it declares); RefreshReport shows the parameter values and, for each data set of the
-// report, the rows of the data source of that name as a grid. A data set with no data source shows the viewer's error.
+// parameters and data sets it declares); RefreshReport shows, for each data set of the report, the rows of the
+// data source of that name as a grid, then the parameter values. A data set with no data source shows the viewer's error.
 using System;
 using System.Collections.Generic;
 using System.Collections.ObjectModel;
@@ -115,7 +115,6 @@ namespace Microsoft.Reporting.WinForms
             m_tabs.TabPages.Clear();
             try
             {
-                AddGrid("Parameters", LocalReport.GetParameters().Select(p => new { p.Name, Value = string.Join(", ", p.Values) }).ToList());
                 foreach (string sName in LocalReport.DataSetNames)
                 {
                     ReportDataSource ds = LocalReport.DataSources[sName];
@@ -124,6 +123,7 @@ namespace Microsoft.Reporting.WinForms
                     else
                         AddGrid(sName, ds.Value is DataTable dt ? dt.DefaultView : ds.Value);
                 }
+                AddGrid("Parameters", LocalReport.GetParameters().Select(p => new { p.Name, Value = string.Join(", ", p.Values) }).ToList());
             }
             catch (Exception ex)
             {

@@ -114,6 +114,15 @@ namespace Enterprise.Tests
         }
 
         [Fact]
+        public void VehicleItem_HasItsClientsConvictionState()
+        {
+            cClientData oClientData = m_oBackEnd.LoggedInClient();
+            oClientData.GetDataLocation(k_Location).UpdateSnapshot();
+            Assert.Equal(20, oClientData.GetVehicleLocal(500102).ConvictionStateID);
+            Assert.Equal(0, oClientData.GetVehicleLocal(999).ConvictionStateID);
+        }
+
+        [Fact]
         public void QueuedFile_IsUploadedToTheBackEnd()
         {
             cClientData oClientData = m_oBackEnd.LoggedInClient();

@@ -47,8 +47,14 @@ namespace Enterprise.Tests
             return null;
         }
 
-        private static DataGridView ReportGrid(Form f, string sDataSet) =>
-            Find<DataGridView>(Find<TabPage>(f, p => p.Text == sDataSet), g => true);
+        /// <summary>The grid of the viewer's page for the data set, brought to the front.</summary>
+        private static DataGridView ReportGrid(Form f, string sDataSet)
+        {
+            TabPage oPage = Find<TabPage>(f, p => p.Text == sDataSet);
+            ((TabControl)oPage.Parent).SelectedTab = oPage;
+            Application.DoEvents();
+            return Find<DataGridView>(oPage, g => true);
+        }
 
         [Fact]
         public void EventLogSummary_ListsTheWarningsAndViolationsAndCountsTheStarts()
@@ -106,6 +112,28 @@ namespace Enterprise.Tests
             {
                 Assert.Equal(2, oPdf.NumberOfPages);
                 Assert.Equal("Unit FC1001 at end", string.Join(" ", oPdf.GetPage(2).GetWords().Select(w => w.Text)));
+            }
+        }
+
+        [Fact]
+        public void ReportClient_EventlogPdfListsEachEventWithItsShownValue()
+        {
+            cClientData oClientData = NewClientData();
+            var oLog = new cEventLogSerializable { HandsetSerialNumber = "FC1001", ServiceDate = DateTimeOffset.Now };
+            var dt = new DateTimeOffset(2024, 5, 6, 8, 0, 0, TimeSpan.Zero);
+            oLog.Events.Add(new SerializableEventLogDetailItem { EventCode = (int)EventLogCodeID.AlcoholWarning, EventValue = 0.0251, EventDate = dt });
+            oLog.Events.Add(new SerializableEventLogDetailItem { EventCode = (int)EventLogCodeID.NDIRClosedness, EventValue = 84.88659106070715, EventDate = dt.AddMinutes(1) });
+            string sLogFile = Path.Combine(m_sDir, "log.sevt");
+            cEventLogSerializable.EncryptEventlog(oLog, sLogFile);
+
+            string sPdf = new cReportClient(oClientData).GetEventlogPDF(sLogFile, 1500);
+
+            using (PdfDocument oPdf = PdfDocument.Open(sPdf))
+            {
+                string sText = string.Join(" ", oPdf.GetPages().SelectMany(p => p.GetWords()).Select(w => w.Text));
+                // the reading as logged; the NDIR closedness rescaled to the 0..5 scale
+                Assert.Contains("EvtVal: 0.025", sText);
+                Assert.Contains("EvtVal: 5.01", sText);
             }
         }
 

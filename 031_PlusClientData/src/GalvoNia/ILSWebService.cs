@@ -56,7 +56,7 @@ namespace PlusClientData.GalvoNia {
         [System.ServiceModel.OperationContractAttribute()] double? GetClientDailyRate(DataWebSession session, long clientID, int jurisdictionID, int webUserID);
         [System.ServiceModel.OperationContractAttribute()] cClientInfoDR GetClientInfo(DataWebSession session, int jurisdictionID, long clientID);
         [System.ServiceModel.OperationContractAttribute()] int GetClientMonitoringIntvl_fleet(DataWebSession session, long clientID, int jurisdictionID);
-        [System.ServiceModel.OperationContractAttribute()] string GetClientPaymentHistoryLast3Days(DataWebSession session, long clientID, int jurisdictionID);
+        [System.ServiceModel.OperationContractAttribute()] cInvoiceHistDR[] GetClientPaymentHistoryLast3Days(DataWebSession session, long clientID, int jurisdictionID);
         [System.ServiceModel.OperationContractAttribute()] bool GetEnableWirelessCheckMMU(DataWebSession session, int locationID, int jurisdictionID);
         [System.ServiceModel.OperationContractAttribute()] List<cFeeListLocClientDR> GetFeeList(DataWebSession session, int jurisdictionID, int locationID);
         [System.ServiceModel.OperationContractAttribute()] List<cInstallDR> GetInstallsByClientDeviceID(DataWebSession session, long clientID, int deviceTypeID);
@@ -112,6 +112,8 @@ namespace PlusClientData.GalvoNia {
         [System.ServiceModel.OperationContractAttribute()] int QS_GetlientMonitoringIntvl(DataWebSession session, long clientID, int jurisdictionID);
         [System.ServiceModel.OperationContractAttribute()] void QS_IsClientPhoneNumberNull(long clientID, int jurisdictionID, ref bool noPhoneNumber);
         [System.ServiceModel.OperationContractAttribute()] bool QS_IsValidInvoiceItems(long vehicleID, int serviceID, DataWebSession session);
+        [System.ServiceModel.OperationContractAttribute()] void QS_ResetInvoicePayDates(DataWebSession session, long vehicleID, int jurisdictionID);
+        [System.ServiceModel.OperationContractAttribute()] void QS_DeleteBadInvoice(DataWebSession session, long vehicleID, int serviceID, int jurisdictionID);
         [System.ServiceModel.OperationContractAttribute()] void QS_LogEvent(DataWebSession session, string eventName);
         [System.ServiceModel.OperationContractAttribute()] void QS_LogMessage(DataWebSession session, string logItemJSON);
         [System.ServiceModel.OperationContractAttribute()] List<cAppointmentDR> QS_OpenAppointments(int jurisdictionID, string handsetSerial, DateTime? fromDT, int hours, DataWebSession session);

@@ -58,7 +58,7 @@ namespace PlusClientData.GalvoNia {
         public double? GetClientDailyRate(DataWebSession session, long clientID, int jurisdictionID, int webUserID) { return base.Channel.GetClientDailyRate(session, clientID, jurisdictionID, webUserID); }
         public cClientInfoDR GetClientInfo(DataWebSession session, int jurisdictionID, long clientID) { return base.Channel.GetClientInfo(session, jurisdictionID, clientID); }
         public int GetClientMonitoringIntvl_fleet(DataWebSession session, long clientID, int jurisdictionID) { return base.Channel.GetClientMonitoringIntvl_fleet(session, clientID, jurisdictionID); }
-        public string GetClientPaymentHistoryLast3Days(DataWebSession session, long clientID, int jurisdictionID) { return base.Channel.GetClientPaymentHistoryLast3Days(session, clientID, jurisdictionID); }
+        public cInvoiceHistDR[] GetClientPaymentHistoryLast3Days(DataWebSession session, long clientID, int jurisdictionID) { return base.Channel.GetClientPaymentHistoryLast3Days(session, clientID, jurisdictionID); }
         public bool GetEnableWirelessCheckMMU(DataWebSession session, int locationID, int jurisdictionID) { return base.Channel.GetEnableWirelessCheckMMU(session, locationID, jurisdictionID); }
         public List<cFeeListLocClientDR> GetFeeList(DataWebSession session, int jurisdictionID, int locationID) { return base.Channel.GetFeeList(session, jurisdictionID, locationID); }
         public List<cInstallDR> GetInstallsByClientDeviceID(DataWebSession session, long clientID, int deviceTypeID) { return base.Channel.GetInstallsByClientDeviceID(session, clientID, deviceTypeID); }
@@ -114,6 +114,8 @@ namespace PlusClientData.GalvoNia {
         public int QS_GetlientMonitoringIntvl(DataWebSession session, long clientID, int jurisdictionID) { return base.Channel.QS_GetlientMonitoringIntvl(session, clientID, jurisdictionID); }
         public void QS_IsClientPhoneNumberNull(long clientID, int jurisdictionID, ref bool noPhoneNumber) { base.Channel.QS_IsClientPhoneNumberNull(clientID, jurisdictionID, ref noPhoneNumber); }
         public bool QS_IsValidInvoiceItems(long vehicleID, int serviceID, DataWebSession session) { return base.Channel.QS_IsValidInvoiceItems(vehicleID, serviceID, session); }
+        public void QS_ResetInvoicePayDates(DataWebSession session, long vehicleID, int jurisdictionID) { base.Channel.QS_ResetInvoicePayDates(session, vehicleID, jurisdictionID); }
+        public void QS_DeleteBadInvoice(DataWebSession session, long vehicleID, int serviceID, int jurisdictionID) { base.Channel.QS_DeleteBadInvoice(session, vehicleID, serviceID, jurisdictionID); }
         public void QS_LogEvent(DataWebSession session, string eventName) { base.Channel.QS_LogEvent(session, eventName); }
         public void QS_LogMessage(DataWebSession session, string logItemJSON) { base.Channel.QS_LogMessage(session, logItemJSON); }
         public List<cAppointmentDR> QS_OpenAppointments(int jurisdictionID, string handsetSerial, DateTime? fromDT, int hours, DataWebSession session) { return base.Channel.QS_OpenAppointments(jurisdictionID, handsetSerial, fromDT, hours, session); }
