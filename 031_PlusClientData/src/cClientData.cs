@@ -425,8 +425,8 @@ namespace PlusClientData {
             cOfflineSnapshotDR oSnap = GetDataLocation(iLocationID).LoadSnapshotsList().FirstOrDefault(x => x.VehicleID == lVehicleID);
             return oSnap == null ? null : CopyInto(oSnap, cPlusBusiBase.Create<cVehicle>(GetJurInfo()));
         }
-        /// <summary>The client's options as kept offline (the manifest's newest, else the location's), made as BRIDEVEL_DeviceCommon's class so callers of either name take them.</summary>
 
+        /// <summary>The client's options as kept offline (the manifest's newest, else the location's), made as BRIDEVEL_DeviceCommon's class so callers of either name take them.</summary>
         public LSA_DeviceCommon.cClientOptionDR GetClientOptionLocal(long lClientID, LocationID iLocationID) {
             return GetManifestWork().LoadLatest<BRIDEVEL_DeviceCommon.cClientOptionDR>(ManifestItemType.ClientOption, x => x.ClientID == lClientID)
                 ?? GetDataStatic().ReadLocation<BRIDEVEL_DeviceCommon.cClientOptionDR>(iLocationID, StaticDataGroup.ClientOption).FirstOrDefault(x => x.ClientID == lClientID);
