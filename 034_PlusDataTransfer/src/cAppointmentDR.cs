@@ -10,7 +10,7 @@ namespace PlusDataTransfer
         public int BayID { get; set; }
         public long? ClientID { get; set; }
         public long? VehicleID { get; set; }
-        public long NewVehicleID { get; set; }
+        public long? NewVehicleID { get; set; }
         public int ServiceID { get; set; }
         public DateTime BeginDT { get; set; }
         public DateTime EndDT { get; set; }

@@ -11,7 +11,8 @@ namespace PlusDataTransfer
         public string FileUrl { get; set; }
         public bool ForceRecall { get; set; }
         public bool ForceUpdate { get; set; }
-        public string ANN { get; set; }
+        /// <summary>The unit type the revision is for (the client matches it with the device's unit type).</summary>
+        public PlusDomain.UnitTypeID ANN { get; set; }
         public string Description { get; set; }
     }
 }

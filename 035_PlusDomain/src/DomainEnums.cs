@@ -579,6 +579,13 @@ namespace PlusDomain
         [EnumMember] CLIC = 24,
     }
 
+    /// <summary>A unit's stock status; 1 is the in-stock status inventory receiving sets.</summary>
+    [Serializable, DataContract]
+    public enum UnitStatusID
+    {
+        [EnumMember] Available = 1,
+    }
+
     [Serializable, DataContract]
     public enum VehicleMakeID
     {

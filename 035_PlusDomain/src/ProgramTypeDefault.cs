@@ -2,8 +2,9 @@ using System;
 
 namespace PlusDomain
 {
+    /// <summary>The client's list holds ProgramTypeDefaultDO rows; enrolment casts them to ProgramTypeDefault and back.</summary>
     [Serializable]
-    public class ProgramTypeDefaultDO
+    public class ProgramTypeDefault
     {
         public int ProgramTypeDefaultID { get; set; }
         public int ProgramTypeID { get; set; }
@@ -13,7 +14,8 @@ namespace PlusDomain
         public int? OptionSettingID { get; set; }
     }
 
-    public class ProgramTypeDefault : ProgramTypeDefaultDO
+    [Serializable]
+    public class ProgramTypeDefaultDO : ProgramTypeDefault
     {
     }
 }

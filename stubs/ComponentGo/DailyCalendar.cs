@@ -1,6 +1,6 @@
 // Stand-in for the commercial ComponentGo.Calendars library (the DailyCalendar day planner), which no registry here
 // serves: only the members TalvaTix's fAppointment/fHmuAppointment set and handle. The day of FirstDate is drawn as
-// hour rows (WorkHourBegin..WorkHourEnd) by one column per resource, with the
+// hour rows (WorkHourBegin..WorkHourEnd, fitted to the height) by one column per resource, with the
 // appointments as blocks; clicking a slot raises DateTimeClick, double-clicking an appointment raises Editing.
 using System;
 using System.Collections.ObjectModel;
@@ -74,17 +74,20 @@ namespace ComponentGo.Calendars
 
     public class DailyCalendar : Control
     {
-        const int k_HeaderHeight = 20, k_TimeWidth = 50, k_RowHeight = 20;
+        const int k_HeaderHeight = 20, k_TimeWidth = 50;
 
         public DailyCalendar()
         {
             DoubleBuffered = true;
+            ResizeRedraw = true;
         }
+
+        DateTime m_dtFirstDate = DateTime.Today;
 
         public AppointmentCollection Appointments { get; } = new AppointmentCollection();
         public ResourceCollection Resources { get; } = new ResourceCollection();
         public Color FreeHourColor { get; set; } = Color.LightGray;
-        public DateTime FirstDate { get; set; } = DateTime.Today;
+        public DateTime FirstDate { get { return m_dtFirstDate; } set { m_dtFirstDate = value; Invalidate(); } }
         public DateTime SelectedDateBegin { get; set; }
         public DateTime SelectedDateEnd { get; set; }
         public BehaviorOptions BehaviorsOptions { get; set; }
@@ -111,12 +114,15 @@ namespace ComponentGo.Calendars
 
         int ColumnCount => Math.Max(1, Resources.Count);
 
+        /// <summary>The hour rows share the height below the header, so the whole work day stays in view.</summary>
+        int RowHeight => Math.Max(1, (ClientSize.Height - k_HeaderHeight) / Math.Max(1, (int)Math.Ceiling((WorkHourEnd - WorkHourBegin).Ticks / (double)Step.Ticks)));
+
         int ColumnWidth => Math.Max(1, (ClientSize.Width - k_TimeWidth) / ColumnCount);
 
         /// <summary>The slot time and resource column under a point; false outside the grid.</summary>
         bool HitTest(Point pt, out DateTime dt, out int iResource)
         {
-            int iRow = (pt.Y - k_HeaderHeight) / k_RowHeight, iCol = (pt.X - k_TimeWidth) / ColumnWidth;
+            int iRow = (pt.Y - k_HeaderHeight) / RowHeight, iCol = (pt.X - k_TimeWidth) / ColumnWidth;
             dt = FirstDate.Date + WorkHourBegin + TimeSpan.FromTicks(Step.Ticks * iRow);
             iResource = Resources.Count == 0 ? -1 : iCol;
             return pt.Y >= k_HeaderHeight && pt.X >= k_TimeWidth && iCol < ColumnCount && dt < FirstDate.Date + WorkHourEnd;
@@ -126,8 +132,8 @@ namespace ComponentGo.Calendars
         {
             DateTime dayBegin = FirstDate.Date + WorkHourBegin;
             double y0 = (a.Start - dayBegin).Ticks / (double)Step.Ticks, y1 = (a.End - dayBegin).Ticks / (double)Step.Ticks;
-            return new Rectangle(k_TimeWidth + Math.Max(0, a.ResourceIndex) * ColumnWidth, k_HeaderHeight + (int)(y0 * k_RowHeight),
-                                 ColumnWidth - 2, Math.Max(1, (int)((y1 - y0) * k_RowHeight)));
+            return new Rectangle(k_TimeWidth + Math.Max(0, a.ResourceIndex) * ColumnWidth, k_HeaderHeight + (int)(y0 * RowHeight),
+                                 ColumnWidth - 2, Math.Max(1, (int)((y1 - y0) * RowHeight)));
         }
 
         protected override void OnPaint(PaintEventArgs e)
@@ -139,7 +145,7 @@ namespace ComponentGo.Calendars
             int iRow = 0;
             for (TimeSpan t = WorkHourBegin; t < WorkHourEnd; t += Step, iRow++)
             {
-                int y = k_HeaderHeight + iRow * k_RowHeight;
+                int y = k_HeaderHeight + iRow * RowHeight;
                 g.DrawLine(Pens.Gray, 0, y, ClientSize.Width, y);
                 g.DrawString(FirstDate.Date.Add(t).ToShortTimeString(), Font, Brushes.Black, 2, y + 2);
             }

@@ -145,13 +145,13 @@ namespace Enterprise.Tests
         [Fact]
         public void Calendar_RaisesDateTimeClickForTheClickedSlot()
         {
-            var oCalendar = new ClickableCalendar { Size = new Size(250, 600), FirstDate = new DateTime(2024, 5, 6), WorkHourBegin = TimeSpan.Zero, WorkHourEnd = TimeSpan.FromHours(24) };
+            var oCalendar = new ClickableCalendar { Size = new Size(250, 500), FirstDate = new DateTime(2024, 5, 6), WorkHourBegin = TimeSpan.Zero, WorkHourEnd = TimeSpan.FromHours(24) };
             oCalendar.Resources.Add(new Resource { Text = "Bay 1" });
             oCalendar.Resources.Add(new Resource { Text = "Bay 2" });
             DateTimeClickEventArgs oClick = null;
             oCalendar.DateTimeClick += (s, e) => oClick = e;
 
-            // a 50 px time column, then two 100 px bay columns; a 20 px header, then one 20 px row per hour
+            // a 50 px time column, then two 100 px bay columns; a 20 px header, then the 24 hour rows share 480 px
             oCalendar.Click(new Point(50 + 100 + 10, 20 + 9 * 20 + 5));
 
             Assert.Equal(new DateTime(2024, 5, 6, 9, 0, 0), oClick.DateTime);

@@ -15,10 +15,18 @@ Public Class ServiceStepTests
         Environment.SetEnvironmentVariable("DEVICE_SIMULATOR", "127.0.0.1:" & m_oSim.Port)
         Dim oConfig As Configuration.Configuration = Configuration.ConfigurationManager.OpenExeConfiguration(Configuration.ConfigurationUserLevel.None)
         For Each oSetting In {Tuple.Create("ConfigMode", "TEST"), Tuple.Create("CryptKey", "test-key"), Tuple.Create("ClientDataDirectory", IO.Path.Combine(IO.Path.GetTempPath(), "stepclient_" & Guid.NewGuid().ToString("N")))}
-            If oConfig.AppSettings.Settings(oSetting.Item1) Is Nothing Then oConfig.AppSettings.Settings.Add(oSetting.Item1, oSetting.Item2)
+            ' A value already there is kept; each is written again so the section is saved.
+            Dim sValue As String = If(oConfig.AppSettings.Settings(oSetting.Item1)?.Value, oSetting.Item2)
+            oConfig.AppSettings.Settings.Remove(oSetting.Item1)
+            oConfig.AppSettings.Settings.Add(oSetting.Item1, sValue)
         Next
         oConfig.Save(Configuration.ConfigurationSaveMode.Modified)
         Configuration.ConfigurationManager.RefreshSection("appSettings")
+        If Configuration.ConfigurationManager.AppSettings("ConfigMode") Is Nothing Then
+            ' Mono's RefreshSection reloads nothing once the settings were read: drop its cached configuration.
+            Dim oSystem As Object = GetType(Configuration.ConfigurationManager).GetField("configSystem", Reflection.BindingFlags.Static Or Reflection.BindingFlags.NonPublic)?.GetValue(Nothing)
+            oSystem?.GetType().GetField("cfg", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic)?.SetValue(oSystem, Nothing)
+        End If
         m_oClientData = New PlusClientData.cClientData("test")
         m_oDevice = CType(PlusDeviceHandler.cDeviceFactory.GetFC250(m_oClientData, False), PlusDeviceHandler.FC250)
         m_oDevice.Connect("", "", False, True, True, False)

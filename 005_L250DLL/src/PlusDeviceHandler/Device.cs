@@ -291,10 +291,10 @@ namespace PlusDeviceHandler
             return RegionRules?.FirstOrDefault(r => r.RegionRuleID == (int)eRule);
         }
 
-        /// <summary>The value of a region rule, null when the region has no such rule.</summary>
+        /// <summary>The region rule by its id (its Value is the setting), null when the region has no such rule.</summary>
         public object GetRuleFromID(eRegionRuleID eRule)
         {
-            return GetRule(eRule)?.Value;
+            return GetRule(eRule);
         }
         #endregion
 

@@ -3,6 +3,7 @@
 // code is 007's own and reads the database through 013.
 using System;
 using System.ServiceModel;
+using System.ServiceModel.Description;
 using UnifiedLocalRepositoryWebService;
 
 namespace BackEnd.Unified
@@ -19,6 +20,9 @@ namespace BackEnd.Unified
             oRepo.AddServiceEndpoint(typeof(LocalRepositoryWebService), oBinding, "");
             var oTest = new ServiceHost(typeof(TestService), new Uri(oBase, "TestService.svc"));
             oTest.AddServiceEndpoint(typeof(TestService), oBinding, "");
+            // No help page: Mono serves it on a transaction-flow binding whose listener leaves an open TransactionScope
+            // on the thread that opens the host (completed, not disposed, on Close), and Npgsql then fails on that thread.
+            foreach (ServiceHost oHost in new[] { oRepo, oTest }) oHost.Description.Behaviors.Find<ServiceDebugBehavior>().HttpHelpPageEnabled = false;
             oRepo.Open();
             oTest.Open();
             return new[] { oRepo, oTest };

@@ -1,0 +1,18 @@
+#!/usr/bin/env bash
+# Starts what the client needs on 127.0.0.1 and then the client: the database (database/start.sh), the back-end
+# stand-in (stubs/BackEnd, port 8090), the handset simulator (stubs/DeviceSimulator, port 9250), then TalvaTix
+# (under Xvfb when there is no display). What it started is stopped when the client exits.
+set -u
+here="$(cd "$(dirname "$0")" && pwd)"
+cd "$here"
+out=bin/Debug/net48
+dotnet build Enterprise.sln -nologo -v q >/dev/null || { echo "build failed: dotnet build Enterprise.sln"; exit 1; }
+bash database/start.sh || exit 1
+export MONO_IOMAP=all
+pids=()
+trap 'kill "${pids[@]}" 2>/dev/null' EXIT
+mono "stubs/BackEnd/$out/BackEnd.exe" --port 8090 & pids+=($!)
+mono "stubs/DeviceSimulator/$out/DeviceSimulator.exe" --port 9250 & pids+=($!)
+sleep 2
+client="011_TalvaTix/src/$out/TalvaTix.exe"
+if [ -n "${DISPLAY:-}" ]; then mono "$client" "$@"; else xvfb-run -a mono "$client" "$@"; fi
