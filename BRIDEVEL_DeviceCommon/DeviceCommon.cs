@@ -4,7 +4,8 @@ using System.Linq;
 using PlusDomain;
 
 // The device DTOs stand once, in LSA_DeviceCommon; this namespace's classes derive from them, so an object made
-// under either name goes where the LSA_DeviceCommon class is asked for.
+// under either name goes where the LSA_DeviceCommon class is asked for. cDeviceInfoDR, never named under this
+// namespace, is LSA_DeviceCommon's alone (files importing this namespace reach it there).
 namespace BRIDEVEL_DeviceCommon
 {
     /// <summary>
@@ -50,9 +51,6 @@ namespace BRIDEVEL_DeviceCommon
 
     [Serializable]
     public class cDeviceOptionDR : LSA_DeviceCommon.cDeviceOptionDR { }
-
-    [Serializable]
-    public class cDeviceInfoDR : LSA_DeviceCommon.cDeviceInfoDR { }
 
     /// <summary>
     /// The event log file of LSA_DeviceCommon whose events are this namespace's cEventlogFileDetailDR, so that

@@ -10,14 +10,18 @@ Public Class cUpdater
 
     Public Event FailedEvent(ByVal ex As Exception)
     ''' <summary>
-    ''' Raised on the thread that called updateApp: (0, total) before the first file, then once
-    ''' per file, counted in files.
+    ''' Raised on the thread that called updateApp: (0, total) before the first file is fetched,
+    ''' then once per file fetched, counted in files.
     ''' </summary>
     Public Event ProgressEvent(ByVal nSizeCurrent As Long, ByVal nSizeTotal As Long)
 
     Public m_oVersionRunning As Version = Reflection.Assembly.GetExecutingAssembly().GetName().Version
 
     Private ReadOnly m_sFolderURL As String
+    ''' <summary>
+    ''' The files of the update being fetched; 0 while none is.
+    ''' </summary>
+    Private m_lTotal As Long
     Private ReadOnly m_sXmlName As String
     Private WithEvents m_oWorker As New ComponentModel.BackgroundWorker With {.WorkerReportsProgress = True}
 
@@ -44,14 +48,18 @@ Public Class cUpdater
 
             Dim rFiles As List(Of String) = oXml.Element("Files").Elements("File").Select(Function(x) IO.Path.GetFileName(x.Value.Trim())).ToList()
             Dim sDir As String = AppDomain.CurrentDomain.BaseDirectory
-            m_oWorker.ReportProgress(0, New Long() {0, rFiles.Count})
+            m_lTotal = rFiles.Count
+            m_oWorker.ReportProgress(0, New Long() {0, m_lTotal})
             ' All files are fetched before any is replaced, so a failed fetch leaves the program as it was.
-            Dim rData As List(Of Byte()) = rFiles.Select(Function(sFile) oWeb.DownloadData(m_sFolderURL & "/" & Uri.EscapeDataString(sFile))).ToList()
+            Dim rData As New List(Of Byte())
+            For Each sFile As String In rFiles
+                rData.Add(oWeb.DownloadData(m_sFolderURL & "/" & Uri.EscapeDataString(sFile)))
+                m_oWorker.ReportProgress(0, New Long() {rData.Count, m_lTotal})
+            Next
             For i As Integer = 0 To rFiles.Count - 1
                 Dim sPath As String = IO.Path.Combine(sDir, rFiles(i))
                 If IO.File.Exists(sPath) Then IO.File.Move(sPath, IO.Path.Combine(sDir, rFiles(i) & "." & Guid.NewGuid().ToString("N") & ".e2e"))
                 IO.File.WriteAllBytes(sPath, rData(i))
-                m_oWorker.ReportProgress(0, New Long() {i + 1, rFiles.Count})
             Next
         End Using
     End Sub
@@ -62,7 +70,12 @@ Public Class cUpdater
     End Sub
 
     Private Sub m_oWorker_RunWorkerCompleted(ByVal sender As Object, ByVal e As ComponentModel.RunWorkerCompletedEventArgs) Handles m_oWorker.RunWorkerCompleted
-        If e.Error IsNot Nothing Then RaiseEvent FailedEvent(e.Error)
+        If e.Error IsNot Nothing Then
+            ' A fetch that failed midway ends its progress too, so the caller's progress window closes.
+            If m_lTotal > 0 Then RaiseEvent ProgressEvent(m_lTotal, m_lTotal)
+            RaiseEvent FailedEvent(e.Error)
+        End If
+        m_lTotal = 0
     End Sub
 
 End Class

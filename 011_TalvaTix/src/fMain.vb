@@ -1816,7 +1816,7 @@ Public Class fMain
         Dim oTerminalInfo As cTerminalInfoDR
 
         EnsureRunningAsAdministrator()
-        Me.Hide()
+        ' no Hide() here: Mono's X11 driver hangs at the maximized Show() below after it; the form is shown once, by that Show()
 
         Me.WindowState = FormWindowState.Maximized
 
@@ -1970,7 +1970,7 @@ Public Class fMain
         archiveFilePath = System.IO.Path.Combine(m_oClientData.GetPath("offline\"), "archive")
         archiveDays = New Date(2017, 2, 6, 4, 58, 0)
         archiveDaye = New Date(2017, 2, 6, 7, 42, 0)
-        archiveHourDif = TimeZoneInfo.FindSystemTimeZoneById("Eastern Standard Time").BaseUtcOffset.Hours - TimeZoneInfo.Local.BaseUtcOffset.Hours
+        archiveHourDif = TimeZoneInfo.FindSystemTimeZoneById(If(Environment.OSVersion.Platform = PlatformID.Unix, "America/New_York", "Eastern Standard Time")).BaseUtcOffset.Hours - TimeZoneInfo.Local.BaseUtcOffset.Hours
 
         archiveDays = archiveDays.AddHours(archiveHourDif)
         archiveDaye = archiveDaye.AddHours(archiveHourDif)

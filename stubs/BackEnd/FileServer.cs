@@ -11,7 +11,7 @@ using Newtonsoft.Json.Linq;
 
 namespace BackEnd {
     /// <summary>
-    /// HTTP under {base}/files/: GET update/[mode/]LSA_Shell.xml, PUT upload/area/folder/name (stored under
+    /// HTTP under {base}/files/: GET update/[mode/]LSA_Shell.xml and the files it lists (the data folder's files/update/), PUT upload/area/folder/name (stored under
     /// the data folder's files/ and listed in the Uploads table), GET download/area/path.
     /// </summary>
     public class FileServer {
@@ -43,6 +43,8 @@ namespace BackEnd {
                 string sFile = Path.Combine(m_oStore.DataDir, "files", sRel);
                 if (sVerb == "update" && aPath.Last().Equals("LSA_Shell.xml", StringComparison.OrdinalIgnoreCase)) {
                     Reply(oContext, 200, Encoding.UTF8.GetBytes(UpdateXml().ToString()));
+                } else if (sVerb == "update" && File.Exists(Path.Combine(m_oStore.DataDir, "files", "update", sRel))) {
+                    Reply(oContext, 200, File.ReadAllBytes(Path.Combine(m_oStore.DataDir, "files", "update", sRel)));
                 } else if (sVerb == "upload" && oContext.Request.HttpMethod == "PUT") {
                     Directory.CreateDirectory(Path.GetDirectoryName(sFile));
                     using (var oOut = File.Create(sFile))

@@ -8,18 +8,18 @@ namespace DeviceSimulator
 {
     /// <summary>
     /// The handset: options, engineering, dates (a running clock), flex field, an event log that grows, a
-    /// calibration/test run with its blow and analysis, and the bootloader that takes a firmware image.
+    /// calibration/test run with its blow and analysis, and the bootloader that takes a firmware image. As the
+    /// PAMv3 sampler board of an MMU it does the same, reporting its status in the sampler's layout.
     /// </summary>
     public class SimHandset : SimUnit
     {
         const byte STATUS_LAYOUT = 16;
         enum Phase { Idle, Warmup, WaitBlow, Blowing, Results }
 
-        // Where the project's own HandsetStatus / FcAnalysis parsers read each field in a block.
-        static readonly int OffState = Probe(s => (int)s.state), OffBasic = Probe(s => (int)s.basicState), OffTimer = Probe(s => s.acsmTimer),
-            OffCalFinished = Probe(s => s.calFinished ? 1 : 0), OffTestFinished = Probe(s => s.testFinished ? 1 : 0), OffLastEvent = Probe(s => (int)s.lastEventLogged),
-            OffNumEvents = Probe(s => s.numEvents), OffGain = Probe(s => s.fcGainSetting), OffClock = Probe(s => s.currentDateTime.year),
-            OffBracFloat = ProbeFc(f => f.bracFloat), OffBrac = ProbeFc(f => f.brac);
+        // Where the project's own HandsetStatus (PamV3SamplerStatus) / FcAnalysis parsers read each field in a block.
+        readonly int OffState, OffBasic, OffTimer, OffCalFinished, OffTestFinished, OffLastEvent, OffNumEvents, OffGain, OffClock;
+        static readonly int OffBracFloat = ProbeFc(f => f.bracFloat), OffBrac = ProbeFc(f => f.brac);
+        readonly Protocol.DeviceType m_appType, m_bootType;
 
         readonly float m_brac;
         readonly List<Protocol.Event> m_log = new List<Protocol.Event>();
@@ -38,12 +38,22 @@ namespace DeviceSimulator
         public byte[] FirmwareImage { get; private set; }
         public uint FirmwareChecksum { get; private set; }
 
-        public SimHandset(Simulator sim, uint serial, ushort firmware, float brac)
-            : base(sim, Protocol.DeviceType.PRO_FC250_HANDSET_DEVICE, serial, firmware)
+        public SimHandset(Simulator sim, uint serial, ushort firmware, float brac, bool sampler = false)
+            : base(sim, sampler ? Protocol.DeviceType.PRO_PAMV3_SAMPLER_DEVICE : Protocol.DeviceType.PRO_FC250_HANDSET_DEVICE, serial, firmware)
         {
             m_brac = brac;
             m_appFirmware = firmware;
-            StatusType = Protocol.PacketType.PRO_PKT_TYPE_HANDSET_STATUS;
+            m_appType = Type;
+            m_bootType = sampler ? Protocol.DeviceType.PRO_PAMV3_SAMPLER_BOOTLOADER_DEVICE : Protocol.DeviceType.PRO_HANDSET_BOOTLOADER_DEVICE;
+            Func<Protocol.HandsetStatus> parser = sampler ? (Func<Protocol.HandsetStatus>)(() => new Protocol.PamV3SamplerStatus()) : () => new Protocol.HandsetStatus();
+            OffState = Probe(parser, s => (int)s.state); OffBasic = Probe(parser, s => (int)s.basicState); OffTimer = Probe(parser, s => s.acsmTimer);
+            OffCalFinished = Probe(parser, s => s.calFinished ? 1 : 0); OffTestFinished = Probe(parser, s => s.testFinished ? 1 : 0);
+            OffLastEvent = Probe(parser, s => (int)s.lastEventLogged); OffNumEvents = Probe(parser, s => s.numEvents);
+            OffGain = Probe(parser, s => s.fcGainSetting); OffClock = Probe(parser, s => s.currentDateTime.year);
+            // The sampler answers both status reads with the MMU status packet, which the PC parses in the sampler's layout.
+            StatusType = sampler ? Protocol.PacketType.PRO_PKT_TYPE_MMU_STATUS : Protocol.PacketType.PRO_PKT_TYPE_HANDSET_STATUS;
+            if (sampler)
+                Reads[Protocol.Commands.PRO_HMB_CMD_READ_STATUS_PKT] = StatusType;
             Blocks[StatusType] = Preamble(Protocol.MagicNumber.PRO_MAGIC_NUMBER_HANDSET_STATUS, STATUS_LAYOUT, STATUS_LENGTH);
             SetState(Protocol.HandsetStatus.HandsetState.RUN, Protocol.HandsetStatus.HandsetBasicState.IDLE);
             Reads[Protocol.Commands.PRO_CMD_READ_HANDSET_STATUS_PKT] = StatusType;
@@ -66,9 +76,9 @@ namespace DeviceSimulator
             m_timer = new Timer(Tick, null, 200, 200);
         }
 
-        static int Probe(Func<Protocol.HandsetStatus, long> field)
+        static int Probe(Func<Protocol.HandsetStatus> parser, Func<Protocol.HandsetStatus, long> field)
         {
-            return ProbeBlock(pkt => { Protocol.HandsetStatus s = new Protocol.HandsetStatus(); s.ParseBlock(ref pkt); return field(s); });
+            return ProbeBlock(pkt => { Protocol.HandsetStatus s = parser(); s.ParseBlock(ref pkt); return field(s); });
         }
 
         static int ProbeFc(Func<Protocol.FcAnalysis, double> field)
@@ -98,7 +108,7 @@ namespace DeviceSimulator
             hs.preamble.length = (ushort)(trim >= 1118 ? 823 : trim == 111 ? 791 : trim >= 109 ? 709 : trim == 108 ? 673 : 655);
             Blocks[Protocol.PacketType.PRO_PKT_TYPE_HANDSET_OPTIONS] = Fit(hs.ToByteArray(), hs.preamble.length);
             Protocol.Engineering eng = new Protocol.Engineering();
-            if (trim <= 109)
+            if (trim >= 107 && trim <= 109)
             {
                 eng.preamble.layout = (byte)(trim == 109 ? 9 : 8);
                 eng.preamble.length = (ushort)(trim == 109 ? 188 : 112);
@@ -109,15 +119,15 @@ namespace DeviceSimulator
             cam.preamble.length = (ushort)(trim <= 108 ? 289 : 321);
             Blocks[Protocol.PacketType.PRO_PKT_TYPE_CAMERA_DEVICE_OPTIONS] = Fit(cam.ToByteArray(), cam.preamble.length);
             Protocol.MmuOptions mmu = new Protocol.MmuOptions();
-            Blocks[Protocol.PacketType.PRO_PKT_TYPE_MMU_OPTIONS] = mmu.ToByteArray();
+            Blocks[Protocol.PacketType.PRO_PKT_TYPE_MMU_OPTIONS] = m_appType == Protocol.DeviceType.PRO_PAMV3_SAMPLER_DEVICE ? PamV3OptionsBlock(m_appFirmware) : mmu.ToByteArray();
         }
 
         public override bool Accepts(Protocol.DeviceType dest)
         {
-            return base.Accepts(dest) || dest == Protocol.DeviceType.PRO_FC250_HANDSET_DEVICE || dest == Protocol.DeviceType.PRO_HANDSET_BOOTLOADER_DEVICE;
+            return base.Accepts(dest) || dest == m_appType || dest == m_bootType;
         }
 
-        bool InBootloader { get { return Type == Protocol.DeviceType.PRO_HANDSET_BOOTLOADER_DEVICE; } }
+        bool InBootloader { get { return Type == m_bootType; } }
 
         public DateTime Clock { get { return DateTime.Now + m_clockOffset; } }
 
@@ -234,7 +244,7 @@ namespace DeviceSimulator
                         Enter(Phase.Blowing, 1000);
                     break;
                 case Protocol.Commands.PRO_CMD_ERASE_APPLICATION:
-                    Type = Protocol.DeviceType.PRO_HANDSET_BOOTLOADER_DEVICE;
+                    Type = m_bootType;
                     Firmware = 2001;
                     m_image = new List<byte>();
                     m_imageSum = 0;
@@ -294,7 +304,7 @@ namespace DeviceSimulator
                         int length = (int)(app.endAddress - app.startAddress);
                         FirmwareImage = m_image.GetRange(0, Math.Min(length, m_image.Count)).ToArray();
                         FirmwareChecksum = app.pcChecksum;
-                        Type = Protocol.DeviceType.PRO_FC250_HANDSET_DEVICE;
+                        Type = m_appType;
                         Firmware = m_appFirmware;
                         m_image = null;
                     }

@@ -8,11 +8,15 @@ namespace DeviceSimulator
 {
     /// <summary>
     /// A unit on the bus: answers SLAVE_SPEAK with its status, acks commands (firmware 1070 and later),
-    /// answers read commands with the stored block of that type and stores every block written to it.
+    /// answers read commands with the stored block of that type and stores every block written to it. The MMU
+    /// base (PAMv3 controller) passes the options written to it on to its sampler board (OptionsPeer).
     /// </summary>
     public class SimUnit
     {
         protected const int STATUS_LENGTH = 600;
+        const byte RELAY_LAYOUT = 7;
+        // Where the project's RelayStatus parser reads the starter, horn and light outputs.
+        static readonly int OffStarter = ProbeRelay(r => r.starterRelayState), OffHorn = ProbeRelay(r => r.hornRelayState), OffLight = ProbeRelay(r => r.lightRelayState);
         protected readonly Simulator Sim;
         protected readonly object Sync = new object();
         protected readonly Dictionary<Protocol.PacketType, byte[]> Blocks = new Dictionary<Protocol.PacketType, byte[]>();
@@ -22,6 +26,8 @@ namespace DeviceSimulator
         protected uint Serial;
         protected ushort Firmware;
         protected Protocol.PacketType StatusType;
+        /// <summary>The unit that gets a copy of the MMU options written here (the base's sampler board).</summary>
+        public SimUnit OptionsPeer;
         /// <summary>Wave files taken by name.</summary>
         public readonly Dictionary<string, byte[]> WaveFiles = new Dictionary<string, byte[]>();
 
@@ -36,7 +42,7 @@ namespace DeviceSimulator
                 StatusType = Protocol.PacketType.PRO_PKT_TYPE_RELAY_STATUS;
                 Reads[Protocol.Commands.PRO_REL_CMD_READ_RELAY_STATUS_PKT] = StatusType;
                 Reads[Protocol.Commands.PRO_REL_CMD_READ_DATES_PKT] = Protocol.PacketType.PRO_PKT_TYPE_DATES;
-                Blocks[StatusType] = Preamble(Protocol.MagicNumber.PRO_MAGIC_NUMBER_RELAY_STATUS, 0, STATUS_LENGTH);
+                Blocks[StatusType] = Preamble(Protocol.MagicNumber.PRO_MAGIC_NUMBER_RELAY_STATUS, RELAY_LAYOUT, STATUS_LENGTH);
             }
             else if (type == Protocol.DeviceType.PRO_FC250_CAMERA_DEVICE)
             {
@@ -48,6 +54,18 @@ namespace DeviceSimulator
                 cam.preamble.length = 321;
                 Blocks[Protocol.PacketType.PRO_PKT_TYPE_CAMERA_DEVICE_OPTIONS] = Fit(cam.ToByteArray(), 321);
                 Reads[Protocol.Commands.PRO_CAM_CMD_READ_OPTIONS_PKT] = Protocol.PacketType.PRO_PKT_TYPE_CAMERA_DEVICE_OPTIONS;
+            }
+            else if (type == Protocol.DeviceType.PRO_MMU_BASE_DEVICE)
+            {
+                StatusType = Protocol.PacketType.PRO_PKT_TYPE_MMU_STATUS;
+                Reads[Protocol.Commands.PRO_HMB_CMD_READ_STATUS_PKT] = StatusType;
+                Reads[Protocol.Commands.PRO_CMD_READ_HANDSET_STATUS_PKT] = StatusType;
+                Reads[Protocol.Commands.PRO_HMB_CMD_READ_DATES_PKT] = Protocol.PacketType.PRO_PKT_TYPE_DATES;
+                Reads[Protocol.Commands.PRO_HMB_CMD_READ_DEVICE_OPTIONS_PKT] = Protocol.PacketType.PRO_PKT_TYPE_MMU_OPTIONS;
+                Reads[Protocol.Commands.PRO_CMD_READ_SOFTWARE_FLEX_FIELD] = Protocol.PacketType.PRO_PKT_TYPE_SOFTWARE_FLEX_FIELD;
+                Blocks[StatusType] = Preamble(Protocol.MagicNumber.PRO_MAGIC_NUMBER_CELL_APP_STATUS, 0, STATUS_LENGTH);
+                Blocks[Protocol.PacketType.PRO_PKT_TYPE_MMU_OPTIONS] = PamV3OptionsBlock(firmware);
+                Blocks[Protocol.PacketType.PRO_PKT_TYPE_SOFTWARE_FLEX_FIELD] = new Protocol.FlexField { lastPacket = 1 }.ToByteArray();
             }
             Protocol.Factory factory = new Protocol.Factory();
             factory.serialNumber = serial;
@@ -67,6 +85,31 @@ namespace DeviceSimulator
             Protocol.BlockPreamble p = new Protocol.BlockPreamble { magicNumber = magic, layout = layout, length = (ushort)length };
             Array.Copy(p.ToByteArray(), block, 7);
             return block;
+        }
+
+        static int ProbeRelay(Func<Protocol.RelayStatus, Protocol.RelayStatus.RelayState> field)
+        {
+            for (int i = 7; i < STATUS_LENGTH; i++)
+            {
+                Protocol.GenericPkt pkt = new Protocol.GenericPkt();
+                pkt.block[4] = RELAY_LAYOUT;
+                pkt.block[i] = 1;
+                Protocol.RelayStatus r = new Protocol.RelayStatus();
+                r.ParseBlock(ref pkt);
+                if (field(r) != Protocol.RelayStatus.RelayState.OPEN)
+                    return i;
+            }
+            throw new InvalidOperationException("field not found");
+        }
+
+        /// <summary>Empty PAMv3 options in the layout and length the PC uses for this firmware.</summary>
+        protected static byte[] PamV3OptionsBlock(ushort firmware)
+        {
+            int trim = firmware / 10;
+            Protocol.PamV3Options pam = new Protocol.PamV3Options();
+            pam.preamble.layout = (byte)(trim == 107 || trim == 108 ? 7 : (trim >= 109 && trim <= 111) || trim == 1118 || trim == 1119 ? 8 : 1);
+            pam.preamble.length = (ushort)(pam.preamble.layout == 7 ? 607 : pam.preamble.layout == 8 ? 639 : 839);
+            return Fit(pam.ToByteArray(), pam.preamble.length);
         }
 
         protected static byte[] Fit(byte[] bytes, int length)
@@ -92,7 +135,7 @@ namespace DeviceSimulator
                 {
                     Protocol.CommandPacket cp = new Protocol.CommandPacket();
                     cp.ParseBlock(ref pkt);
-                    if (Firmware >= 1070)
+                    if (Firmware >= 1070 || AcksAlways)
                         Ack(Protocol.PacketType.PRO_PKT_TYPE_COMMAND, (uint)cp.command, 0);
                     OnCommand(cp);
                 }
@@ -100,6 +143,16 @@ namespace DeviceSimulator
                 {
                     OnData(pkt);
                 }
+            }
+        }
+
+        /// <summary>PAMv3 units ack every command whatever their firmware.</summary>
+        bool AcksAlways
+        {
+            get
+            {
+                return Type == Protocol.DeviceType.PRO_PAMV3_SAMPLER_DEVICE || Type == Protocol.DeviceType.PRO_PAMV3_SAMPLER_BOOTLOADER_DEVICE
+                    || Type == Protocol.DeviceType.PRO_MMU_BASE_DEVICE || Type == Protocol.DeviceType.PRO_MMU_BOOTLOADER_DEVICE;
             }
         }
 
@@ -113,6 +166,22 @@ namespace DeviceSimulator
             Protocol.PacketType type;
             if (Reads.TryGetValue(cp.command, out type))
                 Reply(type, type == StatusType ? StatusBlock() : ReadBlock(type));
+            else if (Type == Protocol.DeviceType.PRO_FC250_RELAY_DEVICE)
+                SetOutput(cp.command);
+        }
+
+        /// <summary>The relay's starter, horn and light outputs follow its close / open commands (1 = closed).</summary>
+        void SetOutput(Protocol.Commands command)
+        {
+            switch (command)
+            {
+                case Protocol.Commands.PRO_REL_CMD_CLOSE_STARTER_RELAY: Blocks[StatusType][OffStarter] = 1; break;
+                case Protocol.Commands.PRO_REL_CMD_OPEN_STARTER_RELAY: Blocks[StatusType][OffStarter] = 0; break;
+                case Protocol.Commands.PRO_REL_CMD_CLOSE_HORN_RELAY: Blocks[StatusType][OffHorn] = 1; break;
+                case Protocol.Commands.PRO_REL_CMD_OPEN_HORN_RELAY: Blocks[StatusType][OffHorn] = 0; break;
+                case Protocol.Commands.PRO_REL_CMD_CLOSE_LIGHT_RELAY: Blocks[StatusType][OffLight] = 1; break;
+                case Protocol.Commands.PRO_REL_CMD_OPEN_LIGHT_RELAY: Blocks[StatusType][OffLight] = 0; break;
+            }
         }
 
         protected virtual byte[] StatusBlock()
@@ -150,6 +219,9 @@ namespace DeviceSimulator
                 if (type == Protocol.PacketType.PRO_PKT_TYPE_FACTORY && block.Length >= 11)
                     Serial = BitConverter.ToUInt32(block, 7);
                 OnStored(type, block);
+                if (type == Protocol.PacketType.PRO_PKT_TYPE_MMU_OPTIONS && OptionsPeer != null)
+                    lock (OptionsPeer.Sync)
+                        OptionsPeer.Blocks[type] = block;
             }
         }
 

@@ -1,6 +1,7 @@
 // Stand-in for the L250 interlock hardware behind the FTDI USB link: a handset (with a relay and a camera when
 // asked for) speaking the packet protocol of L250_DLL, over TCP on 127.0.0.1 (stubs/FTD2XX_NET dials it).
-// Usage: DeviceSimulator [--port 9250] [--serial 250123] [--fw 1115] [--relay] [--camera] [--brac 0.080]
+// Usage: DeviceSimulator [--port 9250] [--serial 250123] [--fw 1115] [--relay] [--camera] [--mmu] [--brac 0.080]
+// --mmu: an MMU (PAMv3 controller base and its sampler board, firmware 1005) in place of the handset.
 using System;
 using System.Collections.Generic;
 using System.Net;
@@ -22,11 +23,15 @@ namespace DeviceSimulator
         public SimHandset Handset { get; private set; }
         public int Port { get { return ((IPEndPoint)m_listener.LocalEndpoint).Port; } }
 
-        public Simulator(int port, uint serial, ushort firmware, bool relay, bool camera, float brac)
+        const ushort PAMV3_FIRMWARE = 1005;
+
+        public Simulator(int port, uint serial, ushort firmware, bool relay, bool camera, float brac, bool mmu = false)
         {
             m_listener = new TcpListener(IPAddress.Loopback, port);
-            Handset = new SimHandset(this, serial, firmware, brac);
+            Handset = new SimHandset(this, serial, mmu ? PAMV3_FIRMWARE : firmware, brac, mmu);
             m_units.Add(Handset);
+            if (mmu)
+                m_units.Add(new SimUnit(this, Protocol.DeviceType.PRO_MMU_BASE_DEVICE, serial + 3, PAMV3_FIRMWARE) { OptionsPeer = Handset });
             if (relay)
                 m_units.Add(new SimUnit(this, Protocol.DeviceType.PRO_FC250_RELAY_DEVICE, serial + 1, firmware));
             if (camera)
@@ -39,7 +44,7 @@ namespace DeviceSimulator
             uint serial = 250123;
             ushort fw = 1115;
             float brac = 0.080f;
-            bool relay = false, camera = false;
+            bool relay = false, camera = false, mmu = false;
             for (int i = 0; i < args.Length; i++)
             {
                 switch (args[i])
@@ -50,11 +55,12 @@ namespace DeviceSimulator
                     case "--brac": brac = float.Parse(args[++i], System.Globalization.CultureInfo.InvariantCulture); break;
                     case "--relay": relay = true; break;
                     case "--camera": camera = true; break;
+                    case "--mmu": mmu = true; break;
                 }
             }
-            Simulator sim = new Simulator(port, serial, fw, relay, camera, brac);
+            Simulator sim = new Simulator(port, serial, fw, relay, camera, brac, mmu);
             sim.Start();
-            Console.WriteLine("Device simulator: handset " + serial + " on 127.0.0.1:" + sim.Port);
+            Console.WriteLine("Device simulator: " + (mmu ? "MMU base " + (serial + 3) + ", sampler " : "handset ") + serial + " on 127.0.0.1:" + sim.Port);
             Thread.Sleep(Timeout.Infinite);
         }
 

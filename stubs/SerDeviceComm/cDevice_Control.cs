@@ -74,8 +74,8 @@ namespace SerDeviceComm
             public int LocationID, OptionFile;
             public TimeSpan ClockOffset;
             public DateTime ServiceDate = DateTime.Today.AddDays(30), LastCalibrationDate = DateTime.MinValue;
-            public cClientOptionDR ClientOptions = new cClientOptionDR();
-            public cDeviceOptionDR DeviceOptions = new cDeviceOptionDR();
+            public cClientOptionDR ClientOptions = new BRIDEVEL_DeviceCommon.cClientOptionDR();
+            public cDeviceOptionDR DeviceOptions = new BRIDEVEL_DeviceCommon.cDeviceOptionDR();
             public List<cEventlogFileDetailDR> Events = new List<cEventlogFileDetailDR>();
             public List<Image> Photos = new List<Image>();
             public Image ClientImage;
@@ -263,7 +263,7 @@ namespace SerDeviceComm
         {
             if (m_oUnit == null || oOptions == null)
                 return false;
-            m_oUnit.ClientOptions = Copy(oOptions);
+            m_oUnit.ClientOptions = Copy<BRIDEVEL_DeviceCommon.cClientOptionDR>(oOptions);
             OptionsUpload?.Invoke(100);
             return true;
         }
@@ -272,7 +272,7 @@ namespace SerDeviceComm
         {
             if (m_oUnit == null)
                 return false;
-            oOptions = Copy(m_oUnit.ClientOptions);
+            oOptions = Copy<BRIDEVEL_DeviceCommon.cClientOptionDR>(m_oUnit.ClientOptions);
             OptionsDownload?.Invoke(100);
             return true;
         }
@@ -281,7 +281,7 @@ namespace SerDeviceComm
         {
             if (m_oUnit == null || oOptions == null)
                 return false;
-            m_oUnit.DeviceOptions = Copy(oOptions);
+            m_oUnit.DeviceOptions = Copy<BRIDEVEL_DeviceCommon.cDeviceOptionDR>(oOptions);
             OptionsUpload?.Invoke(100);
             return true;
         }
@@ -290,14 +290,15 @@ namespace SerDeviceComm
         {
             if (m_oUnit == null)
                 return false;
-            oOptions = Copy(m_oUnit.DeviceOptions);
+            oOptions = Copy<BRIDEVEL_DeviceCommon.cDeviceOptionDR>(m_oUnit.DeviceOptions);
             OptionsDownload?.Invoke(100);
             return true;
         }
 
-        private static T Copy<T>(T o)
+        /// <summary>A copy as the BRIDEVEL_DeviceCommon class, which serves callers of either namespace's name.</summary>
+        private static T Copy<T>(object o)
         {
-            return (T)Newtonsoft.Json.JsonConvert.DeserializeObject(Newtonsoft.Json.JsonConvert.SerializeObject(o), o.GetType());
+            return Newtonsoft.Json.JsonConvert.DeserializeObject<T>(Newtonsoft.Json.JsonConvert.SerializeObject(o));
         }
         #endregion
 
@@ -470,7 +471,7 @@ namespace SerDeviceComm
                 return false;
             ClearClientInfo();
             m_oUnit.Events.Clear();
-            m_oUnit.ClientOptions = new cClientOptionDR();
+            m_oUnit.ClientOptions = new BRIDEVEL_DeviceCommon.cClientOptionDR();
             return true;
         }
 

@@ -579,9 +579,9 @@ namespace L250_DLL
             return SendCommand(device, Protocol.Commands.PRO_CAM_CMD_PLAY_PHRASE, false, (uint)phrase);
         }
 
-        public int SetRtuLed(CameraLedType led, bool on)
+        public int SetRtuLed(CameraLedType led, bool on, Protocol.DeviceType device = Protocol.DeviceType.PRO_FC250_RTU_DEVICE)
         {
-            return SendCommand(Protocol.DeviceType.PRO_FC250_RTU_DEVICE, Protocol.Commands.PRO_CAM_CMD_SET_LED, false, (uint)led, on ? 1u : 0u);
+            return SendCommand(device, Protocol.Commands.PRO_CAM_CMD_SET_LED, false, (uint)led, on ? 1u : 0u);
         }
 
         public int RtuRunClst(Protocol.CameraClst test, Protocol.DeviceType device = Protocol.DeviceType.PRO_FC250_RTU_DEVICE)
@@ -624,6 +624,22 @@ namespace L250_DLL
         public int ClearLastKnownDevices()
         {
             return SendCommand(Protocol.DeviceType.PRO_FC250_HANDSET_DEVICE, Protocol.Commands.PRO_CMD_CLEAR_LAST_KNOWN_DEVICES);
+        }
+
+        /// <summary>Closes or opens one of the relay's outputs: starter, horn or lights.</summary>
+        public int SetStarterRelay(bool close)
+        {
+            return SendCommand(Protocol.DeviceType.PRO_FC250_RELAY_DEVICE, close ? Protocol.Commands.PRO_REL_CMD_CLOSE_STARTER_RELAY : Protocol.Commands.PRO_REL_CMD_OPEN_STARTER_RELAY);
+        }
+
+        public int SetHornRelay(bool close)
+        {
+            return SendCommand(Protocol.DeviceType.PRO_FC250_RELAY_DEVICE, close ? Protocol.Commands.PRO_REL_CMD_CLOSE_HORN_RELAY : Protocol.Commands.PRO_REL_CMD_OPEN_HORN_RELAY);
+        }
+
+        public int SetLightRelay(bool close)
+        {
+            return SendCommand(Protocol.DeviceType.PRO_FC250_RELAY_DEVICE, close ? Protocol.Commands.PRO_REL_CMD_CLOSE_LIGHT_RELAY : Protocol.Commands.PRO_REL_CMD_OPEN_LIGHT_RELAY);
         }
 
         public int SetHybridRelay(bool close)

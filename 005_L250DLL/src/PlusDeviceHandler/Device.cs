@@ -256,7 +256,6 @@ namespace PlusDeviceHandler
         public virtual bool UpdateCameraFirmware(string sFile) { return false; }
         public virtual Image GetPicture() { return null; }
         public virtual bool VerifyTempSettings() { return true; }
-        public virtual bool VerifyInstallation(bool bIgnitionTest, bool bHornTest, bool bLightTest) { return false; }
         public virtual bool InsertEvent(EventLogCodeID eventID) { return false; }
         public virtual bool InsertEvent(EventLogCodeID eventID, DateTime eventTime) { return false; }
         public virtual bool InsertEvent(EventLogCodeID eventID, DateTime eventTime, int eventValue) { return false; }
@@ -302,10 +301,13 @@ namespace PlusDeviceHandler
         /// <summary>
         /// Sets each [UnifiedOption] property of the block from the option of its label: durations in the
         /// attribute's unit, values times the attribute's scale, enums by number. Options not in the
-        /// dictionary, or not convertible, leave the property as it was.
+        /// dictionary, or not convertible, leave the property as it was. A null block (a part not on the
+        /// unit, e.g. the handset of an MMU) is built new from the options.
         /// </summary>
         protected T DeviceOptionsFromDictionary<T>(IDictionary<string, object> dict, T block)
         {
+            if (block == null)
+                block = (T)Activator.CreateInstance(typeof(T));
             foreach (System.Reflection.PropertyInfo p in block.GetType().GetProperties())
             {
                 UnifiedOptionAttribute a = (UnifiedOptionAttribute)Attribute.GetCustomAttribute(p, typeof(UnifiedOptionAttribute));
@@ -321,9 +323,11 @@ namespace PlusDeviceHandler
             return block;
         }
 
-        /// <summary>Adds each [UnifiedOption] property of the block to the dictionary under its label, as the option's value type.</summary>
+        /// <summary>Adds each [UnifiedOption] property of the block to the dictionary under its label, as the option's value type (a null block, a part not on the unit, adds none).</summary>
         protected void DeviceOptionsToDictionary<T>(T block, ref IDictionary<string, object> dict)
         {
+            if (block == null)
+                return;
             foreach (System.Reflection.PropertyInfo p in block.GetType().GetProperties())
             {
                 UnifiedOptionAttribute a = (UnifiedOptionAttribute)Attribute.GetCustomAttribute(p, typeof(UnifiedOptionAttribute));

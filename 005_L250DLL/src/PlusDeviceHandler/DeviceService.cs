@@ -174,6 +174,49 @@ namespace PlusDeviceHandler
         public void CheckCameraRecall(ref bool bRecalled) { bRecalled = (ForceRecall || CameraMustBeSwapped) && CameraConnected; }
         #endregion
 
+        #region Install check
+        /// <summary>
+        /// The install check of the relay wiring (as cLSAXR's for the serial family): the starter test passes when the
+        /// ignition line is seen on or the technician says the engine started; the horn and light tests close the
+        /// output for half a second and pass when the technician saw it. The first failed test ends the check.
+        /// </summary>
+        public virtual bool VerifyInstallation(bool bIgnitionTest, bool bHornTest, bool bLightTest)
+        {
+            if (bIgnitionTest && !CheckIgnitionHookup() && !Confirmed("Did the engine start?", "Starter Relay Test"))
+                return false;
+            if (bHornTest && !PulseConfirmed(v => HornRelay = v, "The horn will be sounding momentarily", "Did you hear the horn honk?", "Horn Relay Test"))
+                return false;
+            if (bLightTest && !PulseConfirmed(v => LightRelay = v, "The lights will flash momentarily", "Did the lights flash?", "Light Relay Test"))
+                return false;
+            return true;
+        }
+
+        private bool PulseConfirmed(Action<bool> output, string sNotice, string sQuestion, string sTitle)
+        {
+            Ask(sNotice, sTitle, eMessageBoxType.OK_BOX);
+            System.Threading.Thread.Sleep(1000);
+            output(true);
+            System.Threading.Thread.Sleep(500);
+            output(false);
+            return Confirmed(sQuestion, sTitle);
+        }
+
+        /// <summary>Asks the technician (ShowMessageBox, answered in place) and reports the test PASSED or FAILED.</summary>
+        private bool Confirmed(string sQuestion, string sTitle)
+        {
+            bool yes = Ask(sQuestion, sTitle, eMessageBoxType.YES_NO_BOX) == System.Windows.Forms.DialogResult.Yes;
+            DeviceStatusMessage((yes ? "PASSED - " : "FAILED - ") + sTitle);
+            return yes;
+        }
+
+        private System.Windows.Forms.DialogResult Ask(string sMessage, string sTitle, eMessageBoxType eType)
+        {
+            MessageBoxArgs e = new MessageBoxArgs { Message = sMessage, Title = sTitle, MessageBoxType = eType, ForceOnTop = true };
+            OnShowMessageBox(e);
+            return e.DialogResult;
+        }
+        #endregion
+
         #region Small tests and camera
         public virtual bool DryGasDetect() { return false; }
         public virtual bool DryGasPurge() { return false; }

@@ -79,7 +79,8 @@ namespace PlusDeviceHandler
             hsOptions.vehicleId = Convert.ToUInt64(lVehicleID);
             hsOptions.jurisdictionId = Convert.ToUInt16(jurID);
             // The warm-up times always come from the device. Values in the dictionary are ignored.
-            HandsetOptions actualHsOptions = m_oDevice.GetHandsetOptions();
+            // A PAMv3 MMU has no handset: its block keeps the option set's times.
+            HandsetOptions actualHsOptions = m_oDevice.GetHandsetOptions() ?? hsOptions;
             hsOptions.warmupTime1 = actualHsOptions.warmupTime1;
             hsOptions.warmupTime2 = actualHsOptions.warmupTime2;
             hsOptions.warmupTime3 = actualHsOptions.warmupTime3;

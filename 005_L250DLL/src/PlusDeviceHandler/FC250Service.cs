@@ -39,6 +39,18 @@ namespace PlusDeviceHandler
             return JsonConvert.DeserializeObject<SortedDictionary<string, object>>(JsonConvert.SerializeObject(m_oFlexFieldCache));
         }
 
+        /// <summary>The relay's ignition line and its starter, horn and light outputs (closed = on).</summary>
+        public override bool IgnitionSwitch { get { return RelayConnected && (m_oDevice.GetRelayStatus(true)?.ignitionSwitch ?? false); } }
+        public override bool IgnitionRelay { get { return RelayOutputClosed(r => r.starterRelayState); } set { if (RelayConnected) m_oDevice.SetStarterRelay(value); } }
+        public override bool HornRelay { get { return RelayOutputClosed(r => r.hornRelayState); } set { if (RelayConnected) m_oDevice.SetHornRelay(value); } }
+        public override bool LightRelay { get { return RelayOutputClosed(r => r.lightRelayState); } set { if (RelayConnected) m_oDevice.SetLightRelay(value); } }
+
+        private bool RelayOutputClosed(Func<Protocol.RelayStatus, Protocol.RelayStatus.RelayState> output)
+        {
+            Protocol.RelayStatus rs = RelayConnected ? m_oDevice.GetRelayStatus(true) : null;
+            return rs != null && output(rs) == Protocol.RelayStatus.RelayState.CLOSED;
+        }
+
         public bool SetHybridRelay(bool bClosed)
         {
             return RelayConnected && m_oDevice.SetHybridRelay(bClosed) > 0;
@@ -48,6 +60,16 @@ namespace PlusDeviceHandler
         public bool ClearLastKnownInfo()
         {
             return m_oDevice.ClearLastKnownDevices() > 0;
+        }
+
+        /// <summary>The camera's green, red or blue LED on (flashing shows as on) or off; "camera" is its red LED.</summary>
+        public override bool SetCameraLED(SerDeviceComm.eLedTypes type, SerDeviceComm.eLedStates state)
+        {
+            if (!CameraConnected)
+                return false;
+            L250.CameraLedType led = type == SerDeviceComm.eLedTypes.Green ? L250.CameraLedType.GREEN
+                : type == SerDeviceComm.eLedTypes.Blue ? L250.CameraLedType.BLUE : L250.CameraLedType.RED;
+            return m_oDevice.SetRtuLed(led, state != SerDeviceComm.eLedStates.Off, Protocol.DeviceType.PRO_FC250_CAMERA_DEVICE) > 0;
         }
 
         public override bool TakePicture()
@@ -196,8 +218,9 @@ namespace PlusDeviceHandler
 
         /// <summary>
         /// Builds the MMU's options (the unit's option set, the vehicle and jurisdiction of oArgs, the client's
-        /// programmed test times) and writes them to the handset, camera and PAM parts. bRemoval (deinstall, the
-        /// old unit of an exchange) writes no test plan.
+        /// programmed test times) and writes them to the handset, camera and PAM parts (a PAMv3 MMU has no handset:
+        /// its block is built from the option set alone). bRemoval (deinstall, the old unit of an exchange) writes
+        /// no test plan.
         /// </summary>
         public bool MMU_SetOptions(MMUServiceArgs oArgs, bool bRemoval)
         {
@@ -206,7 +229,7 @@ namespace PlusDeviceHandler
             Protocol.HandsetOptions hs = m_oDevice.GetHandsetOptions();
             Protocol.CameraOptions cam = m_oDevice.GetCameraOptions(Protocol.DeviceType.PRO_FC250_HANDSET_DEVICE);
             Protocol.Engineering eng = m_oDevice.GetHandsetEngineering();
-            if (hs == null || eng == null)
+            if ((HandsetConnected && hs == null) || eng == null)
             {
                 DeviceStatus("No options returned from device.");
                 return false;

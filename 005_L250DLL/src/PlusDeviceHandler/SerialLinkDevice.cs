@@ -204,6 +204,12 @@ namespace PlusDeviceHandler
                 return new Bitmap(image);
         }
         public override bool SetCameraLED(eLedTypes type, eLedStates state) { return m_oLink.SetCameraLed(type, state); }
+        public override bool SetCameraSerialNumber(string sSerial) { return m_oLink.SetCameraSerialNumber(sSerial); }
+        public override bool StoreClientImage() { return m_oLink.StoreClientImage(); }
+        public override bool DryGasDetect() { return m_oLink.DryGasDetect(); }
+        public override bool DryGasPurge() { return m_oLink.DryGasPurge(); }
+        public override void ChangeAlternatorSwitchMode() { m_oLink.ChangeAlternatorSwitchMode(); }
+        public override void ChangeIgnitionSwitchMode() { m_oLink.ChangeIgnitionSwitchMode(); }
         public override bool SendCommand(string sCmd) { return m_oLink.SendCommand(sCmd); }
         public override string GetResponse() { return m_oLink.GetResponse(); }
         public override bool HandsetCLST(int iTest, int iDetail) { return m_oLink.HandsetClst(iTest, iDetail) > 0; }

@@ -1,9 +1,13 @@
 // Stand-in for the state's GARNOREN interlock web service (ILMGWSWCF, called by 012 SharedBusi's Colorado servicing
 // compliance): driver eligibility, install, check-in, removal eligibility, removal, licence-plate update and the
-// driver's vehicles. The state's drivers are the back end's clients (licence number and date of birth); the state's
-// interlock accounts are kept in the store ("GarnorenAccounts"). Errors use the service's codes (WebServiceErrors).
+// driver's vehicles; for the e-signing site, the technician's documents to sign and a sign-in code. The state's
+// drivers are the back end's clients (licence number and date of birth); the state's interlock accounts are kept in
+// the store ("GarnorenAccounts"), the documents awaiting a technician's signature in "TechSignatureReports"
+// (LocationID, ClientID, AppointmentID, WebUserID, Signed), the codes given in "ResetCodes". Errors use the
+// service's codes (WebServiceErrors).
 using System;
 using System.Linq;
+using System.Security.Cryptography;
 using System.ServiceModel;
 using System.Text;
 using Newtonsoft.Json.Linq;
@@ -22,6 +26,8 @@ namespace BackEnd.Partners
         [OperationContract] void RemoveInterlock(RemovalDetails RemovalDetails, ref RemovalResult RemovalResult, ref Errors Errors, long PlusVehicleID);
         [OperationContract] void CheckInVehicle(CheckInDetails CheckInDetails, ref CheckInResult CheckInResult, ref Errors Errors, long PlusVehicleID);
         [OperationContract] void UpdateLicensePlate(ref UpdateLicensePlateDetails UpdateLicensePlateDetails, ref Errors Errors);
+        [OperationContract] int GetTechSignatureReportCount(int vLocationID, long vClientID, int vWebUserID, int vAppointmentID);
+        [OperationContract] cUserResetCode GenerateResetCodeForPlusWebUser(string vUsername, string vPassword, int vWebUserID, int vPortalId);
     }
 
     [ServiceBehavior(InstanceContextMode = InstanceContextMode.Single, ConcurrencyMode = ConcurrencyMode.Multiple)]
@@ -163,6 +169,31 @@ namespace BackEnd.Partners
                 a["LicensePlateState"] = d.NewLicensePlateState;
                 S.Save();
                 d.Message = "License plate of account " + d.AccountId + " is now " + d.NewLicensePlateState + " " + d.NewLicensePlateNumber;
+            }
+        }
+
+        /// <summary>The appointment's documents the technician has not signed yet.</summary>
+        public int GetTechSignatureReportCount(int vLocationID, long vClientID, int vWebUserID, int vAppointmentID)
+        {
+            lock (S.Lock)
+                return S.Rows("TechSignatureReports", "AppointmentID", vAppointmentID).Count(r => (int?)r["LocationID"] == vLocationID
+                    && (long?)r["ClientID"] == vClientID && (int?)r["WebUserID"] == vWebUserID && (bool?)r["Signed"] != true);
+        }
+
+        /// <summary>A one-time sign-in code for the back end's web user, refused unless the name, password and id match.</summary>
+        public cUserResetCode GenerateResetCodeForPlusWebUser(string vUsername, string vPassword, int vWebUserID, int vPortalId)
+        {
+            string sHash;
+            using (var oSha = SHA256.Create())
+                sHash = string.Concat(oSha.ComputeHash(Encoding.UTF8.GetBytes(vPassword ?? "")).Select(b => b.ToString("x2")));
+            lock (S.Lock)
+            {
+                if (!S.Rows("WebUsers", "UserName", vUsername).Any(u => (string)u["PasswordHash"] == sHash && (int)u["WebUserID"] == vWebUserID))
+                    throw new FaultException("Invalid user name or password");
+                var oCode = new cUserResetCode { ResetCode = Guid.NewGuid().ToString("N") };
+                S.Add("ResetCodes", new JObject { ["ResetCode"] = oCode.ResetCode, ["WebUserID"] = vWebUserID, ["PortalId"] = vPortalId, ["AddDT"] = DateTime.Now });
+                S.Save();
+                return oCode;
             }
         }
 

@@ -20,8 +20,8 @@ namespace BackEnd.Unified
             oRepo.AddServiceEndpoint(typeof(LocalRepositoryWebService), oBinding, "");
             var oTest = new ServiceHost(typeof(TestService), new Uri(oBase, "TestService.svc"));
             oTest.AddServiceEndpoint(typeof(TestService), oBinding, "");
-            // No help page: Mono serves it on a transaction-flow binding whose listener leaves an open TransactionScope
-            // on the thread that opens the host (completed, not disposed, on Close), and Npgsql then fails on that thread.
+            // No help page: Mono serves it on a transaction-flow binding whose listener leaves a TransactionScope on the
+            // thread that opens the host, never disposed (Close completes it); Npgsql's Open then throws on that thread.
             foreach (ServiceHost oHost in new[] { oRepo, oTest }) oHost.Description.Behaviors.Find<ServiceDebugBehavior>().HttpHelpPageEnabled = false;
             oRepo.Open();
             oTest.Open();
