@@ -6,14 +6,14 @@ namespace LSA_DeviceCommon
     /// <summary>Settings and serial-number rules shared by the device code.</summary>
     public static class cLSAX
     {
-        /// <summary>Where downloaded event logs and the link logs (LLF) are written.</summary>
+        /// <summary>Where downloaded event logs and the link logs (LLF) are written; null while no folder is set.</summary>
         public static string EventLogDirectory { get; private set; }
         public static string LLFDirectory { get; private set; }
 
         public static void SetEventLogDirectory(string sEventLogDir, string sLLFDir)
         {
-            EventLogDirectory = sEventLogDir;
-            LLFDirectory = sLLFDir;
+            EventLogDirectory = string.IsNullOrEmpty(sEventLogDir) ? null : sEventLogDir;
+            LLFDirectory = string.IsNullOrEmpty(sLLFDir) ? null : sLLFDir;
         }
 
         /// <summary>The firmware unit type of a device part (the firmware repository is keyed by it).</summary>

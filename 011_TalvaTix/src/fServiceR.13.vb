@@ -150,7 +150,7 @@ Partial Public Class fServiceR
       System.Threading.Thread.Sleep(5000)
     End If
 
-    If eventlogResult.result AndAlso Not String.IsNullOrWhiteSpace(m_sEventLogPath) Then
+    If eventlogResult.result = Device.eEventLogDownloadResult.Success AndAlso Not String.IsNullOrWhiteSpace(m_sEventLogPath) Then
       ' A missing or unreadable report definition is only logged. The viewer below is still
       ' opened.
       If Not System.IO.File.Exists(System.IO.Path.Combine(m_oClientData.GetSSRSDir(), "Eventlog_Summary_Offline.rdl")) Then

@@ -18,8 +18,19 @@ namespace PlusClientData {
         public LocationID LocationID { get; set; }
         public string HandsetComm { get; set; } = "";
         public string DryGasComm { get; set; } = "";
-        public string EventLogDirAppData { get; set; } = "";
-        public string FirmwareDirAppData { get; set; } = "";
+        private string m_sEventLogDirAppData = "";
+        /// <summary>The event log folder; EventLogs under the client data folder when none is set.</summary>
+        public string EventLogDirAppData {
+            get { return string.IsNullOrEmpty(m_sEventLogDirAppData) && DefaultDir != null ? Path.Combine(DefaultDir, "EventLogs") : m_sEventLogDirAppData; }
+            set { m_sEventLogDirAppData = value ?? ""; }
+        }
+
+        private string m_sFirmwareDirAppData = "";
+        /// <summary>The firmware folder; Firmware under the client data folder when none is set.</summary>
+        public string FirmwareDirAppData {
+            get { return string.IsNullOrEmpty(m_sFirmwareDirAppData) && DefaultDir != null ? Path.Combine(DefaultDir, "Firmware") : m_sFirmwareDirAppData; }
+            set { m_sFirmwareDirAppData = value ?? ""; }
+        }
         public bool RemoveLog { get; set; }
         public int SnapshotInterval { get; set; } = 60;
         public bool SnapshotUpdateEnabled { get; set; } = true;
@@ -50,9 +61,9 @@ namespace PlusClientData {
             set { m_sLLFDirectory = value ?? ""; }
         }
 
-        /// <summary>The event log folder: the one set, else EventLogs under the client data folder.</summary>
+        /// <summary>The event log folder (EventLogDirAppData).</summary>
         [XmlIgnore] public string LogDirectory {
-            get { return string.IsNullOrEmpty(EventLogDirAppData) && DefaultDir != null ? Path.Combine(DefaultDir, "EventLogs") : EventLogDirAppData; }
+            get { return EventLogDirAppData; }
         }
 
         private int m_iSolutionBlows;

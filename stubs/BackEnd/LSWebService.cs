@@ -398,8 +398,12 @@ namespace BackEnd {
             var oRequest = JsonConvert.DeserializeObject<PlusBusi.cQuickService.QuickServiceStartRequest>(startDataJSON);
             return J(QS_QuickServiceStart(session, new[] { oRequest.HandsetSerial, oRequest.RelaySerial, oRequest.CameraSerial }.FirstOrDefault(s => !string.IsNullOrEmpty(s)) ?? ""));
         }
-        public void QS_StartRequest(DataWebSession session, PlusBusi.cQuickService.QuickServiceStartResponse response, PlusBusi.cQuickService.QuickServiceStartRequest request) {
+        /// <summary>The start of a Quick Service: what QS_QuickServiceStart answers for the request's first serial, with the client's options.</summary>
+        public void QS_StartRequest(DataWebSession session, ref PlusBusi.cQuickService.QuickServiceStartResponse response, PlusBusi.cQuickService.QuickServiceStartRequest request) {
             Write(() => S.Add("QSLog", new JObject { ["Event"] = "StartRequest", ["Request"] = JObject.FromObject(request), ["AddDT"] = DateTime.Now }));
+            response = QS_QuickServiceStart(session, new[] { request.HandsetSerial, request.RelaySerial, request.CameraSerial }.FirstOrDefault(s => !string.IsNullOrEmpty(s)) ?? "");
+            long? lClientID = (long?)response.oClient?.ClientID;
+            response.ClientsOptions = lClientID == null ? null : Read(() => Store.As<BRIDEVEL_DeviceCommon.cClientOptionDR>(S.Find("ClientOptions", "ClientID", lClientID)));
         }
         public void QS_LogEvent(DataWebSession session, string eventName) { Write(() => S.Add("QSLog", new JObject { ["Event"] = eventName, ["WebUserID"] = session?.WebUserID, ["AddDT"] = DateTime.Now })); }
         public void QS_LogMessage(DataWebSession session, string logItemJSON) { Write(() => S.Add("QSLog", new JObject { ["Event"] = "Message", ["Item"] = JToken.Parse(logItemJSON), ["AddDT"] = DateTime.Now })); }

@@ -43,8 +43,11 @@ namespace BackEnd {
             oBinding.ReaderQuotas.MaxArrayLength = int.MaxValue;
             oBinding.ReaderQuotas.MaxStringContentLength = int.MaxValue;
             oHost.AddServiceEndpoint(tContract, oBinding, "");
-            oHost.Description.Behaviors.Add(new ServiceMetadataBehavior { HttpGetEnabled = true });
+            // Metadata on this binding and no help page: Mono's default binding for both is a transaction-flow binding whose
+            // listener leaves a TransactionScope, never disposed, on the thread that opens the host.
+            oHost.Description.Behaviors.Add(new ServiceMetadataBehavior { HttpGetEnabled = true, HttpGetBinding = oBinding });
             oHost.Description.Behaviors.Find<ServiceDebugBehavior>().IncludeExceptionDetailInFaults = true;
+            oHost.Description.Behaviors.Find<ServiceDebugBehavior>().HttpHelpPageEnabled = false;
             return oHost;
         }
 

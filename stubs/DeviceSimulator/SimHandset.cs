@@ -26,7 +26,6 @@ namespace DeviceSimulator
         readonly List<byte[]> m_flex = new List<byte[]>();
         readonly Timer m_timer;
         readonly ushort m_appFirmware;
-        TimeSpan m_clockOffset = TimeSpan.Zero;
         int m_logNext = -1;
         Phase m_phase = Phase.Idle;
         DateTime m_phaseEnd;
@@ -65,6 +64,8 @@ namespace DeviceSimulator
             Reads[Protocol.Commands.PRO_CMD_READ_BLOW_PKT] = Protocol.PacketType.PRO_PKT_TYPE_BLOW;
             Reads[Protocol.Commands.PRO_CMD_READ_FC_ANALYSIS_PACKET] = Protocol.PacketType.PRO_PKT_TYPE_FC_ANALYSIS;
             Reads[Protocol.Commands.PRO_CMD_READ_CALIBRATION_PKT] = Protocol.PacketType.PRO_PKT_TYPE_HANDSET_CALIBRATION;
+            Reads[Protocol.Commands.PRO_CMD_READ_SERVICE_PROVIDER_PKT] = Protocol.PacketType.PRO_PKT_TYPE_SERVICE_PROVIDER;
+            Blocks[Protocol.PacketType.PRO_PKT_TYPE_SERVICE_PROVIDER] = Preamble(Protocol.MagicNumber.PRO_MAGIC_NUMBER_SERVICE_PROVIDER, 0, 363);
             SeedOptions();
             Blocks[Protocol.PacketType.PRO_PKT_TYPE_BLOW] = Preamble(Protocol.MagicNumber.PRO_MAGIC_NUMBER_BLOW_BLOCK, 0, 100);
             Blocks[Protocol.PacketType.PRO_PKT_TYPE_FC_ANALYSIS] = Preamble(Protocol.MagicNumber.PRO_MAGIC_NUMBER_ANALYSIS_METHOD, 0, 100);
@@ -129,8 +130,6 @@ namespace DeviceSimulator
 
         bool InBootloader { get { return Type == m_bootType; } }
 
-        public DateTime Clock { get { return DateTime.Now + m_clockOffset; } }
-
         public List<Protocol.Event> EventLog { get { lock (Sync) return new List<Protocol.Event>(m_log); } }
 
         void AddEvent(DateTime time, Protocol.Events id, ushort details)
@@ -171,30 +170,6 @@ namespace DeviceSimulator
             return Blocks[StatusType];
         }
 
-        /// <summary>Dates are read with the clock running on from the last time set.</summary>
-        protected override byte[] ReadBlock(Protocol.PacketType type)
-        {
-            if (type != Protocol.PacketType.PRO_PKT_TYPE_DATES)
-                return base.ReadBlock(type);
-            Protocol.GenericPkt pkt = new Protocol.GenericPkt();
-            Blocks[type].CopyTo(pkt.block, 0);
-            Protocol.Dates dates = new Protocol.Dates();
-            dates.ParseBlock(ref pkt);
-            dates.currentDate = dates.currentDate.FromSystemDateTime(Clock);
-            return Fit(dates.ToByteArray(), Blocks[type].Length);
-        }
-
-        protected override void OnStored(Protocol.PacketType type, byte[] block)
-        {
-            if (type != Protocol.PacketType.PRO_PKT_TYPE_DATES)
-                return;
-            Protocol.GenericPkt pkt = new Protocol.GenericPkt();
-            block.CopyTo(pkt.block, 0);
-            Protocol.Dates dates = new Protocol.Dates();
-            dates.ParseBlock(ref pkt);
-            m_clockOffset = dates.currentDate.ToSystemDateTime() - DateTime.Now;
-        }
-
         protected override void OnCommand(Protocol.CommandPacket cp)
         {
             switch (cp.command)
@@ -216,6 +191,7 @@ namespace DeviceSimulator
                     SendLogBlock();
                     break;
                 case Protocol.Commands.PRO_CMD_HS_ACK_LAST_PACKET:
+                case Protocol.Commands.PRO_CAM_CMD_ACK_LAST_PACKET:   // the sampler's ack of a block
                     if (m_logNext >= 0)
                         SendLogBlock();
                     break;

@@ -26,6 +26,8 @@ namespace DeviceSimulator
         protected uint Serial;
         protected ushort Firmware;
         protected Protocol.PacketType StatusType;
+        TimeSpan m_clockOffset = TimeSpan.Zero;
+        public DateTime Clock { get { return DateTime.Now + m_clockOffset; } }
         /// <summary>The unit that gets a copy of the MMU options written here (the base's sampler board).</summary>
         public SimUnit OptionsPeer;
         /// <summary>Wave files taken by name.</summary>
@@ -189,9 +191,17 @@ namespace DeviceSimulator
             return Blocks[StatusType];
         }
 
+        /// <summary>Dates are read with the unit's clock running on from the last time set.</summary>
         protected virtual byte[] ReadBlock(Protocol.PacketType type)
         {
-            return Blocks[type];
+            if (type != Protocol.PacketType.PRO_PKT_TYPE_DATES)
+                return Blocks[type];
+            Protocol.GenericPkt pkt = new Protocol.GenericPkt();
+            Blocks[type].CopyTo(pkt.block, 0);
+            Protocol.Dates dates = new Protocol.Dates();
+            dates.ParseBlock(ref pkt);
+            dates.currentDate = dates.currentDate.FromSystemDateTime(Clock);
+            return Fit(dates.ToByteArray(), Blocks[type].Length);
         }
 
         /// <summary>A written block replaces the stored one of its type; wave files are collected packet by packet.</summary>
@@ -225,7 +235,17 @@ namespace DeviceSimulator
             }
         }
 
-        protected virtual void OnStored(Protocol.PacketType type, byte[] block) { }
+        /// <summary>Dates written set the unit's clock.</summary>
+        protected virtual void OnStored(Protocol.PacketType type, byte[] block)
+        {
+            if (type != Protocol.PacketType.PRO_PKT_TYPE_DATES)
+                return;
+            Protocol.GenericPkt pkt = new Protocol.GenericPkt();
+            block.CopyTo(pkt.block, 0);
+            Protocol.Dates dates = new Protocol.Dates();
+            dates.ParseBlock(ref pkt);
+            m_clockOffset = dates.currentDate.ToSystemDateTime() - DateTime.Now;
+        }
 
         protected void Ack(Protocol.PacketType type, uint detail1, uint detail2)
         {

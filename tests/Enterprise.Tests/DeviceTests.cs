@@ -202,44 +202,33 @@ namespace Enterprise.Tests
         }
 
         [Fact]
-        public void Mmu_answers_as_base_and_sampler_and_takes_the_client_and_its_options()
+        public void Mmu_is_found_as_base_and_sampler_and_services_through_the_sampler()
         {
             Simulator sim = new Simulator(0, 250900, 1115, false, false, 0.080f, true);
             sim.Start();
             string saved = Environment.GetEnvironmentVariable("DEVICE_SIMULATOR");
             Environment.SetEnvironmentVariable("DEVICE_SIMULATOR", "127.0.0.1:" + sim.Port);
             FC250 unit = (FC250)cDeviceFactory.GetFC250(new PlusClientData.cClientData("1.0"), false);
+            string file = Path.Combine(Path.GetTempPath(), "mmutest_" + Guid.NewGuid().ToString("N") + ".ev2");
             try
             {
-                var sw = System.Diagnostics.Stopwatch.StartNew();
                 Assert.True(unit.Connect("", "", false, true, true, false));
-                Console.WriteLine("connect " + sw.ElapsedMilliseconds);
                 Assert.True(unit.IsHmu());
                 Assert.False(unit.HandsetConnected);
                 Assert.Equal("0250903", unit.MMUBaseSerialNumber);
-                Assert.Equal("0250900", unit.PAMV3SamplerBoardSerialNumber);
-                sw.Restart();
-                var args = new PlusDeviceHandler.Device.MMUServiceArgs { ClientID = 42, VehicleID = 4711, JurisdictionID = 7, ClientFirstName = "A", ClientLastName = "B" };
-                args.ProgramTestTimes.Add(new cProgramTestTime { Enable = true, StartTime = new DateTime(2000, 1, 1, 8, 0, 0), EndTime = new DateTime(2000, 1, 1, 9, 0, 0) });
-                Assert.True(unit.MMU_WriteClientInfo(args));
-                Console.WriteLine("client " + sw.ElapsedMilliseconds);
-                sw.Restart();
-                Assert.True(unit.MMU_SetOptions(args, false));
-                Console.WriteLine("options " + sw.ElapsedMilliseconds);
+                Assert.Equal("0250900", unit.PAMSerialNumber);
+                // The client's vehicle goes into the base's PAMv3 options, which the base hands on to its sampler.
+                Assert.True(unit.MMU_WriteClientInfo(new PlusDeviceHandler.Device.MMUServiceArgs { ClientID = 42, VehicleID = 4711, JurisdictionID = 7 }));
                 Assert.Equal(4711ul, unit.m_oDevice.GetPAMV3Options(Protocol.DeviceType.PRO_PAMV3_SAMPLER_DEVICE).vehicleId);
-                sw.Restart();
-                string file = Path.Combine(Path.GetTempPath(), "mmutest_" + Guid.NewGuid().ToString("N") + ".ev2");
                 var result = unit.DownloadEventLog(PlusDomain.EventLogServiceID.Calibration, false, ref file, false, true, true, false, null, false, false, false);
                 Assert.Equal(PlusDeviceHandler.Device.eEventLogDownloadResult.Success, result.result);
-                Console.WriteLine("log " + sw.ElapsedMilliseconds);
-                File.Delete(file);
-                sw.Restart();
-                Assert.True(unit.SyncClock());
-                Console.WriteLine("clock " + sw.ElapsedMilliseconds);
-                sw.Restart();
+                Assert.Equal(sim.Handset.EventLog.Count, cEventLogSerializable.DecryptEventlog(file).Events.Count);
+                Assert.True(unit.ClearEventLog());
+                Assert.Empty(sim.Handset.EventLog);
+                Assert.True(unit.ClearClientInfo());
+                Assert.Equal(0ul, unit.m_oDevice.GetPAMV3Options(Protocol.DeviceType.PRO_PAMV3_SAMPLER_DEVICE).vehicleId);
                 var props = new SerDeviceComm.cCalibrationProperties { Solution = 0.080m, Tolerance = 0.005m, DryGasEnable = true };
                 Assert.Equal(PlusDeviceHandler.Device.eCalibrationResult.Success, unit.Calibrate(props));
-                Console.WriteLine("cal " + sw.ElapsedMilliseconds);
             }
             finally
             {
@@ -247,6 +236,7 @@ namespace Enterprise.Tests
                 unit.StopLLFWriter();
                 sim.Stop();
                 Environment.SetEnvironmentVariable("DEVICE_SIMULATOR", saved);
+                File.Delete(file);
             }
         }
 

@@ -1,24 +1,24 @@
 Imports Newtonsoft.Json.Linq
 
 ''' <summary>
-''' The back-end stand-in (stubs/BackEnd, started on a free loopback port with its own data folder) and the
-''' handset simulator, with the program's settings pointed at both and a technician logged in.
+''' The back-end stand-in (stubs/BackEnd, started on a free loopback port with its own data folder), with the
+''' program's settings pointed at it.
 ''' </summary>
 Public Class ServiceFixture
     Implements IDisposable
 
-    Public ReadOnly Sim As DeviceSimulator.Simulator
+    Public Const k_Location As PlusDomain.LocationID = CType(12, PlusDomain.LocationID)
     Public ReadOnly DataDir As String = IO.Path.Combine(IO.Path.GetTempPath(), "svcbackend_" & Guid.NewGuid().ToString("N"))
     Private ReadOnly m_oBackEnd As Process
 
     Public Sub New()
-        Sim = New DeviceSimulator.Simulator(0, 250779, 1115, False, False, 0.08F)
-        Sim.Start()
-        Environment.SetEnvironmentVariable("DEVICE_SIMULATOR", "127.0.0.1:" & Sim.Port)
-
-        ' The seed, and the steps the back end gives a Quick Service install in the seed's jurisdiction.
+        ' The seed, with the client's booked install visit as the scheduled next appointment, the location's second
+        ' address line and phone, and the steps the back end gives a Quick Service install in the seed's jurisdiction.
         Dim sBin As String = IO.Path.GetFullPath(IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "../../../../../stubs/BackEnd/bin/Debug/net48"))
         Dim oState As JObject = JObject.Parse(IO.File.ReadAllText(IO.Path.Combine(sBin, "seed.json")))
+        oState("Appointments").Single(Function(x) CInt(x("AppointmentID")) = 9002)("AppointmentStatusID") = CInt(PlusDomain.AppointmentStatusID.Scheduled)
+        oState("Locations")(0)("Address2") = ""
+        oState("Locations")(0)("Phone2") = "508-555-0101"
         Dim aSteps As JArray = oState("QSServiceSteps")
         For Each oStep In {Tuple.Create(8, "Clock sync"), Tuple.Create(4, "Calibration"), Tuple.Create(15, "Store client info"), Tuple.Create(13, "Set service date")}
             aSteps.Add(New JObject From {{"QSServiceStepID", oStep.Item1}, {"Name", oStep.Item2}, {"QSServiceID", CInt(PlusDomain.QSServiceID.InstallService)}, {"JurisdictionID", 1}})
@@ -54,18 +54,13 @@ Public Class ServiceFixture
         End If
     End Sub
 
-    ''' <summary>A client logged in as the seeded technician, at the seeded location.</summary>
+    ''' <summary>A client logged in as the seeded technician, with the location's data downloaded as the login does.</summary>
     Public Function LoggedInClient() As PlusClientData.cClientData
         Dim oClientData As New PlusClientData.cClientData("1.0")
         Assert.Null(oClientData.SetLogin(oClientData.Login("tech", "tech123")))
+        oClientData.GetDataStatic().UpdateStaticData(k_Location, True)
+        oClientData.GetDataLocation(k_Location).UpdateSnapshot()
         Return oClientData
-    End Function
-
-    ''' <summary>A handset connected to the simulator.</summary>
-    Public Function ConnectedDevice(ByVal oClientData As PlusClientData.IClientData) As PlusDeviceHandler.FC250
-        Dim oDevice = CType(PlusDeviceHandler.cDeviceFactory.GetFC250(oClientData, False), PlusDeviceHandler.FC250)
-        Assert.True(oDevice.Connect("", "", False, True, True, False))
-        Return oDevice
     End Function
 
     ''' <summary>A table of the back end's stored state.</summary>
@@ -75,7 +70,6 @@ Public Class ServiceFixture
 
     Public Sub Dispose() Implements IDisposable.Dispose
         m_oBackEnd.Kill()
-        Sim.Stop()
     End Sub
 End Class
 
@@ -83,18 +77,67 @@ End Class
 ''' The service jobs of the program against the back-end stand-in and the handset simulator. Runs under Xvfb.
 ''' </summary>
 Public Class ServiceTests
-    Implements IClassFixture(Of ServiceFixture)
+    Implements IClassFixture(Of ServiceFixture), IDisposable
 
     Private ReadOnly m_f As ServiceFixture
+    Private ReadOnly m_oSim As New DeviceSimulator.Simulator(0, 250779, 1115, False, False, 0.08F)
+    ''' <summary>Message boxes shown while a test runs: their text; each is closed so that the run goes on.</summary>
+    Private ReadOnly m_rMessages As New List(Of String)
+    Private WithEvents m_tMessages As New Timer With {.Interval = 250, .Enabled = True}
+
+    ''' <summary>The event log report's count of events, read when the report viewer opens.</summary>
+    Private m_sReportTotalEvents As String
 
     Public Sub New(ByVal f As ServiceFixture)
         m_f = f
+        m_oSim.Start()
+        Environment.SetEnvironmentVariable("DEVICE_SIMULATOR", "127.0.0.1:" & m_oSim.Port)
     End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        m_tMessages.Dispose()
+        m_oSim.Stop()
+    End Sub
+
+    Private Sub CloseDialogs(sender As Object, e As EventArgs) Handles m_tMessages.Tick
+        m_tMessages.Stop()
+        For Each f As Form In Application.OpenForms.Cast(Of Form).ToList()
+            If f.GetType().Name = "MessageBoxForm" Then
+                m_rMessages.Add(CStr(f.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)?.GetValue(f)))
+                f.Close()
+            ElseIf TypeOf f Is MelmeVan.fSSRS_ReportViewer Then
+                m_sReportTotalEvents = CStr(ReportGrid(f, "usp_Rpt_EvtLogDetail_Client").Rows(0).Cells("TotalEvents").Value)
+                f.Close()
+            End If
+        Next
+        m_tMessages.Start()
+    End Sub
+
+    Private Function ConnectedDevice(ByVal oClientData As PlusClientData.IClientData) As PlusDeviceHandler.FC250
+        Dim oDevice = CType(PlusDeviceHandler.cDeviceFactory.GetFC250(oClientData, False), PlusDeviceHandler.FC250)
+        Assert.True(oDevice.Connect("", "", False, True, True, False))
+        Return oDevice
+    End Function
+
+    ''' <summary>
+    ''' The service console, shown, with the simulator's handset as the unit it connected and its toolbar set as its
+    ''' Connect leaves it (Connect itself takes the device type from the main window).
+    ''' </summary>
+    Private Function ServiceConsole(ByVal oClientData As PlusClientData.cClientData) As TalvaTix.fServiceR
+        Dim f As New TalvaTix.fServiceR(Nothing, oClientData)
+        f.Show()
+        Application.DoEvents()
+        Const eMember As Reflection.BindingFlags = Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance
+        GetType(TalvaTix.fServiceR).GetProperty("m_oInterlock", eMember).SetValue(f, ConnectedDevice(oClientData))
+        GetType(TalvaTix.fServiceR).GetField("m_bConnected", eMember).SetValue(f, True)
+        GetType(TalvaTix.fServiceR).GetMethod("ToggleToolbarButtons", eMember).Invoke(f, Nothing)
+        Return f
+    End Function
 
     <Fact>
     Public Sub QuickServiceInstallRunsItsStepsOnTheUnitAndSavesTheInvoice()
         Dim oClientData As PlusClientData.cClientData = m_f.LoggedInClient()
-        Dim oDevice As PlusDeviceHandler.FC250 = m_f.ConnectedDevice(oClientData)
+        Dim oDevice As PlusDeviceHandler.FC250 = ConnectedDevice(oClientData)
         Const lClientID As Long = 5002, lVehicleID As Long = 500201
         Dim iAppointmentID As Integer = oClientData.LSWebService.QS_CreateApp(lVehicleID, PlusDomain.ServiceID.Install, oClientData.DataWebSession)
 
@@ -109,23 +152,32 @@ Public Class ServiceTests
             fInvoice.NextInvoiceNumber = 1
             fInvoice.Show()
             Application.DoEvents()
+            Find(fInvoice, "txtOdometer").Text = "48210"
             Find(fInvoice, "txtPaymentAmt").Text = "80"
             Click(Find(fInvoice, "butAddPayment"))
             Click(Find(fInvoice, "butSave"))
         End Using
+        Assert.Empty(m_rMessages)
         Dim oInvoice As JObject = m_f.Rows("Invoices").Single(Function(x) CInt(x("AppointmentID")) = iAppointmentID)
         Assert.Equal("Install", CStr(oInvoice("DetailItems")(0)("Description")))
 
-        ' The service the invoice is followed by, with the unit's serials and the client's items.
+        ' The service the invoice is followed by, with the unit's serials, the client's items and the location's address.
+        Dim oLocation As PlusDataTransfer.cLocationDR = oClientData.GetLocationDR(ServiceFixture.k_Location)
         Dim oArgs As New PlusDeviceHandler.Device.QuickServiceArgs With {
+            .location_address1 = oLocation.Address1, .location_address2 = oLocation.Address2, .location_cityStateZip = oLocation.City & ", " & oLocation.State & " " & oLocation.Zip,
+            .location_phone = oLocation.Phone2, .ClientBrandID = PlusDomain.BrandID.CydeZo,
             .ServiceID = PlusDomain.ServiceID.Install, .ClientID = lClientID, .VehicleID = lVehicleID, .AppointmentID = iAppointmentID, .JurisdictionID = 1, .LocationID = 12,
             .WebUserID = 101, .ClientFirstName = "Sam", .ClientLastName = "Sober", .HandsetSerial = oDevice.HandsetSerialNumber, .RelaySerial = oDevice.RelaySerialNumber,
             .CameraSerial = oDevice.CameraSerialNumber, .IsHandsetOnlyService = True, .ForceCalibration = True, .NextServiceDate = Date.Today.AddDays(30),
             .CalibrationInfo = New SerDeviceComm.cCalibrationProperties With {.Solution = 0.08D, .Tolerance = 0.005D, .DryGasEnable = True}}
         Dim oService As New TalvaTix.QSService(oDevice, oClientData, oArgs, PlusDomain.QSServiceID.InstallService, oClientData.LSWebService, 1, Nothing, True)
         Dim rSteps As List(Of TalvaTix.ServiceStep) = oService.Steps
-        Assert.Equal(PlusDeviceHandler.Device.eDeviceReturnValue.SUCCESSFUL, oService.RunService(rSteps, False))
+        Dim rStatus As New List(Of String)
+        AddHandler oService.ServiceStatusMessage, Sub(s, e) rStatus.Add(e.message)
+        AddHandler oService.MessageBox, Sub(s, e) rStatus.Add(e.message)
+        Assert.True(oService.RunService(rSteps, False) = PlusDeviceHandler.Device.eDeviceReturnValue.SUCCESSFUL, String.Join(vbLf, rStatus.Concat(m_rMessages)))
 
+        Assert.Empty(m_rMessages)
         Assert.All(rSteps, Sub(s) Assert.Equal(TalvaTix.eServiceStepResult.Success, s.Result.Result))
         Assert.Equal(2, CInt(m_f.Rows("Appointments").Single(Function(x) CInt(x("AppointmentID")) = iAppointmentID)("AppointmentStatusID")))
         Assert.Contains(m_f.Rows("Calibrations"), Function(x) CStr(x("Serial")) = oArgs.HandsetSerial AndAlso CBool(x("IsPass")))
@@ -135,13 +187,52 @@ Public Class ServiceTests
         oDevice.Disconnect()
     End Sub
 
-    Private Shared Function Find(ByVal f As Form, ByVal sName As String) As Control
+    <Fact>
+    Public Sub EventLogDownloadedAtTheServiceConsoleReachesTheReport()
+        Dim oClientData As PlusClientData.cClientData = m_f.LoggedInClient()
+        oClientData.SettingsGeneral.EventLogDirAppData = IO.Path.Combine(IO.Path.GetTempPath(), "svclogs_" & Guid.NewGuid().ToString("N"))
+        Using f As TalvaTix.fServiceR = ServiceConsole(oClientData)
+            Click(ToolItem(f, "tbutDownloadEventlog"))
+            Assert.Empty(m_rMessages)
+            Assert.Equal(m_oSim.Handset.EventLog.Count.ToString(), m_sReportTotalEvents)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub CalibrationAtTheServiceConsoleIsSavedForTheBackEnd()
+        Dim oClientData As PlusClientData.cClientData = m_f.LoggedInClient()
+        oClientData.SettingsGeneral.SolutionValue = 80
+        Using f As TalvaTix.fServiceR = ServiceConsole(oClientData)
+            Click(ToolItem(f, "tsmiDebugCalibration_Calibrate"))
+            Assert.Empty(m_rMessages)
+            oClientData.GetManifestWork().CompleteManifestAndSync()
+            Assert.Contains(m_f.Rows("Calibrations"), Function(x) CStr(x("Serial")) = "0250779" AndAlso CInt(x("Result")) = 80 AndAlso CBool(x("IsPass")))
+        End Using
+    End Sub
+
+    Private Shared Function Find(ByVal f As Control, ByVal sName As String) As Control
         Return f.Controls.Find(sName, True).Single()
     End Function
 
-    ' A button of a form not in front cannot be clicked by PerformClick; its Click is raised directly.
-    Private Shared Sub Click(ByVal oButton As Control)
-        GetType(Control).GetMethod("OnClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(oButton, New Object() {EventArgs.Empty})
+    Private Shared Function ToolItem(ByVal f As Form, ByVal sName As String) As ToolStripItem
+        Return CType(f.GetType().GetField("_" & sName, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(f), ToolStripItem)
+    End Function
+
+    ''' <summary>The grid of the report viewer's page for the data set, brought to the front.</summary>
+    Private Shared Function ReportGrid(ByVal f As Form, ByVal sDataSet As String) As DataGridView
+        Dim oPage As TabPage = Descendants(f).OfType(Of TabPage)().Single(Function(p) p.Text = sDataSet)
+        CType(oPage.Parent, TabControl).SelectedTab = oPage
+        Application.DoEvents()
+        Return Descendants(oPage).OfType(Of DataGridView)().First()
+    End Function
+
+    Private Shared Function Descendants(ByVal oParent As Control) As IEnumerable(Of Control)
+        Return oParent.Controls.Cast(Of Control)().SelectMany(Function(c) {c}.Concat(Descendants(c)))
+    End Function
+
+    ' A control or menu item of a form not in front cannot be clicked by PerformClick; its Click is raised directly.
+    Private Shared Sub Click(ByVal oItem As Object)
+        oItem.GetType().GetMethod("OnClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance, Nothing, {GetType(EventArgs)}, Nothing).Invoke(oItem, New Object() {EventArgs.Empty})
     End Sub
 
 End Class

@@ -146,13 +146,13 @@ namespace L250_DLL
             }
         }
 
-        /// <summary>Clears the event log of a device; PRO_NULL_DEVICE means the handset, allDevices adds the relay and camera.</summary>
+        /// <summary>Clears the event log of a device; PRO_NULL_DEVICE means the handset (an MMU's sampler), allDevices adds the relay and camera.</summary>
         public int ClearLog(Protocol.DeviceType device, bool allDevices = false)
         {
             int result = 1;
             if (device == Protocol.DeviceType.PRO_NULL_DEVICE)
-                device = Protocol.DeviceType.PRO_FC250_HANDSET_DEVICE;
-            if (device == Protocol.DeviceType.PRO_FC250_HANDSET_DEVICE && handsetInfo.isConnected)
+                device = TestDevice;
+            if ((device == Protocol.DeviceType.PRO_FC250_HANDSET_DEVICE || device == Protocol.DeviceType.PRO_PAMV3_SAMPLER_DEVICE) && DeviceIsConnected(device))
                 result = Math.Min(result, SendCommand(device, Protocol.Commands.PRO_CMD_CLEAR_EVENT_LOG_DATA));
             if ((allDevices || device == Protocol.DeviceType.PRO_FC250_RELAY_DEVICE) && relayInfo.isConnected)
                 result = Math.Min(result, SendCommand(Protocol.DeviceType.PRO_FC250_RELAY_DEVICE, Protocol.Commands.PRO_REL_CMD_CLEAR_EVENT_LOG_DATA));
@@ -608,6 +608,18 @@ namespace L250_DLL
         public int HandsetClst(uint test, int detail)
         {
             return SendCommand(TestDevice, Protocol.Commands.PRO_CMD_DO_CLST_FUNCTION, false, test, (uint)detail);
+        }
+
+        /// <summary>Clears the grace periods the handset (or sampler) is running.</summary>
+        public int ResetGracePeriods()
+        {
+            return SendCommand(TestDevice, Protocol.Commands.PRO_CMD_RESET_GRACE_PERIODS);
+        }
+
+        /// <summary>Ends the relay's test mode that driving its outputs by hand starts.</summary>
+        public int ClearRelayTestTimer()
+        {
+            return SendCommand(Protocol.DeviceType.PRO_FC250_RELAY_DEVICE, Protocol.Commands.PRO_REL_CMD_CLEAR_TEST_MODE_TIMER);
         }
 
         public int ClearHandsetFailures()

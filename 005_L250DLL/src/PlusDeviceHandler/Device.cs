@@ -189,7 +189,8 @@ namespace PlusDeviceHandler
         public abstract void Disconnect();
         public virtual bool ConnectForBuild(bool bVMS = false) { return Connect("", "", false, true, false, bVMS); }
         public virtual void PowerDown() { }
-        public void PowerDownUnit() { PowerDown(); Disconnect(); }
+        /// <summary>Powers the unit down before a service run; the link stays open for the steps that follow (their status polls wake it).</summary>
+        public void PowerDownUnit() { PowerDown(); }
         #endregion
 
         #region Service operations

@@ -89,7 +89,8 @@ namespace PlusDeviceHandler
         public bool ISAMConnected { get { return m_oDevice.isamInfo.isConnected; } }
         public override bool IsHmu() { return HmbConnected || SamplerBoardConnected; }
 
-        private string SerialOf(L250.DeviceInfo info) { return info.isConnected ? formatSerial(info.serial) : ""; }
+        /// <summary>The part's serial; a part not connected reads as serial -1 ("00000-1"), the value the forms test for.</summary>
+        private string SerialOf(L250.DeviceInfo info) { return formatSerial(info.isConnected ? info.serial : -1); }
         public override string HandsetSerialNumber { get { return SerialOf(m_oDevice.handsetInfo); } set { SetPartSerial(L250_DLL.Protocol.DeviceType.PRO_FC250_HANDSET_DEVICE, m_oDevice.handsetInfo, value); } }
         public override string RelaySerialNumber { get { return SerialOf(m_oDevice.relayInfo); } set { SetPartSerial(L250_DLL.Protocol.DeviceType.PRO_FC250_RELAY_DEVICE, m_oDevice.relayInfo, value); } }
         public override string CameraSerialNumber { get { return SerialOf(m_oDevice.cameraInfo); } set { SetPartSerial(L250_DLL.Protocol.DeviceType.PRO_FC250_CAMERA_DEVICE, m_oDevice.cameraInfo, value); } }
@@ -465,9 +466,10 @@ namespace PlusDeviceHandler
         #endregion
 
         #region Client and options
+        /// <summary>Clears the vehicle and jurisdiction from the unit: the handset's options, or a PAMv3 MMU's options (no handset).</summary>
         public override bool ClearClientInfo()
         {
-            return QS_ClearClientInfoFromOptions();
+            return HandsetConnected || !SamplerBoardConnected ? QS_ClearClientInfoFromOptions() : MMU_WriteClientInfo(new MMUServiceArgs());
         }
 
         public override cClientOptionDR DownloadClientOptions()

@@ -51,6 +51,12 @@ namespace PlusDeviceHandler
             return rs != null && output(rs) == Protocol.RelayStatus.RelayState.CLOSED;
         }
 
+        public override bool ClearRelayTimer() { return RelayConnected && m_oDevice.ClearRelayTestTimer() > 0; }
+        public override bool ResetGrace() { return m_oDevice.ResetGracePeriods() > 0; }
+
+        /// <summary>The handset's built-in flutter pump test (as Display runs its display test).</summary>
+        public override bool PumpTest() { return HandsetCLST((int)Protocol.HandsetClst.FLUTTER_PUMP, -1); }
+
         public bool SetHybridRelay(bool bClosed)
         {
             return RelayConnected && m_oDevice.SetHybridRelay(bClosed) > 0;

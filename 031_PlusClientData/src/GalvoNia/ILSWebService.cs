@@ -5,6 +5,7 @@ using PlusDataTransfer;
 namespace PlusClientData.GalvoNia {
     /// <summary>The back end's web service, with the operations the client calls.</summary>
     [System.ServiceModel.ServiceContractAttribute(ConfigurationName="GalvoNia.ILSWebService")]
+    [System.ServiceModel.ServiceKnownTypeAttribute(typeof(BRIDEVEL_DeviceCommon.cClientOptionDR))] // QuickServiceStartResponse.ClientsOptions
     public interface ILSWebService {
         [System.ServiceModel.OperationContractAttribute()] void OnlineCheck();
         [System.ServiceModel.OperationContractAttribute()] PlusClientData.cSecurityLocalLoginDR IID_Login(string userName, string password);
@@ -120,7 +121,7 @@ namespace PlusClientData.GalvoNia {
         [System.ServiceModel.OperationContractAttribute()] bool QS_ProcessInstallChanges(DataWebSession session, string installChangesJSON, int jurisdictionID);
         [System.ServiceModel.OperationContractAttribute()] PlusBusi.cQuickService.QuickServiceStartResponse QS_QuickServiceStart(DataWebSession session, string serialNumber);
         [System.ServiceModel.OperationContractAttribute()] void QS_SaveClientMonitoringIntvl(DataWebSession session, long clientID, byte monitoringIntvl, int jurisdictionID);
-        [System.ServiceModel.OperationContractAttribute()] void QS_StartRequest(DataWebSession session, PlusBusi.cQuickService.QuickServiceStartResponse response, PlusBusi.cQuickService.QuickServiceStartRequest request);
+        [System.ServiceModel.OperationContractAttribute()] void QS_StartRequest(DataWebSession session, ref PlusBusi.cQuickService.QuickServiceStartResponse response, PlusBusi.cQuickService.QuickServiceStartRequest request);
         [System.ServiceModel.OperationContractAttribute()] void QS_UpdateFirmwareForUnit(DataWebSession session, int jurisdictionID, string serialNumber, int deviceType, string firmwareVersion, int webUserID);
         [System.ServiceModel.OperationContractAttribute()] void QS_UpdateHSOnlyInterlockExchangeRecords(DataWebSession session, long vehicleID, string handsetSerialNumber, int jurisdictionID, long swapToVehicleID, DateTime nextServiceDT, int webUserID);
         [System.ServiceModel.OperationContractAttribute()] void RecordCalibration(DataWebSession session, int jurisdictionID, cCalibrationDR calibration, int webUserID);

@@ -1,13 +1,14 @@
 using System;
 using System.Collections.Generic;
+using System.Linq;
 using PlusDataTransfer;
 
 namespace PlusClientData.GalvoNia {
     /// <summary>Client proxy of ILSWebService; the endpoint comes from the config name or from a binding and address.</summary>
     [System.Diagnostics.DebuggerStepThroughAttribute()]
     public class LSWebServiceClient : System.ServiceModel.ClientBase<PlusClientData.GalvoNia.ILSWebService>, PlusClientData.GalvoNia.ILSWebService {
-        public LSWebServiceClient(string endpointConfigurationName, string remoteAddress) : base(endpointConfigurationName, remoteAddress) { }
-        public LSWebServiceClient(System.ServiceModel.Channels.Binding binding, System.ServiceModel.EndpointAddress remoteAddress) : base(binding, remoteAddress) { }
+        public LSWebServiceClient(string endpointConfigurationName, string remoteAddress) : base(endpointConfigurationName, remoteAddress) { KnownTypesOperationBehavior.Apply(Endpoint); }
+        public LSWebServiceClient(System.ServiceModel.Channels.Binding binding, System.ServiceModel.EndpointAddress remoteAddress) : base(binding, remoteAddress) { KnownTypesOperationBehavior.Apply(Endpoint); }
         public void OnlineCheck() { base.Channel.OnlineCheck(); }
         public PlusClientData.cSecurityLocalLoginDR IID_Login(string userName, string password) { return base.Channel.IID_Login(userName, password); }
         public string IID_GetStaticDataLocation(DataWebSession session, int staticDataGroup, int locationID, int jurisdictionID) { return base.Channel.IID_GetStaticDataLocation(session, staticDataGroup, locationID, jurisdictionID); }
@@ -122,7 +123,7 @@ namespace PlusClientData.GalvoNia {
         public bool QS_ProcessInstallChanges(DataWebSession session, string installChangesJSON, int jurisdictionID) { return base.Channel.QS_ProcessInstallChanges(session, installChangesJSON, jurisdictionID); }
         public PlusBusi.cQuickService.QuickServiceStartResponse QS_QuickServiceStart(DataWebSession session, string serialNumber) { return base.Channel.QS_QuickServiceStart(session, serialNumber); }
         public void QS_SaveClientMonitoringIntvl(DataWebSession session, long clientID, byte monitoringIntvl, int jurisdictionID) { base.Channel.QS_SaveClientMonitoringIntvl(session, clientID, monitoringIntvl, jurisdictionID); }
-        public void QS_StartRequest(DataWebSession session, PlusBusi.cQuickService.QuickServiceStartResponse response, PlusBusi.cQuickService.QuickServiceStartRequest request) { base.Channel.QS_StartRequest(session, response, request); }
+        public void QS_StartRequest(DataWebSession session, ref PlusBusi.cQuickService.QuickServiceStartResponse response, PlusBusi.cQuickService.QuickServiceStartRequest request) { base.Channel.QS_StartRequest(session, ref response, request); }
         public void QS_UpdateFirmwareForUnit(DataWebSession session, int jurisdictionID, string serialNumber, int deviceType, string firmwareVersion, int webUserID) { base.Channel.QS_UpdateFirmwareForUnit(session, jurisdictionID, serialNumber, deviceType, firmwareVersion, webUserID); }
         public void QS_UpdateHSOnlyInterlockExchangeRecords(DataWebSession session, long vehicleID, string handsetSerialNumber, int jurisdictionID, long swapToVehicleID, DateTime nextServiceDT, int webUserID) { base.Channel.QS_UpdateHSOnlyInterlockExchangeRecords(session, vehicleID, handsetSerialNumber, jurisdictionID, swapToVehicleID, nextServiceDT, webUserID); }
         public void RecordCalibration(DataWebSession session, int jurisdictionID, cCalibrationDR calibration, int webUserID) { base.Channel.RecordCalibration(session, jurisdictionID, calibration, webUserID); }
@@ -139,5 +140,34 @@ namespace PlusClientData.GalvoNia {
         public void UpdateIMEINumber(DataWebSession session, string imeiNumber, string cameraSerialNumber, bool goodIMEI, int webUserID, int locationID, int jurisdictionID) { base.Channel.UpdateIMEINumber(session, imeiNumber, cameraSerialNumber, goodIMEI, webUserID, locationID, jurisdictionID); }
         public void UpdateVehicleLastServiceComplete(DataWebSession session, long vehicleID, DateTime serviceDT, int locationID, int serviceID, int webUserID, int jurisdictionID) { base.Channel.UpdateVehicleLastServiceComplete(session, vehicleID, serviceDT, locationID, serviceID, webUserID, jurisdictionID); }
         public PlusDomain.MMUReferenceImageUploadResult UploadReferenceImage(DataWebSession session, int jurisdictionID, long clientID, byte[] image) { return base.Channel.UploadReferenceImage(session, jurisdictionID, clientID, image); }
+    }
+
+    /// <summary>
+    /// Serializers that also know the contract's ServiceKnownType types: Mono's client leaves them out, so an object-typed
+    /// member (QuickServiceStartResponse.ClientsOptions) would not read back.
+    /// </summary>
+    internal class KnownTypesOperationBehavior : System.ServiceModel.Description.DataContractSerializerOperationBehavior {
+        private readonly Type[] m_aKnownTypes;
+
+        private KnownTypesOperationBehavior(System.ServiceModel.Description.OperationDescription oOperation, Type[] aKnownTypes) : base(oOperation) {
+            m_aKnownTypes = aKnownTypes;
+        }
+
+        public static void Apply(System.ServiceModel.Description.ServiceEndpoint oEndpoint) {
+            Type[] aTypes = oEndpoint.Contract.ContractType.GetCustomAttributes(typeof(System.ServiceModel.ServiceKnownTypeAttribute), true)
+                .Cast<System.ServiceModel.ServiceKnownTypeAttribute>().Select(x => x.Type).ToArray();
+            foreach (System.ServiceModel.Description.OperationDescription oOperation in oEndpoint.Contract.Operations) {
+                oOperation.Behaviors.Remove<System.ServiceModel.Description.DataContractSerializerOperationBehavior>();
+                oOperation.Behaviors.Add(new KnownTypesOperationBehavior(oOperation, aTypes));
+            }
+        }
+
+        public override System.Runtime.Serialization.XmlObjectSerializer CreateSerializer(Type type, string name, string ns, IList<Type> knownTypes) {
+            return base.CreateSerializer(type, name, ns, (knownTypes ?? new Type[0]).Concat(m_aKnownTypes).ToList());
+        }
+
+        public override System.Runtime.Serialization.XmlObjectSerializer CreateSerializer(Type type, System.Xml.XmlDictionaryString name, System.Xml.XmlDictionaryString ns, IList<Type> knownTypes) {
+            return base.CreateSerializer(type, name, ns, (knownTypes ?? new Type[0]).Concat(m_aKnownTypes).ToList());
+        }
     }
 }
