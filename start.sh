@@ -9,10 +9,12 @@ out=bin/Debug/net48
 dotnet build Enterprise.sln -nologo -v q >/dev/null || { echo "build failed: dotnet build Enterprise.sln"; exit 1; }
 bash database/start.sh || exit 1
 export MONO_IOMAP=all
+# The workstation's clock is in the seeded location's time zone (Attleboro, UTC-5 with DST): fMain checks it at login.
+export TZ=America/New_York
 pids=()
 trap 'kill "${pids[@]}" 2>/dev/null' EXIT
 mono "stubs/BackEnd/$out/BackEnd.exe" --port 8090 & pids+=($!)
 mono "stubs/DeviceSimulator/$out/DeviceSimulator.exe" --port 9250 & pids+=($!)
 sleep 2
 client="011_TalvaTix/src/$out/TalvaTix.exe"
-if [ -n "${DISPLAY:-}" ]; then mono "$client" "$@"; else xvfb-run -a mono "$client" "$@"; fi
+if [ -n "${DISPLAY:-}" ]; then mono "$client" "$@"; else xvfb-run -a -s "-screen 0 1600x1000x24" mono "$client" "$@"; fi

@@ -2149,7 +2149,8 @@ OFFLINE:
 
         scaninvUrl = scaninvUrl + "Inventory/ScanOperations.aspx?brand=CydeZo&locid=" + locid + "&wu=" + wuid + "&ts=" + ts + "&hash=" + hash
 
-        Process.Start(New ProcessStartInfo(scaninvUrl))
+        ' Mono's shell execute finds the desktop's URL opener (xdg-open) but does not run it, so it is named here.
+        Process.Start(If(Environment.OSVersion.Platform = PlatformID.Unix, New ProcessStartInfo("xdg-open", """" & scaninvUrl & """"), New ProcessStartInfo(scaninvUrl)))
 
     End Sub
 

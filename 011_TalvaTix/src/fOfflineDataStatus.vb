@@ -89,7 +89,7 @@ Public Class fOfflineDataStatus
                 Dim unified = Newtonsoft.Json.JsonConvert.DeserializeObject(Of PlusDataTransfer.cLocationLocalRepositoryDR)(m_oClientData.LSWebService.GetUnifiedLocationInformation(m_oClientData.DataWebSession, Convert.ToInt32(oLoc.LocationID), m_oClientData.GetJurisdictionID(), m_oClientData.LoginDR.WebUserID))
                 Dim unifiedPath = m_oClientData.GetOfflinePath("unified\")
                 Dim encryptedUnified = PlusCommon.cCrypt.Encrypt(Newtonsoft.Json.JsonConvert.SerializeObject(unified, Newtonsoft.Json.Formatting.Indented))
-                IO.File.WriteAllText(IO.Path.Combine(unifiedPath, String.Format("PlusLocation{0}.json", oLoc.LocationID)), encryptedUnified)
+                IO.File.WriteAllText(IO.Path.Combine(unifiedPath, String.Format("PlusLocation{0}.json", CInt(oLoc.LocationID))), encryptedUnified)
 
             End If
             ' This runs for every row, checked or not.

@@ -17,7 +17,7 @@ namespace PlusClientData {
         public int GetDocCountToBeSignedVA(LocationID iLocationID, long lClientID, int iWebUserID, int iAppointmentID) {
             var oClient = NewGarnorenClient();
             try {
-                return oClient.GetTechSignatureReportCount((int)iLocationID, lClientID, iWebUserID, iAppointmentID);
+                return GalvoNia.WebCall.Run(() => oClient.GetTechSignatureReportCount((int)iLocationID, lClientID, iWebUserID, iAppointmentID));
             } finally {
                 oClient.Abort();
             }
@@ -27,7 +27,7 @@ namespace PlusClientData {
         public VERAService.Token GetVASSOToken(string sUserName, string sPassword, int iWebUserID) {
             var oClient = NewGarnorenClient();
             try {
-                return new VERAService.Token { ResetCode = oClient.GenerateResetCodeForPlusWebUser(sUserName, PlusCommon.cCrypt.Decrypt(sPassword), iWebUserID, 0).ResetCode };
+                return new VERAService.Token { ResetCode = GalvoNia.WebCall.Run(() => oClient.GenerateResetCodeForPlusWebUser(sUserName, PlusCommon.cCrypt.Decrypt(sPassword), iWebUserID, 0)).ResetCode };
             } finally {
                 oClient.Abort();
             }

@@ -153,12 +153,12 @@ namespace PlusClientData {
             return m_oLLFMutex;
         }
 
-        /// <summary>Appends a line to today's LLF log (under the LLF mutex).</summary>
+        /// <summary>Appends a line to today's LLF log, TalvaTix_dd_MM_yyyy.llf (the date as Send LLF reads it), under the LLF mutex.</summary>
         public void WriteLLF(string sText) {
             if (!m_oLLFMutex.WaitOne(5000)) return;
             try {
                 Directory.CreateDirectory(SettingsGeneral.LLFDirectory);
-                File.AppendAllText(Path.Combine(SettingsGeneral.LLFDirectory, DateTime.Now.ToString("yyyyMMdd") + ".llf"),
+                File.AppendAllText(Path.Combine(SettingsGeneral.LLFDirectory, "TalvaTix_" + DateTime.Now.ToString("dd_MM_yyyy") + ".llf"),
                     DateTime.Now.ToString("yyyy-MM-dd HH:mm:ss.fff") + " v" + m_sVersion + " " + sText + Environment.NewLine);
             } finally {
                 m_oLLFMutex.ReleaseMutex();

@@ -140,7 +140,7 @@ namespace PlusClientData {
         public static bool LoadOptionsRepository(int[] aUnifiedOptionIDs, GalvoNia.ILSWebService oWebService) {
             if (oWebService is ClientBase<GalvoNia.ILSWebService> oClient)
                 SetUnifiedServiceAddress(oClient.Endpoint.Address.Uri);
-            return UnifiedLocalRepository.Options.LoadOptionsRepository(aUnifiedOptionIDs);
+            return GalvoNia.WebCall.Run(() => UnifiedLocalRepository.Options.LoadOptionsRepository(aUnifiedOptionIDs));
         }
 
         /// <summary>The unified repository service is on the web service's host (PlusMVC/UnifiedLocalRepositoryWebService.svc).</summary>

@@ -82,11 +82,11 @@ namespace PlusClientData {
         public void UpdateLocation(LocationID iLocationID) {
             Download(StaticDataGroup.Location, iLocationID);
             Download(StaticDataGroup.Jurisdiction, iLocationID);
-            UnifiedLocalRepository.UnifiedLocalRepositoryManager.LoadLocation((int)iLocationID);
+            GalvoNia.WebCall.Run(() => UnifiedLocalRepository.UnifiedLocalRepositoryManager.LoadLocation((int)iLocationID));
         }
 
         public void UpdateUnifiedBase() {
-            UnifiedLocalRepository.UnifiedLocalRepositoryManager.LoadBase();
+            GalvoNia.WebCall.Run(() => UnifiedLocalRepository.UnifiedLocalRepositoryManager.LoadBase());
         }
 
         internal void Download(StaticDataGroup eGroup, LocationID iLocationID) {

@@ -11,8 +11,8 @@ namespace PlusClientData {
 
     public class cDataWebService : ClientBase<IDataWebService>, IDataWebService {
         public cDataWebService(System.ServiceModel.Channels.Binding binding, EndpointAddress remoteAddress) : base(binding, remoteAddress) { }
-        public bool VerifyUnitExists(string sSessionToken, string sSerialNumber, int iJurisdictionID) { return Channel.VerifyUnitExists(sSessionToken, sSerialNumber, iJurisdictionID); }
-        public int ProcessEventLogUploaded(string sSessionToken, PlusDataTransfer.cEventLogDR oEventLogDR, bool bUploaded, int iJurisdictionID, int iWebUserID) { return Channel.ProcessEventLogUploaded(sSessionToken, oEventLogDR, bUploaded, iJurisdictionID, iWebUserID); }
-        public System.Collections.Generic.List<PlusDataTransfer.cAppointmentDR> GetMonitorAppointments(string sSessionToken, long lClientID) { return Channel.GetMonitorAppointments(sSessionToken, lClientID); }
+        public bool VerifyUnitExists(string sSessionToken, string sSerialNumber, int iJurisdictionID) { return GalvoNia.WebCall.Run(() => Channel.VerifyUnitExists(sSessionToken, sSerialNumber, iJurisdictionID)); }
+        public int ProcessEventLogUploaded(string sSessionToken, PlusDataTransfer.cEventLogDR oEventLogDR, bool bUploaded, int iJurisdictionID, int iWebUserID) { return GalvoNia.WebCall.Run(() => Channel.ProcessEventLogUploaded(sSessionToken, oEventLogDR, bUploaded, iJurisdictionID, iWebUserID)); }
+        public System.Collections.Generic.List<PlusDataTransfer.cAppointmentDR> GetMonitorAppointments(string sSessionToken, long lClientID) { return GalvoNia.WebCall.Run(() => Channel.GetMonitorAppointments(sSessionToken, lClientID)); }
     }
 }

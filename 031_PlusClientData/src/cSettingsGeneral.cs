@@ -55,9 +55,9 @@ namespace PlusClientData {
         public int NextAppointmentID { get; set; } = -1;
 
         private string m_sLLFDirectory = "";
-        /// <summary>The folder of the LLF logs; the LLF folder under the client data folder when none is set.</summary>
+        /// <summary>The folder of the LLF logs; llf under the event log folder when none is set (where Send LLF reads them).</summary>
         public string LLFDirectory {
-            get { return string.IsNullOrEmpty(m_sLLFDirectory) && DefaultDir != null ? Path.Combine(DefaultDir, "LLF") : m_sLLFDirectory; }
+            get { return string.IsNullOrEmpty(m_sLLFDirectory) && DefaultDir != null ? Path.Combine(LogDirectory, "llf") : m_sLLFDirectory; }
             set { m_sLLFDirectory = value ?? ""; }
         }
 

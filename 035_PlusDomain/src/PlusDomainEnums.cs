@@ -629,7 +629,7 @@ namespace PlusDomain
         FleetMonitor = 13,
         FleetSwap = 14,
         FleetTransferVehicle = 15,
-        InstallService = 16,
+        InstallService = INSTALL,
         MonitorQSService = 17,
         ReceiveMail = 18,
         ReInstall = 19,

@@ -282,6 +282,7 @@ namespace BackEnd {
                 JObject oUnit = Unit((string)oLoc["Serial"]);
                 if (oUnit == null) return J(Errors("Unit " + (string)oLoc["Serial"] + " does not exist."));
                 oUnit["LocationID"] = oLoc["LocationID"];
+                oUnit["UnitStatusID"] = oLoc["UnitStatusID"];
                 return J(new List<cValidationError>());
             });
         }

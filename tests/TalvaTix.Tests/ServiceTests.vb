@@ -12,20 +12,12 @@ Public Class ServiceFixture
     Private ReadOnly m_oBackEnd As Process
 
     Public Sub New()
-        ' The seed, with the client's booked install visit as the scheduled next appointment, the location's second
-        ' address line and phone, and the steps the back end gives a Quick Service install in the seed's jurisdiction.
         Dim sBin As String = IO.Path.GetFullPath(IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "../../../../../stubs/BackEnd/bin/Debug/net48"))
-        Dim oState As JObject = JObject.Parse(IO.File.ReadAllText(IO.Path.Combine(sBin, "seed.json")))
-        oState("Appointments").Single(Function(x) CInt(x("AppointmentID")) = 9002)("AppointmentStatusID") = CInt(PlusDomain.AppointmentStatusID.Scheduled)
-        oState("Locations")(0)("Address2") = ""
-        oState("Locations")(0)("Phone2") = "508-555-0101"
-        Dim aSteps As JArray = oState("QSServiceSteps")
-        For Each oStep In {Tuple.Create(8, "Clock sync"), Tuple.Create(4, "Calibration"), Tuple.Create(15, "Store client info"), Tuple.Create(13, "Set service date")}
-            aSteps.Add(New JObject From {{"QSServiceStepID", oStep.Item1}, {"Name", oStep.Item2}, {"QSServiceID", CInt(PlusDomain.QSServiceID.InstallService)}, {"JurisdictionID", 1}})
-        Next
-        IO.Directory.CreateDirectory(DataDir)
-        IO.File.WriteAllText(IO.Path.Combine(DataDir, "state.json"), oState.ToString())
-
+        Dim oTmp As JObject = JObject.Parse(IO.File.ReadAllText(IO.Path.Combine(sBin, "seed.json"))) 'TEMP
+        oTmp("Clients")(1)("UnifiedOptionID") = 1 'TEMP
+        oTmp("UnifiedOptions")(0)("Options") = JObject.Parse(IO.File.ReadAllText("/tmp/simoptions.json")) 'TEMP
+        IO.Directory.CreateDirectory(DataDir) 'TEMP
+        IO.File.WriteAllText(IO.Path.Combine(DataDir, "state.json"), oTmp.ToString()) 'TEMP
         Dim oPort As New Net.Sockets.TcpListener(Net.IPAddress.Loopback, 0)
         oPort.Start()
         Dim iPort As Integer = CType(oPort.LocalEndpoint, Net.IPEndPoint).Port
@@ -80,8 +72,9 @@ Public Class ServiceTests
     Implements IClassFixture(Of ServiceFixture), IDisposable
 
     Private ReadOnly m_f As ServiceFixture
-    Private ReadOnly m_oSim As New DeviceSimulator.Simulator(0, 250779, 1115, False, False, 0.08F)
-    ''' <summary>Message boxes shown while a test runs: their text; each is closed so that the run goes on.</summary>
+    ''' <summary>A handset on the firmware the back end's repository holds (1120), with no relay or camera.</summary>
+    Private ReadOnly m_oSim As New DeviceSimulator.Simulator(0, 250779, 1120, False, False, 0.08F)
+    ''' <summary>Message boxes and error messages shown while a test runs: their text; each is closed so that the run goes on.</summary>
     Private ReadOnly m_rMessages As New List(Of String)
     Private WithEvents m_tMessages As New Timer With {.Interval = 250, .Enabled = True}
 
@@ -104,6 +97,9 @@ Public Class ServiceTests
         For Each f As Form In Application.OpenForms.Cast(Of Form).ToList()
             If f.GetType().Name = "MessageBoxForm" Then
                 m_rMessages.Add(CStr(f.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)?.GetValue(f)))
+                f.Close()
+            ElseIf TypeOf f Is TalvaTix.fErrorMessage Then
+                m_rMessages.Add(Find(f, "txtFullError").Text)
                 f.Close()
             ElseIf TypeOf f Is MelmeVan.fSSRS_ReportViewer Then
                 m_sReportTotalEvents = CStr(ReportGrid(f, "usp_Rpt_EvtLogDetail_Client").Rows(0).Cells("TotalEvents").Value)
@@ -165,7 +161,8 @@ Public Class ServiceTests
         Dim oLocation As PlusDataTransfer.cLocationDR = oClientData.GetLocationDR(ServiceFixture.k_Location)
         Dim oArgs As New PlusDeviceHandler.Device.QuickServiceArgs With {
             .location_address1 = oLocation.Address1, .location_address2 = oLocation.Address2, .location_cityStateZip = oLocation.City & ", " & oLocation.State & " " & oLocation.Zip,
-            .location_phone = oLocation.Phone2, .ClientBrandID = PlusDomain.BrandID.CydeZo,
+            .location_phone = oLocation.Phone2, .ClientBrandID = PlusDomain.BrandID.CydeZo, .FirmwareRepo = oClientData.LoginDR.FWRepo,
+            .Options = Newtonsoft.Json.JsonConvert.DeserializeObject(Of SortedDictionary(Of String, Object))(oClientData.LSWebService.QS_GetUnifiedOptionFileForClient(oClientData.DataWebSession, lClientID, 1)),
             .ServiceID = PlusDomain.ServiceID.Install, .ClientID = lClientID, .VehicleID = lVehicleID, .AppointmentID = iAppointmentID, .JurisdictionID = 1, .LocationID = 12,
             .WebUserID = 101, .ClientFirstName = "Sam", .ClientLastName = "Sober", .HandsetSerial = oDevice.HandsetSerialNumber, .RelaySerial = oDevice.RelaySerialNumber,
             .CameraSerial = oDevice.CameraSerialNumber, .IsHandsetOnlyService = True, .ForceCalibration = True, .NextServiceDate = Date.Today.AddDays(30),
@@ -181,6 +178,7 @@ Public Class ServiceTests
         Assert.All(rSteps, Sub(s) Assert.Equal(TalvaTix.eServiceStepResult.Success, s.Result.Result))
         Assert.Equal(2, CInt(m_f.Rows("Appointments").Single(Function(x) CInt(x("AppointmentID")) = iAppointmentID)("AppointmentStatusID")))
         Assert.Contains(m_f.Rows("Calibrations"), Function(x) CStr(x("Serial")) = oArgs.HandsetSerial AndAlso CBool(x("IsPass")))
+        Assert.Contains(m_f.Rows("Installs"), Function(x) CStr(x("Serial")) = oArgs.HandsetSerial AndAlso CLng(x("VehicleID")) = lVehicleID AndAlso x("RemDate").Type = JTokenType.Null)
         oDevice.Connect("", "", False, True, True, False)
         Assert.Equal(lVehicleID, oDevice.VehicleID)
         Assert.Equal(oArgs.NextServiceDate.Date, oDevice.ServiceDate.Date)

@@ -93,14 +93,15 @@ namespace PlusDeviceHandler
             None = 0,
             NotApplicable = None,
             NOT_STARTED = None,
-            NoUpdatesFound = None,
             Success = 1,
             Complete = Success,
             Failed = 2,
             Unsuccessful = Failed,
             FailedDevicesExist = 3,
             OutOfDate = 4,
-            aReconnectNeeded = 5
+            aReconnectNeeded = 5,
+            /// <summary>A repository was checked and every connected part runs its firmware (None: not started, no repository).</summary>
+            NoUpdatesFound = 6
         }
 
         public enum eMessageBoxType

@@ -12,14 +12,19 @@ Namespace My
         End Sub
 
         ' Mono's ShowDialog disables the other open forms and enables them again only when the dialog closes;
-        ' the program ends many dialogs with Hide(), which would leave them disabled. At idle, a dialog that
-        ' is hidden gives them back, as Windows does when the dialog's loop ends.
+        ' the program ends many dialogs with Hide(), which would leave them disabled. At idle, the dialogs
+        ' shown are noted, and one that is hidden gives them back, as Windows does when its loop ends.
         Private Shared ReadOnly s_oDisabledByDialog As System.Reflection.FieldInfo = GetType(System.Windows.Forms.Form).GetField("disabled_by_showdialog", System.Reflection.BindingFlags.NonPublic Or System.Reflection.BindingFlags.Instance)
+        Private ReadOnly m_oDialogs As New List(Of System.Windows.Forms.Form)
 
         Private Sub EnableFormsOfHiddenDialogs(ByVal sender As Object, ByVal e As EventArgs)
-            For Each oForm As System.Windows.Forms.Form In System.Windows.Forms.Application.OpenForms.Cast(Of System.Windows.Forms.Form)().ToList()
-                Dim aDisabled As ArrayList = If(oForm.Visible OrElse s_oDisabledByDialog Is Nothing, Nothing, TryCast(s_oDisabledByDialog.GetValue(oForm), ArrayList))
-                If aDisabled IsNot Nothing AndAlso aDisabled.Count > 0 Then
+            For Each oForm As System.Windows.Forms.Form In System.Windows.Forms.Application.OpenForms
+                If oForm.Modal AndAlso oForm.Visible AndAlso Not m_oDialogs.Contains(oForm) Then m_oDialogs.Add(oForm)
+            Next
+            For Each oDialog As System.Windows.Forms.Form In m_oDialogs.Where(Function(f) Not f.Visible).ToList()
+                m_oDialogs.Remove(oDialog)
+                Dim aDisabled As ArrayList = If(s_oDisabledByDialog Is Nothing, Nothing, TryCast(s_oDisabledByDialog.GetValue(oDialog), ArrayList))
+                If aDisabled IsNot Nothing Then
                     For Each oDisabled As System.Windows.Forms.Form In aDisabled
                         oDisabled.Enabled = True
                     Next

@@ -1,0 +1,113 @@
+''' <summary>
+''' The main window's login (the Login form fMain shows) and its file transfer queue, against stubs/BackEnd
+''' started on a free loopback port.
+''' </summary>
+Public Class MainWindowTests
+
+    ''' <summary>Starts the back end from its build output and points the client's settings at it.</summary>
+    Private Shared Function StartBackEnd(ByVal sDataDir As String) As Diagnostics.Process
+        Dim sRoot As String = AppDomain.CurrentDomain.BaseDirectory
+        While Not IO.File.Exists(IO.Path.Combine(sRoot, "Enterprise.sln"))
+            sRoot = IO.Path.GetDirectoryName(sRoot.TrimEnd(IO.Path.DirectorySeparatorChar))
+        End While
+        Dim oPort As New Net.Sockets.TcpListener(Net.IPAddress.Loopback, 0)
+        oPort.Start()
+        Dim iPort As Integer = CType(oPort.LocalEndpoint, Net.IPEndPoint).Port
+        oPort.Stop()
+        Dim oProcess As Diagnostics.Process = Diagnostics.Process.Start(New Diagnostics.ProcessStartInfo("mono", "BackEnd.exe --port " & iPort & " --data """ & sDataDir & """") With {
+            .WorkingDirectory = IO.Path.Combine(sRoot, "stubs", "BackEnd", "bin", "Debug", "net48"), .UseShellExecute = False, .RedirectStandardOutput = True})
+        Assert.StartsWith("BackEnd listening", oProcess.StandardOutput.ReadLine())
+
+        Dim sBase As String = "http://127.0.0.1:" & iPort & "/"
+        Dim oConfig As Configuration.Configuration = Configuration.ConfigurationManager.OpenExeConfiguration(Configuration.ConfigurationUserLevel.None)
+        For Each oSetting In {Tuple.Create("ConfigMode", "TEST"), Tuple.Create("CryptKey", "test-key"), Tuple.Create("ClientDataDirectory", IO.Path.Combine(IO.Path.GetTempPath(), "mainclient_" & Guid.NewGuid().ToString("N"))),
+                              Tuple.Create("WebServicesURL", sBase & "LSWebService.svc"), Tuple.Create("FileTransferURL", sBase & "files")}
+            oConfig.AppSettings.Settings.Remove(oSetting.Item1)
+            oConfig.AppSettings.Settings.Add(oSetting.Item1, oSetting.Item2)
+        Next
+        oConfig.Save(Configuration.ConfigurationSaveMode.Modified)
+        Configuration.ConfigurationManager.RefreshSection("appSettings")
+        If Configuration.ConfigurationManager.AppSettings("WebServicesURL") <> sBase & "LSWebService.svc" Then
+            ' Mono's RefreshSection reloads nothing once the settings were read: drop its cached configuration.
+            Dim oSystem As Object = GetType(Configuration.ConfigurationManager).GetField("configSystem", Reflection.BindingFlags.Static Or Reflection.BindingFlags.NonPublic)?.GetValue(Nothing)
+            oSystem?.GetType().GetField("cfg", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic)?.SetValue(oSystem, Nothing)
+        End If
+        Return oProcess
+    End Function
+
+    ''' <summary>The Login form's check, as fMain's automatic re-login makes it (no message box).</summary>
+    Private Shared Function TryLogin(ByVal oClientData As PlusClientData.cClientData, ByVal sUser As String, ByVal sPassword As String) As TalvaTix.Login
+        Dim fLogin As New TalvaTix.Login(Nothing, oClientData)
+        ' The form installed WinForms' context on this thread; the program replaces it (My.MyApplication) so that
+        ' its web service calls do not wait on this thread: so does the test.
+        Threading.SynchronizationContext.SetSynchronizationContext(Nothing)
+        fLogin.ProcessLogin(sUser, sPassword, True)
+        Return fLogin
+    End Function
+
+    <Fact>
+    Public Sub LoginFormTakesTheSeededUserOnlineAndRefusesAWrongPassword()
+        Dim oBackEnd As Diagnostics.Process = StartBackEnd(IO.Path.Combine(IO.Path.GetTempPath(), "mainbackend_" & Guid.NewGuid().ToString("N")))
+        Try
+            Dim oClientData As New PlusClientData.cClientData("test")
+            Dim fLogin As TalvaTix.Login = TryLogin(oClientData, "tech", "wrong")
+            Assert.False(fLogin.Passed())
+            Assert.Null(fLogin.LoginDR)
+            fLogin = TryLogin(oClientData, "tech", "tech123")
+            Assert.True(fLogin.Passed())
+            Assert.True(oClientData.IsOnline())
+            Assert.Equal(101, fLogin.LoginDR.WebUserID)
+        Finally
+            oBackEnd.Kill()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub WithTheBackEndDownOnlyTheLastOnlineLoginOfThisPcPasses()
+        Dim oBackEnd As Diagnostics.Process = StartBackEnd(IO.Path.Combine(IO.Path.GetTempPath(), "mainbackend_" & Guid.NewGuid().ToString("N")))
+        Dim oClientData As New PlusClientData.cClientData("test")
+        Try
+            Assert.True(TryLogin(oClientData, "tech", "tech123").Passed())
+        Finally
+            oBackEnd.Kill()
+            oBackEnd.WaitForExit()
+        End Try
+
+        Assert.False(TryLogin(oClientData, "tech", "wrong").Passed())
+        Assert.False(oClientData.IsOnline())
+        Assert.False(TryLogin(oClientData, "admin", "admin123").Passed())
+        Dim fLogin As TalvaTix.Login = TryLogin(oClientData, "tech", "tech123")
+        Assert.True(fLogin.Passed())
+        Assert.Equal("tech", fLogin.LoginDR.UserName)
+    End Sub
+
+    <Fact>
+    Public Sub QueuedUploadsReachTheBackEndAndAreMovedToTheArchive()
+        Dim sDataDir As String = IO.Path.Combine(IO.Path.GetTempPath(), "mainbackend_" & Guid.NewGuid().ToString("N"))
+        Dim oBackEnd As Diagnostics.Process = StartBackEnd(sDataDir)
+        Try
+            Dim oClientData As New PlusClientData.cClientData("test")
+            Assert.True(TryLogin(oClientData, "tech", "tech123").Passed())
+            Dim sArchive As String = oClientData.GetPath("o7")
+            Dim oQueue As New PlusClientData.cFileTransferQueue(oClientData)
+            For Each sName As String In {"12_1_a_ErrorLog.dat", "12_1_b_ErrorLog.dat"}
+                IO.File.WriteAllText(oClientData.GetPath(sName), sName)
+                Assert.True(oQueue.UploadFile(oClientData.GetPath(sName), PlusDomain.FileArea.ErrorLog, "", True, sArchive))
+            Next
+
+            ' The queue sends one file after the other; each sent file is moved to the archive folder.
+            Dim dtUntil As Date = Now.AddSeconds(30)
+            While (oQueue.IsBusy OrElse Not IO.File.Exists(IO.Path.Combine(sArchive, "12_1_b_ErrorLog.dat"))) AndAlso Now < dtUntil
+                Threading.Thread.Sleep(100)
+            End While
+            For Each sName As String In {"12_1_a_ErrorLog.dat", "12_1_b_ErrorLog.dat"}
+                Assert.Equal(sName, IO.File.ReadAllText(IO.Path.Combine(sDataDir, "files", "ErrorLog", sName)))
+                Assert.False(IO.File.Exists(oClientData.GetPath(sName)))
+                Assert.True(IO.File.Exists(IO.Path.Combine(sArchive, sName)))
+            Next
+        Finally
+            oBackEnd.Kill()
+        End Try
+    End Sub
+
+End Class
