@@ -19,6 +19,8 @@ namespace LSA_DeviceCommon
         public DateTimeOffset NextServiceDate { get; set; }
         public int AppointmentID { get; set; }
         public int JurisdictionID { get; set; }
+        /// <summary>The service location the log was taken at.</summary>
+        public int LocationID { get; set; }
         public long ClientID { get; set; }
         public string ClientFirstName { get; set; }
         public string ClientMiddleName { get; set; }

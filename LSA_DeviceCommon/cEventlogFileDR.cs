@@ -95,6 +95,7 @@ namespace LSA_DeviceCommon
             LastName = m_oLog.ClientLastName;
             VehicleID = m_oLog.VehicleID;
             Odometer = m_oLog.Odometer;
+            LocationID = m_oLog.LocationID;
             EventLogServiceID = (int)m_oLog.ServiceType;
             LogDownloadDT = m_oLog.ServiceDate.DateTime;
             ServiceDT = m_oLog.NextServiceDate.DateTime;
@@ -147,6 +148,7 @@ namespace LSA_DeviceCommon
             log.ClientLastName = LastName;
             log.VehicleID = VehicleID;
             log.Odometer = Odometer;
+            log.LocationID = LocationID;
             log.ServiceType = (PlusDomain.EventLogServiceID)EventLogServiceID;
             if (ServiceDT != DateTime.MinValue)
                 log.NextServiceDate = ServiceDT;

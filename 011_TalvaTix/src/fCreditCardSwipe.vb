@@ -106,7 +106,7 @@ Public Class fCreditCardSwipe
             End With
             Dim oReply As TaldeTo.Transact.ProcessTransactionReply = Nothing
             Dim fWait As New fCreditCardSwipeWait(oReply, oTransact, oRequest)
-            ' The wait form sends the charge when it loads and hides when the gateway answers.
+            ' The wait form sends the charge when it loads and closes when the gateway answers.
             fWait.ShowDialog(Me)
             oReply = fWait.Reply
             fWait.Dispose()

@@ -74,7 +74,7 @@ Public Class fCreditCardSwipeWait
     ' Runs on the worker thread, so this call must not touch controls. The reply replaces the one
     ' passed to the constructor and is read back through Reply.
     Me.m_oReply = Me.m_oTransact.ProcessTransaction(Me.m_oRequest, 110)
-    ' Raised before TaldeToResponse. Its handler uses Invoke, which waits, so the form is hidden
+    ' Raised before TaldeToResponse. Its handler uses Invoke, which waits, so the form is closed
     ' before the caller is told.
     RaiseEvent TaldeToResponseReceived(Me)
     ' Subscribers run on the worker thread and must marshal to the UI themselves before touching
@@ -98,10 +98,11 @@ Public Class fCreditCardSwipeWait
         If Me.InvokeRequired Then
             Dim d As New TaldeToResponseReceived_Handler_Callback(AddressOf Handle_TaldeToResponseReceived)
             ' Re-enters this method on the UI thread, where InvokeRequired is False, so it reaches
-            ' Hide.
+            ' Close.
             Me.Invoke(d, New Object() {sender})
         Else
-            Me.Hide()
+            ' Close, not Hide: under Mono a dialog ended by Hide leaves its owner disabled.
+            Me.Close()
         End If
     End Sub
 #End Region

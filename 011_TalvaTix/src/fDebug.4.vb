@@ -377,7 +377,7 @@ Partial Public Class fDebug
             oOptionSet = optionSetList.FirstOrDefault(Function(x) x.LocationID = m_iClientLocationID AndAlso x.DefaultSetting)
         End If
 
-        oDeviceOpt = New cDeviceOptionDR
+        oDeviceOpt = New BRIDEVEL_DeviceCommon.cDeviceOptionDR
 
         If Not oOptionSet Is Nothing Then
             Dim oveh As cVehicle = m_oClientData.GetVehicleLocal(iVehicleID, m_iClientLocationID)

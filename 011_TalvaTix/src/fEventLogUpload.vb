@@ -125,9 +125,11 @@ Public Class fEventLogUpload
         Dim oFileDialog As New OpenFileDialog
         With oFileDialog
             .Title = m_oClientData.LangResource.GetTextC(1959) '"Select an Event Log"
-            ' Opens at the root of the system drive.
-            .InitialDirectory = IO.Path.GetPathRoot(Environment.SystemDirectory)
-            .Filter = m_oClientData.LangResource.GetTextC(1960) '"Event log (*.evt)|*.evt"
+            ' Opens at the root of the system drive (Mono's SystemDirectory is "": the separator keeps it a path).
+            .InitialDirectory = IO.Path.GetPathRoot(Environment.SystemDirectory & IO.Path.DirectorySeparatorChar)
+            Dim sFilter As String = m_oClientData.LangResource.GetTextC(1960) '"Event log (*.evt)|*.evt"
+            ' Where no text is held the lookup gives the id's name, no filter (Filter would throw): all files then.
+            If sFilter.Contains("|") Then .Filter = sFilter
             ' FilterIndex is 1-based, so this selects the second pair in the resource filter
             ' string.
             .FilterIndex = 2

@@ -206,7 +206,7 @@ Public Class fHMU_ConnectPrompt
         If oLocation Is Nothing Then oLocation = New PlusDataTransfer.cLocationDR
         With oCalProps
             .Solution = CDec(m_oClientData.SettingsGeneral.SolutionValue / 1000)
-            .Tolerance = If(oLocation.CalTolerance = 0, 0.005D, oLocation.CalTolerance)
+            .Tolerance = If(oLocation.CalTolerance.GetValueOrDefault() = 0, 0.005D, oLocation.CalTolerance.Value)
             .DryGasBlowTime = oLocation.DryGasBlowTime
             .DryGasPurgeTime = oLocation.DryGasPurgeTime
             .AdjustedSolution = CDec(PlusDeviceHandler.Device.getAltitudeAdjustedSolutionValue(oLocation.Elevation, .Solution))

@@ -362,9 +362,16 @@ Partial Public Class fHmuInvoice
             ' Set for the whole load, as fInvoice does, so handlers fired by the setup steps can
             ' tell automatic changes from user edits.
             m_bAutoLoading = True
+            ' The service's client, vehicle and appointment; the invoice is dated now (as fInvoice).
+            m_iClientID = m_oServiceItems.ClientID
+            m_lVehicleID = m_oServiceItems.VehicleID
+            m_iAppointmentID = m_oServiceItems.AppointmentID
+            m_iClientLocationID = CType(m_oServiceItems.LocationID, LocationID)
+            m_dDefaultDate = Date.Now
             ProcessSecurity()
             SetupDisplay()
             SetupInvoice()
+            BindDropDowns()
             DisplayNextAppointmentDT()
             m_iOriginalServiceID = m_iServiceID
             m_bAutoLoading = False
@@ -411,6 +418,43 @@ Partial Public Class fHmuInvoice
 
     Private Sub InvoiceDoneLoading()
         m_InvoiceLoading = False
+    End Sub
+
+    ''' <summary>
+    ''' Fills the fee, service, payment and adjustment lists and binds the three grids to the
+    ''' invoice, as fInvoice's BindDropDowns does; then shows the totals and the paid-through text.
+    ''' </summary>
+    Private Sub BindDropDowns()
+        m_isLoading = True
+        basGeneral.BindCombo(cbFee, m_colFeeList.Where(Function(x) Not x.AdminOnly).ToListDupe, "Description", "FeeID", False)
+        basGeneral.BindCombo(cbService, m_colFeeList.Where(Function(x) x.Schedulable OrElse x.ServiceID = m_iServiceID).ToListDupe, "Description", "ServiceID", False)
+        cbService.SelectedValue = CInt(m_iServiceID)
+        m_isLoading = False
+        basGeneral.BindCombo(cbPaymentType, m_colPaymentTypeList.ToListDupe, "Description", "PaymentTypeID", False)
+        basGeneral.BindCombo(cbAdjustmentType, m_colAdjustmentTypeList.ToListDupe, "Description", "AdjustmentTypeID", False)
+
+        For Each oGrid As DataGridView In {dgvDetail, dgvAdjustment, dgvPayment}
+            oGrid.AutoGenerateColumns = False
+            oGrid.AllowUserToAddRows = False
+            oGrid.RowHeadersVisible = False
+        Next
+        dgvDetail.DataSource = m_oBusi.DetailItems
+        dgvDetail.Columns.Add(basGeneral.NewGridColumn("Description", "Item", m_oClientData.LangResource.GetTextC(ResTextClient.Item), True, False, ""))
+        dgvDetail.Columns.Add(basGeneral.NewGridColumn("Qty", "Qty", "Qty", False, False, "####"))
+        dgvDetail.Columns.Add(basGeneral.NewGridColumn("UnitPrice", "UnitPrice", m_oClientData.LangResource.GetTextC(ResTextClient.Price), Not m_bAllowEditPrice, False, "$###0.00##"))
+        dgvDetail.Columns.Add(basGeneral.NewGridColumn("LineTotal", "LineTotal", m_oClientData.LangResource.GetTextC(ResTextClient.LineTotal), True, False, "C"))
+        If m_bAllowRemoveInvoice Then dgvDetail.Columns.Add(basGeneral.NewGridColumnButton(m_oClientData.LangResource.GetTextC(ResTextClient.Remove), "Remove"))
+        dgvAdjustment.DataSource = m_oBusi.Adjustments
+        dgvPayment.DataSource = m_oBusi.Payments
+        For Each oGrid As DataGridView In {dgvAdjustment, dgvPayment}
+            oGrid.Columns.Add(basGeneral.NewGridColumn("Description", "Type", m_oClientData.LangResource.GetTextC(ResTextClient.Item), False, False, ""))
+            oGrid.Columns.Add(basGeneral.NewGridColumn("Amt", "Amt", m_oClientData.LangResource.GetTextC(ResTextClient.Amount), False, False, "C"))
+            oGrid.Columns.Add(basGeneral.NewGridColumn(If(oGrid Is dgvPayment, "RefNo", "Note"), If(oGrid Is dgvPayment, "RefNo", "Note"), m_oClientData.LangResource.GetTextC(If(oGrid Is dgvPayment, ResTextClient.Reference, ResTextClient.Note)), False, False, ""))
+            oGrid.Columns.Add(basGeneral.NewGridColumnButton(m_oClientData.LangResource.GetTextC(ResTextClient.Remove), "Remove"))
+        Next
+
+        m_oBusi.UpdateTotals()
+        RefreshGrid()
     End Sub
 
 #Enable Warning BC42105 ' Function doesn't return a value on all code paths

@@ -168,6 +168,7 @@ Public Class fMain
         tbutInventoryReceive.Visible = False
         tbutCalendar.Visible = False
         tButFleetService.Visible = False
+        tbutDebug.Visible = False
     End Sub
 
     Private Sub HandleServerEvent(ByVal sEvent As String, ByVal sEventArgs As Array, ByVal oSendingBrowser As fWebBrowser)
@@ -315,13 +316,17 @@ Public Class fMain
         Return bRetVal
     End Function
 
+    Private m_bExiting As Boolean
     Protected Overrides Sub OnFormClosing(ByVal e As System.Windows.Forms.FormClosingEventArgs)
         MyBase.OnFormClosing(e)
+        ' Mono's Application.Exit raises FormClosing again (.NET not while exiting): without this it recurses to a stack overflow.
+        If m_bExiting Then Return
         Try
             ' make sure it's okay to close the app
             If Not AllowApplicationClose() Then
                 e.Cancel = True
             Else
+                m_bExiting = True
                 Application.Exit()
                 Dim myProc As Process = Process.GetCurrentProcess
                 myProc.Kill()

@@ -608,7 +608,7 @@ Partial Public Class fServiceR
                 ' The device gets UnifiedOptionID from the last snapshot in the list, and the
                 ' options file is checked against the first.
                 m_oInterlock.UnifiedOptionId = clientSnapshots.Last.UnifiedOptionID
-                m_oDeviceSettings = New cDeviceOptionDR()
+                m_oDeviceSettings = New BRIDEVEL_DeviceCommon.cDeviceOptionDR()
                 'Device options file
                 CheckUnifiedOptionFile(clientSnapshots.First.UnifiedOptionID)
 

@@ -16,9 +16,11 @@ namespace PlusBusi
 
         public cVehicle(cJurisdictionInfo oJurInfo, cConfigInfo oConfigInfo = null) : base(oJurInfo, oConfigInfo) { }
 
-        public object VehicleID { get; set; }
-        public object ClientID { get; set; }
-        public object VehicleMakeID { get; set; }
+        // IDs and dates typed as the combos and the back end hold them; the text boxes' fields take the text as typed.
+
+        public long? VehicleID { get; set; }
+        public long? ClientID { get; set; }
+        public int? VehicleMakeID { get; set; }
         public string Model { get; set; }
         public object VehYear { get; set; }
         public string Color { get; set; }
@@ -28,20 +30,20 @@ namespace PlusBusi
         public string Owner { get; set; }
         public string TitleNum { get; set; }
         public object Odometer { get; set; }
-        public object Engine_Run { get; set; }
+        public int? Engine_Run { get; set; }
         public object MinTachFreq { get; set; }
         public object VoltRunLevel { get; set; }
         public object VoltRunRise { get; set; }
-        public object PaidToDt { get; set; }
+        public DateTime? PaidToDt { get; set; }
         public string PaidToDtChangeReason { get; set; }
-        public object LocationID { get; set; }
+        public int? LocationID { get; set; }
         public string Identifier { get; set; }
         public string Address1 { get; set; }
         public string Address2 { get; set; }
         public string City { get; set; }
         public string State { get; set; }
         public string Zip { get; set; }
-        public object CountryID { get; set; }
+        public int? CountryID { get; set; }
         public string Phone { get; set; }
         public object RemoteStart { get; set; }
 

@@ -71,7 +71,8 @@ namespace PlusClientData {
 
         private List<T> Download<T>(StaticDataGroup eGroup) {
             string sJSON = m_oClientData.LSWebService.IID_GetStaticDataLocation(m_oClientData.DataWebSession, (int)eGroup, (int)m_iLocationID, (int)m_iJurisdictionID);
-            return JsonConvert.DeserializeObject<List<T>>(sJSON) ?? new List<T>();
+            // A value the back end holds as null (a vehicle saved without a paid-to date) leaves the member's default.
+            return JsonConvert.DeserializeObject<List<T>>(sJSON, new JsonSerializerSettings { NullValueHandling = NullValueHandling.Ignore }) ?? new List<T>();
         }
 
         private void SaveClient(long lClientID, List<cOfflineSnapshotDR> colRows) {

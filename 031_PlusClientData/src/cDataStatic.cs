@@ -85,8 +85,10 @@ namespace PlusClientData {
             GalvoNia.WebCall.Run(() => UnifiedLocalRepository.UnifiedLocalRepositoryManager.LoadLocation((int)iLocationID));
         }
 
+        /// <summary>The unified repository's base data and the login's jurisdiction's firmware revisions.</summary>
         public void UpdateUnifiedBase() {
             GalvoNia.WebCall.Run(() => UnifiedLocalRepository.UnifiedLocalRepositoryManager.LoadBase());
+            GalvoNia.WebCall.Run(() => UnifiedLocalRepository.UnifiedLocalRepositoryManager.LoadOfflineRepositoryData((int)m_oClientData.GetJurisdictionID()));
         }
 
         internal void Download(StaticDataGroup eGroup, LocationID iLocationID) {
@@ -106,7 +108,7 @@ namespace PlusClientData {
 
         internal List<T> ReadLocation<T>(LocationID iLocationID, StaticDataGroup eGroup) {
             string sFile = GroupFile(eGroup, iLocationID);
-            return File.Exists(sFile) ? JsonConvert.DeserializeObject<List<T>>(File.ReadAllText(sFile)) ?? new List<T>() : new List<T>();
+            return File.Exists(sFile) ? JsonConvert.DeserializeObject<List<T>>(File.ReadAllText(sFile), new JsonSerializerSettings { NullValueHandling = NullValueHandling.Ignore }) ?? new List<T>() : new List<T>();
         }
 
         #endregion

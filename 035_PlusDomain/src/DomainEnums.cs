@@ -36,7 +36,7 @@ namespace PlusDomain
     [Serializable, DataContract]
     public enum CountryID
     {
-        [EnumMember] All = 1,
+        [EnumMember] All = -1,
         [EnumMember] AUS = 2,
         [EnumMember] UnitedStates = 3,
     }
@@ -315,15 +315,16 @@ namespace PlusDomain
         [EnumMember] AlreadyInstalled = 1,
         [EnumMember] Available = 2,
         [EnumMember] AvailableForInstall = 3,
-        [EnumMember] ClientInstalled = 4,
         [EnumMember] Deinstall = 5,
         [EnumMember] DiffClient = 6,
         [EnumMember] Error_ = 7,
         [EnumMember] FULL_INSTALL = 8,
         [EnumMember] InInventory = 9,
-        [EnumMember] Install = 10,
         [EnumMember] INSTALL_COMPLETE = 11,
         [EnumMember] Installed = 12,
+        // The unit is installed (on this client): the service console's and the MMU appointment's names for Installed.
+        Install = Installed,
+        ClientInstalled = Installed,
         [EnumMember] MultipleClientMatch = 13,
         [EnumMember] NA = 14,
         [EnumMember] NoSpot = 15,

@@ -32,6 +32,8 @@ namespace BackEnd {
         private static string J(object o) { return JsonConvert.SerializeObject(o); }
         private static bool B(JToken o) { return o != null && o.Type != JTokenType.Null && (bool)o; }
         private static DateTime? D(JToken o) { return o == null || o.Type == JTokenType.Null ? (DateTime?)null : (DateTime)o; }
+        /// <summary>Merging a saved object into a row: names in any case (the client's PaidToDt is the row's PaidToDT), nulls leave the value, lists are replaced.</summary>
+        private static readonly JsonMergeSettings k_Merge = new JsonMergeSettings { PropertyNameComparison = StringComparison.OrdinalIgnoreCase, MergeArrayHandling = MergeArrayHandling.Replace };
 
         private JObject Loc(int iLocationID) { return S.Find("Locations", "LocationID", iLocationID) ?? new JObject(); }
         private JObject Client(long lClientID) { return S.Find("Clients", "ClientID", lClientID); }
@@ -50,7 +52,7 @@ namespace BackEnd {
         private int NewAppointment(long lClientID, long lVehicleID, int iLocationID, int iServiceID, DateTime dtBegin) {
             int iID = (int)S.NextID("Appointments", "AppointmentID");
             S.Add("Appointments", new JObject { ["AppointmentID"] = iID, ["ClientID"] = lClientID, ["VehicleID"] = lVehicleID, ["NewVehicleID"] = 0, ["LocationID"] = iLocationID,
-                ["BayID"] = 1, ["ServiceID"] = iServiceID, ["BeginDT"] = dtBegin, ["EndDT"] = dtBegin.AddMinutes(30), ["AppointmentStatusID"] = 1, ["ApptTypeID"] = 0, ["Note"] = "" });
+                ["BayID"] = 1, ["ServiceID"] = iServiceID, ["ServiceDesc"] = S.Rows("FeeList", "ServiceID", iServiceID).FirstOrDefault()?["Description"] ?? "", ["BeginDT"] = dtBegin, ["EndDT"] = dtBegin.AddMinutes(30), ["AppointmentStatusID"] = 1, ["ApptTypeID"] = 0, ["Note"] = "" });
             return iID;
         }
         private List<cValidationError> Errors(params string[] aMessages) {
@@ -63,7 +65,7 @@ namespace BackEnd {
             foreach (JObject oClient in ClientsAt(iLocationID))
                 foreach (JObject oVehicle in S.Rows("Vehicles", "ClientID", (long)oClient["ClientID"])) {
                     var oRow = (JObject)oClient.DeepClone();
-                    oRow.Merge(oVehicle);
+                    oRow.Merge(oVehicle, k_Merge);
                     long lVehicleID = (long)oVehicle["VehicleID"];
                     foreach (JObject oInstall in ActiveInstalls().Where(r => (long)r["VehicleID"] == lVehicleID)) {
                         int iType = (int?)Unit((string)oInstall["Serial"])?["UnitTypeID"] ?? 0;
@@ -76,16 +78,35 @@ namespace BackEnd {
             return colRows;
         }
 
+        /// <summary>
+        /// Records the change and applies it to the installs: a removal or swap-out ends the serial's install, a swap moves it to the
+        /// swap-to vehicle, an install puts it in the vehicle (ending its install in any other; the install-remove kinds also end the
+        /// vehicle's other units of its type); other kinds (suspend, pending, mail...) are only recorded.
+        /// </summary>
         private void ApplyInstallChange(cInstallChangeDR oChange) {
             S.Add("InstallChanges", oChange);
-            string sName = oChange.Action.ToString().ToUpperInvariant();
-            if (sName.Contains("DEINSTALL") || sName.Contains("REMOVE")) {
-                foreach (JObject oInstall in ActiveInstalls().Where(r => (string)r["Serial"] == oChange.Serial).ToList())
-                    oInstall["RemDate"] = oChange.dtChangeDate;
-            } else if (sName.Contains("INSTALL") && !ActiveInstalls().Any(r => (string)r["Serial"] == oChange.Serial)) {
-                JObject oUnit = Unit(oChange.Serial);
-                S.Add("Installs", new JObject { ["InstallID"] = S.NextID("Installs", "InstallID"), ["Serial"] = oChange.Serial, ["UnitID"] = oUnit?["UnitId"] ?? 0,
-                    ["ClientID"] = oChange.ClientID, ["VehicleID"] = oChange.VehicleID, ["InstallTypeID"] = 0, ["InstallDate"] = oChange.dtChangeDate, ["RemDate"] = null });
+            List<JObject> colSerial = ActiveInstalls().Where(r => string.Equals((string)r["Serial"], oChange.Serial, StringComparison.OrdinalIgnoreCase)).ToList();
+            switch (oChange.Action) {
+                case eInstallChangeType.DeInstall: case eInstallChangeType.Remove: case eInstallChangeType.REMOVED: case eInstallChangeType.ComponentUninstall:
+                case eInstallChangeType.MMUDeinstall: case eInstallChangeType.SWAPOUT: case eInstallChangeType.SwapOutInstall:
+                    colSerial.ForEach(r => r["RemDate"] = oChange.dtChangeDate);
+                    break;
+                case eInstallChangeType.Swap:
+                    colSerial.ForEach(r => r["VehicleID"] = oChange.SwapToVehicleID);
+                    break;
+                case eInstallChangeType.InstallRemoveOthers: case eInstallChangeType.INSTALL_REMOVE_REPLACED: case eInstallChangeType.INSTALL_REMOVE_SELECT_HS:
+                    int? iType = (int?)Unit(oChange.Serial)?["UnitTypeID"];
+                    foreach (JObject r in ActiveInstalls().Where(r => (long)r["VehicleID"] == oChange.VehicleID && !colSerial.Contains(r) && (int?)Unit((string)r["Serial"])?["UnitTypeID"] == iType).ToList())
+                        r["RemDate"] = oChange.dtChangeDate;
+                    goto case eInstallChangeType.INSTALL;
+                case eInstallChangeType.INSTALL: case eInstallChangeType.Installed: case eInstallChangeType.CGInstall: case eInstallChangeType.ComponentInstall:
+                case eInstallChangeType.MMUInstall: case eInstallChangeType.SwapIn: case eInstallChangeType.INSTALL_64_SWAP_LOCAL_64: case eInstallChangeType.INSTALL_AUTHORIZE_LSAT:
+                    colSerial.Where(r => (long)r["VehicleID"] != oChange.VehicleID).ToList().ForEach(r => r["RemDate"] = oChange.dtChangeDate);
+                    if (colSerial.Any(r => (long)r["VehicleID"] == oChange.VehicleID)) break;
+                    long lClientID = oChange.ClientID != 0 ? oChange.ClientID : (long?)Vehicle(oChange.VehicleID)?["ClientID"] ?? 0;
+                    S.Add("Installs", new JObject { ["InstallID"] = S.NextID("Installs", "InstallID"), ["Serial"] = oChange.Serial, ["UnitID"] = Unit(oChange.Serial)?["UnitId"] ?? 0,
+                        ["ClientID"] = lClientID, ["VehicleID"] = oChange.VehicleID, ["InstallTypeID"] = 0, ["InstDate"] = oChange.dtChangeDate, ["RemDate"] = null });
+                    break;
             }
         }
 
@@ -153,12 +174,33 @@ namespace BackEnd {
                                 oData["AppointmentID"] = (int)S.NextID("Appointments", "AppointmentID");
                                 S.Add("Appointments", oData);
                                 if (iOld <= 0) colMapping.Add(new PlusCommon.cTuple<int, int>(iOld, (int)oData["AppointmentID"]));
-                            } else oAppt.Merge(oData);
+                            } else oAppt.Merge(oData, k_Merge);
                             break;
-                        case PlusBusi.ManifestItemType.Client: Upsert("Clients", "ClientID", oData); break;
-                        case PlusBusi.ManifestItemType.Vehicle: Upsert("Vehicles", "VehicleID", oData); break;
-                        case PlusBusi.ManifestItemType.Invoice: oData["InvoiceID"] = S.NextID("Invoices", "InvoiceID"); S.Add("Invoices", oData); break;
+                        // The kinds the client saves a client, vehicle or client's options under (enrolment, demographics, program end date).
+                        case PlusBusi.ManifestItemType.Client: case PlusBusi.ManifestItemType.ClientObj: case PlusBusi.ManifestItemType.ClientDemographics:
+                        case PlusBusi.ManifestItemType.ClientZ: case PlusBusi.ManifestItemType.tblClient: case PlusBusi.ManifestItemType.BusiClient:
+                        case PlusBusi.ManifestItemType.ClientOffline: Upsert("Clients", "ClientID", oData); break;
+                        case PlusBusi.ManifestItemType.Vehicle: case PlusBusi.ManifestItemType.VehicleObj: Upsert("Vehicles", "VehicleID", oData); break;
+                        case PlusBusi.ManifestItemType.ClientOption: case PlusBusi.ManifestItemType.Client_Option: case PlusBusi.ManifestItemType.ClientOptionObj:
+                            Upsert("ClientOptions", "ClientID", oData); break;
+                        case PlusBusi.ManifestItemType.Unit: case PlusBusi.ManifestItemType.UnitFirmware:
+                            if (Unit((string)oData["Serial"]) is JObject oUnit) oUnit["FirmwareRevisionID"] = oData["FirmwareRevisionID"];
+                            break;
+                        case PlusBusi.ManifestItemType.SystemMessage:
+                            foreach (JObject m in S.Rows("SystemMessages", "SystemMessageID", (string)oData["SystemMessageID"])) m["Viewed"] = true;
+                            break;
+                        case PlusBusi.ManifestItemType.Invoice:
+                        case PlusBusi.ManifestItemType.Case_Invoice:
+                            // The invoice already stored (same ID, else same number: a service's invoice sent again once completed) takes
+                            // the invoice's fields; a case invoice (the service's completion) only its completion and report.
+                            JObject oInvoice = S.Find("Invoices", "InvoiceID", (string)oData["InvoiceID"]) ?? S.Find("Invoices", "InvoiceNumber", (string)oData["InvoiceNumber"]);
+                            bool bInvoice = oItem.TransactionType == (int)PlusBusi.ManifestItemType.Invoice;
+                            if (oInvoice == null && bInvoice) { oData["InvoiceID"] = S.NextID("Invoices", "InvoiceID"); InvoiceDates(S.Add("Invoices", oData)); }
+                            else if (oInvoice != null && bInvoice) { oData["InvoiceID"] = oInvoice["InvoiceID"]; oInvoice.Merge(oData, k_Merge); InvoiceDates(oInvoice); }
+                            else if (oInvoice != null) { oInvoice["Completed"] = B(oInvoice["Completed"]) || B(oData["Completed"]); oInvoice["JurReportGeneric"] = oData["JurReportGeneric"]; }
+                            break;
                         case PlusBusi.ManifestItemType.Calibration: S.Add("Calibrations", oData); break;
+                        case PlusBusi.ManifestItemType.Eventlog: oData["WebUserID"] = oItem.WebUserID; S.Add("EventLogs", oData); break;
                         case PlusBusi.ManifestItemType.DeviceFailure: S.Add("DeviceFailures", oData); break;
                         case PlusBusi.ManifestItemType.InstallChange: ApplyInstallChange(oData.ToObject<cInstallChangeDR>()); break;
                         case PlusBusi.ManifestItemType.Solution: oData["SolutionID"] = S.NextID("Solutions", "SolutionID"); S.Add("Solutions", oData); break;
@@ -169,8 +211,9 @@ namespace BackEnd {
         }
 
         private void Upsert(string sTable, string sKey, JObject oData) {
+            if (((long?)oData[sKey] ?? 0) == 0) return;
             JObject oRow = S.Find(sTable, sKey, (long)oData[sKey]);
-            if (oRow == null) S.Add(sTable, oData); else oRow.Merge(oData);
+            if (oRow == null) S.Add(sTable, oData); else oRow.Merge(oData, k_Merge);
         }
 
         public DateTime IID_GetServerDateTime(DataWebSession session, int locationID) {
@@ -256,11 +299,16 @@ namespace BackEnd {
                     Status = oInstall == null ? (int)InstallStatusID.Available : (long)oInstall["ClientID"] == clientID ? (int)InstallStatusID.ClientInstalled : (int)InstallStatusID.DiffClient,
                     InstalledVehicleID = oInstall == null ? 0 : (long)oInstall["VehicleID"],
                     AvailableVehicleIDs = S.Rows("Vehicles", "ClientID", clientID).Select(v => (long)v["VehicleID"]).Where(v => !ActiveInstalls().Any(r => (long)r["VehicleID"] == v && !(skipSerials ?? new List<string>()).Contains((string)r["Serial"]))).ToList() };
-                return J(new cServiceUnitInstallsDR { ServiceVerifyInstallDR = oDR });
+                // The relays and cameras still installed beside the handset, other than the ones connected (skipSerials).
+                var colOthers = oInstall == null ? new List<JObject>() : ActiveInstalls().Where(r => (long)r["VehicleID"] == (long)oInstall["VehicleID"] && !(skipSerials ?? new List<string>()).Contains((string)r["Serial"], StringComparer.OrdinalIgnoreCase))
+                    .Select(r => Unit((string)r["Serial"])).Where(u => u != null && ((int)u["UnitTypeID"] == k_UnitRelay || (int)u["UnitTypeID"] == k_UnitCamera)).ToList();
+                return J(new cServiceUnitInstallsDR { ServiceVerifyInstallDR = oDR,
+                    RelayAndCameraInstalls = colOthers.Select(u => new cUnit_RelayCameraInstallInfoDR { Serial = (string)u["Serial"], isRelay = (int)u["UnitTypeID"] == k_UnitRelay }).ToList() });
             });
         }
         public ClientMMUInstallDR GetMMUInstallStatus(DataWebSession session, int jurisdictionID, string handsetSerialNumber, string mmuBaseSerialNumber, string pamSerialNumber) {
-            return Read(() => new ClientMMUInstallDR { InstallStatus = ActiveInstalls().Any(r => new[] { handsetSerialNumber, mmuBaseSerialNumber, pamSerialNumber }.Contains((string)r["Serial"])) ? (int)InstallStatusID.Installed : (int)InstallStatusID.Available });
+            // Not installed anywhere: Deinstall, the status MMUService.ConnectNewDevice takes for the unit that replaces a deinstalled one.
+            return Read(() => new ClientMMUInstallDR { InstallStatus = ActiveInstalls().Any(r => new[] { handsetSerialNumber, mmuBaseSerialNumber, pamSerialNumber }.Contains((string)r["Serial"])) ? (int)InstallStatusID.Installed : (int)InstallStatusID.Deinstall });
         }
         public bool CheckForWirelessData(DataWebSession session, int jurisdictionID, string serialNumber, int days, string deviceKind) {
             return Read(() => (D(Unit(serialNumber)?["WirelessDataDT"]) ?? DateTime.MinValue) > DateTime.Now.AddDays(-days));
@@ -389,10 +437,11 @@ namespace BackEnd {
                 JObject oInstall = ActiveInstalls().FirstOrDefault(r => string.Equals((string)r["Serial"], serialNumber, StringComparison.OrdinalIgnoreCase));
                 JObject oClient = oInstall == null ? null : Client((long)oInstall["ClientID"]);
                 return new PlusBusi.cQuickService.QuickServiceStartResponse {
-                    oClient = Store.As<ClientDO>(oClient), oLocationInfo = oClient == null ? null : Store.As<cLocationDR>(Loc((int)oClient["LocationID"])),
+                    // A unit installed nowhere: no client yet (an empty one, of the web user's brand) at the session's location.
+                    oClient = Store.As<ClientDO>(oClient) ?? new ClientDO { BrandId = (int?)S.Find("WebUsers", "WebUserID", session?.WebUserID ?? 0)?["BrandId"] }, oLocationInfo = Store.As<cLocationDR>(Loc((int?)oClient?["LocationID"] ?? session?.LocationID ?? 0)),
                     Installs = oClient == null ? new List<cInstallDR>() : Store.AsList<cInstallDR>(S.Rows("Installs", "ClientID", (long)oClient["ClientID"])),
                     RegionRules = oClient == null ? new List<RegionRuleDetailDR>() : JsonConvert.DeserializeObject<List<RegionRuleDetailDR>>(QS_GetRegionRules((long)oClient["ClientID"], 0, 0)),
-                    ProgramTypeID = (int?)oClient?["ProgramTypeID"] };
+                    ProgramTypeID = (int?)oClient?["ProgramTypeID"] ?? 0 };
             });
         }
         public string QS_GetServiceStart(DataWebSession session, string startDataJSON) {
@@ -425,6 +474,7 @@ namespace BackEnd {
                 int iID = NewAppointment(appointment.ClientID ?? 0, appointment.VehicleID ?? 0, iLocationID, appointment.ServiceID, appointment.BeginDT);
                 JObject oRow = S.Find("Appointments", "AppointmentID", iID);
                 oRow["EndDT"] = appointment.EndDT; oRow["BayID"] = appointment.BayID; oRow["Note"] = appointment.Note;
+                oRow["AppointmentStatusID"] = appointment.AppointmentStatusID; oRow["NewVehicleID"] = appointment.NewVehicleID ?? 0; oRow["ReplacementCodeID"] = appointment.ReplacementCodeID;
                 return iID;
             });
         }
@@ -447,7 +497,7 @@ namespace BackEnd {
             DateTime dtFrom = fromDT ?? DateTime.Now.AddHours(-hours), dtTo = dtFrom.AddHours(2 * hours);
             return Read(() => {
                 var colVehicles = ActiveInstalls().Where(r => (string)r["Serial"] == handsetSerial).Select(r => (long)r["VehicleID"]).ToList();
-                return Store.AsList<cAppointmentDR>(S.Rows("Appointments").Where(a => colVehicles.Contains((long)a["VehicleID"]) && (int)a["AppointmentStatusID"] != k_StatusKept && (DateTime)a["BeginDT"] >= dtFrom && (DateTime)a["BeginDT"] <= dtTo));
+                return Store.AsList<cAppointmentDR>(S.Rows("Appointments").Where(a => colVehicles.Contains((long?)a["VehicleID"] ?? 0) && (int)a["AppointmentStatusID"] != k_StatusKept && (DateTime)a["BeginDT"] >= dtFrom && (DateTime)a["BeginDT"] <= dtTo));
             });
         }
         public void MarkAppointmentsKeptForDate(DataWebSession session, int jurisdictionID, string by, long id, List<int> apptTypes, DateTime keptDT) {
@@ -468,7 +518,8 @@ namespace BackEnd {
                 BayNormalHours = Store.AsList<cBayNormalHourDR>(S.Rows("BayNormalHour", "LocationID", clientLocationID)),
                 BayClosingHours = Store.AsList<BayClosingDO>(S.Rows("BayClosing", "LocationID", clientLocationID)),
                 AppointmentByLocations = Store.AsList<cApptByLocationDR>(S.Rows("Appointments", "LocationID", clientLocationID).Where(a => (DateTime)a["BeginDT"] >= DateTime.Today)),
-                ClientVehicleInfo = Store.AsList<cClientVehicleDR>(S.Rows("Vehicles", "ClientID", clientID)),
+                // One row of the client's fields per vehicle of the client (one when it has none).
+                ClientVehicleInfo = Store.AsList<cClientVehicleDR>(S.Rows("Vehicles", "ClientID", clientID).Select(v => Client(clientID)).DefaultIfEmpty(Client(clientID)).Where(c => c != null)),
                 NameSuffixes = Store.AsList<PlusCommon.cTupleID>(S.Rows("NameSuffix")),
                 ReplacementCodes = Store.AsList<ReplacementCodeDO>(S.Rows("ReplacementCode")) }));
         }
@@ -575,22 +626,32 @@ namespace BackEnd {
                 oInvoice["InvoiceNumber"] = NextInvoiceNumber((int?)oInvoice["LocationID"] ?? 0);
                 oInvoice["InvoiceDate"] = oInvoice["InvoiceDate"] ?? DateTime.Now;
                 S.Add("Invoices", oInvoice);
+                InvoiceDates(oInvoice);
                 foreach (JObject r in UnInvoiced(lClientID)) r["Invoiced"] = true;
                 return (string)oInvoice["InvoiceID"];
             });
         }
+        /// <summary>A stored invoice moves its vehicle's paid-to and next service dates to the invoice's.</summary>
+        private void InvoiceDates(JObject oInvoice) {
+            if (!(Vehicle((long?)oInvoice["VehicleID"] ?? 0) is JObject v)) return;
+            if (oInvoice["PaidToDT"]?.Type == JTokenType.Date) v["PaidToDT"] = oInvoice["PaidToDT"];
+            if (oInvoice["NextServiceDate"]?.Type == JTokenType.Date && (DateTime)oInvoice["NextServiceDate"] > DateTime.MinValue) v["NextServiceDate"] = oInvoice["NextServiceDate"];
+        }
         private long NextInvoiceNumber(int iLocationID) { return S.NextID("Invoices", "InvoiceNumber", iLocationID * 100000L + 1); }
         public string IID_GetNextInvoiceNumber(DataWebSession session, int locationID, int jurisdictionID) { return Read(() => J(NextInvoiceNumber(locationID).ToString())); }
         public string IID_GetInvoiceIncompleteList(DataWebSession session, long vehicleID, int jurisdictionID, bool noComm) {
-            return Read(() => J(Store.AsList<cInvoice_ListIncompleteDR>(S.Rows("Invoices", "VehicleID", vehicleID).Where(i => !B(i["Complete"])))));
+            return Read(() => J(Store.AsList<cInvoice_ListIncompleteDR>(S.Rows("Invoices", "VehicleID", vehicleID).Where(i => !B(i["Completed"])))));
         }
-        public string IID_GetInvoiceServiceInfo(DataWebSession session, int invoiceID, int jurisdictionID) { return Read(() => J(Store.As<cInvoiceServiceInfoDR>(S.Find("Invoices", "InvoiceID", invoiceID)))); }
+        /// <summary>The stored invoice's service fields, with its paid-to date and its items (LoadInvoiceDetails).</summary>
+        public string IID_GetInvoiceServiceInfo(DataWebSession session, int invoiceID, int jurisdictionID) {
+            return Read(() => S.Find("Invoices", "InvoiceID", invoiceID) is JObject i ? J(Store.As<cInvoiceServiceInfoDR>(new JObject(i) { ["PaidToDate"] = i["PaidToDT"], ["FeeTotal"] = i["InvoiceAmt"], ["FeeList"] = LoadInvoiceDetails(session, jurisdictionID, invoiceID) })) : "");
+        }
         public string IID_LoadInvoice(DataWebSession session, int invoiceID, int appointmentID, int clientLocationID, long vehicleID, int serviceID, long clientID, int jurisdictionID) {
             return Read(() => (invoiceID > 0 ? S.Find("Invoices", "InvoiceID", invoiceID) : S.Rows("Invoices", "AppointmentID", appointmentID).LastOrDefault(i => (long?)i["VehicleID"] == vehicleID))?.ToString(Formatting.None) ?? "");
         }
         /// <summary>The invoice's items, as text: their descriptions.</summary>
         public string LoadInvoiceDetails(DataWebSession session, int jurisdictionID, int invoiceID) {
-            return Read(() => string.Join(", ", (S.Find("Invoices", "InvoiceID", invoiceID)?["InvoiceDetails"] ?? new JArray()).Select(d => (string)d["Description"])));
+            return Read(() => string.Join(", ", (S.Find("Invoices", "InvoiceID", invoiceID)?["DetailItems"] ?? new JArray()).Select(d => (string)d["Description"])));
         }
         public void IID_UpdateInvoiceSnapshotSerial(DataWebSession session, string serialRemark, int clientSnapshotID, int clientLocationID, int jurisdictionID, int invoiceID) {
             Write(() => { if (S.Find("Invoices", "InvoiceID", invoiceID) is JObject i) i["SerialNumber"] = serialRemark; });

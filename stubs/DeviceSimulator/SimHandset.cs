@@ -55,6 +55,12 @@ namespace DeviceSimulator
                 Reads[Protocol.Commands.PRO_HMB_CMD_READ_STATUS_PKT] = StatusType;
             Blocks[StatusType] = Preamble(Protocol.MagicNumber.PRO_MAGIC_NUMBER_HANDSET_STATUS, STATUS_LAYOUT, STATUS_LENGTH);
             SetState(Protocol.HandsetStatus.HandsetState.RUN, Protocol.HandsetStatus.HandsetBasicState.IDLE);
+            if (!sampler)
+            {
+                // A handset on a 12.6 V vehicle supply with a fresh backup cell.
+                Put(ProbeBlock(pkt => { Protocol.HandsetStatus st = new Protocol.HandsetStatus(); st.ParseBlock(ref pkt); return st.voltageIn; }), BitConverter.GetBytes(12.6f));
+                Put(ProbeBlock(pkt => { Protocol.HandsetStatus st = new Protocol.HandsetStatus(); st.ParseBlock(ref pkt); return st.lithBattVoltage; }), BitConverter.GetBytes(3.0f));
+            }
             Reads[Protocol.Commands.PRO_CMD_READ_HANDSET_STATUS_PKT] = StatusType;
             Reads[Protocol.Commands.PRO_CMD_READ_DATES_PKT] = Protocol.PacketType.PRO_PKT_TYPE_DATES;
             Reads[Protocol.Commands.PRO_CMD_READ_HANDSET_OPTIONS_PKT] = Protocol.PacketType.PRO_PKT_TYPE_HANDSET_OPTIONS;
@@ -194,17 +200,16 @@ namespace DeviceSimulator
                 case Protocol.Commands.PRO_CAM_CMD_ACK_LAST_PACKET:   // the sampler's ack of a block
                     if (m_logNext >= 0)
                         SendLogBlock();
+                    else
+                        base.OnCommand(cp);   // a photo download's next packet
                     break;
                 case Protocol.Commands.PRO_CMD_STOP_SENDING_EVENT_DATA:
                     m_logNext = -1;
+                    base.OnCommand(cp);
                     break;
                 case Protocol.Commands.PRO_CMD_CLEAR_EVENT_LOG_DATA:
                     m_log.Clear();
                     Put(OffNumEvents, BitConverter.GetBytes(0u));
-                    break;
-                case Protocol.Commands.PRO_CMD_HS_DOWNLOAD_IMAGES:
-                    // No photos are stored: the end marker (no packets) comes at once.
-                    Reply(Protocol.PacketType.PRO_PKT_TYPE_DOWNLOAD_IMAGES, new byte[6]);
                     break;
                 case Protocol.Commands.PRO_CMD_DO_WET_BATH_CALIBRATION:
                 case Protocol.Commands.PRO_CMD_DO_WET_BATH_SIMULATOR_TEST:
@@ -338,6 +343,8 @@ namespace DeviceSimulator
                 : m_test == Protocol.Commands.PRO_CMD_DO_HUMAN_ALCOHOL_TEST ? Protocol.Events.EVENT_HS_BRAC
                 : Protocol.Events.EVENT_HS_BRAC_CALIBRATION_STABILITY;
             AddEvent(Clock, evt, (ushort)Math.Round(m_brac * 1000));
+            if (m_test == Protocol.Commands.PRO_CMD_DO_WET_BATH_CALIBRATION)   // the calibration block's date follows its 7-byte preamble
+                new Protocol.DateTime250().FromSystemDateTime(Clock).ToByteArray().CopyTo(Blocks[Protocol.PacketType.PRO_PKT_TYPE_HANDSET_CALIBRATION], 7);
             Blocks[StatusType][OffCalFinished] = 1;
             Blocks[StatusType][OffTestFinished] = 1;
             Enter(Phase.Idle, 0);

@@ -15,8 +15,9 @@ namespace DeviceSimulator
     {
         protected const int STATUS_LENGTH = 600;
         const byte RELAY_LAYOUT = 7;
-        // Where the project's RelayStatus parser reads the starter, horn and light outputs.
-        static readonly int OffStarter = ProbeRelay(r => r.starterRelayState), OffHorn = ProbeRelay(r => r.hornRelayState), OffLight = ProbeRelay(r => r.lightRelayState);
+        // Where the project's RelayStatus parser reads the starter, horn and light outputs and the battery voltages.
+        static readonly int OffStarter = ProbeRelay(r => (int)r.starterRelayState), OffHorn = ProbeRelay(r => (int)r.hornRelayState), OffLight = ProbeRelay(r => (int)r.lightRelayState);
+        static readonly int OffCarBattery = ProbeRelay(r => r.carBatteryVoltage), OffLithBattery = ProbeRelay(r => r.lithBatteryVoltage);
         protected readonly Simulator Sim;
         protected readonly object Sync = new object();
         protected readonly Dictionary<Protocol.PacketType, byte[]> Blocks = new Dictionary<Protocol.PacketType, byte[]>();
@@ -30,6 +31,12 @@ namespace DeviceSimulator
         public DateTime Clock { get { return DateTime.Now + m_clockOffset; } }
         /// <summary>The unit that gets a copy of the MMU options written here (the base's sampler board).</summary>
         public SimUnit OptionsPeer;
+        /// <summary>The unit that keeps the photos this camera takes (the handset; an MMU base keeps its own).</summary>
+        public SimUnit PhotoStore;
+        /// <summary>Photos held for download: JPEG bytes, then the trailer (name 21, event 16, GPS 32, local time 6).</summary>
+        public readonly List<byte[]> Photos = new List<byte[]>();
+        readonly Queue<byte[]> m_photoPackets = new Queue<byte[]>();
+        bool m_photoDownload;
         /// <summary>Wave files taken by name.</summary>
         public readonly Dictionary<string, byte[]> WaveFiles = new Dictionary<string, byte[]>();
 
@@ -45,6 +52,9 @@ namespace DeviceSimulator
                 Reads[Protocol.Commands.PRO_REL_CMD_READ_RELAY_STATUS_PKT] = StatusType;
                 Reads[Protocol.Commands.PRO_REL_CMD_READ_DATES_PKT] = Protocol.PacketType.PRO_PKT_TYPE_DATES;
                 Blocks[StatusType] = Preamble(Protocol.MagicNumber.PRO_MAGIC_NUMBER_RELAY_STATUS, RELAY_LAYOUT, STATUS_LENGTH);
+                // A parked vehicle's battery and a fresh backup cell; the engine is off.
+                BitConverter.GetBytes(12.6f).CopyTo(Blocks[StatusType], OffCarBattery);
+                BitConverter.GetBytes(3.0f).CopyTo(Blocks[StatusType], OffLithBattery);
             }
             else if (type == Protocol.DeviceType.PRO_FC250_CAMERA_DEVICE)
             {
@@ -68,6 +78,7 @@ namespace DeviceSimulator
                 Blocks[StatusType] = Preamble(Protocol.MagicNumber.PRO_MAGIC_NUMBER_CELL_APP_STATUS, 0, STATUS_LENGTH);
                 Blocks[Protocol.PacketType.PRO_PKT_TYPE_MMU_OPTIONS] = PamV3OptionsBlock(firmware);
                 Blocks[Protocol.PacketType.PRO_PKT_TYPE_SOFTWARE_FLEX_FIELD] = new Protocol.FlexField { lastPacket = 1 }.ToByteArray();
+                PhotoStore = this;
             }
             Protocol.Factory factory = new Protocol.Factory();
             factory.serialNumber = serial;
@@ -89,7 +100,7 @@ namespace DeviceSimulator
             return block;
         }
 
-        static int ProbeRelay(Func<Protocol.RelayStatus, Protocol.RelayStatus.RelayState> field)
+        static int ProbeRelay(Func<Protocol.RelayStatus, double> field)
         {
             for (int i = 7; i < STATUS_LENGTH; i++)
             {
@@ -98,7 +109,7 @@ namespace DeviceSimulator
                 pkt.block[i] = 1;
                 Protocol.RelayStatus r = new Protocol.RelayStatus();
                 r.ParseBlock(ref pkt);
-                if (field(r) != Protocol.RelayStatus.RelayState.OPEN)
+                if (field(r) != 0)
                     return i;
             }
             throw new InvalidOperationException("field not found");
@@ -137,7 +148,8 @@ namespace DeviceSimulator
                 {
                     Protocol.CommandPacket cp = new Protocol.CommandPacket();
                     cp.ParseBlock(ref pkt);
-                    if (Firmware >= 1070 || AcksAlways)
+                    // Acks of the PC's own (a block's ack-last-packet) are not acked back.
+                    if ((Firmware >= 1070 || AcksAlways) && cp.command != Protocol.Commands.PRO_CMD_HS_ACK_LAST_PACKET && cp.command != Protocol.Commands.PRO_CAM_CMD_ACK_LAST_PACKET)
                         Ack(Protocol.PacketType.PRO_PKT_TYPE_COMMAND, (uint)cp.command, 0);
                     OnCommand(cp);
                 }
@@ -166,10 +178,74 @@ namespace DeviceSimulator
         protected virtual void OnCommand(Protocol.CommandPacket cp)
         {
             Protocol.PacketType type;
-            if (Reads.TryGetValue(cp.command, out type))
+            if (cp.command == Protocol.Commands.PRO_CAM_CMD_ACQUIRE_IMAGE && PhotoStore != null)
+                PhotoStore.TakePhoto(Sim.Handset.EventLog);
+            else if (cp.command == Protocol.Commands.PRO_CMD_HS_DOWNLOAD_IMAGES)
+                StartPhotoDownload((int)cp.detail1, (int)cp.detail2);
+            else if ((cp.command == Protocol.Commands.PRO_CAM_CMD_ACK_LAST_PACKET || cp.command == Protocol.Commands.PRO_CMD_HS_ACK_LAST_PACKET) && SendNextPhotoPacket()) { }
+            else if (cp.command == Protocol.Commands.PRO_CMD_STOP_SENDING_EVENT_DATA)
+                m_photoDownload = false;
+            else if (Reads.TryGetValue(cp.command, out type))
                 Reply(type, type == StatusType ? StatusBlock() : ReadBlock(type));
             else if (Type == Protocol.DeviceType.PRO_FC250_RELAY_DEVICE)
                 SetOutput(cp.command);
+        }
+
+        /// <summary>A picture of the unit's clock, tagged with the newest event of the log as the unit stores it.</summary>
+        void TakePhoto(List<Protocol.Event> log)
+        {
+            byte[] jpeg;
+            using (System.Drawing.Bitmap b = new System.Drawing.Bitmap(160, 120))
+            using (System.IO.MemoryStream ms = new System.IO.MemoryStream())
+            {
+                using (System.Drawing.Graphics g = System.Drawing.Graphics.FromImage(b))
+                    g.DrawString(Serial + " " + Clock.ToString("yyyy-MM-dd HH:mm:ss"), System.Drawing.SystemFonts.DefaultFont, System.Drawing.Brushes.White, 4, 50);
+                b.Save(ms, System.Drawing.Imaging.ImageFormat.Jpeg);
+                jpeg = ms.ToArray();
+            }
+            List<byte> photo = new List<byte>(jpeg);
+            photo.AddRange(Fit(System.Text.Encoding.UTF8.GetBytes("IMG" + (Photos.Count + 1).ToString("D4") + ".jpg"), 21));
+            photo.AddRange(Fit((log.Count > 0 ? log[log.Count - 1] : new Protocol.Event()).ToByteArray(), 16));
+            photo.AddRange(Fit(new Protocol.GpsData().ToByteArray(), 32));
+            photo.AddRange(new Protocol.DateTime250().FromSystemDateTime(Clock).ToByteArray());
+            lock (Sync)
+                Photos.Add(photo.ToArray());
+        }
+
+        /// <summary>Queues the photos from start (count 0 = all), 1024 bytes a packet, and sends the first.</summary>
+        void StartPhotoDownload(int start, int count)
+        {
+            m_photoPackets.Clear();
+            for (int i = start; i < Photos.Count && (count == 0 || i < start + count); i++)
+            {
+                int total = (Photos[i].Length + Protocol.ImageData.IMAGE_DATA_SIZE - 1) / Protocol.ImageData.IMAGE_DATA_SIZE;
+                for (int n = 0; n < total; n++)
+                {
+                    int at = n * Protocol.ImageData.IMAGE_DATA_SIZE, len = Math.Min(Protocol.ImageData.IMAGE_DATA_SIZE, Photos[i].Length - at);
+                    byte[] block = new byte[6 + Protocol.ImageData.IMAGE_DATA_SIZE];
+                    ushort sum = 0;
+                    for (int k = 0; k < len; k++)
+                        sum += Photos[i][at + k];
+                    block[0] = (byte)n;
+                    block[1] = (byte)total;
+                    BitConverter.GetBytes((ushort)len).CopyTo(block, 2);
+                    BitConverter.GetBytes(sum).CopyTo(block, 4);
+                    Array.Copy(Photos[i], at, block, 6, len);
+                    m_photoPackets.Enqueue(block);
+                }
+            }
+            m_photoDownload = true;
+            SendNextPhotoPacket();
+        }
+
+        /// <summary>The next photo packet, or the end marker (no packets) after the last; false when no download runs.</summary>
+        bool SendNextPhotoPacket()
+        {
+            if (!m_photoDownload)
+                return false;
+            m_photoDownload = m_photoPackets.Count > 0;
+            Reply(Protocol.PacketType.PRO_PKT_TYPE_DOWNLOAD_IMAGES, m_photoDownload ? m_photoPackets.Dequeue() : new byte[6]);
+            return true;
         }
 
         /// <summary>The relay's starter, horn and light outputs follow its close / open commands (1 = closed).</summary>

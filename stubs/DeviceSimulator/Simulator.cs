@@ -35,7 +35,7 @@ namespace DeviceSimulator
             if (relay)
                 m_units.Add(new SimUnit(this, Protocol.DeviceType.PRO_FC250_RELAY_DEVICE, serial + 1, firmware));
             if (camera)
-                m_units.Add(new SimUnit(this, Protocol.DeviceType.PRO_FC250_CAMERA_DEVICE, serial + 2, firmware));
+                m_units.Add(new SimUnit(this, Protocol.DeviceType.PRO_FC250_CAMERA_DEVICE, serial + 2, firmware) { PhotoStore = Handset });
         }
 
         public static void Main(string[] args)

@@ -341,6 +341,7 @@ namespace SerDeviceComm
             oEventLogFile.LastName = m_oUnit.LastName;
             int odo;
             oEventLogFile.Odometer = int.TryParse(m_oUnit.Odometer, out odo) ? odo : 0;
+            oEventLogFile.LocationID = m_oUnit.LocationID;
             oEventLogFile.LogDownloadDT = DateTime.Now;
             oEventLogFile.EventLogDetails = m_oUnit.Events.ConvertAll(oEventLogFile.NewDetail);
             for (int i = 1; i <= m_oUnit.Events.Count; i++)

@@ -70,12 +70,12 @@ namespace Enterprise.Tests
         }
     }
 
-    public class ClientDataTests : IClassFixture<BackEndFixture>
+    public class ClientDataTests : IClassFixture<BackEndFixture>, IClassFixture<DatabaseFixture>
     {
         private const LocationID k_Location = (LocationID)12;
         private readonly BackEndFixture m_oBackEnd;
 
-        public ClientDataTests(BackEndFixture oBackEnd)
+        public ClientDataTests(BackEndFixture oBackEnd, DatabaseFixture oDatabase)
         {
             m_oBackEnd = oBackEnd;
         }
@@ -96,7 +96,7 @@ namespace Enterprise.Tests
         {
             cClientData oClientData = m_oBackEnd.LoggedInClient();
             oClientData.GetDataStatic().UpdateStaticData(k_Location, true);
-            Assert.Equal(new[] { 1, 2, 3, 4 }, oClientData.GetDataStatic().GetFeeList(k_Location).Select(x => x.FeeID).OrderBy(x => x));
+            Assert.Equal(Enumerable.Range(1, 18), oClientData.GetDataStatic().GetFeeList(k_Location).Select(x => x.FeeID).OrderBy(x => x));
             Assert.Equal(EventLogServiceID.MonitoringCheck, oClientData.GetDataStatic().GetEventLogServiceXREF(ServiceID.Monitoring));
             Assert.Equal(JurisdictionID.FL, oClientData.GetJurisdictionID());
         }
@@ -120,6 +120,18 @@ namespace Enterprise.Tests
             oClientData.GetDataLocation(k_Location).UpdateSnapshot();
             Assert.Equal(20, oClientData.GetVehicleLocal(500102).ConvictionStateID);
             Assert.Equal(0, oClientData.GetVehicleLocal(999).ConvictionStateID);
+        }
+
+        [Fact]
+        public void UnifiedBase_BringsTheJurisdictionsFirmwareRepository()
+        {
+            cClientData oClientData = m_oBackEnd.LoggedInClient();
+            File.Delete(Path.Combine(UnifiedLocalRepository.UnifiedLocalRepositoryManager.UnifiedLocalRepositoryRootFolder, "FirmwareRevisions.json"));
+            oClientData.GetDataStatic().UpdateUnifiedBase();
+
+            UnifiedBusiness.FirmwareRevision.FirmwareRevisionRepository oRepository = null;
+            Assert.True(UnifiedLocalRepository.UnifiedLocalRepositoryManager.GetFirmwareRevisionsFromRepository(ref oRepository));
+            Assert.Equal((int)JurisdictionID.FL, oRepository.JurisdictionID);
         }
 
         [Fact]

@@ -131,6 +131,9 @@ namespace Enterprise.Tests
             Assert.True(m_f.Device.HandsetConnected);
             Assert.Equal("0250777", m_f.Device.HandsetSerialNumber);
             Assert.Equal(1115, m_f.Device.HandsetFirmwareVersion);
+            // Connect drops the link and opens it again at once on the same L250: the unit is found again.
+            Assert.True(m_f.Device.Connect("", "", false, true, true, false));
+            Assert.Equal("0250777", m_f.Device.HandsetSerialNumber);
         }
 
         [Fact]
@@ -223,12 +226,19 @@ namespace Enterprise.Tests
                 var result = unit.DownloadEventLog(PlusDomain.EventLogServiceID.Calibration, false, ref file, false, true, true, false, null, false, false, false);
                 Assert.Equal(PlusDeviceHandler.Device.eEventLogDownloadResult.Success, result.result);
                 Assert.Equal(sim.Handset.EventLog.Count, cEventLogSerializable.DecryptEventlog(file).Events.Count);
+                // The MMU's photo step: the base's camera takes the client's picture and the base hands it over.
+                Assert.True(unit.TakePicture());
+                Assert.NotNull(unit.GetPicture());
                 Assert.True(unit.ClearEventLog());
                 Assert.Empty(sim.Handset.EventLog);
                 Assert.True(unit.ClearClientInfo());
                 Assert.Equal(0ul, unit.m_oDevice.GetPAMV3Options(Protocol.DeviceType.PRO_PAMV3_SAMPLER_DEVICE).vehicleId);
                 var props = new SerDeviceComm.cCalibrationProperties { Solution = 0.080m, Tolerance = 0.005m, DryGasEnable = true };
                 Assert.Equal(PlusDeviceHandler.Device.eCalibrationResult.Success, unit.Calibrate(props));
+                // The stability test that follows runs on the sampler (it logs its own result), not on the base's status.
+                int logged = sim.Handset.EventLog.Count;
+                Assert.Equal(PlusDeviceHandler.Device.eCalibrationResult.Success, unit.StabilityTest(props));
+                Assert.Equal(logged + 1, sim.Handset.EventLog.Count);
             }
             finally
             {

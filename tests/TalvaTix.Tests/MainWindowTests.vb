@@ -110,4 +110,26 @@ Public Class MainWindowTests
         End Try
     End Sub
 
+    <Fact>
+    Public Sub DeclinedCardChargeEndsTheWaitDialogAndLeavesItsOwnerUsable()
+        Dim oBackEnd As Diagnostics.Process = StartBackEnd(IO.Path.Combine(IO.Path.GetTempPath(), "mainbackend_" & Guid.NewGuid().ToString("N")))
+        Try
+            ' The gateway stand-in of the back end, with its merchant account (stubs/BackEnd App.config).
+            Dim oTransact As New TaldeTo.Transact() With {.transURL = Configuration.ConfigurationManager.AppSettings("WebServicesURL").Replace("/LSWebService.svc", "")}
+            Dim oRequest As New TaldeTo.Transact.ProcessTransactionRequest() With {.username = "talvatix", .password = "local-merchant", .transtype = "SALE",
+                .amount = "25.00", .cc = "4111111111111111", .expdate = "1229", .name = "DANA DRIVER", .custid = "5001"}
+            Using oOwner As New Form()
+                oOwner.Show()
+                Using fWait As New TalvaTix.fCreditCardSwipeWait(Nothing, oTransact, oRequest)
+                    ' The dialog sends the charge when it loads and ends itself when the gateway answers.
+                    fWait.ShowDialog(oOwner)
+                    Assert.Equal("DECLINED", fWait.Reply.response)
+                End Using
+                Assert.True(oOwner.Enabled)
+            End Using
+        Finally
+            oBackEnd.Kill()
+        End Try
+    End Sub
+
 End Class

@@ -13,11 +13,6 @@ Public Class ServiceFixture
 
     Public Sub New()
         Dim sBin As String = IO.Path.GetFullPath(IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "../../../../../stubs/BackEnd/bin/Debug/net48"))
-        Dim oTmp As JObject = JObject.Parse(IO.File.ReadAllText(IO.Path.Combine(sBin, "seed.json"))) 'TEMP
-        oTmp("Clients")(1)("UnifiedOptionID") = 1 'TEMP
-        oTmp("UnifiedOptions")(0)("Options") = JObject.Parse(IO.File.ReadAllText("/tmp/simoptions.json")) 'TEMP
-        IO.Directory.CreateDirectory(DataDir) 'TEMP
-        IO.File.WriteAllText(IO.Path.Combine(DataDir, "state.json"), oTmp.ToString()) 'TEMP
         Dim oPort As New Net.Sockets.TcpListener(Net.IPAddress.Loopback, 0)
         oPort.Start()
         Dim iPort As Integer = CType(oPort.LocalEndpoint, Net.IPEndPoint).Port
@@ -76,7 +71,7 @@ Public Class ServiceTests
     Private ReadOnly m_oSim As New DeviceSimulator.Simulator(0, 250779, 1120, False, False, 0.08F)
     ''' <summary>Message boxes and error messages shown while a test runs: their text; each is closed so that the run goes on.</summary>
     Private ReadOnly m_rMessages As New List(Of String)
-    Private WithEvents m_tMessages As New Timer With {.Interval = 250, .Enabled = True}
+    Private WithEvents m_tMessages As Timer
 
     ''' <summary>The event log report's count of events, read when the report viewer opens.</summary>
     Private m_sReportTotalEvents As String
@@ -88,8 +83,31 @@ Public Class ServiceTests
     End Sub
 
     Public Sub Dispose() Implements IDisposable.Dispose
-        m_tMessages.Dispose()
         m_oSim.Stop()
+    End Sub
+
+    ''' <summary>
+    ''' Runs a test on a thread of its own with the WinForms context the program's forms and workers expect, its
+    ''' dialogs closed by a timer of that thread; a test still running after 90 s fails instead of hanging.
+    ''' </summary>
+    Private Sub OnFormsThread(ByVal aTest As Action)
+        Dim oError As Exception = Nothing
+        Dim oThread As New Threading.Thread(
+            Sub()
+                Threading.SynchronizationContext.SetSynchronizationContext(New WindowsFormsSynchronizationContext())
+                Application.DoEvents()   ' Mono starts a timer only on a thread that has its message queue
+                m_tMessages = New Timer With {.Interval = 250, .Enabled = True}
+                Try
+                    aTest()
+                Catch ex As Exception
+                    oError = ex
+                End Try
+                m_tMessages.Dispose()
+            End Sub) With {.IsBackground = True}
+        oThread.SetApartmentState(Threading.ApartmentState.STA)
+        oThread.Start()
+        Assert.True(oThread.Join(TimeSpan.FromSeconds(90)), "Still running after 90 s. " & String.Join(vbLf, m_rMessages))
+        If oError IsNot Nothing Then Runtime.ExceptionServices.ExceptionDispatchInfo.Capture(oError).Throw()
     End Sub
 
     Private Sub CloseDialogs(sender As Object, e As EventArgs) Handles m_tMessages.Tick
@@ -132,80 +150,89 @@ Public Class ServiceTests
 
     <Fact>
     Public Sub QuickServiceInstallRunsItsStepsOnTheUnitAndSavesTheInvoice()
-        Dim oClientData As PlusClientData.cClientData = m_f.LoggedInClient()
-        Dim oDevice As PlusDeviceHandler.FC250 = ConnectedDevice(oClientData)
-        Const lClientID As Long = 5002, lVehicleID As Long = 500201
-        Dim iAppointmentID As Integer = oClientData.LSWebService.QS_CreateApp(lVehicleID, PlusDomain.ServiceID.Install, oClientData.DataWebSession)
+        OnFormsThread(
+            Sub()
+                Dim oClientData As PlusClientData.cClientData = m_f.LoggedInClient()
+                Dim oDevice As PlusDeviceHandler.FC250 = ConnectedDevice(oClientData)
+                Const lClientID As Long = 5002, lVehicleID As Long = 500201
+                Dim iAppointmentID As Integer = oClientData.LSWebService.QS_CreateApp(lVehicleID, PlusDomain.ServiceID.Install, oClientData.DataWebSession)
 
-        ' The invoice the install opens (fQS_ServiceSelect.CreateInvoice), paid in cash and saved.
-        Dim oItems As New PlusBusi.cQuickService.QSInvoiceItems With {.ClientID = lClientID, .PaidToDT = Date.Today, .MonIntvl = 30, .FeeGroupID = 1}
-        Using fInvoice As New TalvaTix.fQSInvoice(Nothing, oClientData, PlusDomain.ServiceID.Install, oItems)
-            fInvoice.AppointmentID = iAppointmentID
-            fInvoice.ClientLocationID = 12
-            fInvoice.SerialNumber = oDevice.HandsetSerialNumber
-            fInvoice.ClientID = lClientID
-            fInvoice.VehicleID = lVehicleID
-            fInvoice.NextInvoiceNumber = 1
-            fInvoice.Show()
-            Application.DoEvents()
-            Find(fInvoice, "txtOdometer").Text = "48210"
-            Find(fInvoice, "txtPaymentAmt").Text = "80"
-            Click(Find(fInvoice, "butAddPayment"))
-            Click(Find(fInvoice, "butSave"))
-        End Using
-        Assert.Empty(m_rMessages)
-        Dim oInvoice As JObject = m_f.Rows("Invoices").Single(Function(x) CInt(x("AppointmentID")) = iAppointmentID)
-        Assert.Equal("Install", CStr(oInvoice("DetailItems")(0)("Description")))
+                ' The invoice the install opens (fQS_ServiceSelect.CreateInvoice), paid in cash and saved.
+                Dim oItems As New PlusBusi.cQuickService.QSInvoiceItems With {.ClientID = lClientID, .PaidToDT = Date.Today, .MonIntvl = 30, .FeeGroupID = 1}
+                Using fInvoice As New TalvaTix.fQSInvoice(Nothing, oClientData, PlusDomain.ServiceID.Install, oItems)
+                    fInvoice.AppointmentID = iAppointmentID
+                    fInvoice.ClientLocationID = 12
+                    fInvoice.SerialNumber = oDevice.HandsetSerialNumber
+                    fInvoice.ClientID = lClientID
+                    fInvoice.VehicleID = lVehicleID
+                    fInvoice.NextInvoiceNumber = 1
+                    fInvoice.Show()
+                    Application.DoEvents()
+                    Find(fInvoice, "txtOdometer").Text = "48210"
+                    Find(fInvoice, "txtPaymentAmt").Text = "80"
+                    Click(Find(fInvoice, "butAddPayment"))
+                    Click(Find(fInvoice, "butSave"))
+                End Using
+                Assert.Empty(m_rMessages)
+                Dim oInvoice As JObject = m_f.Rows("Invoices").Single(Function(x) CInt(x("AppointmentID")) = iAppointmentID)
+                Assert.Equal("Install", CStr(oInvoice("DetailItems")(0)("Description")))
 
-        ' The service the invoice is followed by, with the unit's serials, the client's items and the location's address.
-        Dim oLocation As PlusDataTransfer.cLocationDR = oClientData.GetLocationDR(ServiceFixture.k_Location)
-        Dim oArgs As New PlusDeviceHandler.Device.QuickServiceArgs With {
-            .location_address1 = oLocation.Address1, .location_address2 = oLocation.Address2, .location_cityStateZip = oLocation.City & ", " & oLocation.State & " " & oLocation.Zip,
-            .location_phone = oLocation.Phone2, .ClientBrandID = PlusDomain.BrandID.CydeZo, .FirmwareRepo = oClientData.LoginDR.FWRepo,
-            .Options = Newtonsoft.Json.JsonConvert.DeserializeObject(Of SortedDictionary(Of String, Object))(oClientData.LSWebService.QS_GetUnifiedOptionFileForClient(oClientData.DataWebSession, lClientID, 1)),
-            .ServiceID = PlusDomain.ServiceID.Install, .ClientID = lClientID, .VehicleID = lVehicleID, .AppointmentID = iAppointmentID, .JurisdictionID = 1, .LocationID = 12,
-            .WebUserID = 101, .ClientFirstName = "Sam", .ClientLastName = "Sober", .HandsetSerial = oDevice.HandsetSerialNumber, .RelaySerial = oDevice.RelaySerialNumber,
-            .CameraSerial = oDevice.CameraSerialNumber, .IsHandsetOnlyService = True, .ForceCalibration = True, .NextServiceDate = Date.Today.AddDays(30),
-            .CalibrationInfo = New SerDeviceComm.cCalibrationProperties With {.Solution = 0.08D, .Tolerance = 0.005D, .DryGasEnable = True}}
-        Dim oService As New TalvaTix.QSService(oDevice, oClientData, oArgs, PlusDomain.QSServiceID.InstallService, oClientData.LSWebService, 1, Nothing, True)
-        Dim rSteps As List(Of TalvaTix.ServiceStep) = oService.Steps
-        Dim rStatus As New List(Of String)
-        AddHandler oService.ServiceStatusMessage, Sub(s, e) rStatus.Add(e.message)
-        AddHandler oService.MessageBox, Sub(s, e) rStatus.Add(e.message)
-        Assert.True(oService.RunService(rSteps, False) = PlusDeviceHandler.Device.eDeviceReturnValue.SUCCESSFUL, String.Join(vbLf, rStatus.Concat(m_rMessages)))
+                ' The service the invoice is followed by, with the unit's serials, the client's items and the location's address.
+                Dim oLocation As PlusDataTransfer.cLocationDR = oClientData.GetLocationDR(ServiceFixture.k_Location)
+                Dim oArgs As New PlusDeviceHandler.Device.QuickServiceArgs With {
+                    .location_address1 = oLocation.Address1, .location_address2 = oLocation.Address2, .location_cityStateZip = oLocation.City & ", " & oLocation.State & " " & oLocation.Zip,
+                    .location_phone = oLocation.Phone2, .ClientBrandID = PlusDomain.BrandID.CydeZo, .FirmwareRepo = oClientData.LoginDR.FWRepo,
+                    .Options = Newtonsoft.Json.JsonConvert.DeserializeObject(Of SortedDictionary(Of String, Object))(oClientData.LSWebService.QS_GetUnifiedOptionFileForClient(oClientData.DataWebSession, lClientID, 1)),
+                    .ServiceID = PlusDomain.ServiceID.Install, .ClientID = lClientID, .VehicleID = lVehicleID, .AppointmentID = iAppointmentID, .JurisdictionID = 1, .LocationID = 12,
+                    .WebUserID = 101, .ClientFirstName = "Sam", .ClientLastName = "Sober", .HandsetSerial = oDevice.HandsetSerialNumber, .RelaySerial = oDevice.RelaySerialNumber,
+                    .CameraSerial = oDevice.CameraSerialNumber, .IsHandsetOnlyService = True, .ForceCalibration = True, .NextServiceDate = Date.Today.AddDays(30),
+                    .CalibrationInfo = New SerDeviceComm.cCalibrationProperties With {.Solution = 0.08D, .Tolerance = 0.005D, .DryGasEnable = True}}
+                Dim oService As New TalvaTix.QSService(oDevice, oClientData, oArgs, PlusDomain.QSServiceID.InstallService, oClientData.LSWebService, 1, Nothing, True)
+                Dim rSteps As List(Of TalvaTix.ServiceStep) = oService.Steps
+                Dim rStatus As New List(Of String)
+                AddHandler oService.ServiceStatusMessage, Sub(s, e) rStatus.Add(e.message)
+                AddHandler oService.MessageBox, Sub(s, e) rStatus.Add(e.message)
+                Assert.True(oService.RunService(rSteps, False) = PlusDeviceHandler.Device.eDeviceReturnValue.SUCCESSFUL, String.Join(vbLf, rStatus.Concat(m_rMessages)))
 
-        Assert.Empty(m_rMessages)
-        Assert.All(rSteps, Sub(s) Assert.Equal(TalvaTix.eServiceStepResult.Success, s.Result.Result))
-        Assert.Equal(2, CInt(m_f.Rows("Appointments").Single(Function(x) CInt(x("AppointmentID")) = iAppointmentID)("AppointmentStatusID")))
-        Assert.Contains(m_f.Rows("Calibrations"), Function(x) CStr(x("Serial")) = oArgs.HandsetSerial AndAlso CBool(x("IsPass")))
-        Assert.Contains(m_f.Rows("Installs"), Function(x) CStr(x("Serial")) = oArgs.HandsetSerial AndAlso CLng(x("VehicleID")) = lVehicleID AndAlso x("RemDate").Type = JTokenType.Null)
-        oDevice.Connect("", "", False, True, True, False)
-        Assert.Equal(lVehicleID, oDevice.VehicleID)
-        Assert.Equal(oArgs.NextServiceDate.Date, oDevice.ServiceDate.Date)
-        oDevice.Disconnect()
+                Assert.Empty(m_rMessages)
+                Assert.All(rSteps, Sub(s) Assert.Equal(TalvaTix.eServiceStepResult.Success, s.Result.Result))
+                Assert.Equal(2, CInt(m_f.Rows("Appointments").Single(Function(x) CInt(x("AppointmentID")) = iAppointmentID)("AppointmentStatusID")))
+                Assert.Contains(m_f.Rows("Calibrations"), Function(x) CStr(x("Serial")) = oArgs.HandsetSerial AndAlso CBool(x("IsPass")))
+                Assert.Contains(m_f.Rows("Installs"), Function(x) CStr(x("Serial")) = oArgs.HandsetSerial AndAlso CLng(x("VehicleID")) = lVehicleID AndAlso x("RemDate").Type = JTokenType.Null)
+                oDevice.Connect("", "", False, True, True, False)
+                Assert.Equal(lVehicleID, oDevice.VehicleID)
+                Assert.Equal(oArgs.NextServiceDate.Date, oDevice.ServiceDate.Date)
+                oDevice.Disconnect()
+            End Sub)
     End Sub
 
     <Fact>
     Public Sub EventLogDownloadedAtTheServiceConsoleReachesTheReport()
-        Dim oClientData As PlusClientData.cClientData = m_f.LoggedInClient()
-        oClientData.SettingsGeneral.EventLogDirAppData = IO.Path.Combine(IO.Path.GetTempPath(), "svclogs_" & Guid.NewGuid().ToString("N"))
-        Using f As TalvaTix.fServiceR = ServiceConsole(oClientData)
-            Click(ToolItem(f, "tbutDownloadEventlog"))
-            Assert.Empty(m_rMessages)
-            Assert.Equal(m_oSim.Handset.EventLog.Count.ToString(), m_sReportTotalEvents)
-        End Using
+        OnFormsThread(
+            Sub()
+                Dim oClientData As PlusClientData.cClientData = m_f.LoggedInClient()
+                oClientData.SettingsGeneral.EventLogDirAppData = IO.Path.Combine(IO.Path.GetTempPath(), "svclogs_" & Guid.NewGuid().ToString("N"))
+                Using f As TalvaTix.fServiceR = ServiceConsole(oClientData)
+                    Click(ToolItem(f, "tbutDownloadEventlog"))
+                    Assert.Empty(m_rMessages)
+                    Assert.Equal(m_oSim.Handset.EventLog.Count.ToString(), m_sReportTotalEvents)
+                End Using
+            End Sub)
     End Sub
 
     <Fact>
     Public Sub CalibrationAtTheServiceConsoleIsSavedForTheBackEnd()
-        Dim oClientData As PlusClientData.cClientData = m_f.LoggedInClient()
-        oClientData.SettingsGeneral.SolutionValue = 80
-        Using f As TalvaTix.fServiceR = ServiceConsole(oClientData)
-            Click(ToolItem(f, "tsmiDebugCalibration_Calibrate"))
-            Assert.Empty(m_rMessages)
-            oClientData.GetManifestWork().CompleteManifestAndSync()
-            Assert.Contains(m_f.Rows("Calibrations"), Function(x) CStr(x("Serial")) = "0250779" AndAlso CInt(x("Result")) = 80 AndAlso CBool(x("IsPass")))
-        End Using
+        OnFormsThread(
+            Sub()
+                Dim oClientData As PlusClientData.cClientData = m_f.LoggedInClient()
+                oClientData.SettingsGeneral.SolutionValue = 80
+                Using f As TalvaTix.fServiceR = ServiceConsole(oClientData)
+                    Click(ToolItem(f, "tsmiDebugCalibration_Calibrate"))
+                    Assert.Empty(m_rMessages)
+                    oClientData.GetManifestWork().CompleteManifestAndSync()
+                    Assert.Contains(m_f.Rows("Calibrations"), Function(x) CStr(x("Serial")) = "0250779" AndAlso CInt(x("Result")) = 80 AndAlso CBool(x("IsPass")))
+                End Using
+            End Sub)
     End Sub
 
     Private Shared Function Find(ByVal f As Control, ByVal sName As String) As Control

@@ -817,6 +817,10 @@ namespace L250_DLL
             m_forceShutdown = true;
             if (ftdiHandler != null)
                 ftdiHandler.Set();
+            // The reader and the master must be gone before a new Connect on this object uses the link again.
+            foreach (Thread t in new[] { m_thrdReadData, m_thrdPcMaster })
+                if (t != null && t != Thread.CurrentThread)
+                    t.Join(2000);
 
             handsetInfo = new DeviceInfo();
             cameraInfo = new DeviceInfo();

@@ -515,8 +515,9 @@ namespace L250_DLL
 
         public Protocol.PamV3SamplerStatus GetPamv3SamplerStatus(bool forceNew = false, int waitTime = 1800)
         {
+            // The MMU base reports in the same packet type: only the sampler's own status counts as new.
             if (forceNew
-                && !WaitForRxPacket(Protocol.PacketType.PRO_PKT_TYPE_MMU_STATUS, Protocol.DeviceType.PRO_NULL_DEVICE, waitTime)
+                && !(WaitForRxPacket(Protocol.PacketType.PRO_PKT_TYPE_MMU_STATUS, Protocol.DeviceType.PRO_NULL_DEVICE, waitTime) && m_comparePkt.pktPreamble.sourceDevice == Protocol.DeviceType.PRO_PAMV3_SAMPLER_DEVICE)
                 && GetCommandedPacket(Protocol.DeviceType.PRO_PAMV3_SAMPLER_DEVICE, Protocol.Commands.PRO_HMB_CMD_READ_STATUS_PKT, Protocol.PacketType.PRO_PKT_TYPE_MMU_STATUS, 0, 0, 0) <= 0)
                 return null;
 

@@ -97,7 +97,7 @@ namespace L250_DLL
                 {
                     if (bw.CancellationPending)
                     {
-                        SendCommand(device, Protocol.Commands.PRO_CMD_STOP_SENDING_EVENT_DATA, true, 0, 0, 0, false, false);
+                        SendCommand(device, Protocol.Commands.PRO_CMD_STOP_SENDING_EVENT_DATA, true, 0, 0, 0, false, true);
                         e.Result = (int)LogDownloadResults.CANCEL;
                         return;
                     }
@@ -131,7 +131,7 @@ namespace L250_DLL
                     }
                     if (last)
                     {
-                        SendCommand(device, Protocol.Commands.PRO_CMD_STOP_SENDING_EVENT_DATA, true, 0, 0, 0, false, false);
+                        SendCommand(device, Protocol.Commands.PRO_CMD_STOP_SENDING_EVENT_DATA, true, 0, 0, 0, false, true);
                         bw.ReportProgress(100);
                         e.Result = (int)LogDownloadResults.SUCCESS;
                         return;
@@ -614,6 +614,12 @@ namespace L250_DLL
         public int ResetGracePeriods()
         {
             return SendCommand(TestDevice, Protocol.Commands.PRO_CMD_RESET_GRACE_PERIODS);
+        }
+
+        /// <summary>Opens the dry gas valve of the handset (or sampler).</summary>
+        public int ReleaseDryGas()
+        {
+            return SendCommand(TestDevice, Protocol.Commands.PRO_CMD_BLOW_DRY_GAS);
         }
 
         /// <summary>Ends the relay's test mode that driving its outputs by hand starts.</summary>

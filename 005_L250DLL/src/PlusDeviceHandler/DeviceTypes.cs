@@ -14,12 +14,13 @@ namespace PlusDeviceHandler
     public abstract partial class Device
     {
         #region Enums
+        /// <summary>Numbered as the main window's device list keys (PlusDomain.DeviceTypeID.ND_Ser100/200/250).</summary>
         public enum eDeviceHandlerType
         {
             aNone = 0,
-            aFC100 = 1,
-            aFC200 = 2,
-            aFC250 = 3,
+            aFC100 = 4,
+            aFC200 = 5,
+            aFC250 = 6,
             UNKNOWN = aNone,
             Undefined = aNone,
             LSA200 = aFC100,

@@ -241,7 +241,8 @@ namespace PlusDeviceHandler
                 WriteLLF("DBG - LogDownloadResultHandler called. result = " + e.result.ToString());
                 DownloadisWorking = false;
             };
-            Protocol.DeviceType handsetDevice = Protocol.DeviceType.PRO_FC250_HANDSET_DEVICE;
+            // An MMU's base keeps the photos its camera takes.
+            Protocol.DeviceType handsetDevice = HandsetConnected || !HmbConnected ? Protocol.DeviceType.PRO_FC250_HANDSET_DEVICE : Protocol.DeviceType.PRO_MMU_BASE_DEVICE;
             try
             {
                 OnUpdateProgress(new ProgressChangedEventArgs(0, new ServiceProgressState() { name = "Downloading Photos", isRunning = true }));

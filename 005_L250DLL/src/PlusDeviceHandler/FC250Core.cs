@@ -295,6 +295,7 @@ namespace PlusDeviceHandler
             oEventLog.ClientFirstName = FirstName;
             oEventLog.ClientLastName = LastName;
             oEventLog.Odometer = Odometer;
+            oEventLog.LocationID = (int)(m_oClientData?.GetLocationIDCur() ?? 0);
             oEventLog.ServiceDate = DateTimeOffset.Now;
             oEventLog.Events = events.Select(e => new SerializableEventLogDetailItem
             {
@@ -310,6 +311,7 @@ namespace PlusDeviceHandler
             oEventLogFile.FirmwareVersion = oEventLog.HandsetFirmwareVersion;
             oEventLogFile.ClientID = ClientID;
             oEventLogFile.VehicleID = VehicleID;
+            oEventLogFile.LocationID = oEventLog.LocationID;
             oEventLogFile.LogDownloadDT = DateTime.Now;
             cEventlogFileDR oFile = oEventLogFile;
             oEventLogFile.EventLogDetails = oEventLog.Events.Select(e =>
@@ -417,7 +419,8 @@ namespace PlusDeviceHandler
         private static bool BracPasses(decimal brac, SerDeviceComm.cCalibrationProperties oCal)
         {
             decimal expected = oCal.AdjustedSolution != 0 ? oCal.AdjustedSolution : oCal.Solution;
-            return Math.Abs(brac - expected) <= oCal.Tolerance;
+            // With no solution given (the maintenance calibrations pass empty properties) the unit's own result stands.
+            return expected == 0 || Math.Abs(brac - expected) <= oCal.Tolerance;
         }
 
         /// <summary>The reading in g/210L (the unit reports thousandths), reported through CalibrateResult.</summary>

@@ -45,6 +45,19 @@ namespace PlusDeviceHandler
         public override bool HornRelay { get { return RelayOutputClosed(r => r.hornRelayState); } set { if (RelayConnected) m_oDevice.SetHornRelay(value); } }
         public override bool LightRelay { get { return RelayOutputClosed(r => r.lightRelayState); } set { if (RelayConnected) m_oDevice.SetLightRelay(value); } }
 
+        /// <summary>The vehicle battery and the backup (lithium) cell as the relay measures them (the handset without a relay).</summary>
+        public override double CarBatteryVoltage { get { return RelayConnected ? (double?)m_oDevice.GetRelayStatus(true)?.carBatteryVoltage ?? 0 : (double?)m_oDevice.GetHandsetStatus(true)?.voltageIn ?? 0; } }
+        public override double BackupBatteryVoltage { get { return RelayConnected ? (double?)m_oDevice.GetRelayStatus(true)?.lithBatteryVoltage ?? 0 : (double?)m_oDevice.GetHandsetStatus(true)?.lithBattVoltage ?? 0; } }
+        /// <summary>The relay sees the engine running on its tachometer / alternator input.</summary>
+        public override bool Tachometer { get { return EngineRunningOn(Protocol.RelayStatus.EngineRunCondition.ENGINE_ON_TACH_SIGNAL); } }
+        public override bool AlternatorSwitch { get { return EngineRunningOn(Protocol.RelayStatus.EngineRunCondition.ENGINE_ON_ALTERNATOR); } }
+
+        private bool EngineRunningOn(Protocol.RelayStatus.EngineRunCondition input)
+        {
+            Protocol.RelayStatus rs = RelayConnected ? m_oDevice.GetRelayStatus(true) : null;
+            return rs != null && (rs.engineRunCondition & input) != 0;
+        }
+
         private bool RelayOutputClosed(Func<Protocol.RelayStatus, Protocol.RelayStatus.RelayState> output)
         {
             Protocol.RelayStatus rs = RelayConnected ? m_oDevice.GetRelayStatus(true) : null;
@@ -56,6 +69,10 @@ namespace PlusDeviceHandler
 
         /// <summary>The handset's built-in flutter pump test (as Display runs its display test).</summary>
         public override bool PumpTest() { return HandsetCLST((int)Protocol.HandsetClst.FLUTTER_PUMP, -1); }
+
+        /// <summary>Dry gas on the 250 series: the unit drives the gas valve itself (SupportsDryGas); a purge opens it.</summary>
+        public override bool DryGasDetect() { DeviceStatus(SupportsDryGas ? "Dry gas supported." : "Dry gas not supported."); return SupportsDryGas; }
+        public override bool DryGasPurge() { bool ok = SupportsDryGas && m_oDevice.ReleaseDryGas() > 0; DeviceStatus(ok ? "Dry gas released." : "Dry gas release failed."); return ok; }
 
         public bool SetHybridRelay(bool bClosed)
         {
@@ -80,7 +97,7 @@ namespace PlusDeviceHandler
 
         public override bool TakePicture()
         {
-            return CameraConnected && m_oDevice.CameraAcquireImage() > 0;
+            return CameraConnected ? m_oDevice.CameraAcquireImage() > 0 : PAM_TakePicture();
         }
 
         /// <summary>A photo from the PAMv3 controller's camera.</summary>
@@ -232,10 +249,11 @@ namespace PlusDeviceHandler
         {
             if (oArgs == null)
                 return false;
-            Protocol.HandsetOptions hs = m_oDevice.GetHandsetOptions();
-            Protocol.CameraOptions cam = m_oDevice.GetCameraOptions(Protocol.DeviceType.PRO_FC250_HANDSET_DEVICE);
+            // Without a handset its block starts empty and the camera unit (if any) gives its own block.
+            Protocol.HandsetOptions hs = HandsetConnected ? m_oDevice.GetHandsetOptions() : new Protocol.HandsetOptions();
+            Protocol.CameraOptions cam = m_oDevice.GetCameraOptions(HandsetConnected ? Protocol.DeviceType.PRO_FC250_HANDSET_DEVICE : Protocol.DeviceType.PRO_FC250_CAMERA_DEVICE);
             Protocol.Engineering eng = m_oDevice.GetHandsetEngineering();
-            if ((HandsetConnected && hs == null) || eng == null)
+            if (hs == null || eng == null)
             {
                 DeviceStatus("No options returned from device.");
                 return false;

@@ -25,23 +25,37 @@ namespace UnifiedLocalRepository.UnifiedLocalRepositoryWebService_ServiceReferen
         }
         
         public string BaseLocalRepository() {
-            return base.Channel.BaseLocalRepository();
+            return WebCall(() => base.Channel.BaseLocalRepository());
         }
         
         public string LocationLocalRepository(string locationId_Plus_String) {
-            return base.Channel.LocationLocalRepository(locationId_Plus_String);
+            return WebCall(() => base.Channel.LocationLocalRepository(locationId_Plus_String));
         }
         
         public string LoadOptionsRepository(int[] unitOptionSetIds) {
-            return base.Channel.LoadOptionsRepository(unitOptionSetIds);
+            return WebCall(() => base.Channel.LoadOptionsRepository(unitOptionSetIds));
         }
         
         public string LoadFirmwareRevisions(int JurisdictionID) {
-            return base.Channel.LoadFirmwareRevisions(JurisdictionID);
+            return WebCall(() => base.Channel.LoadFirmwareRevisions(JurisdictionID));
         }
         
         public string LoadJurisdictions() {
             return base.Channel.LoadJurisdictions();
+        }
+        
+        /// <summary>
+        /// Runs a call with no SynchronizationContext: on a UI thread, blocked in the call, Mono's HTTP client may post a
+        /// step of the request to that thread's context, and the call would hang until its SendTimeout.
+        /// </summary>
+        private static T WebCall<T>(System.Func<T> fCall) {
+            System.Threading.SynchronizationContext oContext = System.Threading.SynchronizationContext.Current;
+            System.Threading.SynchronizationContext.SetSynchronizationContext(null);
+            try {
+                return fCall();
+            } finally {
+                System.Threading.SynchronizationContext.SetSynchronizationContext(oContext);
+            }
         }
     }
 }

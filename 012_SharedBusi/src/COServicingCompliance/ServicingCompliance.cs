@@ -53,6 +53,29 @@ namespace SharedBusi.COServicingCompliance
         protected abstract void UpdateXmitRecord(string message, Errors errors, string customError = null);
 
         /// <summary>
+        /// Runs a web call with no SynchronizationContext: on a UI thread, blocked in the call, Mono's HTTP client may post a
+        /// step of the request to that thread's context, and the call would hang until its SendTimeout.
+        /// </summary>
+        protected static T WebCall<T>(Func<T> fCall)
+        {
+            System.Threading.SynchronizationContext oContext = System.Threading.SynchronizationContext.Current;
+            System.Threading.SynchronizationContext.SetSynchronizationContext(null);
+            try
+            {
+                return fCall();
+            }
+            finally
+            {
+                System.Threading.SynchronizationContext.SetSynchronizationContext(oContext);
+            }
+        }
+
+        protected static void WebCall(Action aCall)
+        {
+            WebCall(() => { aCall(); return 0; });
+        }
+
+        /// <summary>
         /// Returns false on missing ClientData, on any exception from the call, or on service
         /// errors. Only the error case fills msg. Otherwise msg is left as passed in.
         /// </summary>
@@ -76,7 +99,7 @@ namespace SharedBusi.COServicingCompliance
             };
             try {
                 JObject.FromObject(d).ToString();
-                Client.GetDriverEligibility(d, ref r, ref e);
+                WebCall(() => Client.GetDriverEligibility(d, ref r, ref e));
                 JObject.FromObject(r).ToString();
             }
             catch (Exception)
@@ -118,7 +141,7 @@ namespace SharedBusi.COServicingCompliance
             try
             {
                 JObject.FromObject(d).ToString();
-                Client.GetDriverRemovalEligibility(d, ref r, ref e);
+                WebCall(() => Client.GetDriverRemovalEligibility(d, ref r, ref e));
                 JObject.FromObject(r).ToString();
             }
             catch (Exception)
@@ -181,7 +204,7 @@ namespace SharedBusi.COServicingCompliance
                 }
 
                 JObject.FromObject(d).ToString();
-                Client.CheckInVehicle(d, ref r, ref e, m_VehicleId);
+                WebCall(() => Client.CheckInVehicle(d, ref r, ref e, m_VehicleId));
                 var r2 = new SharedBusiCommon.COServicingCompliance.CheckInResult { EstimatedRemovalDate = r.EstimatedRemovalDate, FinancialAssistanceAmount = r.FinancialAssistanceAmount, Message = r.Message };
                 JObject.FromObject(r2).ToString();
 
@@ -249,7 +272,7 @@ namespace SharedBusi.COServicingCompliance
                     d.EndOfLeaseDate = d.InstallDate.AddYears(2).AddDays(30);
 
                 JObject.FromObject(d).ToString();
-                Client.InstallInterlock(d, ref r, ref errors, m_VehicleId);
+                WebCall(() => Client.InstallInterlock(d, ref r, ref errors, m_VehicleId));
                 var rdo = new SharedBusiCommon.COServicingCompliance.InstallResult { AccountId = r.AccountId, EstimatedRemovalDate = r.EstimatedRemovalDate, FinancialAssistanceAmount = r.FinancialAssistanceAmount, Message = r.Message };
                 JObject.FromObject(rdo).ToString();
                 if (errors.Any())
@@ -317,7 +340,7 @@ namespace SharedBusi.COServicingCompliance
                 };
 
                 JObject.FromObject(d).ToString();
-                Client.RemoveInterlock(d, ref r, ref errors, m_VehicleId);
+                WebCall(() => Client.RemoveInterlock(d, ref r, ref errors, m_VehicleId));
                 var r2 = new SharedBusiCommon.COServicingCompliance.RemovalResult { FinancialAssistanceAmount = r.FinancialAssistanceAmount, Message = r.Message };
                 JObject.FromObject(r2).ToString();
                 if (errors.Any())
@@ -372,7 +395,7 @@ namespace SharedBusi.COServicingCompliance
             try
             {
                 JObject.FromObject(d).ToString();
-                Client.UpdateLicensePlate(ref d, ref e);
+                WebCall(() => Client.UpdateLicensePlate(ref d, ref e));
                 // The service may rewrite d.Message through the ref parameter, so the transmit
                 // record is updated with the returned text and errors before they are checked.
                 UpdateXmitRecord(d.Message, e);
@@ -415,7 +438,7 @@ namespace SharedBusi.COServicingCompliance
             try
             {
                 JObject.FromObject(d).ToString();
-                Client.GetInterlockVehicles(d, ref vr, ref err);
+                WebCall(() => Client.GetInterlockVehicles(d, ref vr, ref err));
             }
             catch (Exception)
             {

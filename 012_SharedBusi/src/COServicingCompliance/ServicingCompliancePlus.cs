@@ -45,7 +45,7 @@ namespace SharedBusi.COServicingCompliance
                 {
                     using (var client = new SharedBusi.Plus2.LSA_ServiceClient("LSA_ServiceEndpoint", m_lsaAddress))
                     {
-                        return client.GetColoradoServicingCompliance(m_VehicleId, m_JurId);
+                        return WebCall(() => client.GetColoradoServicingCompliance(m_VehicleId, m_JurId));
                     }
                 }
                 else return m_Account;
@@ -66,8 +66,8 @@ namespace SharedBusi.COServicingCompliance
                     {
                         // The account is loaded through the same client together with the vehicle
                         // details, which fills the Account cache as well.
-                        Account = client.GetColoradoServicingCompliance(m_VehicleId, m_JurId);
-                        m_ClientData = client.GetColoradoClientVehicleDetails(m_VehicleId, m_JurId);
+                        Account = WebCall(() => client.GetColoradoServicingCompliance(m_VehicleId, m_JurId));
+                        m_ClientData = WebCall(() => client.GetColoradoClientVehicleDetails(m_VehicleId, m_JurId));
                     }
                 }
 
@@ -102,7 +102,7 @@ namespace SharedBusi.COServicingCompliance
                 {
                     // The service hands back the detail and log ids used later to update this
                     // transmission record.
-                    client.InsertColoradoXmitRecord(m_VehicleId, (int)recordType, data, ref m_DetailId, ref m_LogId);
+                    WebCall(() => client.InsertColoradoXmitRecord(m_VehicleId, (int)recordType, data, ref m_DetailId, ref m_LogId));
                 }
             }
             catch (Exception) { }
@@ -141,7 +141,7 @@ namespace SharedBusi.COServicingCompliance
                             errorMessage = "";
                         }
 
-                        client.UpdateColoradoXmitRecord(m_DetailId, m_LogId, success, errorMessage, message);
+                        WebCall(() => client.UpdateColoradoXmitRecord(m_DetailId, m_LogId, success, errorMessage, message));
                     }
                 }
                 catch (Exception) { }
@@ -154,7 +154,7 @@ namespace SharedBusi.COServicingCompliance
             // has been cached yet.
             using (SharedBusi.Plus2.LSA_ServiceClient client = new SharedBusi.Plus2.LSA_ServiceClient("LSA_ServiceEndpoint", m_lsaAddress))
             {
-                client.SaveColoradoServicingCompliance(Account, m_JurId);
+                WebCall(() => client.SaveColoradoServicingCompliance(Account, m_JurId));
             }
         }
     }

@@ -1,0 +1,84 @@
+Imports Newtonsoft.Json.Linq
+
+''' <summary>
+''' Fleet Service's client selection and the MMU Service's invoice, against the back-end stand-in (ServiceFixture).
+''' Runs under Xvfb.
+''' </summary>
+Public Class FleetMmuTests
+    Implements IClassFixture(Of ServiceFixture), IDisposable
+
+    Private ReadOnly m_f As ServiceFixture
+    ''' <summary>Message boxes shown while a test runs: their text; each is closed so that the run goes on.</summary>
+    Private ReadOnly m_rMessages As New List(Of String)
+    Private WithEvents m_tMessages As New Timer With {.Interval = 250, .Enabled = True}
+
+    Public Sub New(ByVal f As ServiceFixture)
+        m_f = f
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        m_tMessages.Dispose()
+        For Each f As Form In Application.OpenForms.Cast(Of Form).ToList()
+            f.Close()
+        Next
+    End Sub
+
+    Private Sub CloseMessages(sender As Object, e As EventArgs) Handles m_tMessages.Tick
+        For Each f As Form In Application.OpenForms.Cast(Of Form).Where(Function(x) x.GetType().Name = "MessageBoxForm").ToList()
+            m_rMessages.Add(CStr(f.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)?.GetValue(f)))
+            f.Close()
+        Next
+    End Sub
+
+    <Fact>
+    Public Sub FleetClientSelectionOffersTheFleetClientsAndReturnsThePickedOne()
+        Dim oClientData As PlusClientData.cClientData = m_f.LoggedInClient()
+        Using f As New TalvaTix.fFleetClientSelection(Nothing, oClientData, 0, PlusDomain.ClientSelectionType.AnyClient, oClientData.LSWebService)
+            f.Show()
+            Application.DoEvents()
+            Dim lstClients As ListBox = CType(Find(f, "lstClients"), ListBox)
+            ' Only the location's clients of the fleet program types (36, 37) with no unit installed.
+            Assert.Equal({5003L}, lstClients.Items.Cast(Of PlusCommon.cTupleLong)().Select(Function(x) x.ID))
+            lstClients.SelectedIndex = 0
+            Click(Find(f, "butOK"))
+            Assert.Equal(5003L, f.ClientID)
+            Assert.Equal(DialogResult.OK, f.DialogResult)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub MmuInvoiceChargesTheMonitorMonthsAndSavesThePayment()
+        Dim oClientData As PlusClientData.cClientData = m_f.LoggedInClient()
+        Dim oMain As New TalvaTix.fMain()
+        oMain.m_oClientData = oClientData
+        ' What fHMU_ConnectPrompt hands the invoice after an MMU monitor of client 5002's vehicle.
+        Dim oArgs As New PlusDeviceHandler.Device.MMUServiceArgs With {
+            .ServiceID = PlusDomain.ServiceID.PAM_MonthlyMonitor, .ClientID = 5002, .VehicleID = 500201, .LocationID = 12, .JurisdictionID = 1,
+            .WebUserID = 101, .FeeGroupID = 1, .MMU_MonitorInterval = 30, .MMU_MonitorIntervalUnit = "D", .MMU_BaseSerial = "0250126",
+            .AppointmentID = oClientData.LSWebService.QS_CreateInstantAppointment(oClientData.DataWebSession, 1, 500201, Date.Now, PlusDomain.ServiceID.PAM_MonthlyMonitor, 12, 101)}
+        Using f As New TalvaTix.fHmuInvoice(oMain, oClientData, PlusDomain.ServiceID.PAM_MonthlyMonitor, oArgs)
+            f.Show()
+            Application.DoEvents()
+            Dim dgvDetail As DataGridView = CType(Find(f, "dgvDetail"), DataGridView)
+            Assert.Equal("MMU Monitor Months", CStr(dgvDetail.Rows.Cast(Of DataGridViewRow)().Single().Cells(0).Value))
+            Find(f, "txtPaymentAmt").Text = "30"
+            Click(Find(f, "butAddPayment"))
+            Click(Find(f, "butSave"))
+        End Using
+        Dim oInvoice As JObject = m_f.Rows("Invoices").Single(Function(x) CInt(x("AppointmentID")) = oArgs.AppointmentID)
+        Assert.Equal(5002L, CLng(oInvoice("ClientID")))
+        Assert.Equal(30D, CDec(oInvoice("Payments")(0)("Amt")))
+        ' One month paid: the MMU is paid 30 days further (fHmuInvoice.RefreshGrid).
+        Assert.Equal(CDate(oInvoice("BeginPaidToDT")).AddDays(30).Date, CDate(oInvoice("MMUPaidToDT")).Date)
+        oMain.Dispose()
+    End Sub
+
+    Private Shared Function Find(ByVal f As Control, ByVal sName As String) As Control
+        Return f.Controls.Find(sName, True).Single()
+    End Function
+
+    Private Shared Sub Click(ByVal oItem As Object)
+        oItem.GetType().GetMethod("OnClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance, Nothing, {GetType(EventArgs)}, Nothing).Invoke(oItem, New Object() {EventArgs.Empty})
+    End Sub
+
+End Class
