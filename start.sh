@@ -11,6 +11,8 @@ bash database/start.sh || exit 1
 export MONO_IOMAP=all
 # The workstation's clock is in the seeded location's time zone (Attleboro, UTC-5 with DST): fMain checks it at login.
 export TZ=America/New_York
+# ... and its culture US English: the invoice forms read their $ amounts back from the text boxes.
+export LANG=en_US.UTF-8
 pids=()
 trap 'kill "${pids[@]}" 2>/dev/null' EXIT
 mono "stubs/BackEnd/$out/BackEnd.exe" --port 8090 & pids+=($!)

@@ -7,10 +7,10 @@ namespace PlusCommon
     /// <summary>Text helpers for showing and cleaning values.</summary>
     public class cFormatter
     {
-        /// <summary>True when the text is one or more digits only.</summary>
+        /// <summary>True when the text is a number as the current culture writes one, e.g. "12", "37.53", "-5".</summary>
         public static bool IsNumeric(string sValue)
         {
-            return !string.IsNullOrEmpty(sValue) && sValue.All(c => c >= '0' && c <= '9');
+            return decimal.TryParse(sValue, System.Globalization.NumberStyles.Number, System.Globalization.CultureInfo.CurrentCulture, out _);
         }
 
         /// <summary>The digits of the text (and its decimal points when bKeepDecimalPoint), e.g. "(555) 123-4567" gives "5551234567".</summary>

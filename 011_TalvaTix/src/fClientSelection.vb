@@ -112,7 +112,7 @@ Public Class fClientSelection
             ' The False argument matches the unchecked include box. The CheckedChanged handler
             ' reloads with True.
             oList = Newtonsoft.Json.JsonConvert.DeserializeObject(Of List(Of cTupleLong))(strData)
-        ElseIf m_iClientSelectionType = ClientSelectionType.QuickSkin Then
+        ElseIf m_iClientSelectionType = ClientSelectionType.QuickSkin OrElse m_iClientSelectionType = ClientSelectionType.Install Then   ' Quick Service's install (fQS_ServiceSelect) asks for Install
             Me.cbxQSShowAll.Visible = True
             Me.cbxQSShowAll.Enabled = True
             Dim strData As String = m_oWebService.QS_GetInstallableClients(CInt(m_oClientData.GetJurisdictionID), CInt(m_oClientData.GetLocationIDCur), m_oClientData.DataWebSession, False)

@@ -132,6 +132,31 @@ Public Class fClientVehicleVerify
 #End Region
 
     Private Sub fClientVehicleVerify_Load(ByVal sender As Object, ByVal e As EventArgs) Handles MyBase.Load
+        LoadClient()
+    End Sub
+
+    Private Sub fClientVehicleVerify_Shown(ByVal sender As Object, ByVal e As EventArgs) Handles MyBase.Shown
+        ' A unit with no client (e.g. one in stock) gets its client from the technician.
+        If m_oSnapshot Is Nothing Then SelectClient()
+    End Sub
+
+    ''' <summary>
+    ''' The technician picks the client with the program's client selection (the flow's own list for
+    ''' MMU and Install, else the location's clients); that client's vehicles are then shown.
+    ''' False when none was picked.
+    ''' </summary>
+    Private Function SelectClient() As Boolean
+        Dim eType As PlusDomain.ClientSelectionType = If(m_eSelectionType = PlusDomain.ClientSelectionType.MMU OrElse m_eSelectionType = PlusDomain.ClientSelectionType.Install, m_eSelectionType, PlusDomain.ClientSelectionType.Normal)
+        Dim oSelect As New fClientSelection(m_fMainForm, m_oClientData, 0, eType, m_oClientData.LSWebService)
+        oSelect.ShowDialog(Me)
+        If oSelect.DialogResult <> DialogResult.OK OrElse oSelect.ClientID <= 0 Then Return False
+        m_lClientID = oSelect.ClientID
+        m_lVehicleID = -1
+        LoadClient()
+        Return True
+    End Function
+
+    Private Sub LoadClient()
         Try
             Dim oDataLocation As PlusClientData.cDataLocation = m_oClientData.GetDataLocation(m_oClientData.GetLocationIDCur())
             m_rSnapshots = oDataLocation.GetSnapshotsForClient(m_lClientID)
@@ -145,6 +170,7 @@ Public Class fClientVehicleVerify
 
             If m_oSnapshot Is Nothing Then
                 lblClient.Text = "Client " & m_lClientID & " is not on file."
+                lblDetails.Text = ""
             Else
                 lblClient.Text = ClientName & " (" & m_lClientID & ")"
                 lblDetails.Text = "DL " & m_oSnapshot.DLNum & "    Phone " & m_oSnapshot.HomePhone
@@ -180,6 +206,8 @@ Public Class fClientVehicleVerify
 
     Private Sub butNotCorrect_Click(ByVal sender As Object, ByVal e As EventArgs) Handles butNotCorrect.Click
         m_bCorrect = False
+        ' In the Service console the technician picks the right client here.
+        If m_eSelectionType = PlusDomain.ClientSelectionType.ClientName AndAlso SelectClient() Then Return
         Me.Close()
     End Sub
 

@@ -134,20 +134,21 @@ Public Class fHMU_ConnectPrompt
     End Sub
 
     ''' <summary>
-    ''' The client, vehicle, appointment and unit the service runs with. An install lets the
-    ''' technician pick the client; the other services use the install's vehicle. Nothing when
-    ''' the technician does not confirm the vehicle.
+    ''' The client, vehicle, appointment and unit the service runs with. An install (or an install
+    ''' recorded without a vehicle) lets the technician pick the client; the other services use the
+    ''' install's vehicle. Nothing when the technician does not confirm the vehicle.
     ''' </summary>
     Private Function GetServiceArgs(ByVal iServiceID As PlusDomain.ServiceID) As PlusDeviceHandler.Device.MMUServiceArgs
         Dim lClientID As Long
         Dim lVehicleID As Long = -1
-        If m_oInstall Is Nothing Then
+        ' An MMU install is recorded without a vehicle (MMUService.SendInstallChange): the technician picks its client.
+        If m_oInstall Is Nothing OrElse m_oInstall.VehicleID <= 0 Then
             Dim oSelect As New fClientSelection(m_fMainForm, m_oClientData, 0, PlusDomain.ClientSelectionType.MMU, m_oWebService)
             oSelect.ShowDialog(Me)
             If oSelect.DialogResult <> DialogResult.OK OrElse oSelect.ClientID <= 0 Then Return Nothing
             lClientID = oSelect.ClientID
             ' The selection turns an install for a client who has an MMU already into a package.
-            If oSelect.ServiceID = PlusDomain.ServiceID.PackageMMU Then iServiceID = PlusDomain.ServiceID.PackageMMU
+            If m_oInstall Is Nothing AndAlso oSelect.ServiceID = PlusDomain.ServiceID.PackageMMU Then iServiceID = PlusDomain.ServiceID.PackageMMU
         Else
             lVehicleID = m_oInstall.VehicleID
             lClientID = m_oInstall.VehicleID \ 100
@@ -155,7 +156,7 @@ Public Class fHMU_ConnectPrompt
 
         Dim oVerify As New fClientVehicleVerify(m_fMainForm, m_oClientData, UnitSerial(), lClientID, lVehicleID, PlusDomain.ClientSelectionType.MMU)
         oVerify.ShowDialog(Me)
-        If Not oVerify.Correct OrElse (m_oInstall IsNot Nothing AndAlso oVerify.VehicleID <> m_oInstall.VehicleID) Then Return Nothing
+        If Not oVerify.Correct OrElse (m_oInstall IsNot Nothing AndAlso m_oInstall.VehicleID > 0 AndAlso oVerify.VehicleID <> m_oInstall.VehicleID) Then Return Nothing
 
         Dim iLocationID As PlusDomain.LocationID = m_oClientData.GetLocationIDCur()
         Dim oSnapshot As PlusDataTransfer.cOfflineSnapshotDR = m_oClientData.GetDataLocation(iLocationID).GetSnapshotsForClient(oVerify.ClientID).FirstOrDefault(Function(x) x.VehicleID = oVerify.VehicleID)

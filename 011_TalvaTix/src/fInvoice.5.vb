@@ -18,7 +18,7 @@ Partial Public Class fInvoice
     ''' </summary>
     Private Sub dgvPayment_CellContentClick(ByVal sender As System.Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles dgvPayment.CellContentClick
         Try
-            If Me.dgvPayment.Columns(e.ColumnIndex).Name = m_oClientData.LangResource.GetTextC(ResTextClient.RemovePayment) Then
+            If Me.dgvPayment.Columns(e.ColumnIndex).Name = m_oClientData.LangResource.GetTextC(ResTextClient.Remove) Then
                 If e.RowIndex >= 0 Then
                     Dim oPayment As cPayment
                     oPayment = CType(dgvPayment.Rows(e.RowIndex).DataBoundItem, cPayment)
@@ -51,7 +51,7 @@ Partial Public Class fInvoice
 
                     ' A payment with type ID 24 is never removed here; the user only sees the
                     ' calibration message.
-                    If oPayment.PaymentTypeID = 24 AndAlso Me.dgvPayment.Columns(e.ColumnIndex).Name = m_oClientData.LangResource.GetTextC(ResTextClient.RemovePayment) Then
+                    If oPayment.PaymentTypeID = 24 AndAlso Me.dgvPayment.Columns(e.ColumnIndex).Name = m_oClientData.LangResource.GetTextC(ResTextClient.Remove) Then
                         MsgBox(m_oClientData.LangResource.GetTextC(ResTextClient.ErrorCannotRemoveCalibration))
                     Else
                         Me.dgvPayment.Rows.RemoveAt(e.RowIndex)

@@ -79,8 +79,8 @@ Partial Public Class fServiceR
             Return
         End If
         ' The snapshot is looked up by m_sSerialNumber, not by iClientID. The ID only decides
-        ' whether the check runs at all.
-        UpdateVehicleSnapshot(m_sSerialNumber)
+        ' whether the check runs at all; a unit not yet installed has no snapshot to check.
+        If Not UpdateVehicleSnapshot(m_sSerialNumber) Then Return
         Dim dtProgEndDate As DateTime = m_oVehicleSnapshot.ProgEndDate
 
         If Not IsNothing(dtProgEndDate) AndAlso Not cNull.IsNullVal(dtProgEndDate) Then

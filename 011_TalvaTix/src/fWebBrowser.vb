@@ -146,6 +146,7 @@ Public Class fWebBrowser
         m_wbe.Navigate(New System.Uri(sURL), "", oASCII.GetBytes(psData), "Content-Type: application/x-www-form-urlencoded")
         With Me.MdiParent
             Me.MdiParent = Nothing
+            DropMdiHandlers()
             Me.WindowState = FormWindowState.Normal
             Me.StartPosition = FormStartPosition.Manual
             Me.Top = 1
@@ -185,6 +186,7 @@ Public Class fWebBrowser
         If bShowDialog Then
             Dim oparent As Form = Me.MdiParent
             Me.MdiParent = Nothing
+            DropMdiHandlers()
             Me.WindowState = FormWindowState.Normal
             Me.StartPosition = FormStartPosition.Manual
             Me.Top = oparent.Top + 79
@@ -640,5 +642,18 @@ Public Class fWebBrowser
         Me.Text = m_oClientData.LangResource.GetTextC(PlusResource.ResTextClient._3114)
     End Sub
 
+
+    ''' <summary>
+    ''' Mono's MDI window manager keeps its LocationChanged/SizeChanged/... handlers on a form after its MdiParent is
+    ''' cleared, and they throw on the missing parent at the next move or show: they are taken off the form here.
+    ''' </summary>
+    Private Sub DropMdiHandlers()
+        Dim oEvents As System.ComponentModel.EventHandlerList = CType(GetType(System.ComponentModel.Component).GetProperty("Events", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(Me), System.ComponentModel.EventHandlerList)
+        For Each oKey As Object In GetType(Control).GetFields(Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Static).Where(Function(x) x.Name.EndsWith("Event")).Select(Function(x) x.GetValue(Nothing))
+            For Each d As [Delegate] In If(oEvents(oKey)?.GetInvocationList(), New [Delegate]() {})
+                If d.Target IsNot Nothing AndAlso d.Target.GetType().Name = "MdiWindowManager" Then oEvents.RemoveHandler(oKey, d)
+            Next
+        Next
+    End Sub
 
 End Class

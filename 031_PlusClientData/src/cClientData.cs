@@ -408,7 +408,7 @@ namespace PlusClientData {
         public cClient GetClientLocal(long lClientID, LocationID iLocationID) {
             cClient oClient = GetManifestWork().LoadLatest<cClient>(ManifestItemType.Client, x => Convert.ToInt64(x.ClientID) == lClientID);
             if (oClient != null) return oClient;
-            cOfflineSnapshotDR oSnap = GetDataLocation(iLocationID).GetSnapshotsForClient(lClientID).FirstOrDefault();
+            Newtonsoft.Json.Linq.JObject oSnap = GetDataLocation(iLocationID).LoadSnapshotRows().FirstOrDefault(x => (long?)x["ClientID"] == lClientID);
             return oSnap == null ? null : CopyInto(oSnap, cPlusBusiBase.Create<cClient>(GetJurInfo()));
         }
 
@@ -422,7 +422,7 @@ namespace PlusClientData {
         public cVehicle GetVehicleLocal(long lVehicleID, LocationID iLocationID) {
             cVehicle oVehicle = GetManifestWork().LoadLatest<cVehicle>(ManifestItemType.Vehicle, x => Convert.ToInt64(x.VehicleID) == lVehicleID);
             if (oVehicle != null) return oVehicle;
-            cOfflineSnapshotDR oSnap = GetDataLocation(iLocationID).LoadSnapshotsList().FirstOrDefault(x => x.VehicleID == lVehicleID);
+            Newtonsoft.Json.Linq.JObject oSnap = GetDataLocation(iLocationID).LoadSnapshotRows().FirstOrDefault(x => (long?)x["VehicleID"] == lVehicleID);
             return oSnap == null ? null : CopyInto(oSnap, cPlusBusiBase.Create<cVehicle>(GetJurInfo()));
         }
 

@@ -4,6 +4,7 @@ using System.IO;
 using System.Linq;
 using System.ServiceModel;
 using Newtonsoft.Json;
+using Newtonsoft.Json.Linq;
 using PlusBusi;
 using PlusCommon;
 using PlusDataTransfer;
@@ -20,6 +21,8 @@ namespace PlusClientData {
         public event SnapshotUpdateEventHandler SnapshotUpdateFailed;
 
         private const string k_Appointments = "appointments.json";
+        /// <summary>A value the back end holds as null (a vehicle saved without a paid-to date) leaves the member's default.</summary>
+        private static readonly JsonSerializerSettings k_Settings = new JsonSerializerSettings { NullValueHandling = NullValueHandling.Ignore };
         private readonly cClientData m_oClientData;
         private readonly LocationID m_iLocationID;
         private readonly JurisdictionID m_iJurisdictionID;
@@ -40,13 +43,16 @@ namespace PlusClientData {
 
         #region Download
 
-        /// <summary>Downloads the location's snapshots and appointments, replacing those on disk (run on a thread by the main form).</summary>
+        /// <summary>
+        /// Downloads the location's snapshots and appointments, replacing those on disk (run on a thread by the main form). The
+        /// snapshot rows are kept as the back end gives them, so the client and vehicle made from them keep every field.
+        /// </summary>
         public void UpdateSnapshot() {
             try {
-                List<cOfflineSnapshotDR> colSnapshots = Download<cOfflineSnapshotDR>(StaticDataGroup.Snapshot);
+                List<JObject> colSnapshots = Download<JObject>(StaticDataGroup.Snapshot);
                 foreach (string sFile in Directory.GetFiles(SnapshotDir, "*.json"))
                     File.Delete(sFile);
-                foreach (var oClient in colSnapshots.GroupBy(x => x.ClientID))
+                foreach (var oClient in colSnapshots.GroupBy(x => (long)x["ClientID"]))
                     SaveClient(oClient.Key, oClient.ToList());
                 SaveAppointments(Download<cOfflineAppointmentSnapshotDR>(StaticDataGroup.AppointmentSnapshot));
                 cSettingsLocation oSettings = m_oClientData.GetSettingsLocation(m_iLocationID);
@@ -61,7 +67,7 @@ namespace PlusClientData {
 
         /// <summary>Refreshes one client's snapshot from the location the client belongs to.</summary>
         public void UpdateSnapshotsForeign(long lClientID) {
-            SaveClient(lClientID, Download<cOfflineSnapshotDR>(StaticDataGroup.Snapshot).Where(x => x.ClientID == lClientID).ToList());
+            SaveClient(lClientID, Download<JObject>(StaticDataGroup.Snapshot).Where(x => (long)x["ClientID"] == lClientID).ToList());
         }
 
         public void DeleteSnapshot() {
@@ -71,11 +77,10 @@ namespace PlusClientData {
 
         private List<T> Download<T>(StaticDataGroup eGroup) {
             string sJSON = m_oClientData.LSWebService.IID_GetStaticDataLocation(m_oClientData.DataWebSession, (int)eGroup, (int)m_iLocationID, (int)m_iJurisdictionID);
-            // A value the back end holds as null (a vehicle saved without a paid-to date) leaves the member's default.
-            return JsonConvert.DeserializeObject<List<T>>(sJSON, new JsonSerializerSettings { NullValueHandling = NullValueHandling.Ignore }) ?? new List<T>();
+            return JsonConvert.DeserializeObject<List<T>>(sJSON, k_Settings) ?? new List<T>();
         }
 
-        private void SaveClient(long lClientID, List<cOfflineSnapshotDR> colRows) {
+        private void SaveClient(long lClientID, List<JObject> colRows) {
             if (colRows.Count == 0)
                 FileUtil.FileDelete(ClientFile(lClientID));
             else
@@ -92,12 +97,17 @@ namespace PlusClientData {
 
         /// <summary>Every vehicle snapshot of the location.</summary>
         public List<cOfflineSnapshotDR> LoadSnapshotsList() {
-            return Directory.GetFiles(SnapshotDir, "*.json").SelectMany(x => JsonConvert.DeserializeObject<List<cOfflineSnapshotDR>>(File.ReadAllText(x))).ToList();
+            return Directory.GetFiles(SnapshotDir, "*.json").SelectMany(x => JsonConvert.DeserializeObject<List<cOfflineSnapshotDR>>(File.ReadAllText(x), k_Settings)).ToList();
+        }
+
+        /// <summary>Every snapshot row of the location with all the back end's fields.</summary>
+        internal List<JObject> LoadSnapshotRows() {
+            return Directory.GetFiles(SnapshotDir, "*.json").SelectMany(x => JsonConvert.DeserializeObject<List<JObject>>(File.ReadAllText(x))).ToList();
         }
 
         public List<cOfflineSnapshotDR> GetSnapshotsForClient(long lClientID) {
             string sFile = ClientFile(lClientID);
-            return File.Exists(sFile) ? JsonConvert.DeserializeObject<List<cOfflineSnapshotDR>>(File.ReadAllText(sFile)) : new List<cOfflineSnapshotDR>();
+            return File.Exists(sFile) ? JsonConvert.DeserializeObject<List<cOfflineSnapshotDR>>(File.ReadAllText(sFile), k_Settings) : new List<cOfflineSnapshotDR>();
         }
 
         /// <summary>The vehicle's snapshot, found by vehicle or else by the unit installed in it.</summary>

@@ -546,17 +546,18 @@ namespace PlusDomain
         D14 = 33,
         D2 = 34,
         D30 = 35,
-        D6Months = 36,
-        DUILicense = 37,
+        // The fleet programs are 36 and 37: the fleet client selection asks for those.
+        FLT = 36,
+        FLT_CAM = 37,
         Expansion = 38,
-        FLT = 39,
-        FLT_CAM = 40,
         IIP = 41,
         IIPP = 42,
         LTM = 43,
         REGISTRATION = 44,
         ReverseCourt = 45,
         Monitoring = 46,
+        D6Months = 47,
+        DUILicense = 48,
     }
 
     [Serializable]

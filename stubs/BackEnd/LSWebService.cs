@@ -100,7 +100,7 @@ namespace BackEnd {
                         r["RemDate"] = oChange.dtChangeDate;
                     goto case eInstallChangeType.INSTALL;
                 case eInstallChangeType.INSTALL: case eInstallChangeType.Installed: case eInstallChangeType.CGInstall: case eInstallChangeType.ComponentInstall:
-                case eInstallChangeType.MMUInstall: case eInstallChangeType.SwapIn: case eInstallChangeType.INSTALL_64_SWAP_LOCAL_64: case eInstallChangeType.INSTALL_AUTHORIZE_LSAT:
+                case eInstallChangeType.MMUInstall: case eInstallChangeType.ReadyMMUCompleted: case eInstallChangeType.SwapIn: case eInstallChangeType.INSTALL_64_SWAP_LOCAL_64: case eInstallChangeType.INSTALL_AUTHORIZE_LSAT:
                     colSerial.Where(r => (long)r["VehicleID"] != oChange.VehicleID).ToList().ForEach(r => r["RemDate"] = oChange.dtChangeDate);
                     if (colSerial.Any(r => (long)r["VehicleID"] == oChange.VehicleID)) break;
                     long lClientID = oChange.ClientID != 0 ? oChange.ClientID : (long?)Vehicle(oChange.VehicleID)?["ClientID"] ?? 0;
@@ -392,11 +392,11 @@ namespace BackEnd {
             return Read(() => {
                 JObject oRow = (JObject)Vehicle(vehicleID).DeepClone();
                 oRow["LocationID"] = Client((long)oRow["ClientID"])?["LocationID"];
-                oRow["EngineRun"] = oRow["EngineRunType"];
+                oRow["EngineRun"] = oRow["Engine_Run"];
                 return J(Store.As<cVehicleForVehicleEdit>(oRow));
             });
         }
-        public void SaveEngineRunType(DataWebSession session, long vehicleID, int engineRunType, int jurisdictionID) { Write(() => Vehicle(vehicleID)["EngineRunType"] = engineRunType); }
+        public void SaveEngineRunType(DataWebSession session, long vehicleID, int engineRunType, int jurisdictionID) { Write(() => Vehicle(vehicleID)["Engine_Run"] = engineRunType); }
         public string GetVehiclePaidToDate(DataWebSession session, long vehicleID, int locationID, int jurisdictionID) { return Read(() => J((DateTime?)Vehicle(vehicleID)?["PaidToDT"] ?? DateTime.MinValue)); }
         public void UpdateVehicleLastServiceComplete(DataWebSession session, long vehicleID, DateTime serviceDT, int locationID, int serviceID, int webUserID, int jurisdictionID) {
             Write(() => { if (Vehicle(vehicleID) is JObject v) v["LastServiceDT"] = serviceDT; });

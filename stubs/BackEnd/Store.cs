@@ -13,10 +13,13 @@ namespace BackEnd {
         private readonly JObject m_oData;
         public readonly object Lock = new object();
 
-        /// <summary>The state file's data, or the seed's when there is no state file yet.</summary>
+        /// <summary>The state file's data, or the seed's when there is no state file yet; a table the state file lacks comes from the seed.</summary>
         public Store(string sSeedPath, string sStatePath) {
             m_sStatePath = sStatePath;
-            m_oData = JObject.Parse(File.ReadAllText(File.Exists(sStatePath) ? sStatePath : sSeedPath));
+            JObject oSeed = JObject.Parse(File.ReadAllText(sSeedPath));
+            m_oData = File.Exists(sStatePath) ? JObject.Parse(File.ReadAllText(sStatePath)) : oSeed;
+            foreach (JProperty oTable in oSeed.Properties().Where(x => m_oData[x.Name] == null).ToList())
+                m_oData[oTable.Name] = oTable.Value;
         }
 
         public string DataDir { get { return Path.GetDirectoryName(Path.GetFullPath(m_sStatePath)); } }

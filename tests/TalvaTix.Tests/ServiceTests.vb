@@ -87,15 +87,19 @@ Public Class ServiceTests
     End Sub
 
     ''' <summary>
-    ''' Runs a test on a thread of its own with the WinForms context the program's forms and workers expect, its
-    ''' dialogs closed by a timer of that thread; a test still running after 90 s fails instead of hanging.
+    ''' Runs a test on a thread of its own, its dialogs closed by a timer of that thread; a test still running after
+    ''' 90 s fails instead of hanging. Mono's WindowsFormsSynchronizationContext posts to one control, made by the first
+    ''' thread that used it: for the workers of the test's forms and device to report back, it is made on this thread.
     ''' </summary>
     Private Sub OnFormsThread(ByVal aTest As Action)
         Dim oError As Exception = Nothing
+        Dim oPostTo As Reflection.FieldInfo = GetType(WindowsFormsSynchronizationContext).GetField("invoke_control", Reflection.BindingFlags.Static Or Reflection.BindingFlags.NonPublic)
         Dim oThread As New Threading.Thread(
             Sub()
-                Threading.SynchronizationContext.SetSynchronizationContext(New WindowsFormsSynchronizationContext())
-                Application.DoEvents()   ' Mono starts a timer only on a thread that has its message queue
+                Dim oPrevious As Object = oPostTo.GetValue(Nothing)
+                Dim oControl As New Control()
+                oControl.CreateControl()   ' also gives the thread the message queue Mono's timers need
+                oPostTo.SetValue(Nothing, oControl)
                 m_tMessages = New Timer With {.Interval = 250, .Enabled = True}
                 Try
                     aTest()
@@ -103,6 +107,7 @@ Public Class ServiceTests
                     oError = ex
                 End Try
                 m_tMessages.Dispose()
+                oPostTo.SetValue(Nothing, oPrevious)
             End Sub) With {.IsBackground = True}
         oThread.SetApartmentState(Threading.ApartmentState.STA)
         oThread.Start()

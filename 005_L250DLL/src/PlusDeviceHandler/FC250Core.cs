@@ -577,8 +577,9 @@ namespace PlusDeviceHandler
         public override bool SelfTest(bool bShowStatus = true, List<string> aErrors = null)
         {
             List<string> errors = new List<string>();
-            HandsetStatus hs = m_oDevice.GetHandsetStatus(true);
-            if (HandsetConnected && hs == null)
+            // An MMU's sampler board is its test device (it has no handset).
+            HandsetStatus hs = SamplerBoardConnected ? m_oDevice.GetPamv3SamplerStatus(true) : m_oDevice.GetHandsetStatus(true);
+            if ((HandsetConnected || SamplerBoardConnected) && hs == null)
                 errors.Add("Handset did not report its status.");
             else if (hs != null && hs.failurePresent)
                 errors.Add("Handset failure present.");
