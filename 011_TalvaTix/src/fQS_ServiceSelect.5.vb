@@ -443,7 +443,7 @@ Partial Public Class fQS_ServiceSelect
       'Log the invoice items in the event log so that if there are ever problems they can be reproduced.
 
       'create this DR as the item in a quickservice invoice list
-      If WSUtils.WSRetry(Sub() CreateInvoice(0), 3, 3000) = False Then bDisconnected = True : Exit Sub
+      If WSUtils.WSRetry(Sub() GetInvoiceItems(), 3, 3000) = False Then bDisconnected = True : Exit Sub
 
       If WSUtils.WSRetry(Sub() GetUsageCounts(), 3, 3000) = False Then bDisconnected = True : Exit Sub
 

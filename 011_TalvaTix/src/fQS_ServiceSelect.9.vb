@@ -304,7 +304,7 @@ Partial Public Class fQS_ServiceSelect
         End If
 
         Dim strNodeSerial As String = ""
-        If Not WSRetry(Sub() strNodeSerial = String.Empty, 3, 3000) Then
+        If Not WSRetry(Sub() strNodeSerial = GetCustomerUnifiedOptionFile(m_oServiceItems.Clientid), 3, 3000) Then
             bDisconnected = True
             Exit Sub
         End If
@@ -424,7 +424,7 @@ Partial Public Class fQS_ServiceSelect
 
         Dim strNodeSerial As String = ""
 
-        If Not WSRetry(Sub() strNodeSerial = String.Empty, 3, 3000) Then
+        If Not WSRetry(Sub() strNodeSerial = GetCustomerUnifiedOptionFile(m_oServiceItems.Clientid), 3, 3000) Then
             bDisconnected = True
             Exit Sub
         End If

@@ -613,6 +613,7 @@ Partial Public Class fServiceR
         oEventLog.LocationID = m_oClientData.GetLocationIDCur
         oEventLog.SerialNumber = m_sSerialNumber
         oEventLog.VehicleID = m_iVehicleID
+        oEventLog.ServiceDate = Date.Now
         oEventLog.Comments = txtTechComment.Text
         oEventLog.Ccomments = txtClientComment.Text
         oEventLog.Tampering = chkTampering.Checked

@@ -588,7 +588,7 @@ Partial Public Class fServiceR
         Dim lfiltedredUnits = (From r As cUnit_ListDR In lUnits Where (r.UnitStatusID = UnitStatusID.Available AndAlso (r.UnitTypeID = UnitTypeID.Relay OrElse r.UnitTypeID = UnitTypeID.Relay_Old OrElse r.UnitTypeID = UnitTypeID.CB OrElse r.UnitTypeID = UnitTypeID.Handset)) Select r)
         Dim lsub = (From r As cUnit_ListDR In lfiltedredUnits Select r).ToList()
         ' A blank first entry lets the combo show no selection.
-        lsub.Insert(0, New cUnit_ListDR)
+        lsub.Insert(0, New cUnit_ListDR With {.Serial = ""})
         BindCombo(cboRelay, lsub, "Serial", "UnitID", False)
     End Sub
 
@@ -637,7 +637,8 @@ Partial Public Class fServiceR
             ' Copies matching option setting properties into the device settings.
             StaticValueInjecter.InjectFrom(Of cObjectInjection)(odeviceSettings.Settings, oOption)
 
-            m_oClientOption = m_oClientData.GetClientOptionLocal(iClientID, m_iClientLocationID)
+            ' A client with no options on file (a new install) starts from an empty set.
+            m_oClientOption = If(m_oClientData.GetClientOptionLocal(iClientID, m_iClientLocationID), New BRIDEVEL_DeviceCommon.cClientOptionDR)
 
             sSettingsFilePath = m_oClientData.GetPath(k_sOptionFileName)
 

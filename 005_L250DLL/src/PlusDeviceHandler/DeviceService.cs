@@ -10,7 +10,7 @@ namespace PlusDeviceHandler
     public abstract partial class Device
     {
         #region Service visits
-        /// <summary>Install (and swap in): self test, clock, client and device options, service date, empty log, calibration.</summary>
+        /// <summary>Install (and swap in): self test, clock, client and device options, service date, the log downloaded and cleared, calibration.</summary>
         public virtual eDeviceReturnValue Install(cIIDInstallObjs o) { return Setup(o); }
         public virtual eDeviceReturnValue SwapIn(cIIDSwapInObjs o) { return Setup(o); }
 
@@ -37,7 +37,9 @@ namespace PlusDeviceHandler
                 return eDeviceReturnValue.eDataError;
             if (o.dtNextServiceDate != DateTime.MinValue && !SetServiceDate(o.dtNextServiceDate))
                 return eDeviceReturnValue.COMMAND_FAILED;
-            ClearEventLog();
+            string file = null;
+            if (DownloadEventLog(EventLogServiceID.Install, true, ref file, false, true, true, false, null, o.bHasCameraInstalled, false, false).result != eEventLogDownloadResult.Success)
+                return eDeviceReturnValue.eDataError;
             return Calibration(o);
         }
 

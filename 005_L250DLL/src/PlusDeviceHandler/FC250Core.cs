@@ -193,6 +193,11 @@ namespace PlusDeviceHandler
             if (!ConnectForBuild(bVMS))
                 return false;
             RefreshFlexField();
+            // The unit keeps the vehicle it is installed in (handset, else PAMv3 options); a vehicle's ID is its client's * 100 + n.
+            ulong lVehicle = (HandsetConnected ? m_oDevice.GetHandsetOptions()?.vehicleId
+                : SamplerBoardConnected ? m_oDevice.GetPAMV3Options(L250_DLL.Protocol.DeviceType.PRO_MMU_BASE_DEVICE)?.vehicleId : null) ?? 0;
+            VehicleID = (long)lVehicle;
+            ClientID = VehicleID / 100;
             return true;
         }
 
