@@ -4,37 +4,6 @@
 ''' </summary>
 Public Class MainWindowTests
 
-    ''' <summary>Starts the back end from its build output and points the client's settings at it.</summary>
-    Private Shared Function StartBackEnd(ByVal sDataDir As String) As Diagnostics.Process
-        Dim sRoot As String = AppDomain.CurrentDomain.BaseDirectory
-        While Not IO.File.Exists(IO.Path.Combine(sRoot, "Enterprise.sln"))
-            sRoot = IO.Path.GetDirectoryName(sRoot.TrimEnd(IO.Path.DirectorySeparatorChar))
-        End While
-        Dim oPort As New Net.Sockets.TcpListener(Net.IPAddress.Loopback, 0)
-        oPort.Start()
-        Dim iPort As Integer = CType(oPort.LocalEndpoint, Net.IPEndPoint).Port
-        oPort.Stop()
-        Dim oProcess As Diagnostics.Process = Diagnostics.Process.Start(New Diagnostics.ProcessStartInfo("mono", "BackEnd.exe --port " & iPort & " --data """ & sDataDir & """") With {
-            .WorkingDirectory = IO.Path.Combine(sRoot, "stubs", "BackEnd", "bin", "Debug", "net48"), .UseShellExecute = False, .RedirectStandardOutput = True})
-        Assert.StartsWith("BackEnd listening", oProcess.StandardOutput.ReadLine())
-
-        Dim sBase As String = "http://127.0.0.1:" & iPort & "/"
-        Dim oConfig As Configuration.Configuration = Configuration.ConfigurationManager.OpenExeConfiguration(Configuration.ConfigurationUserLevel.None)
-        For Each oSetting In {Tuple.Create("ConfigMode", "TEST"), Tuple.Create("CryptKey", "test-key"), Tuple.Create("ClientDataDirectory", IO.Path.Combine(IO.Path.GetTempPath(), "mainclient_" & Guid.NewGuid().ToString("N"))),
-                              Tuple.Create("WebServicesURL", sBase & "LSWebService.svc"), Tuple.Create("FileTransferURL", sBase & "files")}
-            oConfig.AppSettings.Settings.Remove(oSetting.Item1)
-            oConfig.AppSettings.Settings.Add(oSetting.Item1, oSetting.Item2)
-        Next
-        oConfig.Save(Configuration.ConfigurationSaveMode.Modified)
-        Configuration.ConfigurationManager.RefreshSection("appSettings")
-        If Configuration.ConfigurationManager.AppSettings("WebServicesURL") <> sBase & "LSWebService.svc" Then
-            ' Mono's RefreshSection reloads nothing once the settings were read: drop its cached configuration.
-            Dim oSystem As Object = GetType(Configuration.ConfigurationManager).GetField("configSystem", Reflection.BindingFlags.Static Or Reflection.BindingFlags.NonPublic)?.GetValue(Nothing)
-            oSystem?.GetType().GetField("cfg", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic)?.SetValue(oSystem, Nothing)
-        End If
-        Return oProcess
-    End Function
-
     ''' <summary>The Login form's check, as fMain's automatic re-login makes it (no message box).</summary>
     Private Shared Function TryLogin(ByVal oClientData As PlusClientData.cClientData, ByVal sUser As String, ByVal sPassword As String) As TalvaTix.Login
         Dim fLogin As New TalvaTix.Login(Nothing, oClientData)
@@ -47,7 +16,7 @@ Public Class MainWindowTests
 
     <Fact>
     Public Sub LoginFormTakesTheSeededUserOnlineAndRefusesAWrongPassword()
-        Dim oBackEnd As Diagnostics.Process = StartBackEnd(IO.Path.Combine(IO.Path.GetTempPath(), "mainbackend_" & Guid.NewGuid().ToString("N")))
+        Dim oBackEnd As Diagnostics.Process = ServiceFixture.StartBackEnd(IO.Path.Combine(IO.Path.GetTempPath(), "mainbackend_" & Guid.NewGuid().ToString("N")), False)
         Try
             Dim oClientData As New PlusClientData.cClientData("test")
             Dim fLogin As TalvaTix.Login = TryLogin(oClientData, "tech", "wrong")
@@ -64,7 +33,7 @@ Public Class MainWindowTests
 
     <Fact>
     Public Sub WithTheBackEndDownOnlyTheLastOnlineLoginOfThisPcPasses()
-        Dim oBackEnd As Diagnostics.Process = StartBackEnd(IO.Path.Combine(IO.Path.GetTempPath(), "mainbackend_" & Guid.NewGuid().ToString("N")))
+        Dim oBackEnd As Diagnostics.Process = ServiceFixture.StartBackEnd(IO.Path.Combine(IO.Path.GetTempPath(), "mainbackend_" & Guid.NewGuid().ToString("N")), False)
         Dim oClientData As New PlusClientData.cClientData("test")
         Try
             Assert.True(TryLogin(oClientData, "tech", "tech123").Passed())
@@ -84,7 +53,7 @@ Public Class MainWindowTests
     <Fact>
     Public Sub QueuedUploadsReachTheBackEndAndAreMovedToTheArchive()
         Dim sDataDir As String = IO.Path.Combine(IO.Path.GetTempPath(), "mainbackend_" & Guid.NewGuid().ToString("N"))
-        Dim oBackEnd As Diagnostics.Process = StartBackEnd(sDataDir)
+        Dim oBackEnd As Diagnostics.Process = ServiceFixture.StartBackEnd(sDataDir, False)
         Try
             Dim oClientData As New PlusClientData.cClientData("test")
             Assert.True(TryLogin(oClientData, "tech", "tech123").Passed())
@@ -112,7 +81,7 @@ Public Class MainWindowTests
 
     <Fact>
     Public Sub DeclinedCardChargeEndsTheWaitDialogAndLeavesItsOwnerUsable()
-        Dim oBackEnd As Diagnostics.Process = StartBackEnd(IO.Path.Combine(IO.Path.GetTempPath(), "mainbackend_" & Guid.NewGuid().ToString("N")))
+        Dim oBackEnd As Diagnostics.Process = ServiceFixture.StartBackEnd(IO.Path.Combine(IO.Path.GetTempPath(), "mainbackend_" & Guid.NewGuid().ToString("N")), False)
         Try
             ' The gateway stand-in of the back end, with its merchant account (stubs/BackEnd App.config).
             Dim oTransact As New TaldeTo.Transact() With {.transURL = Configuration.ConfigurationManager.AppSettings("WebServicesURL").Replace("/LSWebService.svc", "")}

@@ -12,19 +12,25 @@ Public Class ServiceFixture
     Private ReadOnly m_oBackEnd As Process
 
     Public Sub New()
+        m_oBackEnd = StartBackEnd(DataDir, True)
+    End Sub
+
+    ''' <summary>Starts stubs/BackEnd on a free port with its data in sDataDir and points the settings at it; the client
+    ''' folder is a new one unless bKeepClientFolder and another fixture set one.</summary>
+    Public Shared Function StartBackEnd(ByVal sDataDir As String, ByVal bKeepClientFolder As Boolean) As Process
         Dim sBin As String = IO.Path.GetFullPath(IO.Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "../../../../../stubs/BackEnd/bin/Debug/net48"))
         Dim oPort As New Net.Sockets.TcpListener(Net.IPAddress.Loopback, 0)
         oPort.Start()
         Dim iPort As Integer = CType(oPort.LocalEndpoint, Net.IPEndPoint).Port
         oPort.Stop()
-        m_oBackEnd = Process.Start(New ProcessStartInfo("mono", "BackEnd.exe --port " & iPort & " --data """ & DataDir & """") With {
+        Dim oBackEnd As Process = Process.Start(New ProcessStartInfo("mono", "BackEnd.exe --port " & iPort & " --data """ & sDataDir & """") With {
             .WorkingDirectory = sBin, .UseShellExecute = False, .RedirectStandardOutput = True})
-        Assert.StartsWith("BackEnd listening", m_oBackEnd.StandardOutput.ReadLine())
+        Assert.StartsWith("BackEnd listening", oBackEnd.StandardOutput.ReadLine())
 
         Dim sBase As String = "http://127.0.0.1:" & iPort & "/"
         Dim oConfig As Configuration.Configuration = Configuration.ConfigurationManager.OpenExeConfiguration(Configuration.ConfigurationUserLevel.None)
         For Each oSetting In {Tuple.Create("ConfigMode", "TEST", True), Tuple.Create("CryptKey", "test-key", True),
-                              Tuple.Create("ClientDataDirectory", IO.Path.Combine(IO.Path.GetTempPath(), "svcclient_" & Guid.NewGuid().ToString("N")), True),
+                              Tuple.Create("ClientDataDirectory", IO.Path.Combine(IO.Path.GetTempPath(), "svcclient_" & Guid.NewGuid().ToString("N")), bKeepClientFolder),
                               Tuple.Create("WebServicesURL", sBase & "LSWebService.svc", False), Tuple.Create("Plus2WebServicesURL", sBase & "Plus2/LSA_Service.asmx", False),
                               Tuple.Create("FileTransferURL", sBase & "files", False)}
             ' Mode, key and folder keep a value another fixture wrote; the addresses are this back end's.
@@ -39,7 +45,8 @@ Public Class ServiceFixture
             Dim oSystem As Object = GetType(Configuration.ConfigurationManager).GetField("configSystem", Reflection.BindingFlags.Static Or Reflection.BindingFlags.NonPublic)?.GetValue(Nothing)
             oSystem?.GetType().GetField("cfg", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic)?.SetValue(oSystem, Nothing)
         End If
-    End Sub
+        Return oBackEnd
+    End Function
 
     ''' <summary>A client logged in as the seeded technician, with the location's data downloaded as the login does.</summary>
     Public Function LoggedInClient() As PlusClientData.cClientData
