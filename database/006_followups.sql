@@ -394,3 +394,6 @@ ALTER TABLE jurisdiction ADD COLUMN IF NOT EXISTS name text, ADD COLUMN IF NOT E
   ADD COLUMN IF NOT EXISTS userelays boolean NOT NULL DEFAULT false, ADD COLUMN IF NOT EXISTS bracfilterlevel numeric NOT NULL DEFAULT 0,
   ADD COLUMN IF NOT EXISTS engine_run integer NOT NULL DEFAULT 0, ADD COLUMN IF NOT EXISTS voltrunlevel numeric NOT NULL DEFAULT 0,
   ADD COLUMN IF NOT EXISTS voltrunrise numeric NOT NULL DEFAULT 0;
+-- The card on file of the back end's seeded client 5001 (stubs/BackEnd seed.json RecurringBilling), which fChargeCardOnFile charges.
+INSERT INTO recurringpaymentcard (clientid, locationid, gateid, cardtype, cclastfour, creditcardstatusid)
+  SELECT 5001, 12, '1', 'VISA', '4242', 1 WHERE NOT EXISTS (SELECT 1 FROM recurringpaymentcard WHERE clientid = 5001);

@@ -322,8 +322,8 @@ Public Class fMain
         ' Mono's Application.Exit raises FormClosing again (.NET not while exiting): without this it recurses to a stack overflow.
         If m_bExiting Then Return
         Try
-            ' make sure it's okay to close the app
-            If Not AllowApplicationClose() Then
+            ' make sure it's okay to close the app (an MDI child that refused, e.g. a running Quick Service, has set e.Cancel)
+            If Not AllowApplicationClose() OrElse e.Cancel Then
                 e.Cancel = True
             Else
                 m_bExiting = True

@@ -555,6 +555,8 @@ Partial Public Class fServiceR
   End Sub
 
   Private Sub Handle_MergePrintComplete(ByVal oSendingBrowser As fWebBrowser)
+    ' The browser's ChildBrowser_MergePrintComplete below raises this event again: taken off first, or it recurses.
+    RemoveHandler oSendingBrowser.MergePrintComplete, AddressOf Handle_MergePrintComplete
     Dim temp As Action = Sub()
                            Me.m_bPrintDocsTimerElapsed = True
                            oSendingBrowser.ChildBrowser_MergePrintComplete(oSendingBrowser)

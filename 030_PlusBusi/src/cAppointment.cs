@@ -27,7 +27,7 @@ namespace PlusBusi
         public DateTime BeginDT { get; set; }
         public DateTime? EndDT { get; set; }
         public string Note { get; set; }
-        public int? ReplacementCodeID { get; set; }
+        public int ReplacementCodeID { get; set; }
 
         /// <summary>An appointment is for a vehicle and a service at a bay, and ends after it begins.</summary>
         public virtual List<cValidationError> ValidateAppointment(List<string> SkipFields, bool bInInvoiceProcess, bool bFirstMonitorAfterVehicleSwap = false, bool isProcessor = false)

@@ -58,6 +58,8 @@ namespace PlusClientData {
                 if (!bForce && (DateTime.Now - oSettings.LastStaticUpdateDT).TotalMinutes < m_oClientData.SettingsGeneral.StaticInterval) return;
                 foreach (StaticDataGroup eGroup in Enum.GetValues(typeof(StaticDataGroup)).Cast<StaticDataGroup>().Except(k_NotStatic))
                     Download(eGroup, iLocationID);
+                // Read again: the snapshot update (on another thread) may have saved its LastSyncDT meanwhile.
+                oSettings = m_oClientData.GetSettingsLocation(iLocationID);
                 oSettings.LastStaticUpdateDT = DateTime.Now;
                 oSettings.SaveSettingsLoc();
                 StaticUpdateComplete?.Invoke();

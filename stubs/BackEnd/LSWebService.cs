@@ -84,6 +84,8 @@ namespace BackEnd {
         /// vehicle's other units of its type); other kinds (suspend, pending, mail...) are only recorded.
         /// </summary>
         private void ApplyInstallChange(cInstallChangeDR oChange) {
+            // The client names the vehicle only (an MMU's change, made without one, names its client): the change is the vehicle's client's.
+            if (oChange.ClientID == 0) oChange.ClientID = (long?)Vehicle(oChange.VehicleID)?["ClientID"] ?? 0;
             S.Add("InstallChanges", oChange);
             List<JObject> colSerial = ActiveInstalls().Where(r => string.Equals((string)r["Serial"], oChange.Serial, StringComparison.OrdinalIgnoreCase)).ToList();
             switch (oChange.Action) {
@@ -103,9 +105,8 @@ namespace BackEnd {
                 case eInstallChangeType.MMUInstall: case eInstallChangeType.ReadyMMUCompleted: case eInstallChangeType.SwapIn: case eInstallChangeType.INSTALL_64_SWAP_LOCAL_64: case eInstallChangeType.INSTALL_AUTHORIZE_LSAT:
                     colSerial.Where(r => (long)r["VehicleID"] != oChange.VehicleID).ToList().ForEach(r => r["RemDate"] = oChange.dtChangeDate);
                     if (colSerial.Any(r => (long)r["VehicleID"] == oChange.VehicleID)) break;
-                    long lClientID = oChange.ClientID != 0 ? oChange.ClientID : (long?)Vehicle(oChange.VehicleID)?["ClientID"] ?? 0;
                     S.Add("Installs", new JObject { ["InstallID"] = S.NextID("Installs", "InstallID"), ["Serial"] = oChange.Serial, ["UnitID"] = Unit(oChange.Serial)?["UnitId"] ?? 0,
-                        ["ClientID"] = lClientID, ["VehicleID"] = oChange.VehicleID, ["InstallTypeID"] = 0, ["InstDate"] = oChange.dtChangeDate, ["RemDate"] = null });
+                        ["ClientID"] = oChange.ClientID, ["VehicleID"] = oChange.VehicleID, ["InstallTypeID"] = 0, ["InstDate"] = oChange.dtChangeDate, ["RemDate"] = null });
                     break;
             }
         }
@@ -647,7 +648,11 @@ namespace BackEnd {
             return Read(() => S.Find("Invoices", "InvoiceID", invoiceID) is JObject i ? J(Store.As<cInvoiceServiceInfoDR>(new JObject(i) { ["PaidToDate"] = i["PaidToDT"], ["FeeTotal"] = i["InvoiceAmt"], ["FeeList"] = LoadInvoiceDetails(session, jurisdictionID, invoiceID) })) : "");
         }
         public string IID_LoadInvoice(DataWebSession session, int invoiceID, int appointmentID, int clientLocationID, long vehicleID, int serviceID, long clientID, int jurisdictionID) {
-            return Read(() => (invoiceID > 0 ? S.Find("Invoices", "InvoiceID", invoiceID) : S.Rows("Invoices", "AppointmentID", appointmentID).LastOrDefault(i => (long?)i["VehicleID"] == vehicleID))?.ToString(Formatting.None) ?? "");
+            // With none stored, a new invoice preset for the appointment (its lines are the client's to add), as the server's cInvoice.LoadInvoice(0, ...).
+            return Read(() => (invoiceID > 0 ? S.Find("Invoices", "InvoiceID", invoiceID) : S.Rows("Invoices", "AppointmentID", appointmentID).LastOrDefault(i => (long?)i["VehicleID"] == vehicleID))?.ToString(Formatting.None)
+                ?? (invoiceID > 0 ? "" : J(new JObject { ["AppointmentID"] = appointmentID, ["LocationID"] = clientLocationID, ["VehicleID"] = vehicleID, ["ServiceID"] = serviceID, ["ClientID"] = clientID,
+                    ["InvoiceDate"] = DateTime.Now, ["PaidToDT"] = Vehicle(vehicleID)?["PaidToDT"], ["Indigent"] = Client(clientID)?["Indigent"], ["ProgramTypeID"] = Client(clientID)?["ProgramTypeID"],
+                    ["TaxRates"] = new JArray(S.Rows("InvoiceTax", "LocationID", clientLocationID)) })));
         }
         /// <summary>The invoice's items, as text: their descriptions.</summary>
         public string LoadInvoiceDetails(DataWebSession session, int jurisdictionID, int invoiceID) {

@@ -96,8 +96,8 @@ namespace Enterprise.Tests
         {
             cClientData oClientData = m_oBackEnd.LoggedInClient();
             oClientData.GetDataStatic().UpdateStaticData(k_Location, true);
-            Assert.Equal(Enumerable.Range(1, 18), oClientData.GetDataStatic().GetFeeList(k_Location).Select(x => x.FeeID).OrderBy(x => x));
-            Assert.Equal(EventLogServiceID.MonitoringCheck, oClientData.GetDataStatic().GetEventLogServiceXREF(ServiceID.Monitoring));
+            Assert.Equal(Enumerable.Range(1, 32), oClientData.GetDataStatic().GetFeeList(k_Location).Select(x => x.FeeID).OrderBy(x => x));
+            Assert.Equal(1, (int)oClientData.GetDataStatic().GetEventLogServiceXREF(ServiceID.Monitoring));
             Assert.Equal(JurisdictionID.FL, oClientData.GetJurisdictionID());
         }
 

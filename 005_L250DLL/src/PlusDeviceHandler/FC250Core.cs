@@ -65,7 +65,7 @@ namespace PlusDeviceHandler
             if (!string.IsNullOrEmpty(llfDir))
             {
                 Directory.CreateDirectory(llfDir);
-                m_sLogFilePath = Path.Combine(llfDir, "FC250_" + DateTime.Now.ToString("dd_MM_yyyy", System.Globalization.CultureInfo.InvariantCulture) + ".llf");   // fMain's LLF upload reads the date from the last three "_" parts
+                m_sLogFilePath = Path.Combine(llfDir, "TalvaTix_" + DateTime.Now.ToString("dd_MM_yyyy", System.Globalization.CultureInfo.InvariantCulture) + ".llf");   // the client's one daily LLF file (PlusClientData WriteLLF, same mutex): fMain's upload names it by its date alone
                 m_oLLFwriterWorker = new BackgroundWorker { WorkerSupportsCancellation = true };
                 m_oLLFwriterWorker.DoWork += m_oLLFwriterWorker_DoWork;
                 m_oLLFwriterWorker.RunWorkerAsync();
