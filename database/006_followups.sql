@@ -397,3 +397,9 @@ ALTER TABLE jurisdiction ADD COLUMN IF NOT EXISTS name text, ADD COLUMN IF NOT E
 -- The card on file of the back end's seeded client 5001 (stubs/BackEnd seed.json RecurringBilling), which fChargeCardOnFile charges.
 INSERT INTO recurringpaymentcard (clientid, locationid, gateid, cardtype, cclastfour, creditcardstatusid)
   SELECT 5001, 12, '1', 'VISA', '4242', 1 WHERE NOT EXISTS (SELECT 1 FROM recurringpaymentcard WHERE clientid = 5001);
+-- A handset (FC250 HandsetUnitType SL_500_70 = 23) firmware newer than the device simulator's 1115, offered to jurisdiction 1
+-- (the back end's seeded Florida); its file hs_1116.bin is served by stubs/BackEnd (files/OfflineFirmware, seed.json Firmware).
+INSERT INTO firmwarerevision (actualdescription, displaydescription, unittypeid, filename)
+  SELECT '1116', '1116', 23, 'hs_1116.bin' WHERE NOT EXISTS (SELECT 1 FROM firmwarerevision WHERE filename = 'hs_1116.bin');
+INSERT INTO firmwarerevisionjurisdictionxref (firmwarerevisionid, jurisdictionid)
+  SELECT min(firmwarerevisionid), 1 FROM firmwarerevision WHERE filename = 'hs_1116.bin' ON CONFLICT DO NOTHING;

@@ -268,7 +268,7 @@ Partial Public Class fHmuInvoice
                 'Disabling these even handlers so they don't go off while the user clicks remove.
                 RemoveHandler dgvDetail.RowValidated, AddressOf dgvDetail_RowValidated
 
-                dgvDetail.Rows.RemoveAt(e.RowIndex)
+                CType(dgvDetail.DataSource, System.Collections.IList).RemoveAt(e.RowIndex)
 
                 AddHandler dgvDetail.RowValidated, AddressOf dgvDetail_RowValidated
                 ' This recalculates the invoice totals after a line is removed.
@@ -290,7 +290,7 @@ Partial Public Class fHmuInvoice
                 'Disabling these even handlers so they don't go off while the user clicks remove.
                 RemoveHandler dgvAdjustment.RowValidated, AddressOf dgvAdjustment_RowValidated
 
-                dgvAdjustment.Rows.RemoveAt(e.RowIndex)
+                CType(dgvAdjustment.DataSource, System.Collections.IList).RemoveAt(e.RowIndex)
 
                 AddHandler dgvAdjustment.RowValidated, AddressOf dgvAdjustment_RowValidated
 
@@ -326,7 +326,7 @@ Partial Public Class fHmuInvoice
                 If payment.PaymentTypeID = 24 AndAlso dgvPayment.Columns(e.ColumnIndex).Name = m_oClientData.LangResource.GetTextC(ResTextClient.MMU_PaymentMaskedRef) Then
                     MsgBox(m_oClientData.LangResource.GetTextC(ResTextClient.MMU_CheckRequiresEntry))
                 Else
-                    dgvPayment.Rows.RemoveAt(e.RowIndex)
+                    CType(dgvPayment.DataSource, System.Collections.IList).RemoveAt(e.RowIndex)
                 End If
 
                 AddHandler dgvPayment.RowValidated, AddressOf dgvPayment_RowValidated

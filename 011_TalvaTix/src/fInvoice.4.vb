@@ -498,7 +498,7 @@ Partial Public Class fInvoice
                 ' being removed. It is attached again right after.
                 RemoveHandler Me.dgvDetail.RowValidated, AddressOf Me.dgvDetail_RowValidated
                 'this will fail if there is something in the column of a disallowed class
-                Me.dgvDetail.Rows.RemoveAt(e.RowIndex)
+                CType(Me.dgvDetail.DataSource, System.Collections.IList).RemoveAt(e.RowIndex)
                 AddHandler Me.dgvDetail.RowValidated, AddressOf Me.dgvDetail_RowValidated
 
                 ' The business object's totals are recalculated before the form's totals are
@@ -520,7 +520,7 @@ Partial Public Class fInvoice
                 ' during the removal.
                 RemoveHandler Me.dgvAdjustment.RowValidated, AddressOf Me.dgvAdjustment_RowValidated
                 'this will fail if there is something in the column of a disallowed class
-                Me.dgvAdjustment.Rows.RemoveAt(e.RowIndex)
+                CType(Me.dgvAdjustment.DataSource, System.Collections.IList).RemoveAt(e.RowIndex)
                 AddHandler Me.dgvAdjustment.RowValidated, AddressOf Me.dgvAdjustment_RowValidated
             End If
 

@@ -54,7 +54,7 @@ Partial Public Class fInvoice
                     If oPayment.PaymentTypeID = 24 AndAlso Me.dgvPayment.Columns(e.ColumnIndex).Name = m_oClientData.LangResource.GetTextC(ResTextClient.Remove) Then
                         MsgBox(m_oClientData.LangResource.GetTextC(ResTextClient.ErrorCannotRemoveCalibration))
                     Else
-                        Me.dgvPayment.Rows.RemoveAt(e.RowIndex)
+                        CType(Me.dgvPayment.DataSource, System.Collections.IList).RemoveAt(e.RowIndex)
                     End If
 
                     AddHandler Me.dgvPayment.RowValidated, AddressOf Me.dgvPayment_RowValidated

@@ -352,11 +352,11 @@ Partial Public Class fOptions
         ' DateTimePicker.Value throws ArgumentOutOfRangeException for a date before its MinDate
         ' (1753 by default).
         dtDstStartDate.Value = Convert.ToDateTime(m_oDeviceSettings.Settings.DstStart).Date
-        ' ToShortTimeString and the picker's Text parsing both use the current culture, so the
-        ' string round-trips on the same machine.
-        dtDstStartTime.Text = Convert.ToDateTime(m_oDeviceSettings.Settings.DstStart).ToShortTimeString
+        ' ToLongTimeString and the picker's Text parsing both use the current culture (Mono's
+        ' time picker takes only the long time pattern), so the string round-trips on the same machine.
+        dtDstStartTime.Text = Convert.ToDateTime(m_oDeviceSettings.Settings.DstStart).ToLongTimeString
         dtDstEndDate.Value = Convert.ToDateTime(m_oDeviceSettings.Settings.DstEnd).Date
-        dtDstEndTime.Text = Convert.ToDateTime(m_oDeviceSettings.Settings.DstEnd).ToShortTimeString
+        dtDstEndTime.Text = Convert.ToDateTime(m_oDeviceSettings.Settings.DstEnd).ToLongTimeString
 
         txtRetestBrACWaitTime.Text = CStr(m_oDeviceSettings.Settings.Retest_Wait_Time)
 
@@ -379,16 +379,16 @@ Partial Public Class fOptions
         chkEnable1st.Checked = m_oClientSettings.WarmEnable1
         ' Only the time of day is shown, so the date part of WarmTime1 is dropped from the
         ' display.
-        dtWarmup1.Text = m_oClientSettings.WarmTime1.ToShortTimeString
+        dtWarmup1.Text = m_oClientSettings.WarmTime1.ToLongTimeString
         chkEnable2nd.Checked = m_oClientSettings.WarmEnable2
-        dtWarmup2.Text = m_oClientSettings.WarmTime2.ToShortTimeString
+        dtWarmup2.Text = m_oClientSettings.WarmTime2.ToLongTimeString
         chkEnable3rd.Checked = m_oClientSettings.WarmEnable3
-        dtWarmup3.Text = m_oClientSettings.WarmTime3.ToShortTimeString
+        dtWarmup3.Text = m_oClientSettings.WarmTime3.ToLongTimeString
         chkImmobilization.Checked = m_oClientSettings.ImmobileEnable
         ' The same DateTimePicker MinDate limit applies to ImmobileDT. The date and time halves go
         ' to separate controls.
         dtImmoCal.Value = m_oClientSettings.ImmobileDT.Date
-        dtImmoTime.Text = m_oClientSettings.ImmobileDT.ToShortTimeString
+        dtImmoTime.Text = m_oClientSettings.ImmobileDT.ToLongTimeString
         chkRestrictedDriving.Checked = m_oClientSettings.RestrictEnable
 
         ' The "1" day checkboxes belong to restriction set A and the "2" checkboxes to set B.
@@ -410,19 +410,19 @@ Partial Public Class fOptions
 
         ' Controls 1 to 3 take set A's three windows (A1 to A3), and controls 4 to 6 take set B's
         ' (B1 to B3). The "To" boxes below follow the same mapping.
-        dtAllowTimesFrom1.Text = m_oClientSettings.RestrictStartTimeA1.ToShortTimeString
-        dtAllowTimesFrom2.Text = m_oClientSettings.RestrictStartTimeA2.ToShortTimeString
-        dtAllowTimesFrom3.Text = m_oClientSettings.RestrictStartTimeA3.ToShortTimeString
-        dtAllowTimesFrom4.Text = m_oClientSettings.RestrictStartTimeB1.ToShortTimeString
-        dtAllowTimesFrom5.Text = m_oClientSettings.RestrictStartTimeB2.ToShortTimeString
-        dtAllowTimesFrom6.Text = m_oClientSettings.RestrictStartTimeB3.ToShortTimeString
+        dtAllowTimesFrom1.Text = m_oClientSettings.RestrictStartTimeA1.ToLongTimeString
+        dtAllowTimesFrom2.Text = m_oClientSettings.RestrictStartTimeA2.ToLongTimeString
+        dtAllowTimesFrom3.Text = m_oClientSettings.RestrictStartTimeA3.ToLongTimeString
+        dtAllowTimesFrom4.Text = m_oClientSettings.RestrictStartTimeB1.ToLongTimeString
+        dtAllowTimesFrom5.Text = m_oClientSettings.RestrictStartTimeB2.ToLongTimeString
+        dtAllowTimesFrom6.Text = m_oClientSettings.RestrictStartTimeB3.ToLongTimeString
 
-        dtAllowTimesTo1.Text = m_oClientSettings.RestrictEndTimeA1.ToShortTimeString
-        dtAllowTimesTo2.Text = m_oClientSettings.RestrictEndTimeA2.ToShortTimeString
-        dtAllowTimesTo3.Text = m_oClientSettings.RestrictEndTimeA3.ToShortTimeString
-        dtAllowTimesTo4.Text = m_oClientSettings.RestrictEndTimeB1.ToShortTimeString
-        dtAllowTimesTo5.Text = m_oClientSettings.RestrictEndTimeB2.ToShortTimeString
-        dtAllowTimesTo6.Text = m_oClientSettings.RestrictEndTimeB3.ToShortTimeString
+        dtAllowTimesTo1.Text = m_oClientSettings.RestrictEndTimeA1.ToLongTimeString
+        dtAllowTimesTo2.Text = m_oClientSettings.RestrictEndTimeA2.ToLongTimeString
+        dtAllowTimesTo3.Text = m_oClientSettings.RestrictEndTimeA3.ToLongTimeString
+        dtAllowTimesTo4.Text = m_oClientSettings.RestrictEndTimeB1.ToLongTimeString
+        dtAllowTimesTo5.Text = m_oClientSettings.RestrictEndTimeB2.ToLongTimeString
+        dtAllowTimesTo6.Text = m_oClientSettings.RestrictEndTimeB3.ToLongTimeString
 
         txtAllowTimeBeforeAfterService.Text = CStr(m_oClientSettings.RestrictAllowDriveTime)
 

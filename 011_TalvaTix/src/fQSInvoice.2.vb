@@ -566,7 +566,7 @@ Partial Public Class fQSInvoice
         Try
             If Me.dgvDetail.Columns(e.ColumnIndex).Name = m_oClientData.LangResource.GetTextC(ResTextClient.Remove) AndAlso e.RowIndex >= 0 Then
                 RemoveHandler Me.dgvDetail.RowValidated, AddressOf Me.dgvDetail_RowValidated
-                Me.dgvDetail.Rows.RemoveAt(e.RowIndex)
+                CType(Me.dgvDetail.DataSource, System.Collections.IList).RemoveAt(e.RowIndex)
                 AddHandler Me.dgvDetail.RowValidated, AddressOf Me.dgvDetail_RowValidated
                 m_oBusi.UpdateTotals()
                 UpdateTotals()
@@ -580,7 +580,7 @@ Partial Public Class fQSInvoice
         Try
             If Me.dgvAdjustment.Columns(e.ColumnIndex).Name = m_oClientData.LangResource.GetTextC(ResTextClient.Remove) AndAlso e.RowIndex >= 0 Then
                 RemoveHandler Me.dgvAdjustment.RowValidated, AddressOf Me.dgvAdjustment_RowValidated
-                Me.dgvAdjustment.Rows.RemoveAt(e.RowIndex)
+                CType(Me.dgvAdjustment.DataSource, System.Collections.IList).RemoveAt(e.RowIndex)
                 AddHandler Me.dgvAdjustment.RowValidated, AddressOf Me.dgvAdjustment_RowValidated
             End If
         Catch ex As Exception
@@ -590,7 +590,7 @@ Partial Public Class fQSInvoice
 
     Private Sub dgvPayment_CellContentClick(ByVal sender As System.Object, ByVal e As System.Windows.Forms.DataGridViewCellEventArgs) Handles dgvPayment.CellContentClick
         Try
-            If Me.dgvPayment.Columns(e.ColumnIndex).Name = m_oClientData.LangResource.GetTextC(ResTextClient.RemovePayment) AndAlso e.RowIndex >= 0 Then
+            If Me.dgvPayment.Columns(e.ColumnIndex).Name = m_oClientData.LangResource.GetTextC(ResTextClient.Remove) AndAlso e.RowIndex >= 0 Then
                 Dim oPayment As cPayment = CType(dgvPayment.Rows(e.RowIndex).DataBoundItem, cPayment)
                 ' A grant payment is never removed, a financial assistance payment only with the token.
                 If TypeOf m_oBusi Is SELTEZA.cInvoice Then
@@ -605,7 +605,7 @@ Partial Public Class fQSInvoice
                 If oPayment.PaymentTypeID = 24 Then
                     MsgBox(m_oClientData.LangResource.GetTextC(ResTextClient.ErrorCannotRemoveCalibration))
                 Else
-                    Me.dgvPayment.Rows.RemoveAt(e.RowIndex)
+                    CType(Me.dgvPayment.DataSource, System.Collections.IList).RemoveAt(e.RowIndex)
                 End If
                 AddHandler Me.dgvPayment.RowValidated, AddressOf Me.dgvPayment_RowValidated
             End If

@@ -48,9 +48,9 @@ Partial Public Class fServiceR
             sRemark = " / FC200"
         End If
 
-        ' Local and server entries are merged with no repeated InvoiceNumber, so the first match
-        ' is the only one.
-        Dim oInvoice = lstInvoicesByDate.FirstOrDefault(Function(i) i.InvoiceNumber = flstInvoice.SelectedInvoice)
+        ' Local and server entries are merged with no repeated invoice, so the first match on the
+        ' InvoiceID that fIncompleteInvoices gives is the only one.
+        Dim oInvoice = lstInvoicesByDate.FirstOrDefault(Function(i) i.InvoiceID = flstInvoice.SelectedInvoice)
         If oInvoice Is Nothing Then Return False
 
         'Check if device serial on snapshot differs from invoice serial, if online update it.

@@ -12,7 +12,7 @@ using Newtonsoft.Json.Linq;
 namespace BackEnd {
     /// <summary>
     /// HTTP under {base}/files/: GET update/[mode/]LSA_Shell.xml and the files it lists (the data folder's files/update/), PUT upload/area/folder/name (stored under
-    /// the data folder's files/ and listed in the Uploads table), GET download/area/path.
+    /// the data folder's files/ and listed in the Uploads table), GET download/area/path (from the data folder's files/, else the program's).
     /// </summary>
     public class FileServer {
         private readonly Store m_oStore;
@@ -41,6 +41,8 @@ namespace BackEnd {
                 string sVerb = aPath.Length > 1 ? aPath[1] : "";
                 string sRel = Path.Combine(aPath.Skip(2).Where(x => x != ".." && x != ".").ToArray());
                 string sFile = Path.Combine(m_oStore.DataDir, "files", sRel);
+                // A download the data folder lacks comes from the files shipped beside the program (firmware images).
+                if (sVerb == "download" && !File.Exists(sFile)) sFile = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "files", sRel);
                 if (sVerb == "update" && aPath.Last().Equals("LSA_Shell.xml", StringComparison.OrdinalIgnoreCase)) {
                     Reply(oContext, 200, Encoding.UTF8.GetBytes(UpdateXml().ToString()));
                 } else if (sVerb == "update" && File.Exists(Path.Combine(m_oStore.DataDir, "files", "update", sRel))) {

@@ -110,7 +110,7 @@ namespace Enterprise.Tests
             oOffline.SetOnlineStateOff();
             var colVehicles = oOffline.GetDataLocation(k_Location).GetSnapshotsForClient(5001);
             Assert.Equal(new long[] { 500101, 500102 }, colVehicles.Select(x => x.VehicleID).OrderBy(x => x));
-            Assert.Equal("H100001", colVehicles.Single(x => x.VehicleID == 500101).Serial);
+            Assert.Equal("0250130", colVehicles.Single(x => x.VehicleID == 500101).Serial);
         }
 
         [Fact]

@@ -146,6 +146,27 @@ namespace Enterprise.Tests
         }
 
         [Fact]
+        public void Options_download_carries_the_units_dates_and_six_program_tests()
+        {
+            Protocol.HandsetOptions hs = m_f.Device.m_oDevice.GetHandsetOptions();
+            hs.dstStartCurrent = new Protocol.DateTime250(27, 3, 14, 2, 0, 0);
+            hs.immobilizationEndTime = new Protocol.DateTime250();
+            Assert.True(m_f.Device.m_oDevice.SetHandsetOptions(ref hs) > 0);
+            Protocol.MmuOptions mmu = m_f.Device.m_oDevice.GetPAMV2Options();
+            mmu.programTests[1] = new Protocol.ProgramTestTime { hour = 7, minute = 30, window = 15, dayMask = 0x02 };
+            Assert.True(m_f.Device.m_oDevice.SetPAMV2Options(ref mmu) > 0);
+
+            Assert.Equal(new DateTime(2027, 3, 14, 2, 0, 0), m_f.Device.DownloadDeviceOptions().Settings.DstStart);
+            var c = m_f.Device.DownloadClientOptions();
+            Assert.Equal(new DateTime(2000, 1, 1), c.ImmobileDT);   // unset on the unit: a date the option form's picker takes
+            Assert.True(c.ProgramTestTimes.Count >= 6);
+            Assert.False(c.ProgramTestTimes[0].Enable);
+            Assert.True(c.ProgramTestTimes[1].Enable);
+            Assert.Equal(new TimeSpan(7, 30, 0), c.ProgramTestTimes[1].StartTime.TimeOfDay);
+            Assert.Equal(0x02, c.ProgramTestTimes[1].Days);
+        }
+
+        [Fact]
         public void Event_log_download_writes_the_units_events()
         {
             string file = Path.Combine(Path.GetTempPath(), "devtest_" + Guid.NewGuid().ToString("N") + ".ev2");

@@ -491,14 +491,31 @@ namespace PlusDeviceHandler
             c.Horn = hs.hornEnabled;
             c.RunningRetest = hs.runningRetestEnabled;
             c.ImmobileEnable = hs.immobilizationEnabled;
-            c.ImmobileDT = hs.immobilizationEndTime.ToSystemDateTime();
+            c.ImmobileDT = UnitDate(hs.immobilizationEndTime);
             c.FlowAmount = (short)Math.Round(hs.minBreathSampleVolume * 10);
             int ob = (int)hs.overrideBypassSetting;
             c.EmergencyOverride = (ob == 1 || ob == 3) ? 1 : 0;
             c.EmergencyBypass = (ob == 2 || ob == 3) ? 1 : 0;
             c.RestrictEnable = hs.restrictedEnabled;
             c.RestrictAllowDriveTime = hs.restrictedServiceSetting.minute == 0 ? -1 : hs.restrictedServiceSetting.minute;
+            // The unit's program tests (its PAM block) as MMU_SetOptions writes them: a blank slot is a disabled test.
+            ProgramTestTime[] tests = (SamplerBoardConnected ? m_oDevice.GetPAMV3Options()?.programTests : m_oDevice.GetPAMV2Options()?.programTests) ?? new ProgramTestTime[6];
+            c.ProgramTestTimes = tests.Select(t => t ?? new ProgramTestTime()).Select(t => new cProgramTestTime
+            {
+                Enable = t.hour + t.minute + t.window + t.dayMask > 0,
+                ProgramTime = UnitDate(new DateTime250()).AddHours(t.hour).AddMinutes(t.minute),
+                StartTime = UnitDate(new DateTime250()).AddHours(t.hour).AddMinutes(t.minute),
+                Window = t.window,
+                Days = t.dayMask
+            }).ToList();
             return c;
+        }
+
+        /// <summary>A date the unit stores; one it holds unset (zero) is 1 January 2000, the date the upload's DST rules give for none.</summary>
+        private static DateTime UnitDate(DateTime250 d)
+        {
+            DateTime dt = d.ToSystemDateTime();
+            return dt == DateTime.MinValue ? DateTime.MinValue.AddYears(1999) : dt;
         }
 
         public override cDeviceOptionDR DownloadDeviceOptions()
@@ -511,7 +528,9 @@ namespace PlusDeviceHandler
                 RunRise = (decimal)hs.engineRunRiseVolt,
                 RunLevel = (decimal)hs.run12VoltAltLevel,
                 EngineRun = (int)hs.L250_runMethod,
-                MinTachFreq = (int)hs.minTachFreq
+                MinTachFreq = (int)hs.minTachFreq,
+                Settings = { DstEnabled = hs.dstEnabled, DstStart = UnitDate(hs.dstStartCurrent), DstEnd = UnitDate(hs.dstEndCurrent),
+                    Tone_Time = (int)hs.rrtSanctionToneSec, Horn_Time = (int)hs.rrtSanctionHornBlowsSec, Violation_Time = (int)hs.rrtSanctionHornViolationSec }
             };
         }
 
