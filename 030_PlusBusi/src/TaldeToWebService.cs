@@ -1,10 +1,6 @@
 using System;
-using System.Collections.Specialized;
 using System.Configuration;
 using System.Linq;
-using System.Net;
-using System.Text;
-using System.Xml.Linq;
 using PlusDataMgr;
 using PlusDataTransfer;
 
@@ -35,16 +31,17 @@ namespace PlusBusi
             string sURL = ConfigurationManager.AppSettings["TaldeToTransURL"];
             if (oCard == null || string.IsNullOrEmpty(sURL))
                 return new TaldeToWebService.TransactionReply { response = "ERROR", description = oCard == null ? "No card on file" : "No payment gateway set" };
-            using (WebClient oClient = new WebClient())
+            string sForm = string.Join("&", new[]
             {
-                XElement oReply = XElement.Parse(Encoding.UTF8.GetString(oClient.UploadValues(sURL.TrimEnd('/') + "/wswebservices/transact.asp", new NameValueCollection
-                {
-                    { "username", ConfigurationManager.AppSettings["TaldeToUserName"] }, { "password", ConfigurationManager.AppSettings["TaldeToPassword"] }, { "transtype", "SALE" },
-                    { "gateid", oCard.GateID }, { "amount", nAmount.ToString("0.00", System.Globalization.CultureInfo.InvariantCulture) },
-                    { "custid", lClientID.ToString() }, { "brandid", iBrandID.ToString() }, { "webuserid", iWebUserID.ToString() }, { "application", sApplication },
-                })));
-                return new TaldeToWebService.TransactionReply { response = (string)oReply.Element("response"), authcode = (string)oReply.Element("authcode"), description = (string)oReply.Element("description") };
-            }
+                "username=" + global::TaldeTo.Utility.UrlEncode(ConfigurationManager.AppSettings["TaldeToUserName"]), "password=" + global::TaldeTo.Utility.UrlEncode(ConfigurationManager.AppSettings["TaldeToPassword"]),
+                "transtype=SALE", "gateid=" + global::TaldeTo.Utility.UrlEncode(oCard.GateID), "amount=" + nAmount.ToString("0.00", System.Globalization.CultureInfo.InvariantCulture),
+                "custid=" + lClientID, "brandid=" + iBrandID, "webuserid=" + iWebUserID, "application=" + global::TaldeTo.Utility.UrlEncode(sApplication),
+            });
+            global::TaldeTo.HttpPostReply oPost = global::TaldeTo.Utility.HttpPost(sURL.TrimEnd('/') + "/wswebservices/transact.asp", sForm, 60);
+            if (oPost.response != "SUCCESS")
+                return new TaldeToWebService.TransactionReply { response = oPost.response, description = oPost.description };
+            return new TaldeToWebService.TransactionReply { response = global::TaldeTo.Utility.XMLExtract(oPost.recvdata, "response"),
+                authcode = global::TaldeTo.Utility.XMLExtract(oPost.recvdata, "authcode"), description = global::TaldeTo.Utility.XMLExtract(oPost.recvdata, "description") };
         }
     }
 }
