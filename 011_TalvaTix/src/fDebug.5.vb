@@ -28,6 +28,7 @@ Partial Public Class fDebug
             oOptionForm.DeviceOptions = oDeviceOptionDR
             oOptionForm.ClientOptions = oClientOptionDR
             oOptionForm.SetDeviceObject(m_oInterlock)
+            oOptionForm.AllowEdit = m_oClientData.HasToken(SecTokID.SetOption)
             oOptionForm.ShowDialog(Me)
         Else
             ' The SortedDictionary keeps the grid rows in key order.

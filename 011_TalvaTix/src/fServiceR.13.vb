@@ -596,6 +596,7 @@ Partial Public Class fServiceR
       frmOptions.DeviceOptions = oDeviceOption
       frmOptions.ClientOptions = oClientOption
       frmOptions.SetDeviceObject(Me.m_oInterlock)
+      frmOptions.AllowEdit = Me.m_oClientData.HasToken(SecTokID.OptionUpdates)
       frmOptions.ShowDialog(Me)
     Else
       Dim sdOptions As SortedDictionary(Of String, Object) = Me.m_oInterlock.GetDeviceOptions

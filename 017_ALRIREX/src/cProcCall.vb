@@ -1,6 +1,3 @@
-Imports System.Data.Common
-Imports System.Reflection
-
 ''' <summary>
 ''' Calls a stored procedure on an open connection of a data manager: the properties of the
 ''' parameter objects become its @parameters, the columns of its rows fill the properties of that name.

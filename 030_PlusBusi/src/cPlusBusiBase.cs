@@ -163,11 +163,6 @@ namespace PlusBusi
             return m_aRequiredFields.Contains(sField);
         }
 
-        public bool IsAllowEditField(string sField)
-        {
-            return !m_aDisableEditFields.Contains(sField);
-        }
-
         private static void SetField(List<string> aFields, string sField, bool bOn)
         {
             aFields.Remove(sField);

@@ -1406,7 +1406,7 @@ namespace PlusDomain
         XtraReports,
         SprocToCsv,
         SSRS,
-        Installation = 6,
+        Installation = Doc,
     }    
 
     public enum MIEventTypeID

@@ -41,7 +41,7 @@ namespace BackEnd {
                 string sVerb = aPath.Length > 1 ? aPath[1] : "";
                 string sRel = Path.Combine(aPath.Skip(2).Where(x => x != ".." && x != ".").ToArray());
                 string sFile = Path.Combine(m_oStore.DataDir, "files", sRel);
-                // A download the data folder lacks comes from the files shipped beside the program (firmware images).
+                // A download the data folder lacks comes from the files shipped beside the program (firmware images, report templates).
                 if (sVerb == "download" && !File.Exists(sFile)) sFile = Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "files", sRel);
                 if (sVerb == "update" && aPath.Last().Equals("LSA_Shell.xml", StringComparison.OrdinalIgnoreCase)) {
                     Reply(oContext, 200, Encoding.UTF8.GetBytes(UpdateXml().ToString()));

@@ -462,7 +462,7 @@ namespace BackEnd {
             return Read(() => J(Store.AsList<cQSServiceStepDR>(S.Rows("QSServiceSteps", "QSServiceID", serviceTypeID).Where(r => (int)r["JurisdictionID"] == jurisdictionID))));
         }
         public string QS_GetFirmwareRepository(int webUserID, int jurisdictionID) {
-            return Read(() => J(new JObject { ["JurisdictionID"] = jurisdictionID, ["LastUpdateDate"] = DateTime.Now, ["FirmwareRevisionItems"] = new JArray(S.Rows("FirmwareRevisions", "JurisdictionID", jurisdictionID)) }));
+            return J(new UnifiedBusiness.FirmwareRevision().GetFirmwareRevisions(jurisdictionID));
         }
 
         #endregion

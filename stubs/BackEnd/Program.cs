@@ -1,8 +1,8 @@
 // Stands in for the back end the client talks to: the web service ILSWebService, the legacy Plus2
 // service, the update server and the file areas, all in one process on 127.0.0.1; beside them the
 // partner and payment stand-ins and 007's service (Partners/PartnerHosts.cs).
-// Usage: mono BackEnd.exe [--port N] [--data DIR]   (port also from the app setting Port; data:
-// DIR/state.json, first filled from seed.json beside the program).
+// Usage: mono BackEnd.exe [--port N] [--data DIR] [--sftp-port N]   (ports also from the app settings Port and SftpPort; data:
+// DIR/state.json, first filled from seed.json beside the program; the event-log SFTP server, SftpServer.cs, writes to DIR/files/eventlogs).
 using System;
 using System.Collections.Generic;
 using System.Configuration;
@@ -27,8 +27,15 @@ namespace BackEnd {
             foreach (ServiceHost oHost in colHosts) oHost.Open();
             new FileServer(oStore, sBase + "files/").Start();
             Partners.PartnerHosts.Open(oStore, sBase);
-
             Console.WriteLine("BackEnd listening on " + sBase);
+            string sSftpPort = Arg(args, "--sftp-port") ?? ConfigurationManager.AppSettings["SftpPort"] ?? "2222";
+            try {
+                new SftpServer(Path.Combine(sDataDir, "files", "eventlogs"), ConfigurationManager.AppSettings["SftpUser"], ConfigurationManager.AppSettings["SftpPassword"]).Start(int.Parse(sSftpPort));
+                Console.WriteLine("SFTP listening on 127.0.0.1:" + sSftpPort);
+            } catch (Exception ex) {
+                Console.WriteLine("SFTP not started on port " + sSftpPort + ": " + ex.Message);
+            }
+
             Thread.Sleep(Timeout.Infinite);
             return 0;
         }

@@ -25,7 +25,7 @@ namespace DeviceSimulator
         readonly List<Protocol.Event> m_log = new List<Protocol.Event>();
         readonly List<byte[]> m_flex = new List<byte[]>();
         readonly Timer m_timer;
-        readonly ushort m_appFirmware;
+        ushort m_appFirmware;
         int m_logNext = -1;
         Phase m_phase = Phase.Idle;
         DateTime m_phaseEnd;
@@ -286,7 +286,9 @@ namespace DeviceSimulator
                         FirmwareImage = m_image.GetRange(0, Math.Min(length, m_image.Count)).ToArray();
                         FirmwareChecksum = app.pcChecksum;
                         Type = m_appType;
+                        m_appFirmware = ImageVersion(FirmwareImage) ?? m_appFirmware;
                         Firmware = m_appFirmware;
+                        Console.WriteLine("Firmware image taken: " + FirmwareImage.Length + " bytes, now running " + Firmware);
                         m_image = null;
                     }
                     break;
@@ -294,6 +296,17 @@ namespace DeviceSimulator
                     base.OnData(pkt);
                     break;
             }
+        }
+
+        /// <summary>The version an image carries: the number its text ends with (the stand-in images end so, "... Handset 1116"), else none.</summary>
+        static ushort? ImageVersion(byte[] image)
+        {
+            string s = System.Text.Encoding.ASCII.GetString(image).TrimEnd('\0', ' ', '\r', '\n');
+            int i = s.Length;
+            while (i > 0 && char.IsDigit(s[i - 1]))
+                i--;
+            ushort v;
+            return ushort.TryParse(s.Substring(i), out v) ? v : (ushort?)null;
         }
 
         void Enter(Phase phase, int ms)

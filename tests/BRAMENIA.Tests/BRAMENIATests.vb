@@ -1,6 +1,3 @@
-Imports PlusBusi
-Imports PlusDataTransfer
-
 Public Class BRAMENIATests
 
     <Fact>

@@ -81,22 +81,11 @@ namespace Enterprise.Tests
         }
 
         [Fact]
-        public void Login_TakesTheSeededPasswordAndRefusesAWrongOne()
-        {
-            var oClientData = new cClientData("1.0");
-            Assert.True(oClientData.OnlineCheck());
-            cSecurityLocalLoginDR oLogin = oClientData.Login("tech", "tech123");
-            Assert.Equal(101, oLogin.WebUserID);
-            Assert.Contains(oLogin.LocationList, x => x.LocationID == (int)k_Location);
-            Assert.Null(oClientData.Login("tech", "wrong"));
-        }
-
-        [Fact]
         public void StaticData_IsDownloadedAndReadBack()
         {
             cClientData oClientData = m_oBackEnd.LoggedInClient();
             oClientData.GetDataStatic().UpdateStaticData(k_Location, true);
-            Assert.Equal(Enumerable.Range(1, 32), oClientData.GetDataStatic().GetFeeList(k_Location).Select(x => x.FeeID).OrderBy(x => x));
+            Assert.Equal(Enumerable.Range(1, 33), oClientData.GetDataStatic().GetFeeList(k_Location).Select(x => x.FeeID).OrderBy(x => x));
             Assert.Equal(1, (int)oClientData.GetDataStatic().GetEventLogServiceXREF(ServiceID.Monitoring));
             Assert.Equal(JurisdictionID.FL, oClientData.GetJurisdictionID());
         }

@@ -167,6 +167,24 @@ namespace Enterprise.Tests
         }
 
         [Fact]
+        public void Options_download_carries_the_units_levels_and_violation_settings()
+        {
+            Protocol.HandsetOptions hs = m_f.Device.m_oDevice.GetHandsetOptions();
+            hs.warnLevel = 300;
+            hs.maxVioHighBac = 255;
+            hs.maxVioStart = 2;
+            hs.gracePeriodStart = new Protocol.DateTime250(0, 0, 4, 0, 0, 0);
+            Assert.True(m_f.Device.m_oDevice.SetHandsetOptions(ref hs) > 0);
+
+            var s = m_f.Device.DownloadDeviceOptions().Settings;
+            Assert.Equal(0.03m, s.Warn_Level);
+            Assert.False(s.Max_High_Brac_OnOff);   // 255: the unit keeps the violation off
+            Assert.True(s.Max_Startup_Violation_OnOff);
+            Assert.Equal(2, s.Max_Startup_Violation);
+            Assert.Equal(4, s.Max_Startup_Grace);
+        }
+
+        [Fact]
         public void Event_log_download_writes_the_units_events()
         {
             string file = Path.Combine(Path.GetTempPath(), "devtest_" + Guid.NewGuid().ToString("N") + ".ev2");

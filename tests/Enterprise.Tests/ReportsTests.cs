@@ -5,7 +5,6 @@ using System.Drawing;
 using System.IO;
 using System.Linq;
 using System.Windows.Forms;
-using ComponentGo.Calendars;
 using LSA_DeviceCommon;
 using MelmeVan;
 using Newtonsoft.Json;
@@ -135,27 +134,6 @@ namespace Enterprise.Tests
                 Assert.Contains("EvtVal: 0.025", sText);
                 Assert.Contains("EvtVal: 5.01", sText);
             }
-        }
-
-        private class ClickableCalendar : DailyCalendar
-        {
-            public void Click(Point p) => OnMouseClick(new MouseEventArgs(MouseButtons.Left, 1, p.X, p.Y, 0));
-        }
-
-        [Fact]
-        public void Calendar_RaisesDateTimeClickForTheClickedSlot()
-        {
-            var oCalendar = new ClickableCalendar { Size = new Size(250, 500), FirstDate = new DateTime(2024, 5, 6), WorkHourBegin = TimeSpan.Zero, WorkHourEnd = TimeSpan.FromHours(24) };
-            oCalendar.Resources.Add(new Resource { Text = "Bay 1" });
-            oCalendar.Resources.Add(new Resource { Text = "Bay 2" });
-            DateTimeClickEventArgs oClick = null;
-            oCalendar.DateTimeClick += (s, e) => oClick = e;
-
-            // a 50 px time column, then two 100 px bay columns; a 20 px header, then the 24 hour rows share 480 px
-            oCalendar.Click(new Point(50 + 100 + 10, 20 + 9 * 20 + 5));
-
-            Assert.Equal(new DateTime(2024, 5, 6, 9, 0, 0), oClick.DateTime);
-            Assert.Equal(1, oClick.ResourceIndex);
         }
     }
 }

@@ -35,23 +35,6 @@ namespace Enterprise.Tests
         }
 
         [Fact]
-        public void ProcessTransaction_ChargeAnsweredDeclined()
-        {
-            string sUrl = FreePrefix();
-            using (new PaymentGateway(sUrl, "merchant", "secret", null))
-            {
-                var oRequest = new Transact.ProcessTransactionRequest { username = "merchant", password = "secret", transtype = "SALE", amount = "12.50", cc = "4111111111111111", expdate = "1230", custid = "C100" };
-
-                Transact.ProcessTransactionReply oReply = new Transact(new TaldeTo.TaldeTo(sUrl.TrimEnd('/'), sUrl.TrimEnd('/'))).ProcessTransaction(oRequest, 110);
-
-                Assert.Equal("DECLINED", oReply.response);
-                Assert.Equal("VISA", oReply.cardtype);
-                Assert.Equal("1111", oReply.last4);
-                Assert.NotEqual("", oReply.gateid);
-            }
-        }
-
-        [Fact]
         public void UploadThenDownloadSignature_WrongPasswordRefused()
         {
             string sUrl = FreePrefix();

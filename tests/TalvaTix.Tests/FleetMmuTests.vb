@@ -1,5 +1,3 @@
-Imports Newtonsoft.Json.Linq
-
 ''' <summary>
 ''' Fleet Service's client selection and the MMU Service's invoice, against the back-end stand-in (ServiceFixture).
 ''' Runs under Xvfb.

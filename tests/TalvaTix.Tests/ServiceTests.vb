@@ -1,5 +1,3 @@
-Imports Newtonsoft.Json.Linq
-
 ''' <summary>
 ''' The back-end stand-in (stubs/BackEnd, started on a free loopback port with its own data folder), with the
 ''' program's settings pointed at it.
@@ -74,8 +72,8 @@ Public Class ServiceTests
     Implements IClassFixture(Of ServiceFixture), IDisposable
 
     Private ReadOnly m_f As ServiceFixture
-    ''' <summary>A handset on the firmware the back end's repository holds (1120), with no relay or camera.</summary>
-    Private ReadOnly m_oSim As New DeviceSimulator.Simulator(0, 250779, 1120, False, False, 0.08F)
+    ''' <summary>A handset on the firmware the back end's repository holds (1116, hs_1116.bin), with no relay or camera.</summary>
+    Private ReadOnly m_oSim As New DeviceSimulator.Simulator(0, 250779, 1116, False, False, 0.08F)
     ''' <summary>Message boxes and error messages shown while a test runs: their text; each is closed so that the run goes on.</summary>
     Private ReadOnly m_rMessages As New List(Of String)
     Private WithEvents m_tMessages As Timer

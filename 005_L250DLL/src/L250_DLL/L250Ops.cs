@@ -40,12 +40,6 @@ namespace L250_DLL
             return LogReturn(1, "Log download started from " + device.ToString());
         }
 
-        public void CancelLogDownload()
-        {
-            if (bwLogDownloadMonitor != null && bwLogDownloadMonitor.IsBusy)
-                bwLogDownloadMonitor.CancelAsync();
-        }
-
         /// <summary>The events of the last download, oldest first.</summary>
         public List<Protocol.Event> GetEventLog()
         {
@@ -442,10 +436,6 @@ namespace L250_DLL
             return LogReturn(1, "Firmware update started. Target " + device.ToString());
         }
 
-        public int GetFwUploadProgress()
-        {
-            return m_fwUpdateProgress;
-        }
         #endregion
 
         #region Factory block

@@ -11,8 +11,8 @@ namespace PlusDeviceHandler
     {
         #region Service visits
         /// <summary>Install (and swap in): self test, clock, client and device options, service date, the log downloaded and cleared, calibration.</summary>
-        public virtual eDeviceReturnValue Install(cIIDInstallObjs o) { return Setup(o); }
-        public virtual eDeviceReturnValue SwapIn(cIIDSwapInObjs o) { return Setup(o); }
+        public virtual eDeviceReturnValue Install(cIIDInstallObjs o) { return Setup(o, EventLogServiceID.Install); }
+        public virtual eDeviceReturnValue SwapIn(cIIDSwapInObjs o) { return Setup(o, EventLogServiceID.SwapIn); }
 
         /// <summary>Monitor (and send mail, early recall): the log is downloaded, then clock, calibration, service date.</summary>
         public virtual eDeviceReturnValue Monitor(cIIDMonitorObjs o) { return Visit(o); }
@@ -24,7 +24,7 @@ namespace PlusDeviceHandler
         public virtual eDeviceReturnValue ReceiveMail(cIIDReceiveMailObjs o) { return Remove(o.oCal, o.bIncludeStabilityTest); }
         public virtual eDeviceReturnValue SwapOut(object oSwapOutInfo) { return Remove(null, false); }
 
-        private eDeviceReturnValue Setup(cIIDServiceObjs o)
+        private eDeviceReturnValue Setup(cIIDServiceObjs o, EventLogServiceID iLogService)
         {
             if (!IsConnected && !HandsetConnected)
                 return eDeviceReturnValue.COMMAND_FAILED;
@@ -38,7 +38,7 @@ namespace PlusDeviceHandler
             if (o.dtNextServiceDate != DateTime.MinValue && !SetServiceDate(o.dtNextServiceDate))
                 return eDeviceReturnValue.COMMAND_FAILED;
             string file = null;
-            if (DownloadEventLog(EventLogServiceID.Install, true, ref file, false, true, true, false, null, o.bHasCameraInstalled, false, false).result != eEventLogDownloadResult.Success)
+            if (DownloadEventLog(iLogService, true, ref file, false, true, true, false, null, o.bHasCameraInstalled, false, false).result != eEventLogDownloadResult.Success)
                 return eDeviceReturnValue.eDataError;
             return Calibration(o);
         }

@@ -112,7 +112,6 @@ namespace PlusDeviceHandler
         }
         public override string MMUBaseSerialNumber { get { return HmbConnected ? SerialOf(m_oDevice.pamV3ControllerInfo) : SerialOf(m_oDevice.cellAppInfo); } }
         public override string PAMV3SamplerBoardSerialNumber { get { return SerialOf(m_oDevice.pamV3SamplerInfo); } }
-        public string RTUSerialNumber { get { return SerialOf(m_oDevice.rtuInfo); } }
 
         public override int HandsetFirmwareVersion { get { return m_oDevice.handsetInfo.firmwareVersion; } }
         public override int RelayFirmwareVersion { get { return m_oDevice.relayInfo.firmwareVersion; } }
@@ -498,8 +497,26 @@ namespace PlusDeviceHandler
             c.EmergencyBypass = (ob == 2 || ob == 3) ? 1 : 0;
             c.RestrictEnable = hs.restrictedEnabled;
             c.RestrictAllowDriveTime = hs.restrictedServiceSetting.minute == 0 ? -1 : hs.restrictedServiceSetting.minute;
-            // The unit's program tests (its PAM block) as MMU_SetOptions writes them: a blank slot is a disabled test.
-            ProgramTestTime[] tests = (SamplerBoardConnected ? m_oDevice.GetPAMV3Options()?.programTests : m_oDevice.GetPAMV2Options()?.programTests) ?? new ProgramTestTime[6];
+            c.RestrictSundayA = hs.restrictedDaysSun1 != 0; c.RestrictMondayA = hs.restrictedDaysMon1 != 0; c.RestrictTuesdayA = hs.restrictedDaysTue1 != 0;
+            c.RestrictWednesdayA = hs.restrictedDaysWed1 != 0; c.RestrictThursdayA = hs.restrictedDaysThu1 != 0; c.RestrictFridayA = hs.restrictedDaysFri1 != 0;
+            c.RestrictSaturdayA = hs.restrictedDaysSat1 != 0; c.RestrictSundayB = hs.restrictedDaysSun2 != 0; c.RestrictMondayB = hs.restrictedDaysMon2 != 0;
+            c.RestrictTuesdayB = hs.restrictedDaysTue2 != 0; c.RestrictWednesdayB = hs.restrictedDaysWed2 != 0; c.RestrictThursdayB = hs.restrictedDaysThu2 != 0;
+            c.RestrictFridayB = hs.restrictedDaysFri2 != 0; c.RestrictSaturdayB = hs.restrictedDaysSat2 != 0;
+            c.RestrictStartTimeA1 = UnitDate(hs.restrictedOnTime1); c.RestrictEndTimeA1 = UnitDate(hs.restrictedOffTime1);
+            c.RestrictStartTimeA2 = UnitDate(hs.restrictedOnTime2); c.RestrictEndTimeA2 = UnitDate(hs.restrictedOffTime2);
+            c.RestrictStartTimeA3 = UnitDate(hs.restrictedOnTime3); c.RestrictEndTimeA3 = UnitDate(hs.restrictedOffTime3);
+            c.RestrictStartTimeB1 = UnitDate(hs.restrictedOnTime5); c.RestrictEndTimeB1 = UnitDate(hs.restrictedOffTime5);
+            c.RestrictStartTimeB2 = UnitDate(hs.restrictedOnTime6); c.RestrictEndTimeB2 = UnitDate(hs.restrictedOffTime6);
+            c.RestrictStartTimeB3 = UnitDate(hs.restrictedOnTime7); c.RestrictEndTimeB3 = UnitDate(hs.restrictedOffTime7);
+            c.DisplayPassBrac = hs.dispPassBrac; c.DisplayWarnBrac = hs.dispWarnBrac; c.DisplayFailBrac = hs.dispFailBrac;
+            // The unit's program and random tests (its PAM block) as MMU_SetOptions writes them: a blank slot is a disabled test.
+            var pamV3 = SamplerBoardConnected ? m_oDevice.GetPAMV3Options() : null;
+            var pamV2 = SamplerBoardConnected ? null : m_oDevice.GetPAMV2Options();
+            ProgramTestTime[] tests = (pamV3 != null ? pamV3.programTests : pamV2?.programTests) ?? new ProgramTestTime[6];
+            c.RandomTestTimes = ((pamV3 != null ? pamV3.randomTests : pamV2?.randomTests) ?? new Protocol.RandomTestTime[0])
+                .Where(t => t != null && t.startHour + t.startMinute + t.endHour + t.endMinute + t.window + t.dayMask > 0)
+                .Select(t => new RandomTestTimeDO { Enable = true, StartTime = UnitDate(new DateTime250()).AddHours(t.startHour).AddMinutes(t.startMinute),
+                    EndTime = UnitDate(new DateTime250()).AddHours(t.endHour).AddMinutes(t.endMinute), Window = t.window, Days = t.dayMask, NoPrompt = t.noPrompt }).ToList();
             c.ProgramTestTimes = tests.Select(t => t ?? new ProgramTestTime()).Select(t => new cProgramTestTime
             {
                 Enable = t.hour + t.minute + t.window + t.dayMask > 0,
@@ -523,15 +540,69 @@ namespace PlusDeviceHandler
             HandsetOptions hs = m_oDevice.GetHandsetOptions();
             if (hs == null)
                 return null;
+            // The handset block's options by what they stand for: levels in BrAC, periods in seconds, minutes (60) or
+            // days (Day); a violation count of 255 is one the unit keeps off.
+            const int Day = 86400;
+            const byte Off = 255;
             return new BRIDEVEL_DeviceCommon.cDeviceOptionDR
             {
                 RunRise = (decimal)hs.engineRunRiseVolt,
                 RunLevel = (decimal)hs.run12VoltAltLevel,
+                MaxRunLevel = (decimal)hs.engineRunMaxVolt,
                 EngineRun = (int)hs.L250_runMethod,
                 MinTachFreq = (int)hs.minTachFreq,
                 Settings = { DstEnabled = hs.dstEnabled, DstStart = UnitDate(hs.dstStartCurrent), DstEnd = UnitDate(hs.dstEndCurrent),
-                    Tone_Time = (int)hs.rrtSanctionToneSec, Horn_Time = (int)hs.rrtSanctionHornBlowsSec, Violation_Time = (int)hs.rrtSanctionHornViolationSec }
+                    Tone_Time = (int)hs.rrtSanctionToneSec, Horn_Time = (int)hs.rrtSanctionHornBlowsSec, Violation_Time = (int)hs.rrtSanctionHornViolationSec,
+                    High_BrAC_Violation = hs.highBracEnabled, Lockout_Violation = hs.lockoutViolationEnabled, Stall_Protect_Time = (int)hs.stallProtectSec,
+                    Valid_Test_Confirmation_OnOff = hs.vtcStartEnable, Valid_Retest_Confirmation_OnOff = hs.vtcRetestEnable,
+                    Valid_Test_Confirmation = hs.vtcStartWaitTime, Valid_Retest_Confirmation = hs.vtcRetestWaitTime,
+                    Blow_Wait_Time = (int)hs.blowWaitSec, Start_Wait_Time = (int)hs.startupWaitSec,
+                    Warn_Level = hs.warnLevel / 10000m, Fail_Level = hs.failLevel / 10000m, Retest_Fail_Level = hs.failLevelRrt / 10000m, High_Brac_Level = hs.highBacLevel / 10000m,
+                    Startup_LoudToneTime = (int)hs.startSanctionToneSec, Startup_HornBlowTime = (int)hs.startSanctionHornBlowsSec, Startup_LogViolationTime = (int)hs.startSanctionHornViolationSec,
+                    First_Retest_Low = Span(hs.firstRunningRetestLow, 60), First_Retest_High = Span(hs.firstRunningRetestHigh, 60),
+                    Second_Retest_Low = Span(hs.secondRunningRetestLow, 60), Second_Retest_High = Span(hs.secondRunningRetestHigh, 60),
+                    Subsequent_Retest_Low = Span(hs.thirdRunningRetestLow, 60), Subsequent_Retest_High = Span(hs.thirdRunningRetestHigh, 60),
+                    Repeated_Retest = hs.repeatedRetest, Louder_Tone_In = (int)hs.rrtSanctionToneSec, Horn_Blows_In = (int)hs.rrtSanctionHornBlowsSec,
+                    Violation_Recorded_In = (int)hs.rrtSanctionHornViolationSec, Violation_Recorded_After = hs.maxRetestAttempts,
+                    High_Brac_Lockout = hs.highBracLockoutEnabled, High_Brac_Lockout_Time = Span(hs.highBacLockoutDateSetting, 60), Max_High_Brac_Temp_Lockout = hs.maxLockoutHighBacs,
+                    Max_Attempts = hs.maxStartupAttempts, Max_Aborts = hs.maxAborts, Wait_Time_After_Max_Aborts = (int)hs.mabtWaitAbortsTimeSec,
+                    Wait_Time_After_Initial_Abort = hs.abortIntervalSec, Wait_Time_After_Initial_Fail = hs.initialFailWaitSec,
+                    Wait_Time_After_Retest_Fail = hs.retestFailWaitSec, Retest_Wait_Time = hs.initialFailWaitSec,
+                    First_Lockout_Time_Fail = Span(hs.periodLockout1, 60), Second_Lockout_Time_Fail = Span(hs.periodLockout2, 60),
+                    Third_Lockout_Time_Fail = Span(hs.periodLockout3, 60), Subsequent_Lockout_Time_Fail = Span(hs.periodLockout4, 60),
+                    HighBracCountIL = hs.maxTimedHighBracFails, HighBracTimeIL = hs.timedHighBracFailsMin, Fail_Brac_Count = hs.maxTimedFails, Fail_Brac_Time = hs.timedFailsMin,
+                    Violation_Reset_Counter = hs.maxVio, Grace_Period_After_Vio = Span(hs.gracePeriodViolation, Day),
+                    Max_High_Brac_OnOff = hs.maxVioHighBac != Off, Max_High_Brac = hs.maxVioHighBac, Max_High_Brac_Grace = Span(hs.gracePeriodHighBac, Day), Max_High_Brac_Applied = hs.vioHighBacCountToOverall,
+                    Max_Startup_Violation_OnOff = hs.maxVioStart != Off, Max_Startup_Violation = hs.maxVioStart, Max_Startup_Grace = Span(hs.gracePeriodStart, Day), Max_Startup_Applied = hs.vioStartCountToOverall,
+                    Retest_Failed_Vio_OnOff = hs.maxVioRrtFailed != Off, Retest_Failed_Vio = hs.maxVioRrtFailed, Retest_Failed_Grace = Span(hs.gracePeriodRrtFailed, Day), Retest_Failed_Applied = hs.vioRrtFailedCountToOverall,
+                    Retest_Refused_Vio_OnOff = hs.maxVioRrtRefused != Off, Retest_Refused_Vio = hs.maxVioRrtRefused, Retest_Refused_Grace = Span(hs.gracePeriodRrtRefused, Day), Retest_Refused_Applied = hs.vioRrtRefusedCountToOverall,
+                    Max_Running_Retest_OnOff = hs.maxVioRunningRetest != Off, Max_Running_Retest = hs.maxVioRunningRetest, Max_Retest_Grace = Span(hs.gracePeriodRunningRetest, Day), Max_Retest_Applied = hs.vioRunningRetestCountToOverall,
+                    Max_Lockout_Vio_OnOff = hs.maxVioLockout != Off, Max_Lockout_vio = hs.maxVioLockout, Max_Lockout_Grace = Span(hs.gracePeriodLockout, Day), Max_Lockout_Applied = hs.vioLockoutCountToOverall,
+                    Max_Disconnects_OnOff = hs.maxVioRelayDisconnect != Off, Max_Disconnects = hs.maxVioRelayDisconnect, Max_Disconnects_Grace = Span(hs.gracePeriodRelayDisconnect, Day), Max_Disconnects_Applied = hs.vioRelayDisconnectCountToOverall,
+                    Too_Many_Fails_OnOff = hs.maxVioFails != Off, Too_Many_Fails = hs.maxVioFails, Too_Many_Fails_Grace = Span(hs.gracePeriodFails, Day), Too_Many_Fails_Applied = hs.vioFailsCountToOverall,
+                    Max_Subsequent_Lockouts_OnOff = hs.maxVio2ndAttempts != Off, Max_Subsequent_Lockouts = hs.maxVio2ndAttempts, Max_Subsequent_Lockouts_Grace = Span(hs.gracePeriodViolation2ndAttempts, Day), Max_Subsequent_Lockouts_Applied = hs.vio2ndAttemptsCountToOverall,
+                    Startup_Test_Refused_OnOff = hs.maxVioStartRefused != Off, Startup_Test_Refused = hs.maxVioStartRefused, Startup_Test_Refused_Grace = Span(hs.gracePeriodStartRefused, Day), Startup_Test_Refused_Applied = hs.vioStartRefusedCountToOverall,
+                    Startup_Test_Failed_OnOff = hs.maxVioStartFailed != Off, Startup_Test_Failed = hs.maxVioStartFailed, Startup_Test_Failed_Grace = Span(hs.gracePeriodStartFailed, Day), Startup_Test_Failed_Applied = hs.vioStartFailedCountToOverall,
+                    Camera_Power_Disconnect_Vio_OnOff = hs.maxVioCameraDisconnect != Off, Camera_Power_Disconnect_Vio = hs.maxVioCameraDisconnect, Camera_Power_Disconnect_Grace = Span(hs.gracePeriodCameraDisconnect, Day), Camera_Power_Disconnect_Applied = hs.vioCameraDisconnectCountToOverall,
+                    Refused_Program_Test_Vio_OnOff = hs.maxVioProgramTestRefused != Off, Refused_Program_Test_Vio = hs.maxVioProgramTestRefused, Refused_Program_Test_Grace = Span(hs.gracePeriodProgramTestRefused, Day), Refused_Program_Test_Applied = hs.vioProgramTestRefusedCountToOverall,
+                    Failed_Program_Test_Vio_OnOff = hs.maxVioProgramTestFailed != Off, Failed_Program_Test_Vio = hs.maxVioProgramTestFailed, Failed_Program_Test_Grace = Span(hs.gracePeriodProgramTestFailed, Day), Failed_Program_Test_Applied = hs.vioProgramTestFailedCountToOverall,
+                    Refused_Random_Test_Vio_OnOff = hs.maxVioRandomTestRefused != Off, Refused_Random_Test_Vio = hs.maxVioRandomTestRefused, Refused_Random_Test_Grace = Span(hs.gracePeriodRandomTestRefused, Day), Refused_Random_Test_Applied = hs.vioRandomTestRefusedCountToOverall,
+                    Failed_Random_Test_Vio_OnOff = hs.maxVioRandomTestFailed != Off, Failed_Random_Test_Vio = hs.maxVioRandomTestFailed, Failed_Random_Test_Grace = Span(hs.gracePeriodRandomTestFailed, Day), Failed_Random_Test_Applied = hs.vioRandomTestFailedCountToOverall,
+                    Retest_EngineOff_OnOff = hs.maxVioRrtEngineOff != Off, Retest_EngineOff_Vio = hs.maxVioRrtEngineOff, Retest_EngineOff_Grace = Span(hs.gracePeriodRrtEngineOff, Day), Retest_EngineOff_Applied = hs.vioRrtEngineOffCountToOverall,
+                    Timed_Fail_OnOff = hs.maxVioTimedFail != Off, Timed_Fail_Violations = hs.maxVioTimedFail, Timed_Fail_Grace = Span(hs.gracePeriodTimedFail, Day), Timed_Fail_Applied = hs.vioTimedFailCountToOverall,
+                    Timed_High_Brac_OnOff = hs.maxVioTimedHighBracFail != Off, Timed_High_Brac_Violations = hs.maxVioTimedHighBracFail, Timed_High_Brac_Grace = Span(hs.gracePeriodTimedHighBracFail, Day), Timed_High_Brac_Applied = hs.vioTimedHighBracFailCountToOverall,
+                    Grace_Period_Before_Serv = Span(hs.periodServiceReminder, Day), Grace_Period_After_Serv = Span(hs.gracePeriodServiceDate, Day),
+                    Grace_Period_After_Device_Mal = Span(hs.gracePeriodFailure, Day), Grace_Period_After_Event_Log_Full = Span(hs.gracePeriodEventLogFull, Day),
+                    Retest_Violation_EngineOff = hs.rrtEngineOffViolation, BrAC_Fail_Horn_Enable = hs.bracFailHornEnable, Brac_Fail_Engine_Off_Horn_Off = hs.bracFailEngineOffHornOff,
+                    Count_Aborts_As_Attempts = hs.countAbortsAsAttempts, Lockout_After_Retest_Enable = hs.lockoutAfterRetestEnabled, No_ReAttempts_Until_Retest = hs.noReattemptsUntilRetest,
+                    Speaker = hs.audioLevel != 0, MaxHandsetDisconnectTime = (int)hs.maxHandsetDisconnectTime }
             };
+        }
+
+        /// <summary>A period the unit keeps as days, hours, minutes and seconds, in units of iSeconds seconds.</summary>
+        private static int Span(DateTime250 d, int iSeconds)
+        {
+            return (int)Math.Round(new TimeSpan(d.day, d.hour, d.minute, d.second).TotalSeconds / iSeconds);
         }
 
         public override bool UploadClientOptions(cClientOptionDR oClientOptions)

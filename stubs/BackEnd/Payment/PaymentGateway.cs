@@ -61,15 +61,6 @@ namespace BackEnd.Payment
             }
         }
 
-        /// <summary>For tests only: marks a recorded transaction approved.</summary>
-        public void Approve(int iGateId)
-        {
-            lock (m_oLock)
-            {
-                m_oState.Transactions[iGateId].Approved = true;
-                Save();
-            }
-        }
 
         private void Serve()
         {
