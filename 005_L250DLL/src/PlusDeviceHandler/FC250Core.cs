@@ -517,13 +517,13 @@ namespace PlusDeviceHandler
                 .Where(t => t != null && t.startHour + t.startMinute + t.endHour + t.endMinute + t.window + t.dayMask > 0)
                 .Select(t => new RandomTestTimeDO { Enable = true, StartTime = UnitDate(new DateTime250()).AddHours(t.startHour).AddMinutes(t.startMinute),
                     EndTime = UnitDate(new DateTime250()).AddHours(t.endHour).AddMinutes(t.endMinute), Window = t.window, Days = t.dayMask, NoPrompt = t.noPrompt }).ToList();
-            c.ProgramTestTimes = tests.Select(t => t ?? new ProgramTestTime()).Select(t => new cProgramTestTime
+            c.ProgramTestTimes = tests.Select(t => t ?? new ProgramTestTime()).Select(t => new { t, dt = UnitDate(new DateTime250()).AddHours(t.hour).AddMinutes(t.minute) }).Select(x => new cProgramTestTime
             {
-                Enable = t.hour + t.minute + t.window + t.dayMask > 0,
-                ProgramTime = UnitDate(new DateTime250()).AddHours(t.hour).AddMinutes(t.minute),
-                StartTime = UnitDate(new DateTime250()).AddHours(t.hour).AddMinutes(t.minute),
-                Window = t.window,
-                Days = t.dayMask
+                Enable = x.t.hour + x.t.minute + x.t.window + x.t.dayMask > 0,
+                ProgramTime = x.dt,
+                StartTime = x.dt,
+                Window = x.t.window,
+                Days = x.t.dayMask
             }).ToList();
             return c;
         }
