@@ -11,7 +11,13 @@ namespace PlusDataTransfer
         public int RemoveAll(Predicate<cInvoiceDetail> match)
         {
             List<cInvoiceDetail> colRemove = this.Where(x => match(x)).ToList();
+            // A grid bound to the list is told once, after the lines are gone, to show the list anew.
+            bool bRaise = RaiseListChangedEvents;
+            RaiseListChangedEvents = false;
             colRemove.ForEach(x => Remove(x));
+            RaiseListChangedEvents = bRaise;
+            if (colRemove.Count > 0 && bRaise)
+                ResetBindings();
             return colRemove.Count;
         }
     }

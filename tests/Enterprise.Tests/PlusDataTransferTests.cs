@@ -1,3 +1,4 @@
+using System.Linq;
 using PlusDataTransfer;
 using Xunit;
 
@@ -42,6 +43,21 @@ namespace Enterprise.Tests
             // Adjustments may be negative; only zero is refused.
             Assert.True(new cAdjustment { Amt = -10m }.IsValid);
             Assert.False(new cAdjustment { Amt = 0m }.IsValid);
+        }
+
+        [Fact]
+        public void InvoiceDetails_RemovedWhileAGridWithoutColumnsIsBoundToThem()
+        {
+            // fInvoice binds its detail grid before it makes the grid's columns.
+            cInvoiceDetailCollection colDetail = new cInvoiceDetailCollection();
+            colDetail.Add(new cInvoiceDetail(new cInvoiceDetailDR { Description = "Monitoring check", Qty = 1, UnitPrice = 45m }));
+            colDetail.Add(new cInvoiceDetail(new cInvoiceDetailDR { Description = "Lease (daily)", Qty = 10, UnitPrice = 2.5m }));
+            using (System.Windows.Forms.DataGridView dgv = new System.Windows.Forms.DataGridView { AutoGenerateColumns = false, AllowUserToAddRows = false })
+            {
+                dgv.DataSource = colDetail;
+                Assert.Equal(1, colDetail.RemoveAll(x => x.Description.StartsWith("Lease")));
+            }
+            Assert.Equal("Monitoring check", colDetail.Single().Description);
         }
 
         [Fact]

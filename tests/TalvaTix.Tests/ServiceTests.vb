@@ -179,6 +179,8 @@ Public Class ServiceTests
                     fInvoice.Show()
                     Application.DoEvents()
                     Find(fInvoice, "txtOdometer").Text = "48210"
+                    Find(fInvoice, "txtAdjustmentAmt").Text = "5"
+                    Click(Find(fInvoice, "butAddAdjustment"))
                     Find(fInvoice, "txtPaymentAmt").Text = "80"
                     Click(Find(fInvoice, "butAddPayment"))
                     Click(Find(fInvoice, "butSave"))
@@ -186,6 +188,8 @@ Public Class ServiceTests
                 Assert.Empty(m_rMessages)
                 Dim oInvoice As JObject = m_f.Rows("Invoices").Single(Function(x) CInt(x("AppointmentID")) = iAppointmentID)
                 Assert.Equal("Install", CStr(oInvoice("DetailItems")(0)("Description")))
+                ' The adjustment counts with its type's sign (a courtesy credit takes 5 off).
+                Assert.Equal(-1, CInt(oInvoice("Adjustments").Single()("Factor")))
 
                 ' The service the invoice is followed by, with the unit's serials, the client's items and the location's address.
                 Dim oLocation As PlusDataTransfer.cLocationDR = oClientData.GetLocationDR(ServiceFixture.k_Location)

@@ -37,7 +37,7 @@ namespace PlusDeviceHandler
             MMU = EventLogServiceID.Service,
             MMUInstall = EventLogServiceID.Install,
             MMUMonitor = EventLogServiceID.Monitor,
-            SecurityRecall = EventLogServiceID.Recall,
+            SecurityRecall = EventLogServiceID.EarlyRecall,
             Interlock_Ex = EventLogServiceID.InterlockExchange,
             MMUDeInstall = EventLogServiceID.Deinstall
         }
