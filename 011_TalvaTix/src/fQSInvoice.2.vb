@@ -226,9 +226,9 @@ Partial Public Class fQSInvoice
         End Try
     End Sub
 
-#Region "Ported from fInvoice"
-    ' fInvoice's handlers and the helpers they call, built on the Quick Service items
-    ' (m_oInvoiceItems) where fInvoice reads the vehicle snapshot. Quick Service runs online.
+#Region "Invoice Handlers"
+    ' The invoice's handlers and the helpers they call, built on the Quick Service items
+    ' (m_oInvoiceItems) in place of a vehicle snapshot. Quick Service runs online.
 
     Private Sub ProcessSecurity()
         m_bAllowEditPrice = m_oClientData.HasToken(SecTokID.CanEditPrice)
@@ -626,6 +626,7 @@ Partial Public Class fQSInvoice
                     .InvoiceDetailID = -1
                     .FeeID = oFeeDR.FeeID
                     .ServiceID = oFeeDR.ServiceID
+                    .ServiceFeeID = oFeeDR.ServiceID
                     .Qty = oFeeDR.Qty
                     .Description = oFeeDR.Description
                     .BasePrice = oFeeDR.Price

@@ -175,7 +175,14 @@ namespace PlusBusi
                 PrevBal = DataMgr().getClientCurrentBalance(iClientID);
                 PopulateDetail(DataMgr().GetInvoiceDefaults(iApptID, iVehicleID, iServiceID, GetJurisdictionID(), iClientID));
             }
+            decimal nSavedAmt = InvoiceAmt;
             UpdateTotalsInt();
+            // A saved invoice keeps the amount it was saved with; its tax is what that amount holds beyond its lines (no rates are stored with it).
+            if (iInvoiceID > 0)
+            {
+                TotalTax = nSavedAmt - InvoiceAmt;
+                InvoiceAmt = nSavedAmt;
+            }
         }
 
         /// <summary>Adds the lines (with their quantities set) of all services but those to ignore.</summary>

@@ -23,12 +23,12 @@ namespace PlusBusi
             return oList;
         }
 
-        /// <summary>Appointment lengths in minutes: quarter hours up to four hours.</summary>
+        /// <summary>Appointment lengths in quarter hours, up to four hours.</summary>
         public virtual List<cTupleID> GetDurationList()
         {
             List<cTupleID> oList = new List<cTupleID>();
-            for (int iMinutes = 15; iMinutes <= 240; iMinutes += 15)
-                oList.Add(new cTupleID(iMinutes, iMinutes < 60 ? iMinutes + " min" : (iMinutes / 60.0) + " hr"));
+            for (int iQuarters = 1; iQuarters <= 16; iQuarters++)
+                oList.Add(new cTupleID(iQuarters, iQuarters < 4 ? iQuarters * 15 + " min" : (iQuarters / 4.0) + " hr"));
             return oList;
         }
     }

@@ -318,9 +318,10 @@ namespace PlusClientData {
             return m_oLoginDR != null && m_oLoginDR.SecTokIDs.Contains((int)eToken);
         }
 
-        /// <summary>Registers this PC with the back end for the current location; keeps the terminal and PC IDs it gives.</summary>
+        /// <summary>Registers this PC with the back end for the current location; keeps the terminal and PC IDs it gives. Offline: the PC ID kept.</summary>
         public cTerminalInfoDR VerifyTerminalInfo() {
             cSettingsLocation oSettings = GetSettingsLocationCur();
+            if (!IsOnline()) return new cTerminalInfoDR { PCID = oSettings.PCID };
             cTerminalInfoDR oInfo = LSWebService.IID_VerifyTerminal(DataWebSession, (int)GetLocationIDCur(), Environment.MachineName, oSettings.PCID);
             oSettings.TerminalId = oInfo.PCID;
             oSettings.PCID = oInfo.PCID;
@@ -375,7 +376,7 @@ namespace PlusClientData {
         }
 
         public OptionSetting GetOptionSettingById(int iOptionSettingID) {
-            return GetDataStatic().LoadLocalOptionSetting(iOptionSettingID, GetLocationIDCur());
+            return GetDataStatic().GetOptionSettingsForLocation(GetLocationIDCur()).FirstOrDefault(x => x.OptionSettingID == iOptionSettingID);
         }
 
         /// <summary>The region rules of the client's conviction state and county (county rules last).</summary>
@@ -464,11 +465,11 @@ namespace PlusClientData {
             return GetDataLocation(iLocationID).LoadSnapshotsList().FirstOrDefault(x => string.Equals(x.Serial, sSerialNumber, StringComparison.OrdinalIgnoreCase));
         }
 
-        /// <summary>The snapshot of a vehicle made offline: its client and vehicle from the manifest.</summary>
+        /// <summary>The snapshot of a vehicle made offline: its client and vehicle from the manifest; an empty one (VehicleID 0) when the manifest has no such vehicle.</summary>
         public cOfflineSnapshotDR GetVehicleSnapshotFromManifest(long lVehicleID) {
-            cVehicle oVehicle = GetManifestWork().LoadLatest<cVehicle>(ManifestItemType.Vehicle, x => Convert.ToInt64(x.VehicleID) == lVehicleID);
-            if (oVehicle == null) return null;
             cOfflineSnapshotDR oSnap = new cOfflineSnapshotDR();
+            cVehicle oVehicle = GetManifestWork().LoadLatest<cVehicle>(ManifestItemType.Vehicle, x => Convert.ToInt64(x.VehicleID) == lVehicleID);
+            if (oVehicle == null) return oSnap;
             cClient oClient = GetManifestWork().LoadLatest<cClient>(ManifestItemType.Client, x => Convert.ToInt64(x.ClientID) == Convert.ToInt64(oVehicle.ClientID));
             if (oClient != null) CopyInto(oClient, oSnap);
             return CopyInto(oVehicle, oSnap);

@@ -136,9 +136,9 @@ namespace PlusClientData {
         public List<cReportXREF_OfflineListDR> GetReportXREFOfflineList(LocationID iLocationID) { return ReadLocation<cReportXREF_OfflineListDR>(iLocationID, StaticDataGroup.OfflineReports); }
         public List<cReport_OfflineListDR> GetReportsByLocation(LocationID iLocationID) { return ReadLocation<cReport_OfflineListDR>(iLocationID, StaticDataGroup.Reports); }
 
-        /// <summary>The option setting of that ID among the location's.</summary>
+        /// <summary>The option setting of that ID among the location's; an empty one (no grace periods) when there is none.</summary>
         public OptionSetting LoadLocalOptionSetting(int iOptionSettingID, LocationID iLocationID) {
-            return GetOptionSettingsForLocation(iLocationID).FirstOrDefault(x => x.OptionSettingID == iOptionSettingID);
+            return GetOptionSettingsForLocation(iLocationID).FirstOrDefault(x => x.OptionSettingID == iOptionSettingID) ?? new OptionSetting();
         }
 
         /// <summary>Marks an offline system message as seen, so it is not shown again.</summary>

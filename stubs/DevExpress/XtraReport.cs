@@ -1,6 +1,6 @@
 // Stand-in for the commercial DevExpress XtraReports (class XtraReport), which no registry here serves: only the
-// members the project calls. The report's data is the XML file at XmlDataPath; ExportToPdf writes the report's name
-// and every row of that data (one "field: value" line each) to a PDF file.
+// members the project calls. The report's data is the XML file at XmlDataPath (and its subreports' files); ExportToPdf
+// writes the report's name and every row of that data (one "field: value" line each) to a PDF file.
 using System.Collections.Generic;
 using System.Data;
 using System.IO;
@@ -20,11 +20,20 @@ namespace DevExpress.XtraReports.UI
 
         public string XmlDataPath { get; set; }
 
-        /// <summary>Reads the data from XmlDataPath.</summary>
+        /// <summary>The data files the layout's subreports are bound to, beside XmlDataPath's file.</summary>
+        public List<string> SubreportDataFiles { get; } = new List<string>();
+
+        /// <summary>Reads the data from XmlDataPath and the subreports' files.</summary>
         public void FillDataSource()
         {
             m_data = new DataSet();
             m_data.ReadXml(XmlDataPath);
+            foreach (string sFile in SubreportDataFiles)
+            {
+                var oSub = new DataSet();
+                oSub.ReadXml(Path.Combine(Path.GetDirectoryName(XmlDataPath), sFile));
+                m_data.Merge(oSub);
+            }
         }
 
         public void ExportToPdf(string path)

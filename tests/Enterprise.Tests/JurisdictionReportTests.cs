@@ -137,5 +137,20 @@ namespace Enterprise.Tests
             Assert.Equal(DHSMVReportDO.k_iRecordLength, oFL2.GetRawReportLine(iReportID).Length);
             Assert.Equal(1L, m_oDb.Sql("SELECT count(*) FROM clientcomment WHERE clientid = @p0 AND comments = 'Lockout 2'", lClientID));
         }
+
+        [Fact]
+        public void Invoice_LoadedByItsID_KeepsTheTaxItWasSavedWith()
+        {
+            var oInvoice = new PlusBusi.cInvoice(Jur(JurisdictionID.TEST), m_oConfig) { ClientID = NewClient(), InvoiceDate = DateTime.Today };
+            oInvoice.DetailItems.Add(new cInvoiceDetail(new cInvoiceDetailDR { Description = "Monitoring", Qty = 1, UnitPrice = 7.20m, Taxed = true }));
+            oInvoice.DetailItems.Add(new cInvoiceDetail(new cInvoiceDetailDR { Description = "Lease", Qty = 1, UnitPrice = 40.30m }));
+            oInvoice.TaxRates.Add(new cInvoiceTaxDR { TaxRegionID = 25, Rate = 6.25m });
+            Assert.Empty(oInvoice.SaveInvoice((WebUserID)1, false));
+
+            var oLoaded = new PlusBusi.cInvoice(Jur(JurisdictionID.TEST), m_oConfig);
+            oLoaded.LoadInvoice(Convert.ToInt32(oInvoice.InvoiceID));
+            Assert.Equal(47.95m, oLoaded.InvoiceAmt);
+            Assert.Equal(0.45m, oLoaded.TotalTax);
+        }
     }
 }

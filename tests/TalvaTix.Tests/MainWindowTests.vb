@@ -35,8 +35,10 @@ Public Class MainWindowTests
     Public Sub WithTheBackEndDownOnlyTheLastOnlineLoginOfThisPcPasses()
         Dim oBackEnd As Diagnostics.Process = ServiceFixture.StartBackEnd(IO.Path.Combine(IO.Path.GetTempPath(), "mainbackend_" & Guid.NewGuid().ToString("N")), False)
         Dim oClientData As New PlusClientData.cClientData("test")
+        Dim iPCID As Integer
         Try
             Assert.True(TryLogin(oClientData, "tech", "tech123").Passed())
+            iPCID = oClientData.VerifyTerminalInfo().PCID
         Finally
             oBackEnd.Kill()
             oBackEnd.WaitForExit()
@@ -48,6 +50,8 @@ Public Class MainWindowTests
         Dim fLogin As TalvaTix.Login = TryLogin(oClientData, "tech", "tech123")
         Assert.True(fLogin.Passed())
         Assert.Equal("tech", fLogin.LoginDR.UserName)
+        ' fMain's start asks for the terminal after every login: offline it is the one this PC was given.
+        Assert.Equal(iPCID, oClientData.VerifyTerminalInfo().PCID)
     End Sub
 
     <Fact>

@@ -217,6 +217,62 @@ Public Class ServiceTests
     End Sub
 
     <Fact>
+    Public Sub QuickServiceCalculateDaysBillsTheAddedMonitoringDaysAndTheInvoiceSaves()
+        OnFormsThread(
+            Sub()
+                Dim oClientData As PlusClientData.cClientData = m_f.LoggedInClient()
+                Dim iAppointmentID As Integer = oClientData.LSWebService.QS_CreateApp(500201, PlusDomain.ServiceID.Install, oClientData.DataWebSession)
+                Dim oItems As New PlusBusi.cQuickService.QSInvoiceItems With {.ClientID = 5002, .PaidToDT = Date.Today, .MonIntvl = 30, .FeeGroupID = 1}
+                Using fInvoice As New TalvaTix.fQSInvoice(Nothing, oClientData, PlusDomain.ServiceID.Install, oItems)
+                    fInvoice.AppointmentID = iAppointmentID
+                    fInvoice.ClientLocationID = 12
+                    fInvoice.SerialNumber = "0250779"
+                    fInvoice.ClientID = 5002
+                    fInvoice.VehicleID = 500201
+                    fInvoice.NextInvoiceNumber = 1
+                    fInvoice.Show()
+                    Application.DoEvents()
+                    Find(fInvoice, "txtOdometer").Text = "48210"
+                    ' Monitoring check, 45.00 a day and taxed at 6.25 %: 100.00 buys 2 days.
+                    CType(Find(fInvoice, "cbFee"), ComboBox).SelectedValue = 2
+                    Click(Find(fInvoice, "butAddService"))
+                    Find(fInvoice, "txtCalculateDay").Text = "100"
+                    Click(Find(fInvoice, "butCalculateDays"))
+                    Find(fInvoice, "txtPaymentAmt").Text = "200"
+                    Click(Find(fInvoice, "butAddPayment"))
+                    Click(Find(fInvoice, "butSave"))
+                End Using
+                Assert.Empty(m_rMessages)
+                Dim oInvoice As JObject = m_f.Rows("Invoices").Single(Function(x) CInt(x("AppointmentID")) = iAppointmentID)
+                Assert.Equal(2, CInt(oInvoice("DetailItems").Single(Function(d) CStr(d("Description")) = "Monitoring check")("Qty")))
+            End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub AppointmentOfAThirtyMinuteServiceEndsThirtyMinutesAfterItsStart()
+        OnFormsThread(
+            Sub()
+                Dim oMain As New TalvaTix.fMain()
+                oMain.m_oClientData = m_f.LoggedInClient()
+                Dim dtBegin As Date = Date.Today.AddDays(1).AddHours(9)
+                Using f As New TalvaTix.fAppointment(oMain, oMain.m_oClientData, Nothing, 5002, ServiceFixture.k_Location, PlusDomain.InstallStatusID.Installed)
+                    f.VehicleID = 500201
+                    f.DefaultDate = dtBegin
+                    f.Show()
+                    Application.DoEvents()
+                    ' Monitoring check: 30 minutes in the location's fee list.
+                    CType(Find(f, "cbService"), ComboBox).SelectedValue = CInt(PlusDomain.ServiceID.Monitoring)
+                    Dim oCalendar As Control = Find(f, "dcSelTime")
+                    CType(oCalendar.GetType().GetField("DateTimeClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(oCalendar), [Delegate]).DynamicInvoke(oCalendar, New ComponentGo.Calendars.DateTimeClickEventArgs(dtBegin, 0))
+                    Click(Find(f, "btnSave"))
+                    Assert.Empty(m_rMessages)
+                    Assert.Equal(dtBegin.AddMinutes(30), CDate(f.Appointment.EndDT))
+                End Using
+                oMain.Dispose()
+            End Sub)
+    End Sub
+
+    <Fact>
     Public Sub EventLogDownloadedAtTheServiceConsoleReachesTheReport()
         OnFormsThread(
             Sub()
