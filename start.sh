@@ -6,6 +6,16 @@ set -u
 here="$(cd "$(dirname "$0")" && pwd)"
 cd "$here"
 out=bin/Debug/net48
+# What it runs on, installed where missing as .ci/run does; Inventory Scan and the service documents' PDF are
+# handed to xdg-open (xdg-utils).
+need=""
+command -v mono >/dev/null || need="$need mono-complete"
+command -v xvfb-run >/dev/null || need="$need xvfb"
+[ -x /usr/lib/postgresql/15/bin/initdb ] || need="$need postgresql"
+command -v xdg-open >/dev/null || need="$need xdg-utils"
+if [ -n "$need" ]; then
+  apt-get update -qq && DEBIAN_FRONTEND=noninteractive apt-get install -y -qq $need >/dev/null || exit 1
+fi
 dotnet build Enterprise.sln -nologo -v q >/dev/null || { echo "build failed: dotnet build Enterprise.sln"; exit 1; }
 bash database/start.sh || exit 1
 export MONO_IOMAP=all

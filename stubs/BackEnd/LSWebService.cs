@@ -17,7 +17,7 @@ using PlusDomain;
 namespace BackEnd {
     [ServiceBehavior(InstanceContextMode = InstanceContextMode.Single, ConcurrencyMode = ConcurrencyMode.Multiple)]
     public class LSWebService : ILSWebService {
-        private const int k_UnitHandset = 9, k_UnitRelay = 7, k_UnitCamera = 5, k_StatusKept = 2;
+        private const int k_UnitRelay = 7, k_UnitCamera = 5, k_StatusKept = 2;
         private readonly Store S;
 
         public LSWebService(Store oStore) {

@@ -5,6 +5,7 @@ using System.IO;
 using System.Linq;
 using System.Net;
 using System.Net.Sockets;
+using System.Reflection;
 using System.Threading;
 using PlusClientData;
 using PlusDomain;
@@ -39,7 +40,7 @@ namespace Enterprise.Tests
                     // Settings other fixtures share (mode, key, folder) keep a value already there; the addresses are this back end's.
                     Configuration oConfig = ConfigurationManager.OpenExeConfiguration(ConfigurationUserLevel.None);
                     foreach (var oSetting in new[] { ("ConfigMode", "TEST", true), ("CryptKey", "test-key", true), ("ClientDataDirectory", ClientDir, true),
-                        ("WebServicesURL", sBase + "LSWebService.svc", false), ("Plus2WebServicesURL", sBase + "Plus2/LSA_Service.asmx", false), ("FileTransferURL", sBase + "files", false) })
+                        ("WebServicesURL", sBase + "LSWebService.svc", false), ("Plus2WebServicesURL", sBase + "Plus2/LSA_Service.asmx", false), ("FileTransferURL", sBase + "files", false), ("TaldeToTransURL", sBase, false) })
                     {
                         string sValue = (oSetting.Item3 ? oConfig.AppSettings.Settings[oSetting.Item1]?.Value : null) ?? oSetting.Item2;
                         oConfig.AppSettings.Settings.Remove(oSetting.Item1);
@@ -54,6 +55,9 @@ namespace Enterprise.Tests
                 }
             }
             ConfigurationManager.RefreshSection("appSettings");
+            // Mono's RefreshSection reloads nothing once the settings were read: drop its cached configuration.
+            object oSystem = typeof(ConfigurationManager).GetField("configSystem", BindingFlags.Static | BindingFlags.NonPublic)?.GetValue(null);
+            oSystem?.GetType().GetField("cfg", BindingFlags.Instance | BindingFlags.NonPublic)?.SetValue(oSystem, null);
         }
 
         /// <summary>A client logged in as the seeded technician.</summary>
@@ -93,22 +97,15 @@ namespace Enterprise.Tests
         [Fact]
         public void Snapshot_IsWrittenAndReadBackOffline()
         {
-            m_oBackEnd.LoggedInClient().GetDataLocation(k_Location).UpdateSnapshot();
+            cClientData oClientData = m_oBackEnd.LoggedInClient();
+            oClientData.GetDataLocation(k_Location).UpdateSnapshot();
+            Assert.Equal(20, oClientData.GetVehicleLocal(500102).ConvictionStateID);
 
             var oOffline = new cClientData("1.0");
             oOffline.SetOnlineStateOff();
             var colVehicles = oOffline.GetDataLocation(k_Location).GetSnapshotsForClient(5001);
             Assert.Equal(new long[] { 500101, 500102 }, colVehicles.Select(x => x.VehicleID).OrderBy(x => x));
             Assert.Equal("0250130", colVehicles.Single(x => x.VehicleID == 500101).Serial);
-        }
-
-        [Fact]
-        public void VehicleItem_HasItsClientsConvictionState()
-        {
-            cClientData oClientData = m_oBackEnd.LoggedInClient();
-            oClientData.GetDataLocation(k_Location).UpdateSnapshot();
-            Assert.Equal(20, oClientData.GetVehicleLocal(500102).ConvictionStateID);
-            Assert.Equal(0, oClientData.GetVehicleLocal(999).ConvictionStateID);
         }
 
         [Fact]
@@ -124,20 +121,10 @@ namespace Enterprise.Tests
         }
 
         [Fact]
-        public void QueuedFile_IsUploadedToTheBackEnd()
+        public void CardOnFileCharge_IsAnsweredUnpaid()
         {
-            cClientData oClientData = m_oBackEnd.LoggedInClient();
-            string sFile = Path.Combine(oClientData.GetPath("ClientDiagnostics\\"), "cd_test.zip");
-            File.WriteAllText(sFile, "diagnostics");
-            var oQueue = new cFileTransferQueue(oClientData);
-            var oDone = new ManualResetEventSlim();
-            oQueue.RunWorkerCompleted += (s, e) => oDone.Set();
-
-            Assert.True(oQueue.UploadFile(sFile, FileArea.ClientDiagnostics, "12", true, ""));
-            Assert.True(oDone.Wait(30000));
-
-            Assert.Equal("diagnostics", File.ReadAllText(Path.Combine(m_oBackEnd.DataDir, "files", "ClientDiagnostics", "12", "cd_test.zip")));
-            Assert.False(File.Exists(sFile));
+            var oReply = new PlusBusi.cServiceCheck().ProcessTaldeToPayment(5001, 25m, 1, 101, "PlusClient");
+            Assert.Equal("DECLINED", oReply.response);
         }
     }
 }

@@ -79,18 +79,5 @@ namespace Enterprise.Tests
             oInvoice.UpdateDetailsForRecurringPayments(true, k_dtDay.AddDays(-2), 3, false);
             Assert.Empty(oInvoice.DetailItems);
         }
-
-        [Fact]
-        public void AddingAPaymentOrAdjustment_UpdatesItsTotalAndTellsTheForm()
-        {
-            cInvoice oInvoice = Invoice();
-            decimal nSeen = 0;
-            oInvoice.PaymentUpdated += (s, e) => nSeen = oInvoice.TotalPayment;
-            oInvoice.Payments.Add(new cPayment(-1, "Cash", 1, k_dtDay, "", 20m));
-            oInvoice.Adjustments.Add(new cAdjustment { Amt = 5m, Factor = -1 });
-
-            Assert.Equal(20m, nSeen);
-            Assert.Equal(-5m, oInvoice.TotalAdjustment);
-        }
     }
 }

@@ -67,6 +67,8 @@ namespace Enterprise.Tests
             oInvoice.DetailItems.Add(new cInvoiceDetail(new cInvoiceDetailDR { Qty = 2, UnitPrice = 40.05m, Taxed = true }));
             oInvoice.DetailItems.Add(new cInvoiceDetail(new cInvoiceDetailDR { Qty = 1, UnitPrice = 50m, Taxed = false }));
             oInvoice.TaxRates.Add(new cInvoiceTaxDR { Rate = 7m });
+            decimal nSeen = 0;
+            oInvoice.PaymentUpdated += (s, e) => nSeen = oInvoice.TotalPayment;
             oInvoice.Payments.Add(new cPayment { Amt = 60m });
             oInvoice.Adjustments.Add(new cAdjustment { Amt = 10m, Factor = -1 });
             oInvoice.UpdateTotals();
@@ -75,6 +77,7 @@ namespace Enterprise.Tests
             Assert.Equal(5.61m, oInvoice.TotalTax);
             Assert.Equal(135.71m, oInvoice.InvoiceAmt);
             Assert.Equal(60m, oInvoice.TotalPayment);
+            Assert.Equal(60m, nSeen);
             Assert.Equal(-10m, oInvoice.TotalAdjustment);
         }
 

@@ -245,6 +245,26 @@ Public Class ServiceTests
             End Sub)
     End Sub
 
+    <Fact>
+    Public Sub InventoryReceiveConnectsTheOlderUnitAndStocksItAtTheLocation()
+        OnFormsThread(
+            Sub()
+                Environment.SetEnvironmentVariable("SERIAL_DEVICE_SERIAL", "FC100123")
+                Using f As New TalvaTix.fInventoryReceive(Nothing, m_f.LoggedInClient())
+                    f.Show()
+                    Const eMember As Reflection.BindingFlags = Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance
+                    Dim oInterlock As TalvaTix.cLSAXR = CType(GetType(TalvaTix.fInventoryReceive).GetProperty("m_oInterlock", eMember).GetValue(f), TalvaTix.cLSAXR)
+                    Dim bConnected As Boolean = oInterlock.Connect("COM1", "FC100123", IO.Path.GetTempPath())
+                    Environment.SetEnvironmentVariable("SERIAL_DEVICE_SERIAL", Nothing)
+                    Assert.True(bConnected)
+                    GetType(TalvaTix.fInventoryReceive).GetMethod("OnConnect", eMember).Invoke(f, Nothing)
+                    Click(Find(f, "butReceive"))
+                End Using
+                Assert.Equal({"Inventoryisreceived"}, m_rMessages)
+                Assert.Equal(1, CInt(m_f.Rows("Units").Single(Function(x) CStr(x("Serial")) = "FC100123")("UnitStatusID")))
+            End Sub)
+    End Sub
+
     Private Shared Function Find(ByVal f As Control, ByVal sName As String) As Control
         Return f.Controls.Find(sName, True).Single()
     End Function

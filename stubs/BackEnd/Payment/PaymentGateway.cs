@@ -1,6 +1,6 @@
 // Stand-in for the TaldeTo payment gateway (038 TaldeTo.Transact and TaldeTo.Images): the charge page transact.asp,
 // images.asmx/*, GetSignatureImage.ashx, getreceipt.asp and sendreceipt.asp over HTTP on 127.0.0.1. Every charge it
-// records is answered unpaid (declined); only a test's own call to Approve makes one approved.
+// records is answered unpaid (declined).
 using System;
 using System.Collections.Generic;
 using System.IO;
