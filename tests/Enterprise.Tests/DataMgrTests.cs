@@ -156,7 +156,8 @@ namespace Enterprise.Tests
         {
             long lClientID = NewClient();
             var oMgr = new cInventoryMgr(m_oConfig, Jur);
-            int iRequestID = oMgr.CreateInventoryRequest(1, 1, "rush", 1, false, lClientID);
+            int iLocationID = Convert.ToInt32(m_oDb.Sql("INSERT INTO location (name) VALUES ('Shop') RETURNING locationid"));
+            int iRequestID = oMgr.CreateInventoryRequest(iLocationID, 1, "rush", 1, false, lClientID);
             var dt = new DataTable();
             foreach (var c in new[] { "InventoryRequestId", "UnitTypeId", "NBUnitTypeId", "QuantityRequested" }) dt.Columns.Add(c, typeof(int));
             dt.Columns.Add("Description", typeof(string));
