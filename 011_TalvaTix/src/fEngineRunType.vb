@@ -15,7 +15,8 @@ Public Class fEngineRunType
     Public Sub New(ByVal oClientData As PlusClientData.IClientData)
         InitializeComponent()
         m_oClientData = oClientData
-        cbEngineRunType.DataSource = [Enum].GetValues(GetType(PlusDeviceHandler.FC250.eEngineRunType))
+        ' One entry per run type: the enum's other names for a type are not listed again.
+        cbEngineRunType.DataSource = [Enum].GetValues(GetType(PlusDeviceHandler.FC250.eEngineRunType)).Cast(Of PlusDeviceHandler.FC250.eEngineRunType).Distinct().ToList()
     End Sub
 
     Public Property EngineRunType() As PlusDeviceHandler.FC250.eEngineRunType Implements PlusClientHelper.IEngineRunTypeView.EngineRunType

@@ -137,6 +137,14 @@ Partial Public Class fOptions
         txtRelaySanctionTone.Enabled = m_bAllowEdit AndAlso chkSanctionTone.Checked
         txtRelaySanctionHorn.Enabled = m_bAllowEdit AndAlso chkSanctionHorn.Checked
         txtRelaySanctionViolation.Enabled = m_bAllowEdit AndAlso chkSanctionViolation.Checked
+        ' A bypass on or after a failure lasts txtLength minutes; a lockout bypass allows txtStarts
+        ' starts, shown in txtLength's place. Any bypass has its grace period.
+        Dim bLockoutBypass As Boolean = cbxBypass.SelectedIndex = k_iBYPASS_SERVICE_LOCKOUT OrElse cbxBypass.SelectedIndex = k_iBYPASS_ANY_LOCKOUT
+        txtStarts.Visible = bLockoutBypass
+        txtLength.Visible = Not bLockoutBypass
+        txtStarts.Enabled = m_bAllowEdit AndAlso bLockoutBypass
+        txtLength.Enabled = m_bAllowEdit AndAlso (cbxBypass.SelectedIndex = k_iBYPASS_ON OrElse cbxBypass.SelectedIndex = k_iBYPASS_FAILURE)
+        txtGracePeriod.Enabled = m_bAllowEdit AndAlso cbxBypass.SelectedIndex > k_iBYPASS_OFF
     End Sub
 
     ''' <summary>
@@ -156,6 +164,15 @@ Partial Public Class fOptions
             If sender Is chkVtcRetestEnable Then .Valid_Retest_Confirmation_OnOff = chkVtcRetestEnable.Checked
             If sender Is chkVtcStartEnable Then .Valid_Test_Confirmation_OnOff = chkVtcStartEnable.Checked
         End With
+    End Sub
+
+    ''' <summary>
+    ''' The bypass choice sets its option (as BuildDataRecord does) and the fields it switches on.
+    ''' </summary>
+    Private Sub cbxBypass_SelectedIndexChanged(sender As Object, e As EventArgs) Handles cbxBypass.SelectedIndexChanged
+        UpdateCheckFields()
+        If m_oClientSettings Is Nothing Then Exit Sub
+        m_oClientSettings.EmergencyOverride = cbxBypass.SelectedIndex
     End Sub
 
     ''' <summary>

@@ -79,7 +79,7 @@ namespace DeviceSimulator
             // The unit arrives with a few days of use in its log.
             DateTime start = DateTime.Now.AddDays(-3);
             for (int i = 0; i < 24; i++)
-                AddEvent(start.AddHours(3 * i), i % 4 == 0 ? Protocol.Events.EVENT_HS_BAC_WARN : Protocol.Events.EVENT_HS_BAC_PASS, (ushort)(i % 4 == 0 ? 25 : 0));
+                AddEvent(start.AddHours(3 * i), i % 4 == 0 ? Protocol.Events.EVENT_HS_BAC_WARN : Protocol.Events.EVENT_HS_BAC_PASS, (ushort)(i % 4 == 0 ? 250 : 0));
             m_timer = new Timer(Tick, null, 200, 200);
         }
 
@@ -351,12 +351,15 @@ namespace DeviceSimulator
             Array.Copy(BitConverter.GetBytes(m_brac), 0, fc, OffBracFloat, 4);
             Array.Copy(BitConverter.GetBytes((ushort)Math.Round(m_brac * 1000)), 0, fc, OffBrac, 2);
             Put(OffGain, BitConverter.GetBytes((ushort)128));
-            Protocol.Events evt = m_test == Protocol.Commands.PRO_CMD_DO_WET_BATH_CALIBRATION ? Protocol.Events.EVENT_HS_CALIBRATION
+            // A calibration whose fuel cell reads no alcohol fails on the unit.
+            bool failed = m_test == Protocol.Commands.PRO_CMD_DO_WET_BATH_CALIBRATION && m_brac <= 0;
+            Protocol.Events evt = failed ? Protocol.Events.EVENT_HS_FAILED_CALIBRATION_FC
+                : m_test == Protocol.Commands.PRO_CMD_DO_WET_BATH_CALIBRATION ? Protocol.Events.EVENT_HS_CALIBRATION
                 : m_test == Protocol.Commands.PRO_CMD_VALIDATE_CALIBRATION ? Protocol.Events.EVENT_HS_CALIBRATION_VALIDATED
                 : m_test == Protocol.Commands.PRO_CMD_DO_HUMAN_ALCOHOL_TEST ? Protocol.Events.EVENT_HS_BRAC
                 : Protocol.Events.EVENT_HS_BRAC_CALIBRATION_STABILITY;
-            AddEvent(Clock, evt, (ushort)Math.Round(m_brac * 1000));
-            if (m_test == Protocol.Commands.PRO_CMD_DO_WET_BATH_CALIBRATION)   // the calibration block's date follows its 7-byte preamble
+            AddEvent(Clock, evt, (ushort)Math.Round(m_brac * 10000));   // the event's BrAC in 1/10000 g/210L, as Event.ExtractDetails reads it
+            if (m_test == Protocol.Commands.PRO_CMD_DO_WET_BATH_CALIBRATION && !failed)   // the calibration block's date follows its 7-byte preamble
                 new Protocol.DateTime250().FromSystemDateTime(Clock).ToByteArray().CopyTo(Blocks[Protocol.PacketType.PRO_PKT_TYPE_HANDSET_CALIBRATION], 7);
             Blocks[StatusType][OffCalFinished] = 1;
             Blocks[StatusType][OffTestFinished] = 1;

@@ -11,17 +11,14 @@ namespace FTD2XX_NET
 {
     public class FTDI
     {
-        public enum FT_STATUS { FT_OK = 0, FT_INVALID_HANDLE, FT_DEVICE_NOT_FOUND, FT_DEVICE_NOT_OPENED, FT_IO_ERROR, FT_OTHER_ERROR = 18 }
-        public class FT_EVENTS { public const uint FT_EVENT_RXCHAR = 1, FT_EVENT_MODEM_STATUS = 2, FT_EVENT_LINE_STATUS = 4; }
+        public enum FT_STATUS { FT_OK = 0, FT_DEVICE_NOT_FOUND = 2, FT_DEVICE_NOT_OPENED, FT_IO_ERROR, FT_OTHER_ERROR = 18 }
+        public class FT_EVENTS { public const uint FT_EVENT_RXCHAR = 1, FT_EVENT_LINE_STATUS = 4; }
         public class FT_PURGE { public const byte FT_PURGE_RX = 1, FT_PURGE_TX = 2; }
         public class FT_LINE_STATUS { public const byte OVERRUN_ERROR = 0x02, PARITY_ERROR = 0x04, FRAMING_ERROR = 0x08, BREAK_INTERRUPT = 0x10; }
 
         public class FT_DEVICE_INFO_NODE
         {
-            public uint Flags;
-            public uint Type;
             public uint ID;
-            public uint LocId;
             public string SerialNumber;
             public string Description;
         }

@@ -1,8 +1,8 @@
 // Stand-in for SerDeviceComm's serial link to the older interlock family (cDevice_Control over cFtdiSerialPort):
-// the first commit holds no protocol for it, so the link reaches an in-process simulated unit that keeps what is
-// written to it (serials, client info, options, clock, event log, photos, firmware). A unit is on the line only
-// when the setting SerialDeviceSerial (appSettings key or environment variable SERIAL_DEVICE_SERIAL) names its
-// handset serial (e.g. FC123456); its solution reading for calibrations is the setting SerialDeviceBrac.
+// the link reaches an in-process simulated unit that keeps what is written to it (serials, client info, options,
+// clock, event log, photos, firmware). A unit is on the line only when the setting SerialDeviceSerial (appSettings
+// key or environment variable SERIAL_DEVICE_SERIAL) names its handset serial (e.g. FC123456); its solution reading
+// for calibrations is the setting SerialDeviceBrac.
 using System;
 using System.Collections;
 using System.Collections.Generic;

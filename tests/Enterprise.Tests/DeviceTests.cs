@@ -257,6 +257,7 @@ namespace Enterprise.Tests
                 Assert.True(unit.Connect("", "", false, true, true, false));
                 Assert.True(unit.IsHmu());
                 Assert.False(unit.HandsetConnected);
+                Assert.Equal("0250900", unit.HandsetSerialNumber);   // the sampler takes the handset's place
                 Assert.Equal("0250903", unit.MMUBaseSerialNumber);
                 Assert.Equal("0250900", unit.PAMSerialNumber);
                 // The client's vehicle goes into the base's PAMv3 options, which the base hands on to its sampler.
@@ -301,6 +302,14 @@ namespace Enterprise.Tests
                 Assert.Equal(PlusDeviceHandler.Device.eCalibrationResult.Success, m_f.Device.Calibrate(props));
                 Assert.Equal(0.080m, reported.dBrValue);
                 Assert.True(reported.IsPass);
+                Assert.Equal((int)PlusDomain.CalibrationTypeID.CALBLOW_DRY, reported.iTestType);
+                // The unit's calibration event carries the reading the event-log report shows.
+                string file = Path.Combine(Path.GetTempPath(), "caltest_" + Guid.NewGuid().ToString("N") + ".ev2");
+                m_f.Device.DownloadEventLog(PlusDomain.EventLogServiceID.Calibration, false, ref file, false, true, true, false, null, false, false, false);
+                Assert.Equal(0.080, cEventLogSerializable.DecryptEventlog(file).Events.Last(e => e.EventCode == (int)Protocol.Events.EVENT_HS_CALIBRATION).EventValue, 3);
+                File.Delete(file);
+                Assert.Equal(PlusDeviceHandler.Device.eCalibrationResult.Success, m_f.Device.StabilityTest(props));
+                Assert.Equal((int)PlusDomain.CalibrationTypeID.STABILITY_DRY, reported.iTestType);
 
                 props.Solution = 0.100m;
                 Assert.Equal(PlusDeviceHandler.Device.eCalibrationResult.Failure, m_f.Device.Calibrate(props));
@@ -309,6 +318,32 @@ namespace Enterprise.Tests
             finally
             {
                 m_f.Device.CalibrateResult -= h;
+            }
+        }
+
+        [Fact]
+        public void Calibration_the_unit_fails_is_reported_failed()
+        {
+            Simulator sim = new Simulator(0, 250901, 1115, false, false, 0f);
+            sim.Start();
+            string saved = Environment.GetEnvironmentVariable("DEVICE_SIMULATOR");
+            Environment.SetEnvironmentVariable("DEVICE_SIMULATOR", "127.0.0.1:" + sim.Port);
+            FC250 unit = (FC250)cDeviceFactory.GetFC250(new PlusClientData.cClientData("1.0"), false);
+            PlusDeviceHandler.Device.CalibrateResultArgs reported = null;
+            unit.CalibrateResult += (s, e) => reported = e;
+            try
+            {
+                Assert.True(unit.Connect("", "", false, true, true, false));
+                // No solution given: the reading alone would pass, the unit's failure decides.
+                Assert.Equal(PlusDeviceHandler.Device.eCalibrationResult.Failure, unit.Calibrate(new SerDeviceComm.cCalibrationProperties { DryGasEnable = true }));
+                Assert.False(reported.IsPass);
+            }
+            finally
+            {
+                unit.Disconnect();
+                unit.StopLLFWriter();
+                sim.Stop();
+                Environment.SetEnvironmentVariable("DEVICE_SIMULATOR", saved);
             }
         }
     }

@@ -1,5 +1,6 @@
 ''' <summary>
-''' fOptions' handlers, on a form given a client's options as the service console gives them.
+''' fOptions' handlers, on a form given a client's options as the service console gives them, and
+''' fEngineRunType's list.
 ''' Runs under Xvfb.
 ''' </summary>
 Public Class TalvaTixTests
@@ -71,6 +72,32 @@ Public Class TalvaTixTests
             Assert.Equal(0, lst.Items.Count)
             Assert.Equal(24, oClient.RandomTestTimes.Count)
             Assert.False(oClient.RandomTestTimes(0).Enable)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub BypassChoiceSetsItsOptionAndSwitchesItsFields()
+        Dim oClient As New BRIDEVEL_DeviceCommon.cClientOptionDR()
+        Using f As TalvaTix.fOptions = NewOptionsForm(New BRIDEVEL_DeviceCommon.cDeviceOptionDR(), oClient)
+            Dim cbx As ComboBox = Find(f, "cbxBypass")
+            cbx.SelectedIndex = 4
+            Assert.Equal(4, oClient.EmergencyOverride)
+            Assert.True(Find(f, "txtStarts").Enabled)
+            Assert.False(Find(f, "txtLength").Enabled)
+            cbx.SelectedIndex = 1
+            Assert.Equal(1, oClient.EmergencyOverride)
+            Assert.True(Find(f, "txtLength").Enabled)
+            Assert.True(Find(f, "txtGracePeriod").Enabled)
+            cbx.SelectedIndex = 0
+            Assert.False(Find(f, "txtGracePeriod").Enabled)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub EngineRunTypeListHasOneEntryPerType()
+        Using f As New TalvaTix.fEngineRunType(New PlusClientData.cClientData("test"))
+            Dim cb As ComboBox = Find(f, "cbEngineRunType")
+            Assert.Equal(4, cb.Items.Count)
         End Using
     End Sub
 

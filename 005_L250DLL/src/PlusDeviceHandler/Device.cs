@@ -64,10 +64,7 @@ namespace PlusDeviceHandler
         protected virtual void OnOptionsUploadCount(OptionsUploadArgs e) { OptionsUploadCount?.Invoke(this, e); }
         protected virtual void OnOptionsDownloadCount(OptionsDownloadArgs e) { OptionsDownloadCount?.Invoke(this, e); }
         protected virtual void OnFirmwareUpdateCount(FirmwareUpdateArgs e) { FirmwareUpdateCount?.Invoke(this, e); }
-        protected virtual void OnInfoDownloadCount(InfoDownloadArgs e) { InfoDownloadCount?.Invoke(this, e); }
-        protected virtual void OnForceSwapout(ForceSwapoutArgs e) { ForceSwapout?.Invoke(this, e); }
         protected virtual void OnDebugPrint(DebugPrintArgs e) { DebugPrint?.Invoke(this, e); }
-        protected virtual void OnLaunchPicture() { LaunchPicture?.Invoke(this, EventArgs.Empty); }
         protected virtual void OnPeak() { Peak?.Invoke(this, EventArgs.Empty); }
         protected virtual void OnCalibrateBlow() { CalibrateBlow?.Invoke(this, EventArgs.Empty); }
 
@@ -97,7 +94,6 @@ namespace PlusDeviceHandler
 
         #region Unit and link state
         public abstract BRIDEVEL_DeviceCommon.eDeviceType DeviceType { get; }
-        public abstract eDeviceHandlerType DeviceHandlerType { get; }
         public virtual UnitTypeID UnitType { get { return UnitTypeID.Handset; } }
         public virtual bool IsConnected { get; protected set; }
 

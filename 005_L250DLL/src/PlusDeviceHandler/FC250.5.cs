@@ -26,7 +26,7 @@ namespace PlusDeviceHandler
             Rpm = TACH,
             erMech = TACH,
             AlternatorSwitch = ALT,
-            erElec = VOLT
+            erElec = ALT
         };
     }
 }

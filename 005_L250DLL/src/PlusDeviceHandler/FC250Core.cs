@@ -76,7 +76,6 @@ namespace PlusDeviceHandler
 
         #region Parts and link
         public override BRIDEVEL_DeviceCommon.eDeviceType DeviceType { get { return BRIDEVEL_DeviceCommon.eDeviceType.FC250; } }
-        public override eDeviceHandlerType DeviceHandlerType { get { return eDeviceHandlerType.aFC250; } }
 
         public override bool HandsetConnected { get { return m_oDevice.handsetInfo.isConnected; } }
         public override bool RelayConnected { get { return m_oDevice.relayInfo.isConnected; } }
@@ -91,7 +90,8 @@ namespace PlusDeviceHandler
 
         /// <summary>The part's serial; a part not connected reads as serial -1 ("00000-1"), the value the forms test for.</summary>
         private string SerialOf(L250.DeviceInfo info) { return formatSerial(info.isConnected ? info.serial : -1); }
-        public override string HandsetSerialNumber { get { return SerialOf(m_oDevice.handsetInfo); } set { SetPartSerial(L250_DLL.Protocol.DeviceType.PRO_FC250_HANDSET_DEVICE, m_oDevice.handsetInfo, value); } }
+        /// <summary>The handset's serial; an MMU without a handset (PAMv3 base and sampler) answers with its sampler's, which takes the tests and keeps the log.</summary>
+        public override string HandsetSerialNumber { get { return SerialOf(HandsetConnected || !SamplerBoardConnected ? m_oDevice.handsetInfo : m_oDevice.pamV3SamplerInfo); } set { SetPartSerial(L250_DLL.Protocol.DeviceType.PRO_FC250_HANDSET_DEVICE, m_oDevice.handsetInfo, value); } }
         public override string RelaySerialNumber { get { return SerialOf(m_oDevice.relayInfo); } set { SetPartSerial(L250_DLL.Protocol.DeviceType.PRO_FC250_RELAY_DEVICE, m_oDevice.relayInfo, value); } }
         public override string CameraSerialNumber { get { return SerialOf(m_oDevice.cameraInfo); } set { SetPartSerial(L250_DLL.Protocol.DeviceType.PRO_FC250_CAMERA_DEVICE, m_oDevice.cameraInfo, value); } }
 
@@ -414,8 +414,12 @@ namespace PlusDeviceHandler
             }
             if (complete.result == L250.CalibrationResults.CANCELLED || (blow != null && blow.testAborted))
                 return eCalibrationResult.Aborted;
-            decimal brac = CalibrationResult((int)type, blow == null ? (ushort)0 : blow.fc.brac, oCal);
-            if (complete.result != L250.CalibrationResults.SUCCESS)
+            CalibrationTypeID calType = type == L250.TestType.CALIBRATION
+                ? (oCal.DryGasEnable ? CalibrationTypeID.CALBLOW_DRY : CalibrationTypeID.CALBLOW_WET)
+                : (oCal.DryGasEnable ? CalibrationTypeID.STABILITY_DRY : CalibrationTypeID.STABILITY_WET);
+            bool unitPassed = complete.result == L250.CalibrationResults.SUCCESS;
+            decimal brac = CalibrationResult((int)calType, blow == null ? (ushort)0 : blow.fc.brac, oCal, unitPassed);
+            if (!unitPassed)
                 return eCalibrationResult.Failure;
             return BracPasses(brac, oCal) ? eCalibrationResult.Success : (type == L250.TestType.STABILITY ? eCalibrationResult.UNSTABLE : eCalibrationResult.Failure);
         }
@@ -427,8 +431,11 @@ namespace PlusDeviceHandler
             return expected == 0 || Math.Abs(brac - expected) <= oCal.Tolerance;
         }
 
-        /// <summary>The reading in g/210L (the unit reports thousandths), reported through CalibrateResult.</summary>
-        private decimal CalibrationResult(int iTestType, ushort rawBrac, SerDeviceComm.cCalibrationProperties oCal)
+        /// <summary>
+        /// The reading in g/210L (the unit reports thousandths), reported through CalibrateResult with its calibration
+        /// type (0 outside a calibration); it passes when the unit passed it and it is within the tolerance.
+        /// </summary>
+        private decimal CalibrationResult(int iTestType, ushort rawBrac, SerDeviceComm.cCalibrationProperties oCal, bool bUnitPassed = true)
         {
             decimal brac = rawBrac / 1000m;
             Protocol.HandsetStatus status = m_oDevice.GetHandsetStatus(false);
@@ -439,7 +446,7 @@ namespace PlusDeviceHandler
                 dSolutionValue = oCal.Solution,
                 dTestTemp = status == null ? 0 : (decimal)status.fcCaseTemp,
                 GainFC = status == null ? 0 : status.fcGainSetting,
-                IsPass = BracPasses(brac, oCal),
+                IsPass = bUnitPassed && BracPasses(brac, oCal),
                 FailedDeviceSerial = HandsetSerialNumber
             });
             return brac;

@@ -219,13 +219,11 @@ namespace PlusDeviceHandler
     {
         public FC100(PlusClientData.IClientData oClientData) : base(oClientData) { }
         public override BRIDEVEL_DeviceCommon.eDeviceType DeviceType { get { return BRIDEVEL_DeviceCommon.eDeviceType.FC100; } }
-        public override eDeviceHandlerType DeviceHandlerType { get { return eDeviceHandlerType.aFC100; } }
     }
 
     public class FC200 : SerialLinkDevice
     {
         public FC200(PlusClientData.IClientData oClientData) : base(oClientData) { }
         public override BRIDEVEL_DeviceCommon.eDeviceType DeviceType { get { return BRIDEVEL_DeviceCommon.eDeviceType.FC200; } }
-        public override eDeviceHandlerType DeviceHandlerType { get { return eDeviceHandlerType.aFC200; } }
     }
 }
