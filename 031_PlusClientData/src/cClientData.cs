@@ -461,8 +461,9 @@ namespace PlusClientData {
             return oSnap == null ? 0 : oSnap.VehicleID;
         }
 
+        /// <summary>The snapshot of the vehicle the unit is in; an empty one (ClientID 0) when no vehicle holds it.</summary>
         public cOfflineSnapshotDR GetVehicleSnapshotBySerial(string sSerialNumber, LocationID iLocationID) {
-            return GetDataLocation(iLocationID).LoadSnapshotsList().FirstOrDefault(x => string.Equals(x.Serial, sSerialNumber, StringComparison.OrdinalIgnoreCase));
+            return GetDataLocation(iLocationID).LoadSnapshotsList().FirstOrDefault(x => string.Equals(x.Serial, sSerialNumber, StringComparison.OrdinalIgnoreCase)) ?? new cOfflineSnapshotDR();
         }
 
         /// <summary>The snapshot of a vehicle made offline: its client and vehicle from the manifest; an empty one (VehicleID 0) when the manifest has no such vehicle.</summary>

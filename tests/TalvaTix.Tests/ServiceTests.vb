@@ -75,7 +75,7 @@ Public Class ServiceTests
     ''' <summary>A handset on the firmware the back end's repository holds (1116, hs_1116.bin), with no relay or camera.</summary>
     Private ReadOnly m_oSim As New DeviceSimulator.Simulator(0, 250779, 1116, False, False, 0.08F)
     ''' <summary>Message boxes and error messages shown while a test runs: their text; each is closed so that the run goes on.</summary>
-    Private ReadOnly m_rMessages As New List(Of String)
+    Friend ReadOnly m_rMessages As New List(Of String)
     Private WithEvents m_tMessages As Timer
 
     ''' <summary>The event log report's count of events, read when the report viewer opens.</summary>
@@ -96,7 +96,7 @@ Public Class ServiceTests
     ''' 90 s fails instead of hanging. Mono's WindowsFormsSynchronizationContext posts to one control, made by the first
     ''' thread that used it: for the workers of the test's forms and device to report back, it is made on this thread.
     ''' </summary>
-    Private Sub OnFormsThread(ByVal aTest As Action)
+    Friend Sub OnFormsThread(ByVal aTest As Action)
         Dim oError As Exception = Nothing
         Dim oPostTo As Reflection.FieldInfo = GetType(WindowsFormsSynchronizationContext).GetField("invoke_control", Reflection.BindingFlags.Static Or Reflection.BindingFlags.NonPublic)
         Dim oThread As New Threading.Thread(
@@ -325,11 +325,11 @@ Public Class ServiceTests
             End Sub)
     End Sub
 
-    Private Shared Function Find(ByVal f As Control, ByVal sName As String) As Control
+    Friend Shared Function Find(ByVal f As Control, ByVal sName As String) As Control
         Return f.Controls.Find(sName, True).Single()
     End Function
 
-    Private Shared Function ToolItem(ByVal f As Form, ByVal sName As String) As ToolStripItem
+    Friend Shared Function ToolItem(ByVal f As Form, ByVal sName As String) As ToolStripItem
         Return CType(f.GetType().GetField("_" & sName, Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(f), ToolStripItem)
     End Function
 
@@ -346,7 +346,7 @@ Public Class ServiceTests
     End Function
 
     ' A control or menu item of a form not in front cannot be clicked by PerformClick; its Click is raised directly.
-    Private Shared Sub Click(ByVal oItem As Object)
+    Friend Shared Sub Click(ByVal oItem As Object)
         oItem.GetType().GetMethod("OnClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance, Nothing, {GetType(EventArgs)}, Nothing).Invoke(oItem, New Object() {EventArgs.Empty})
     End Sub
 
