@@ -127,4 +127,10 @@ Public Class ServiceStepTests
         Assert.Contains("unit did not answer", oView.Messages.Single())
     End Sub
 
+    <Fact>
+    Public Sub AMonitorVisitFilesItsEventLogUnderTheMonitorService()
+        Assert.Equal(PlusDeviceHandler.Device.eDeviceReturnValue.Success, m_oDevice.Monitor(New PlusDeviceHandler.Device.cIIDMonitorObjs()))
+        Assert.Equal(PlusDomain.EventLogServiceID.Monitor, m_oDevice.m_oEventLogCache.ServiceType)
+    End Sub
+
 End Class

@@ -15,14 +15,14 @@ namespace PlusDeviceHandler
         public virtual eDeviceReturnValue SwapIn(cIIDSwapInObjs o) { return Setup(o, EventLogServiceID.SwapIn); }
 
         /// <summary>Monitor (and send mail, early recall): the log is downloaded, then clock, calibration, service date.</summary>
-        public virtual eDeviceReturnValue Monitor(cIIDMonitorObjs o) { return Visit(o); }
-        public virtual eDeviceReturnValue SendMail(cIIDSendMailObjs o) { return Visit(o); }
-        public virtual eDeviceReturnValue EarlyRecall(cIIDEarlyRecallObjs o) { return Visit(o); }
+        public virtual eDeviceReturnValue Monitor(cIIDMonitorObjs o) { return Visit(o, EventLogServiceID.Monitor); }
+        public virtual eDeviceReturnValue SendMail(cIIDSendMailObjs o) { return Visit(o, EventLogServiceID.SendMail); }
+        public virtual eDeviceReturnValue EarlyRecall(cIIDEarlyRecallObjs o) { return Visit(o, EventLogServiceID.EarlyRecall); }
 
         /// <summary>Removal (uninstall, receive mail, swap out): final log download, optional stability test, client data cleared.</summary>
-        public virtual eDeviceReturnValue UnInstall(cIIDUninstallObjs o) { return Remove(o.oCal, o.bIncludeStabilityTest); }
-        public virtual eDeviceReturnValue ReceiveMail(cIIDReceiveMailObjs o) { return Remove(o.oCal, o.bIncludeStabilityTest); }
-        public virtual eDeviceReturnValue SwapOut(object oSwapOutInfo) { return Remove(null, false); }
+        public virtual eDeviceReturnValue UnInstall(cIIDUninstallObjs o) { return Remove(o.oCal, o.bIncludeStabilityTest, EventLogServiceID.Deinstall); }
+        public virtual eDeviceReturnValue ReceiveMail(cIIDReceiveMailObjs o) { return Remove(o.oCal, o.bIncludeStabilityTest, EventLogServiceID.ReceiveMail); }
+        public virtual eDeviceReturnValue SwapOut(object oSwapOutInfo) { return Remove(null, false, EventLogServiceID.SwapOut); }
 
         private eDeviceReturnValue Setup(cIIDServiceObjs o, EventLogServiceID iLogService)
         {
@@ -43,10 +43,10 @@ namespace PlusDeviceHandler
             return Calibration(o);
         }
 
-        private eDeviceReturnValue Visit(cIIDServiceObjs o)
+        private eDeviceReturnValue Visit(cIIDServiceObjs o, EventLogServiceID iLogService)
         {
             string file = null;
-            if (DownloadEventLog(EventLogServiceID.Service, true, ref file, false, true, true, false, null, o.bHasCameraInstalled, o.bDownloadPhotos, false).result != eEventLogDownloadResult.Success)
+            if (DownloadEventLog(iLogService, true, ref file, false, true, true, false, null, o.bHasCameraInstalled, o.bDownloadPhotos, false).result != eEventLogDownloadResult.Success)
                 return eDeviceReturnValue.eDataError;
             if (!SyncClock())
                 return eDeviceReturnValue.COMMAND_FAILED;
@@ -69,10 +69,10 @@ namespace PlusDeviceHandler
             return eDeviceReturnValue.eDataError;
         }
 
-        private eDeviceReturnValue Remove(SerDeviceComm.cCalibrationProperties oCal, bool bStability)
+        private eDeviceReturnValue Remove(SerDeviceComm.cCalibrationProperties oCal, bool bStability, EventLogServiceID iLogService)
         {
             string file = null;
-            if (DownloadEventLog(EventLogServiceID.FinalDownload, false, ref file, false, true, true, false, null, CameraConnected, false, false).result != eEventLogDownloadResult.Success)
+            if (DownloadEventLog(iLogService, false, ref file, false, true, true, false, null, CameraConnected, false, false).result != eEventLogDownloadResult.Success)
                 return eDeviceReturnValue.eDataError;
             if (bStability && oCal != null && StabilityTest(oCal) != eCalibrationResult.Success)
                 return eDeviceReturnValue.eCriticalError;
