@@ -101,7 +101,7 @@ namespace PlusDomain
         [EnumMember] BreathTempLow = 13,
         [EnumMember] BreathTestFail = 14,
         [EnumMember] BreathTestFailAttempt = 15,
-        [EnumMember] BreathTestWarn = 16,
+        [EnumMember] BreathTestWarn = 56, // the handset's EVENT_HS_BAC_WARN: the event-log reports cast the device's event code
         [EnumMember] BufferError = 17,
         [EnumMember] BypassStart = 18,
         [EnumMember] CanBusConnectionLost = 19,
@@ -142,7 +142,7 @@ namespace PlusDomain
         [EnumMember] MissedRetestViolation = 54,
         [EnumMember] NDIRClosedness = 55,
         [EnumMember] None = 0,
-        [EnumMember] NotUsedForLongTime = 56,
+        [EnumMember] NotUsedForLongTime = 16,
         [EnumMember] PowerOnMECondition = 57,
         [EnumMember] PowerOnTooManyTestFailures = 58,
         [EnumMember] PowerRemoved = 59,

@@ -61,7 +61,7 @@ namespace Enterprise.Tests
             var oLog = new cEventLogSerializable { HandsetSerialNumber = "FC1001", RelaySerialNumber = "R7", HandsetFirmwareVersion = "2.1", ServiceDate = DateTimeOffset.Now };
             var dt = new DateTimeOffset(2024, 5, 6, 8, 0, 0, TimeSpan.Zero);
             oLog.Events.Add(new SerializableEventLogDetailItem { EventCode = (int)EventLogCodeID.PwrOn, EventDate = dt });
-            oLog.Events.Add(new SerializableEventLogDetailItem { EventCode = (int)EventLogCodeID.BreathTestWarn, EventValue = 0.025, EventDate = dt.AddMinutes(1) });
+            oLog.Events.Add(new SerializableEventLogDetailItem { EventCode = (int)L250_DLL.Protocol.Events.EVENT_HS_BAC_WARN, EventValue = 0.025, EventDate = dt.AddMinutes(1) });
             oLog.Events.Add(new SerializableEventLogDetailItem { EventCode = (int)EventLogCodeID.StartFail, EventDate = dt.AddMinutes(2) });
 
             using (var f = new fSSRS_ReportViewer(true, false) { client = NewClientData(), eventlog = oLog, odometer = 1234 })
@@ -74,6 +74,7 @@ namespace Enterprise.Tests
                 Assert.Equal("0.025", oRows.Rows[0].Cells["evtval"].Value);
                 DataGridViewRow oHeader = ReportGrid(f, "usp_Rpt_EvtLogDetail_Client").Rows[0];
                 Assert.Equal("1", oHeader.Cells["EngineStarts"].Value);
+                Assert.Equal("1", oHeader.Cells["TotalWarns"].Value);
                 Assert.Equal("1", oHeader.Cells["TotalViolations"].Value);
                 Assert.Equal("3", oHeader.Cells["TotalEvents"].Value);
             }
