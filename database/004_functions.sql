@@ -97,7 +97,7 @@ END $$;
 
 -- The client's balance: what the client's non-void invoices charge less what was paid and adjusted on them.
 CREATE FUNCTION clientbalance("ClientID" bigint) RETURNS numeric LANGUAGE sql STABLE AS $$
-  SELECT coalesce(sum(i.invoiceamt + i.totaltax), 0)
+  SELECT coalesce(sum(i.invoiceamt), 0)
        - coalesce((SELECT sum(p.amt) FROM payment p JOIN invoice x ON x.invoiceid = p.invoiceid
                    WHERE x.clientid = $1 AND NOT x.void), 0)
        - coalesce((SELECT sum(a.amt) FROM adjustment a JOIN invoice x ON x.invoiceid = a.invoiceid
@@ -118,7 +118,7 @@ CREATE FUNCTION usp_invoice_listhistory("ClientID" bigint, "GetOtherJurs" boolea
 RETURNS TABLE("TransDT" timestamp, "Trans" text, "InvoiceNumber" bigint, "InvoiceID" integer, "InvoiceAmt" numeric,
   "CreditAmt" numeric, "RefundAmt" numeric, "DebitAmt" numeric, "Void" integer, "PaymentType" text, "RefNo" text,
   "PmtAmt" numeric, "ReportID" integer) LANGUAGE sql AS $$
-  SELECT i.invoicedate, 'invoice', i.invoicenumber, i.invoiceid, i.invoiceamt + i.totaltax, NULL::numeric, NULL::numeric,
+  SELECT i.invoicedate, 'invoice', i.invoicenumber, i.invoiceid, i.invoiceamt, NULL::numeric, NULL::numeric,
          NULL::numeric, i.void::integer, NULL::text, NULL::text, NULL::numeric, NULL::integer
   FROM invoice i WHERE i.clientid = $1
   UNION ALL

@@ -65,21 +65,21 @@ namespace Enterprise.Tests
         }
 
         [Fact]
-        public void Invoice_SavedReadBack_BalanceIsChargeLessPayment_VoidClearsIt()
+        public void Invoice_SavedReadBack_BalanceIsTaxedChargeLessPayment_VoidClearsIt()
         {
             long lClientID = NewClient();
             var oMgr = new cInvoiceMgr(m_oConfig, Jur);
             var colDetail = new cInvoiceDetailCollection { new cInvoiceDetail { Description = "Monitoring", Qty = 2, UnitPrice = 50m, BasePrice = 50m } };
             var colPayment = new cPaymentCollection { new cPayment(null, "Cash", 1, DateTime.Now, "R1", 30m) };
-            var oInvoice = new cInvoiceDR { ClientID = lClientID, InvoiceAmt = 100m, InvoiceNumber = 7 };
+            var oInvoice = new cInvoiceDR { ClientID = lClientID, InvoiceAmt = 106.25m, TotalTax = 6.25m, InvoiceNumber = 7 };
 
             int iInvoiceID = oMgr.SaveInvoice(oInvoice, new System.Collections.Generic.List<cInvoiceTaxDR>(), colDetail, colPayment,
                 new cAdjustmentCollection(), (WebUserID)1, false);
 
             Assert.True(iInvoiceID > 0);
             Assert.Equal(2, oMgr.GetInvoiceDetails(iInvoiceID).Single().Qty);
-            Assert.Equal(70m, oMgr.getClientCurrentBalance(lClientID));
-            Assert.Equal(70m, oMgr.GetClientBalanceFromInvoiceSnapshot(lClientID));
+            Assert.Equal(76.25m, oMgr.getClientCurrentBalance(lClientID));
+            Assert.Equal(76.25m, oMgr.GetClientBalanceFromInvoiceSnapshot(lClientID));
             oMgr.VoidInvoice(iInvoiceID, "entered twice", (WebUserID)1);
             Assert.True(oMgr.GetInvoice_ByInvoiceID(iInvoiceID).Single().Void);
             Assert.Equal(0m, oMgr.getClientCurrentBalance(lClientID));
