@@ -63,6 +63,8 @@ namespace Enterprise.Tests
             oLog.Events.Add(new SerializableEventLogDetailItem { EventCode = (int)EventLogCodeID.PwrOn, EventDate = dt });
             oLog.Events.Add(new SerializableEventLogDetailItem { EventCode = (int)L250_DLL.Protocol.Events.EVENT_HS_BAC_WARN, EventValue = 0.025, EventDate = dt.AddMinutes(1) });
             oLog.Events.Add(new SerializableEventLogDetailItem { EventCode = (int)EventLogCodeID.StartFail, EventDate = dt.AddMinutes(2) });
+            foreach (L250_DLL.Protocol.Events e in new[] { L250_DLL.Protocol.Events.EVENT_HS_HIGH_BAC_VIOLATION, L250_DLL.Protocol.Events.EVENT_DISCONNECT_VIOLATION, L250_DLL.Protocol.Events.EVENT_HS_LOCKOUT_VIOLATION })
+                oLog.Events.Add(new SerializableEventLogDetailItem { EventCode = (int)e, EventDate = dt.AddMinutes(3) });
 
             using (var f = new fSSRS_ReportViewer(true, false) { client = NewClientData(), eventlog = oLog, odometer = 1234 })
             {
@@ -70,13 +72,13 @@ namespace Enterprise.Tests
                 Application.DoEvents();
 
                 DataGridView oRows = ReportGrid(f, "usp_Rpt_VA_Summary_Details");
-                Assert.Equal(new[] { "BrAC tests above warn, below fail", "Start violations" }, oRows.Rows.Cast<DataGridViewRow>().Select(r => r.Cells["summarydesc"].Value));
+                Assert.Equal(new[] { "BrAC tests above warn, below fail", "Start violations", "High BrAC violations", "Disconnect violations", "Lockout violations" }, oRows.Rows.Cast<DataGridViewRow>().Select(r => r.Cells["summarydesc"].Value));
                 Assert.Equal("0.025", oRows.Rows[0].Cells["evtval"].Value);
                 DataGridViewRow oHeader = ReportGrid(f, "usp_Rpt_EvtLogDetail_Client").Rows[0];
                 Assert.Equal("1", oHeader.Cells["EngineStarts"].Value);
                 Assert.Equal("1", oHeader.Cells["TotalWarns"].Value);
-                Assert.Equal("1", oHeader.Cells["TotalViolations"].Value);
-                Assert.Equal("3", oHeader.Cells["TotalEvents"].Value);
+                Assert.Equal("4", oHeader.Cells["TotalViolations"].Value);
+                Assert.Equal("6", oHeader.Cells["TotalEvents"].Value);
             }
         }
 
