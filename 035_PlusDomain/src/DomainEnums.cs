@@ -83,6 +83,7 @@ namespace PlusDomain
         [EnumMember] VehicleSwap = 2,
     }
 
+    // The event-log reports cast the handset's event code to this enum: a member tied to a device event carries its number.
     [Serializable, DataContract]
     public enum EventLogCodeID
     {
@@ -101,7 +102,7 @@ namespace PlusDomain
         [EnumMember] BreathTempLow = 13,
         [EnumMember] BreathTestFail = 25, // EVENT_HS_HIGH_BAC_VIOLATION
         [EnumMember] BreathTestFailAttempt = 15,
-        [EnumMember] BreathTestWarn = 56, // the handset's EVENT_HS_BAC_WARN: the event-log reports cast the device's event code
+        [EnumMember] BreathTestWarn = 56, // EVENT_HS_BAC_WARN
         [EnumMember] BufferError = 17,
         [EnumMember] BypassStart = 18,
         [EnumMember] CanBusConnectionLost = 19,
