@@ -80,8 +80,8 @@ namespace BackEnd {
 
         /// <summary>
         /// Records the change and applies it to the installs: a removal or swap-out ends the serial's install, a swap moves it to the
-        /// swap-to vehicle, an install puts it in the vehicle (ending its install in any other; the install-remove kinds also end the
-        /// vehicle's other units of its type); other kinds (suspend, pending, mail...) are only recorded.
+        /// swap-to vehicle, an install puts it in the vehicle (ending its install in any other; the install-remove kinds and a component
+        /// install, which replaces the vehicle's component, also end the vehicle's other units of its type); other kinds (suspend, pending, mail...) are only recorded.
         /// </summary>
         private void ApplyInstallChange(cInstallChangeDR oChange) {
             // The client names the vehicle only (an MMU's change, made without one, names its client): the change is the vehicle's client's.
@@ -96,12 +96,12 @@ namespace BackEnd {
                 case eInstallChangeType.Swap:
                     colSerial.ForEach(r => r["VehicleID"] = oChange.SwapToVehicleID);
                     break;
-                case eInstallChangeType.InstallRemoveOthers: case eInstallChangeType.INSTALL_REMOVE_REPLACED: case eInstallChangeType.INSTALL_REMOVE_SELECT_HS:
+                case eInstallChangeType.InstallRemoveOthers: case eInstallChangeType.INSTALL_REMOVE_REPLACED: case eInstallChangeType.INSTALL_REMOVE_SELECT_HS: case eInstallChangeType.ComponentInstall:
                     int? iType = (int?)Unit(oChange.Serial)?["UnitTypeID"];
                     foreach (JObject r in ActiveInstalls().Where(r => (long)r["VehicleID"] == oChange.VehicleID && !colSerial.Contains(r) && (int?)Unit((string)r["Serial"])?["UnitTypeID"] == iType).ToList())
                         r["RemDate"] = oChange.dtChangeDate;
                     goto case eInstallChangeType.INSTALL;
-                case eInstallChangeType.INSTALL: case eInstallChangeType.Installed: case eInstallChangeType.CGInstall: case eInstallChangeType.ComponentInstall:
+                case eInstallChangeType.INSTALL: case eInstallChangeType.Installed: case eInstallChangeType.CGInstall:
                 case eInstallChangeType.MMUInstall: case eInstallChangeType.ReadyMMUCompleted: case eInstallChangeType.SwapIn: case eInstallChangeType.INSTALL_64_SWAP_LOCAL_64: case eInstallChangeType.INSTALL_AUTHORIZE_LSAT:
                     colSerial.Where(r => (long)r["VehicleID"] != oChange.VehicleID).ToList().ForEach(r => r["RemDate"] = oChange.dtChangeDate);
                     if (colSerial.Any(r => (long)r["VehicleID"] == oChange.VehicleID)) break;

@@ -221,6 +221,41 @@ Public Class ServiceTests
     End Sub
 
     <Fact>
+    Public Sub QuickServiceInterlockExchangeRemovesTheOldUnitsAndInstallsTheNewOnes()
+        ' The installed handset and relay (seed's 0250123/4), and the new ones (0250140/1) plugged in at the Swap device step.
+        Dim oOld As New DeviceSimulator.Simulator(0, 250123, 1116, True, False, 0.08F), oNew As New DeviceSimulator.Simulator(0, 250140, 1116, True, False, 0.08F)
+        oOld.Start()
+        oNew.Start()
+        Environment.SetEnvironmentVariable("DEVICE_SIMULATOR", "127.0.0.1:" & oOld.Port)
+        OnFormsThread(
+            Sub()
+                Dim oClientData As PlusClientData.cClientData = m_f.LoggedInClient()
+                Const lVehicleID As Long = 500201
+                oClientData.LSWebService.QS_ProcessInstallChanges(oClientData.DataWebSession, Newtonsoft.Json.JsonConvert.SerializeObject({"0250123", "0250124"}.Select(
+                    Function(s) New PlusDataTransfer.cInstallChangeDR With {.Action = PlusDataTransfer.eInstallChangeType.ComponentInstall, .Serial = s, .VehicleID = lVehicleID, .dtChangeDate = Date.Now})), 1)
+                Dim oDevice As PlusDeviceHandler.FC250 = ConnectedDevice(oClientData)
+                Dim oLocation As PlusDataTransfer.cLocationDR = oClientData.GetLocationDR(ServiceFixture.k_Location)
+                Dim oArgs As New PlusDeviceHandler.Device.QuickServiceArgs With {
+                    .location_address1 = oLocation.Address1, .location_address2 = oLocation.Address2, .location_cityStateZip = oLocation.City, .location_phone = oLocation.Phone2,
+                    .Options = Newtonsoft.Json.JsonConvert.DeserializeObject(Of SortedDictionary(Of String, Object))(oClientData.LSWebService.QS_GetUnifiedOptionFileForClient(oClientData.DataWebSession, 5002, 1)),
+                    .ClientBrandID = PlusDomain.BrandID.CydeZo, .ClientFirstName = "Sam", .ClientLastName = "Sober", .ServiceID = PlusDomain.ServiceID.Interlock_Exchange, .ClientID = 5002, .VehicleID = lVehicleID, .JurisdictionID = 1, .LocationID = 12, .WebUserID = 101,
+                    .AppointmentID = oClientData.LSWebService.QS_CreateApp(lVehicleID, PlusDomain.ServiceID.Interlock_Exchange, oClientData.DataWebSession), .EventLogServiceID = 3,
+                    .HandsetSerial = "0250123", .RelaySerial = "0250124", .CameraSerial = oDevice.CameraSerialNumber, .NextServiceDate = Date.Today.AddDays(30)}
+                Dim oService As New TalvaTix.QSService(oDevice, oClientData, oArgs, PlusDomain.QSServiceID.Exchange, oClientData.LSWebService, 1, New PlusDataTransfer.cTamperingCommentsDR(), False)
+                AddHandler oService.UpdateProgress, Sub(s, e) If e.name = "Swap device" Then Environment.SetEnvironmentVariable("DEVICE_SIMULATOR", "127.0.0.1:" & oNew.Port)
+                ' Download event log uploads over SFTP, which the fixture leaves unset.
+                Dim rSteps As List(Of TalvaTix.ServiceStep) = oService.Steps.Where(Function(x) x.Name <> "Download event log").ToList()
+                Assert.True(oService.RunService(rSteps, False) = PlusDeviceHandler.Device.eDeviceReturnValue.SUCCESSFUL, String.Join(vbLf, m_rMessages))
+                oDevice.Disconnect()
+            End Sub)
+        oOld.Stop()
+        oNew.Stop()
+        Dim rInstalls As List(Of JObject) = m_f.Rows("Installs").Where(Function(x) CLng(x("VehicleID")) = 500201 AndAlso x("Serial").ToString().StartsWith("02501")).ToList()
+        Assert.Equal({"0250123", "0250124"}, rInstalls.Where(Function(x) x("RemDate").Type <> JTokenType.Null).Select(Function(x) CStr(x("Serial"))))
+        Assert.Equal({"0250140", "0250141"}, rInstalls.Where(Function(x) x("RemDate").Type = JTokenType.Null).Select(Function(x) CStr(x("Serial"))))
+    End Sub
+
+    <Fact>
     Public Sub QuickServiceCalculateDaysBillsTheAddedMonitoringDaysAndTheInvoiceSaves()
         OnFormsThread(
             Sub()
