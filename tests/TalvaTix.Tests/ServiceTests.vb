@@ -240,7 +240,8 @@ Public Class ServiceTests
                     .Options = Newtonsoft.Json.JsonConvert.DeserializeObject(Of SortedDictionary(Of String, Object))(oClientData.LSWebService.QS_GetUnifiedOptionFileForClient(oClientData.DataWebSession, 5002, 1)),
                     .ClientBrandID = PlusDomain.BrandID.CydeZo, .ClientFirstName = "Sam", .ClientLastName = "Sober", .ServiceID = PlusDomain.ServiceID.Interlock_Exchange, .ClientID = 5002, .VehicleID = lVehicleID, .JurisdictionID = 1, .LocationID = 12, .WebUserID = 101,
                     .AppointmentID = oClientData.LSWebService.QS_CreateApp(lVehicleID, PlusDomain.ServiceID.Interlock_Exchange, oClientData.DataWebSession), .EventLogServiceID = 3,
-                    .HandsetSerial = "0250123", .RelaySerial = "0250124", .CameraSerial = oDevice.CameraSerialNumber, .NextServiceDate = Date.Today.AddDays(30)}
+                    .HandsetSerial = "0250123", .RelaySerial = "0250124", .CameraSerial = oDevice.CameraSerialNumber, .NextServiceDate = Date.Today.AddDays(30),
+                    .CalibrationInfo = New SerDeviceComm.cCalibrationProperties With {.Solution = 0.08D, .Tolerance = 0.005D, .DryGasEnable = True}}
                 Dim oService As New TalvaTix.QSService(oDevice, oClientData, oArgs, PlusDomain.QSServiceID.Exchange, oClientData.LSWebService, 1, New PlusDataTransfer.cTamperingCommentsDR(), False)
                 AddHandler oService.UpdateProgress, Sub(s, e) If e.name = "Swap device" Then Environment.SetEnvironmentVariable("DEVICE_SIMULATOR", "127.0.0.1:" & oNew.Port)
                 ' Download event log uploads over SFTP, which the fixture leaves unset.
@@ -253,6 +254,7 @@ Public Class ServiceTests
         Dim rInstalls As List(Of JObject) = m_f.Rows("Installs").Where(Function(x) CLng(x("VehicleID")) = 500201 AndAlso x("Serial").ToString().StartsWith("02501")).ToList()
         Assert.Equal({"0250123", "0250124"}, rInstalls.Where(Function(x) x("RemDate").Type <> JTokenType.Null).Select(Function(x) CStr(x("Serial"))))
         Assert.Equal({"0250140", "0250141"}, rInstalls.Where(Function(x) x("RemDate").Type = JTokenType.Null).Select(Function(x) CStr(x("Serial"))))
+        Assert.Contains(m_f.Rows("Calibrations"), Function(x) CStr(x("Serial")) = "0250140" AndAlso CBool(x("IsPass")))
     End Sub
 
     <Fact>
