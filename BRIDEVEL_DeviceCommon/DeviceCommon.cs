@@ -125,13 +125,20 @@ namespace BRIDEVEL_DeviceCommon
         }
 
         /// <summary>
-        /// The EventLogCodeID of a raw device event type. The 250 family logs in the same code space, so the
-        /// code is kept; sLastCode (the previous converted code) is the context older units need.
+        /// The EventLogCodeID of a raw device event type. The 250 family logs in the same code space: its breath
+        /// warning and pass become the members the summary counts, any other code is kept; sLastCode (the previous
+        /// converted code) is the context older units need.
         /// </summary>
         public static string ConvertEventCode(string sRawCode, string sLastCode)
         {
             int code;
-            return int.TryParse(sRawCode, out code) ? code.ToString() : sRawCode;
+            if (!int.TryParse(sRawCode, out code))
+                return sRawCode;
+            if (code == (int)EventLogCodeID.BreathTestWarn)
+                code = (int)EventLogCodeID.AlcoholWarning;
+            else if (code == (int)EventLogCodeID.StartPass)
+                code = (int)EventLogCodeID.ManualRetestResult;
+            return code.ToString();
         }
     }
 }

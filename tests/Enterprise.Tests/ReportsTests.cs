@@ -63,6 +63,9 @@ namespace Enterprise.Tests
             oLog.Events.Add(new SerializableEventLogDetailItem { EventCode = (int)EventLogCodeID.PwrOn, EventDate = dt });
             oLog.Events.Add(new SerializableEventLogDetailItem { EventCode = (int)L250_DLL.Protocol.Events.EVENT_HS_BAC_WARN, EventValue = 0.025, EventDate = dt.AddMinutes(1) });
             oLog.Events.Add(new SerializableEventLogDetailItem { EventCode = (int)EventLogCodeID.StartFail, EventDate = dt.AddMinutes(2) });
+            // a passed test and a blow timeout (no temporary lockout) of the handset
+            foreach (L250_DLL.Protocol.Events e in new[] { L250_DLL.Protocol.Events.EVENT_HS_BAC_PASS, L250_DLL.Protocol.Events.EVENT_HS_BLOW_TIMEOUT })
+                oLog.Events.Add(new SerializableEventLogDetailItem { EventCode = (int)e, EventDate = dt.AddMinutes(2) });
             foreach (L250_DLL.Protocol.Events e in new[] { L250_DLL.Protocol.Events.EVENT_HS_HIGH_BAC_VIOLATION, L250_DLL.Protocol.Events.EVENT_DISCONNECT_VIOLATION, L250_DLL.Protocol.Events.EVENT_HS_LOCKOUT_VIOLATION })
                 oLog.Events.Add(new SerializableEventLogDetailItem { EventCode = (int)e, EventDate = dt.AddMinutes(3) });
 
@@ -76,9 +79,10 @@ namespace Enterprise.Tests
                 Assert.Equal("0.025", oRows.Rows[0].Cells["evtval"].Value);
                 DataGridViewRow oHeader = ReportGrid(f, "usp_Rpt_EvtLogDetail_Client").Rows[0];
                 Assert.Equal("1", oHeader.Cells["EngineStarts"].Value);
+                Assert.Equal("1", oHeader.Cells["TotalTests"].Value);
                 Assert.Equal("1", oHeader.Cells["TotalWarns"].Value);
                 Assert.Equal("4", oHeader.Cells["TotalViolations"].Value);
-                Assert.Equal("6", oHeader.Cells["TotalEvents"].Value);
+                Assert.Equal("8", oHeader.Cells["TotalEvents"].Value);
             }
         }
 
@@ -141,6 +145,23 @@ namespace Enterprise.Tests
                 Assert.Contains("itemdesc: Monitoring check", sText);
                 Assert.Contains("Description: Cash Payment", sText);
             }
+        }
+
+        [Fact]
+        public void ReportClient_EventlogSummaryCountsTheHandsetsPassesAsTestsAndItsWarnings()
+        {
+            cClientData oClientData = NewClientData();
+            var oLog = new cEventLogSerializable { HandsetSerialNumber = "0250123", ServiceDate = DateTimeOffset.Now };
+            var dt = new DateTimeOffset(2024, 5, 6, 8, 0, 0, TimeSpan.Zero);
+            foreach (L250_DLL.Protocol.Events e in new[] { L250_DLL.Protocol.Events.EVENT_HS_BAC_WARN, L250_DLL.Protocol.Events.EVENT_HS_BAC_PASS, L250_DLL.Protocol.Events.EVENT_HS_BAC_PASS, L250_DLL.Protocol.Events.EVENT_HS_HUM_ABORT })
+                oLog.Events.Add(new SerializableEventLogDetailItem { EventCode = (int)e, EventDate = dt });
+            string sLogFile = Path.Combine(m_sDir, "log.ev2");
+            cEventLogSerializable.EncryptEventlog(oLog, sLogFile);
+
+            string sPdf = new cReportClient(oClientData).GetEventlogSummaryPDF(sLogFile, 1500);
+
+            using (PdfDocument oPdf = PdfDocument.Open(sPdf))
+                Assert.Contains("TotalEvents: 4 TotalTests: 2 TotalWarns: 1", string.Join(" ", oPdf.GetPage(1).GetWords().Select(w => w.Text)));
         }
 
         [Fact]
