@@ -126,7 +126,7 @@ namespace BRIDEVEL_DeviceCommon
 
         /// <summary>
         /// The EventLogCodeID of a raw device event type. The 250 family logs in the same code space: its breath
-        /// warning and pass become the members the summary counts, any other code is kept; sLastCode (the previous
+        /// warning, pass and fail become the members the summary counts, any other code is kept; sLastCode (the previous
         /// converted code) is the context older units need.
         /// </summary>
         public static string ConvertEventCode(string sRawCode, string sLastCode)
@@ -138,6 +138,8 @@ namespace BRIDEVEL_DeviceCommon
                 code = (int)EventLogCodeID.AlcoholWarning;
             else if (code == (int)EventLogCodeID.StartPass)
                 code = (int)EventLogCodeID.ManualRetestResult;
+            else if (code == (int)EventLogCodeID.BreathTestFailAttempt)
+                code = (int)EventLogCodeID.AlcoholFail;
             return code.ToString();
         }
     }

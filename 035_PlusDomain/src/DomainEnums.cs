@@ -102,7 +102,7 @@ namespace PlusDomain
         [EnumMember] BreathTempHigh = 2012,
         [EnumMember] BreathTempLow = 2013,
         [EnumMember] BreathTestFail = 25, // EVENT_HS_HIGH_BAC_VIOLATION
-        [EnumMember] BreathTestFailAttempt = 2015,
+        [EnumMember] BreathTestFailAttempt = 26, // EVENT_HS_BAC_FAILED
         [EnumMember] BreathTestWarn = 56, // EVENT_HS_BAC_WARN
         [EnumMember] BufferError = 2017,
         [EnumMember] BypassStart = 2018,

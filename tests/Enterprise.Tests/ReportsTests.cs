@@ -153,7 +153,7 @@ namespace Enterprise.Tests
             cClientData oClientData = NewClientData();
             var oLog = new cEventLogSerializable { HandsetSerialNumber = "0250123", ServiceDate = DateTimeOffset.Now };
             var dt = new DateTimeOffset(2024, 5, 6, 8, 0, 0, TimeSpan.Zero);
-            foreach (L250_DLL.Protocol.Events e in new[] { L250_DLL.Protocol.Events.EVENT_HS_BAC_WARN, L250_DLL.Protocol.Events.EVENT_HS_BAC_PASS, L250_DLL.Protocol.Events.EVENT_HS_BAC_PASS, L250_DLL.Protocol.Events.EVENT_HS_HUM_ABORT })
+            foreach (L250_DLL.Protocol.Events e in new[] { L250_DLL.Protocol.Events.EVENT_HS_BAC_WARN, L250_DLL.Protocol.Events.EVENT_HS_BAC_PASS, L250_DLL.Protocol.Events.EVENT_HS_BAC_PASS, L250_DLL.Protocol.Events.EVENT_HS_BAC_FAILED, L250_DLL.Protocol.Events.EVENT_HS_HUM_ABORT })
                 oLog.Events.Add(new SerializableEventLogDetailItem { EventCode = (int)e, EventDate = dt });
             string sLogFile = Path.Combine(m_sDir, "log.ev2");
             cEventLogSerializable.EncryptEventlog(oLog, sLogFile);
@@ -161,7 +161,7 @@ namespace Enterprise.Tests
             string sPdf = new cReportClient(oClientData).GetEventlogSummaryPDF(sLogFile, 1500);
 
             using (PdfDocument oPdf = PdfDocument.Open(sPdf))
-                Assert.Contains("TotalEvents: 4 TotalTests: 2 TotalWarns: 1", string.Join(" ", oPdf.GetPage(1).GetWords().Select(w => w.Text)));
+                Assert.Contains("TotalEvents: 5 TotalTests: 2 TotalWarns: 1 TotalFails: 1", string.Join(" ", oPdf.GetPage(1).GetWords().Select(w => w.Text)));
         }
 
         [Fact]
