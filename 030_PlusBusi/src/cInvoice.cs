@@ -53,7 +53,7 @@ namespace PlusBusi
         public object BeginPaidToDT { get; set; }
         public DateTime NextServiceDate { get; set; }
         public object NextMonitorDate { get; set; }
-        public object NextAppointmentDT { get; set; }
+        public DateTime NextAppointmentDT { get; set; }
         public object ProgramTypeID { get; set; }
         public object Indigent { get; set; }
         public object MonitorDiscount { get; set; }
@@ -432,7 +432,7 @@ namespace PlusBusi
         {
             StringBuilder sb = new StringBuilder();
             foreach (Tuple<string, object> oDate in new[] { Tuple.Create("Paid to before this invoice", BeginPaidToDT), Tuple.Create("Paid to after this invoice", PaidToDT),
-                Tuple.Create("Next service", (object)NextServiceDate), Tuple.Create("Next monitor", NextMonitorDate), Tuple.Create("Next appointment", NextAppointmentDT),
+                Tuple.Create("Next service", (object)NextServiceDate), Tuple.Create("Next monitor", NextMonitorDate), Tuple.Create("Next appointment", (object)NextAppointmentDT),
                 Tuple.Create("End of program eligible", ProgEOPEligibleDate) })
                 if (cNull.ToNDateTime(oDate.Item2) != null)
                     sb.AppendLine(oDate.Item1 + ": " + cNull.ToSysDateTime(oDate.Item2).ToShortDateString());

@@ -22,7 +22,7 @@ namespace PlusBusi
         public long? ClientID { get; set; }
         public int? VehicleMakeID { get; set; }
         public string Model { get; set; }
-        public object VehYear { get; set; }
+        public string VehYear { get; set; }
         public string Color { get; set; }
         public string LicensePlate { get; set; }
         public string IssuingState { get; set; }

@@ -632,10 +632,11 @@ namespace BackEnd {
                 return (string)oInvoice["InvoiceID"];
             });
         }
-        /// <summary>A stored invoice moves its vehicle's paid-to and next service dates to the invoice's.</summary>
+        /// <summary>A stored invoice moves its vehicle's paid-to (an MMU invoice's: its MMUPaidToDT) and next service dates and its odometer to the invoice's.</summary>
         private void InvoiceDates(JObject oInvoice) {
             if (!(Vehicle((long?)oInvoice["VehicleID"] ?? 0) is JObject v)) return;
-            if (oInvoice["PaidToDT"]?.Type == JTokenType.Date) v["PaidToDT"] = oInvoice["PaidToDT"];
+            if (oInvoice["PaidToDT"]?.Type == JTokenType.Date) v["PaidToDT"] = D(oInvoice["MMUPaidToDT"]) > DateTime.MinValue ? oInvoice["MMUPaidToDT"] : oInvoice["PaidToDT"];
+            if ((int?)oInvoice["Odometer"] > 0) v["Odometer"] = oInvoice["Odometer"];
             if (oInvoice["NextServiceDate"]?.Type == JTokenType.Date && (DateTime)oInvoice["NextServiceDate"] > DateTime.MinValue) v["NextServiceDate"] = oInvoice["NextServiceDate"];
         }
         private long NextInvoiceNumber(int iLocationID) { return S.NextID("Invoices", "InvoiceNumber", iLocationID * 100000L + 1); }

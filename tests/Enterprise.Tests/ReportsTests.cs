@@ -124,11 +124,11 @@ namespace Enterprise.Tests
             PlusBusi.cClient oClient = PlusBusi.cPlusBusiBase.Create<PlusBusi.cClient>(oClientData.GetJurInfo());
             oClient.ClientID = 71L; oClient.LastName = "Sober"; oClient.DOB = new DateTime(1980, 1, 2);
             PlusBusi.cVehicle oVehicle = PlusBusi.cPlusBusiBase.Create<PlusBusi.cVehicle>(oClientData.GetJurInfo());
-            oVehicle.VehicleID = 7101L; oVehicle.ClientID = 71L; oVehicle.VIN = "1M8GDM9AXKP042788"; oVehicle.VehYear = 2019; oVehicle.Odometer = 48210;
+            oVehicle.VehicleID = 7101L; oVehicle.ClientID = 71L; oVehicle.VIN = "1M8GDM9AXKP042788"; oVehicle.VehYear = "2019"; oVehicle.Odometer = 48210;
             oClientData.GetManifestWork().SaveManifestObject(PlusBusi.ManifestItemType.Client, oClient);
             oClientData.GetManifestWork().SaveManifestObject(PlusBusi.ManifestItemType.Vehicle, oVehicle);
             PlusBusi.cInvoice oInvoice = PlusBusi.cPlusBusiBase.Create<PlusBusi.cInvoice>(oClientData.GetJurInfo());
-            oInvoice.ClientID = 71L; oInvoice.VehicleID = 7101L; oInvoice.InvoiceDate = DateTime.Now; oInvoice.NextAppointmentDT = DateTime.MinValue;
+            oInvoice.ClientID = 71L; oInvoice.VehicleID = 7101L; oInvoice.InvoiceDate = DateTime.Now;
             oInvoice.DetailItems.Add(new cInvoiceDetail(new cInvoiceDetailDR { Description = "Monitoring check", Qty = 1, UnitPrice = 45m }));
             oInvoice.Payments.Add(new cPayment { Description = "Cash", Amt = 45m, PaymentDT = DateTime.Today });
 

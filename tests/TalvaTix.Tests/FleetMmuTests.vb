@@ -68,6 +68,8 @@ Public Class FleetMmuTests
         Assert.Equal(30D, CDec(oInvoice("Payments")(0)("Amt")))
         ' One month paid: the MMU is paid 30 days further (fHmuInvoice.RefreshGrid).
         Assert.Equal(CDate(oInvoice("BeginPaidToDT")).AddDays(30).Date, CDate(oInvoice("MMUPaidToDT")).Date)
+        ' The vehicle is paid to the date the invoice paid the MMU through.
+        Assert.Equal(CDate(oInvoice("MMUPaidToDT")), CDate(m_f.Rows("Vehicles").Single(Function(x) CLng(x("VehicleID")) = 500201)("PaidToDT")))
         oMain.Dispose()
     End Sub
 

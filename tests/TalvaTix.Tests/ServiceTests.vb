@@ -190,6 +190,9 @@ Public Class ServiceTests
                 Assert.Equal("Install", CStr(oInvoice("DetailItems")(0)("Description")))
                 ' The adjustment counts with its type's sign (a courtesy credit takes 5 off).
                 Assert.Equal(-1, CInt(oInvoice("Adjustments").Single()("Factor")))
+                ' The vehicle keeps the invoice's odometer: the next service's reading is checked against it.
+                oClientData.GetDataLocation(ServiceFixture.k_Location).UpdateSnapshot()
+                Assert.Equal(48210, CInt(oClientData.GetVehicleLocal(lVehicleID, ServiceFixture.k_Location).Odometer))
 
                 ' The service the invoice is followed by, with the unit's serials, the client's items and the location's address.
                 Dim oLocation As PlusDataTransfer.cLocationDR = oClientData.GetLocationDR(ServiceFixture.k_Location)
@@ -249,6 +252,32 @@ Public Class ServiceTests
                 Assert.Empty(m_rMessages)
                 Dim oInvoice As JObject = m_f.Rows("Invoices").Single(Function(x) CInt(x("AppointmentID")) = iAppointmentID)
                 Assert.Equal(2, CInt(oInvoice("DetailItems").Single(Function(d) CStr(d("Description")) = "Monitoring check")("Qty")))
+            End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub QuickServiceLeaseAddedToAMonitoringTakesTheDaysCalculated()
+        OnFormsThread(
+            Sub()
+                Dim oClientData As PlusClientData.cClientData = m_f.LoggedInClient()
+                Dim oItems As New PlusBusi.cQuickService.QSInvoiceItems With {.ClientID = 5001, .PaidToDT = Date.Today, .MonIntvl = 30, .FeeGroupID = 2}
+                Using fInvoice As New TalvaTix.fQSInvoice(Nothing, oClientData, PlusDomain.ServiceID.Monitoring, oItems)
+                    fInvoice.AppointmentID = oClientData.LSWebService.QS_CreateApp(500101, PlusDomain.ServiceID.Monitoring, oClientData.DataWebSession)
+                    fInvoice.ClientLocationID = 12
+                    fInvoice.SerialNumber = "0250130"
+                    fInvoice.ClientID = 5001
+                    fInvoice.VehicleID = 500101
+                    fInvoice.NextInvoiceNumber = 1
+                    fInvoice.Show()
+                    Application.DoEvents()
+                    ' Lease (daily), the location's fee linked to the days of a monitoring; 200.00 buys 3 days of the camera monitoring check (55.00 taxed at 6.25 %).
+                    CType(Find(fInvoice, "cbFee"), ComboBox).SelectedValue = 4
+                    Click(Find(fInvoice, "butAddService"))
+                    Find(fInvoice, "txtCalculateDay").Text = "200"
+                    Click(Find(fInvoice, "butCalculateDays"))
+                    Dim rLines = CType(Find(fInvoice, "dgvDetail"), DataGridView).Rows.Cast(Of DataGridViewRow)().Select(Function(r) CType(r.DataBoundItem, PlusDataTransfer.cInvoiceDetail))
+                    Assert.Equal(3, CInt(rLines.Single(Function(d) d.Description = "Lease (daily)").Qty))
+                End Using
             End Sub)
     End Sub
 
