@@ -73,11 +73,14 @@ namespace LSA_DeviceCommon
                 if (p.CanWrite)
                     p.SetValue(this, p.PropertyType.IsValueType ? Activator.CreateInstance(p.PropertyType) : null);
         }
+    }
 
-        /// <summary>True when every option equals the other's.</summary>
-        public bool EqualsPrivate(cClientOptionDR other)
+    public static class cClientOptionDRExtensions
+    {
+        /// <summary>True when every option equals the other's; a client with no options on file (Nothing) equals only another with none.</summary>
+        public static bool EqualsPrivate(this cClientOptionDR oOption, cClientOptionDR other)
         {
-            return other != null && JsonConvert.SerializeObject(this) == JsonConvert.SerializeObject(other);
+            return JsonConvert.SerializeObject(oOption) == JsonConvert.SerializeObject(other);
         }
     }
 }

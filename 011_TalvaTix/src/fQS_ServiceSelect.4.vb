@@ -471,14 +471,14 @@ Partial Public Class fQS_ServiceSelect
         End If
     End Sub
 
-    Private Sub fQS_ServiceSelect_FormClosed(sender As Object, e As System.Windows.Forms.FormClosedEventArgs)
+    Private Sub fQS_ServiceSelect_FormClosed(sender As Object, e As System.Windows.Forms.FormClosedEventArgs) Handles Me.FormClosed
         If Not m_oDevice Is Nothing Then
             m_oDevice.Disconnect()
             m_oDevice.StopLLFWriter()
         End If
     End Sub
 
-    Private Sub fQS_ServiceSelect_FormClosing(sender As Object, e As System.Windows.Forms.FormClosingEventArgs)
+    Private Sub fQS_ServiceSelect_FormClosing(sender As Object, e As System.Windows.Forms.FormClosingEventArgs) Handles Me.FormClosing
         If Not m_oDevice Is Nothing Then
             m_oDevice.Disconnect()
             m_oDevice.StopLLFWriter()

@@ -637,8 +637,7 @@ Partial Public Class fServiceR
             ' Copies matching option setting properties into the device settings.
             StaticValueInjecter.InjectFrom(Of cObjectInjection)(odeviceSettings.Settings, oOption)
 
-            ' A client with no options on file (a new install) starts from an empty set.
-            m_oClientOption = If(m_oClientData.GetClientOptionLocal(iClientID, m_iClientLocationID), New BRIDEVEL_DeviceCommon.cClientOptionDR)
+            m_oClientOption = m_oClientData.GetClientOptionLocal(iClientID, m_iClientLocationID)
 
             sSettingsFilePath = m_oClientData.GetPath(k_sOptionFileName)
 

@@ -135,6 +135,22 @@ Public Class MenuJobTests
     End Sub
 
     <Fact>
+    Public Sub QuickServiceClosedWithItsCloseBoxLetsTheNextConnectFindTheHandset()
+        m_oService.OnFormsThread(
+            Sub()
+                Dim oMain As TalvaTix.fMain = LoggedInMain()
+                GetType(TalvaTix.fMain).GetField("m_oWebService", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).SetValue(oMain, oMain.m_oClientData.LSWebService)
+                ServiceTests.Click(ServiceTests.ToolItem(oMain, "tButQuickService"))
+                oMain.MdiChildren.OfType(Of TalvaTix.fQS_ServiceSelect)().Single().Close()
+                Dim oDevice = CType(PlusDeviceHandler.cDeviceFactory.GetFC250(oMain.m_oClientData, False), PlusDeviceHandler.FC250)
+                Assert.True(oDevice.Connect("", "", False, True, True, False))
+                Assert.Equal("0250123", oDevice.HandsetSerialNumber)
+                oDevice.Disconnect()
+                oMain.Dispose()
+            End Sub)
+    End Sub
+
+    <Fact>
     Public Sub ChangedSolutionIsSavedAtTheBackEndAndKeptForTheNextStart()
         m_oService.OnFormsThread(
             Sub()

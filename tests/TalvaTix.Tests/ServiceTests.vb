@@ -291,6 +291,30 @@ Public Class ServiceTests
     End Sub
 
     <Fact>
+    Public Sub ConsoleInstallForAClientWithNoOptionsOnFileKeepsTheUnifiedBreathVolume()
+        OnFormsThread(
+            Sub()
+                Dim oClientData As PlusClientData.cClientData = m_f.LoggedInClient()
+                oClientData.SettingsGeneral.EventLogDirAppData = IO.Path.Combine(IO.Path.GetTempPath(), "svclogs_" & Guid.NewGuid().ToString("N"))
+                Using f As TalvaTix.fServiceR = ServiceConsole(oClientData)
+                    Const eMember As Reflection.BindingFlags = Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance
+                    Dim oForm As Type = GetType(TalvaTix.fServiceR)
+                    f.ClientLocationID = ServiceFixture.k_Location
+                    ' Client 5002 has no options on file; the install takes the console's option set and then saves what changed.
+                    oForm.GetMethod("GetOptionFilePath", eMember).Invoke(f, New Object() {5002L, 500201L})
+                    oForm.GetMethod("ReviewClientOptions", eMember).Invoke(f, Nothing)
+                    Dim oDevice = CType(oForm.GetProperty("m_oInterlock", eMember).GetValue(f), PlusDeviceHandler.FC250)
+                    Assert.Equal(PlusDeviceHandler.Device.eDeviceReturnValue.Success, oDevice.Install(New PlusDeviceHandler.Device.cIIDInstallObjs With {.iClientID = 5002, .iVehicleID = 500201,
+                        .oClientOptions = CType(oForm.GetField("m_oClientOption", eMember).GetValue(f), LSA_DeviceCommon.cClientOptionDR),
+                        .oDeviceOptions = CType(oForm.GetField("m_oDeviceSettings", eMember).GetValue(f), LSA_DeviceCommon.cDeviceOptionDR)}))
+                    oForm.GetMethod("SaveClientOption", eMember).Invoke(f, Nothing)
+                    ' The unified option set's breath volume, 1.5 L, stays on the unit.
+                    Assert.Equal(15, CInt(oDevice.DownloadClientOptions().FlowAmount))
+                End Using
+            End Sub)
+    End Sub
+
+    <Fact>
     Public Sub CalibrationAtTheServiceConsoleIsSavedForTheBackEnd()
         OnFormsThread(
             Sub()
