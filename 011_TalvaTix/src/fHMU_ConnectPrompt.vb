@@ -151,7 +151,7 @@ Public Class fHMU_ConnectPrompt
             If m_oInstall Is Nothing AndAlso oSelect.ServiceID = PlusDomain.ServiceID.PackageMMU Then iServiceID = PlusDomain.ServiceID.PackageMMU
         Else
             lVehicleID = m_oInstall.VehicleID
-            lClientID = m_oInstall.VehicleID \ 100
+            lClientID = m_oClientData.GetVehicleSnapshotBySerial(m_oInstall.Serial, m_oClientData.GetLocationIDCur()).ClientID
         End If
 
         Dim oVerify As New fClientVehicleVerify(m_fMainForm, m_oClientData, UnitSerial(), lClientID, lVehicleID, PlusDomain.ClientSelectionType.MMU)

@@ -1,5 +1,5 @@
 ''' <summary>
-''' Fleet Service's client selection and the MMU Service's invoice, against the back-end stand-in (ServiceFixture).
+''' Fleet Service's client selection, the MMU Service's client check and its invoice, against the back-end stand-in (ServiceFixture).
 ''' Runs under Xvfb.
 ''' </summary>
 Public Class FleetMmuTests
@@ -9,6 +9,8 @@ Public Class FleetMmuTests
     ''' <summary>Message boxes shown while a test runs: their text; each is closed so that the run goes on.</summary>
     Private ReadOnly m_rMessages As New List(Of String)
     Private WithEvents m_tMessages As New Timer With {.Interval = 250, .Enabled = True}
+    ''' <summary>The client and vehicle each client/vehicle check showed; the check is then declined.</summary>
+    Private ReadOnly m_rVerified As New List(Of Long())
 
     Public Sub New(ByVal f As ServiceFixture)
         m_f = f
@@ -24,6 +26,14 @@ Public Class FleetMmuTests
     Private Sub CloseMessages(sender As Object, e As EventArgs) Handles m_tMessages.Tick
         For Each f As Form In Application.OpenForms.Cast(Of Form).Where(Function(x) x.GetType().Name = "MessageBoxForm").ToList()
             m_rMessages.Add(CStr(f.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)?.GetValue(f)))
+            f.Close()
+        Next
+        For Each f As TalvaTix.fClientVehicleVerify In Application.OpenForms.OfType(Of TalvaTix.fClientVehicleVerify)().Where(Function(x) x.Visible).ToList()
+            m_rVerified.Add({f.ClientID, f.VehicleID})
+            Click(Find(f, "butNotCorrect"))
+        Next
+        ' A client not on file makes the check open the client selection: it is left unanswered.
+        For Each f As TalvaTix.fClientSelection In Application.OpenForms.OfType(Of TalvaTix.fClientSelection)().ToList()
             f.Close()
         Next
     End Sub
@@ -71,6 +81,35 @@ Public Class FleetMmuTests
         ' The vehicle is paid to the date the invoice paid the MMU through.
         Assert.Equal(CDate(oInvoice("MMUPaidToDT")), CDate(m_f.Rows("Vehicles").Single(Function(x) CLng(x("VehicleID")) = 500201)("PaidToDT")))
         oMain.Dispose()
+    End Sub
+
+    <Fact>
+    Public Sub MmuMonitorOfAnInstalledUnitChecksTheClientOfItsVehicle()
+        Dim oClientData As PlusClientData.cClientData = m_f.LoggedInClient()
+        ' Client 5002's vehicle 770001 (a number not made of the client's) holds the MMU's sampler 0250123.
+        Dim oVehicle As PlusBusi.cVehicle = PlusBusi.cPlusBusiBase.Create(Of PlusBusi.cVehicle)(oClientData.GetJurInfo())
+        oVehicle.VehicleID = 770001L : oVehicle.ClientID = 5002L : oVehicle.VehYear = "2021" : oVehicle.Model = "Escape"
+        oClientData.GetManifestWork().SaveManifestObject(PlusBusi.ManifestItemType.Vehicle, oVehicle)
+        oClientData.GetManifestWork().CompleteManifestAndSync()
+        oClientData.LSWebService.RecordInstallChange(oClientData.DataWebSession, oClientData.GetJurisdictionID(), New PlusDataTransfer.cInstallChangeDR With {
+            .Action = PlusDataTransfer.eInstallChangeType.INSTALL, .ClientID = 5002, .VehicleID = 770001, .Serial = "0250123", .LocationID = 12, .WebUserID = 101, .dtChangeDate = Date.Now})
+        oClientData.GetDataLocation(ServiceFixture.k_Location).UpdateSnapshot()
+        Dim oSim As New DeviceSimulator.Simulator(0, 250123, 0, False, False, 0.08F, True)
+        oSim.Start()
+        Environment.SetEnvironmentVariable("DEVICE_SIMULATOR", "127.0.0.1:" & oSim.Port)
+        Dim oMain As New TalvaTix.fMain()
+        oMain.m_oClientData = oClientData
+        Try
+            Dim f As New TalvaTix.fHMU_ConnectPrompt(oMain, oClientData, oClientData.LSWebService)
+            Assert.True(f.Connect())
+            Click(Find(f, "butMonitor"))
+            ' The check shows the vehicle's client with the vehicle.
+            Assert.Equal({5002L, 770001L}, m_rVerified.Single())
+            f.Close()
+        Finally
+            oMain.Dispose()
+            oSim.Stop()
+        End Try
     End Sub
 
     Private Shared Function Find(ByVal f As Control, ByVal sName As String) As Control
