@@ -125,7 +125,7 @@ namespace PlusClientHelper
                 Phone = oClient.HomePhone,
                 WorkPhone = oClient.WorkPhone,
                 WorkExtension = oClient.WorkExtension,
-                dob = oClient.DOB.ToString(),
+                dob = Convert.ToString(oClient.DOB),
                 License = oClient.DLNum,
                 County = oClient.County,
                 cProbationOfficer = oSnapshotVehicle.POName,
@@ -178,7 +178,7 @@ namespace PlusClientHelper
             }
             else
             {
-                oRptInvoiceDR.vOdometer = oVehicle.Odometer.ToString();
+                oRptInvoiceDR.vOdometer = Convert.ToString(oVehicle.Odometer);
             }
 
             oRptInvoiceDR.vYear = oVehicle.VehYear.ToString();

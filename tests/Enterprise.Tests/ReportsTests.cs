@@ -122,13 +122,13 @@ namespace Enterprise.Tests
         }
 
         [Fact]
-        public void ReportClient_InvoicePdfOfAVehicleMadeOfflineListsItsLinesAndPayments()
+        public void ReportClient_InvoicePdfOfAVehicleMadeOfflineWithoutDobOrOdometerListsItsLinesAndPayments()
         {
             cClientData oClientData = NewClientData();
             PlusBusi.cClient oClient = PlusBusi.cPlusBusiBase.Create<PlusBusi.cClient>(oClientData.GetJurInfo());
-            oClient.ClientID = 71L; oClient.LastName = "Sober"; oClient.DOB = new DateTime(1980, 1, 2);
+            oClient.ClientID = 71L; oClient.LastName = "Sober"; // no date of birth
             PlusBusi.cVehicle oVehicle = PlusBusi.cPlusBusiBase.Create<PlusBusi.cVehicle>(oClientData.GetJurInfo());
-            oVehicle.VehicleID = 7101L; oVehicle.ClientID = 71L; oVehicle.VIN = "1M8GDM9AXKP042788"; oVehicle.VehYear = "2019"; oVehicle.Odometer = 48210;
+            oVehicle.VehicleID = 7101L; oVehicle.ClientID = 71L; oVehicle.VIN = "1M8GDM9AXKP042788"; oVehicle.VehYear = "2019"; // no odometer, none on the invoice
             oClientData.GetManifestWork().SaveManifestObject(PlusBusi.ManifestItemType.Client, oClient);
             oClientData.GetManifestWork().SaveManifestObject(PlusBusi.ManifestItemType.Vehicle, oVehicle);
             PlusBusi.cInvoice oInvoice = PlusBusi.cPlusBusiBase.Create<PlusBusi.cInvoice>(oClientData.GetJurInfo());
