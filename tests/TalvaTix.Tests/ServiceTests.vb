@@ -298,8 +298,9 @@ Public Class ServiceTests
             Sub()
                 Dim oClientData As PlusClientData.cClientData = m_f.LoggedInClient()
                 Dim oItems As New PlusBusi.cQuickService.QSInvoiceItems With {.ClientID = 5001, .PaidToDT = Date.Today, .MonIntvl = 30, .FeeGroupID = 2}
-                Using fInvoice As New TalvaTix.fQSInvoice(Nothing, oClientData, PlusDomain.ServiceID.Monitoring, oItems)
-                    fInvoice.AppointmentID = oClientData.LSWebService.QS_CreateApp(500101, PlusDomain.ServiceID.Monitoring, oClientData.DataWebSession)
+                ' The Quick Service monitor's invoice is a scheduled calibration (fQS_ServiceSelect.btnMonitor_Click).
+                Using fInvoice As New TalvaTix.fQSInvoice(Nothing, oClientData, PlusDomain.ServiceID.SCHEDULED_CAL, oItems)
+                    fInvoice.AppointmentID = oClientData.LSWebService.QS_CreateApp(500101, PlusDomain.ServiceID.SCHEDULED_CAL, oClientData.DataWebSession)
                     fInvoice.ClientLocationID = 12
                     fInvoice.SerialNumber = "0250130"
                     fInvoice.ClientID = 5001
