@@ -483,7 +483,7 @@ namespace BackEnd {
         public int QS_CreateInstantAppointment(DataWebSession session, int jurisdictionID, long vehicleID, DateTime? beginDT, int serviceType, int locationID, int webUserID) {
             return Write(() => NewAppointment((long?)Vehicle(vehicleID)?["ClientID"] ?? 0, vehicleID, locationID, serviceType, beginDT ?? DateTime.Now));
         }
-        public List<cAppointmentDR> GetClientAppointments(DataWebSession session, int jurisdictionID, long clientID, int webUserID) { return Read(() => Store.AsList<cAppointmentDR>(S.Rows("Appointments", "ClientID", clientID))); }
+        public List<cAppointmentDR> GetClientAppointments(DataWebSession session, int jurisdictionID, long clientID, int webUserID) { return Read(() => S.Appointments(S.Rows("Appointments", "ClientID", clientID))); }
         public string QS_GetAppointmentsForLocation(DataWebSession session, int locationID, int jurisdictionID) {
             return Read(() => J(Store.AsList<cAppointmentDR>(S.Rows("Appointments", "LocationID", locationID).Where(a => ((DateTime)a["BeginDT"]).Date == DateTime.Today))));
         }
@@ -498,7 +498,7 @@ namespace BackEnd {
             DateTime dtFrom = fromDT ?? DateTime.Now.AddHours(-hours), dtTo = dtFrom.AddHours(2 * hours);
             return Read(() => {
                 var colVehicles = ActiveInstalls().Where(r => (string)r["Serial"] == handsetSerial).Select(r => (long)r["VehicleID"]).ToList();
-                return Store.AsList<cAppointmentDR>(S.Rows("Appointments").Where(a => colVehicles.Contains((long?)a["VehicleID"] ?? 0) && (int)a["AppointmentStatusID"] != k_StatusKept && (DateTime)a["BeginDT"] >= dtFrom && (DateTime)a["BeginDT"] <= dtTo));
+                return S.Appointments(S.Rows("Appointments").Where(a => colVehicles.Contains((long?)a["VehicleID"] ?? 0) && (int)a["AppointmentStatusID"] != k_StatusKept && (DateTime)a["BeginDT"] >= dtFrom && (DateTime)a["BeginDT"] <= dtTo));
             });
         }
         public void MarkAppointmentsKeptForDate(DataWebSession session, int jurisdictionID, string by, long id, List<int> apptTypes, DateTime keptDT) {

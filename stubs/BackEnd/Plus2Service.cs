@@ -53,7 +53,7 @@ namespace BackEnd {
 
         /// <summary>The client's appointments.</summary>
         public List<cAppointmentDR> GetMonitorAppointments(string sSessionToken, long lClientID) {
-            lock (S.Lock) return Store.AsList<cAppointmentDR>(S.Rows("Appointments", "ClientID", lClientID));
+            lock (S.Lock) return S.Appointments(S.Rows("Appointments", "ClientID", lClientID));
         }
     }
 }

@@ -71,5 +71,12 @@ namespace BackEnd {
         public static List<T> AsList<T>(IEnumerable<JToken> colRows) {
             return colRows.Select(As<T>).ToList();
         }
+
+        /// <summary>Appointment rows as the back end gives them: each with its client's "FirstName LastName" as ClientFullName.</summary>
+        public List<PlusDataTransfer.cAppointmentDR> Appointments(IEnumerable<JToken> colRows) {
+            List<PlusDataTransfer.cAppointmentDR> colAppts = AsList<PlusDataTransfer.cAppointmentDR>(colRows);
+            foreach (var a in colAppts) { JObject c = Find("Clients", "ClientID", a.ClientID); a.ClientFullName = c == null ? null : c["FirstName"] + " " + c["LastName"]; }
+            return colAppts;
+        }
     }
 }

@@ -251,6 +251,10 @@ Public Class ServiceTests
                 Dim rSteps As List(Of TalvaTix.ServiceStep) = oService.Steps.Where(Function(x) x.Name <> "Download event log").ToList()
                 Assert.True(oService.RunService(rSteps, False) = PlusDeviceHandler.Device.eDeviceReturnValue.SUCCESSFUL, String.Join(vbLf, m_rMessages))
                 oDevice.Disconnect()
+                ' Connected again, as the next Quick Service does (fQS_ServiceSelect takes the client's name from it), the new unit gives its client.
+                Dim oAgain As PlusDeviceHandler.FC250 = ConnectedDevice(oClientData)
+                Assert.Equal("Sam Sober", oAgain.FirstName & " " & oAgain.LastName)
+                oAgain.Disconnect()
             End Sub)
         oOld.Stop()
         oNew.Stop()

@@ -197,6 +197,10 @@ namespace PlusDeviceHandler
                 : SamplerBoardConnected ? m_oDevice.GetPAMV3Options(L250_DLL.Protocol.DeviceType.PRO_MMU_BASE_DEVICE)?.vehicleId : null) ?? 0;
             VehicleID = (long)lVehicle;
             ClientID = VehicleID / 100;
+            // The handset keeps no name: the client's is the one the client data keeps for the location.
+            PlusBusi.cClient oClient = ClientID > 0 ? m_oClientData?.GetClientLocal(ClientID, m_oClientData.GetLocationIDCur()) : null;
+            FirstName = oClient?.FirstName;
+            LastName = oClient?.LastName;
             return true;
         }
 
