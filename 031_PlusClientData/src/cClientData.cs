@@ -35,7 +35,7 @@ namespace PlusClientData {
 
         private readonly string m_sVersion;
         private readonly string m_sDir;
-        private readonly Mutex m_oLLFMutex = new Mutex();
+        private static readonly Mutex m_oLLFMutex = new Mutex();   // one LLF file a day for the whole process, whichever client data writes it
         private readonly object m_oLogLock = new object();
         private bool m_bOnline;
         private Timer m_oOnlineTimer;
