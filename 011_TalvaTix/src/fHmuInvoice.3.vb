@@ -187,6 +187,7 @@ Partial Public Class fHmuInvoice
         Next
 
         dgvDetail.Refresh()
+        m_oBusi.UpdateTotals()
 
         '8/4/15 New formula for how many days they pay for....
 

@@ -59,11 +59,7 @@ Public Class FleetMmuTests
         Dim oClientData As PlusClientData.cClientData = m_f.LoggedInClient()
         Dim oMain As New TalvaTix.fMain()
         oMain.m_oClientData = oClientData
-        ' What fHMU_ConnectPrompt hands the invoice after an MMU monitor of client 5002's vehicle.
-        Dim oArgs As New PlusDeviceHandler.Device.MMUServiceArgs With {
-            .ServiceID = PlusDomain.ServiceID.PAM_MonthlyMonitor, .ClientID = 5002, .VehicleID = 500201, .LocationID = 12, .JurisdictionID = 1,
-            .WebUserID = 101, .FeeGroupID = 1, .MMU_MonitorInterval = 30, .MMU_MonitorIntervalUnit = "D", .MMU_BaseSerial = "0250126",
-            .AppointmentID = oClientData.LSWebService.QS_CreateInstantAppointment(oClientData.DataWebSession, 1, 500201, Date.Now, PlusDomain.ServiceID.PAM_MonthlyMonitor, 12, 101)}
+        Dim oArgs As PlusDeviceHandler.Device.MMUServiceArgs = MmuMonitorArgs(oClientData)
         Using f As New TalvaTix.fHmuInvoice(oMain, oClientData, PlusDomain.ServiceID.PAM_MonthlyMonitor, oArgs)
             f.Show()
             Application.DoEvents()
@@ -82,6 +78,35 @@ Public Class FleetMmuTests
         Assert.Equal(CDate(oInvoice("MMUPaidToDT")), CDate(m_f.Rows("Vehicles").Single(Function(x) CLng(x("VehicleID")) = 500201)("PaidToDT")))
         oMain.Dispose()
     End Sub
+
+    <Fact>
+    Public Sub MmuInvoiceTotalsFollowTheMonitorMonths()
+        Dim oClientData As PlusClientData.cClientData = m_f.LoggedInClient()
+        Dim oMain As New TalvaTix.fMain()
+        oMain.m_oClientData = oClientData
+        Dim oArgs As PlusDeviceHandler.Device.MMUServiceArgs = MmuMonitorArgs(oClientData)
+        Using f As New TalvaTix.fHmuInvoice(oMain, oClientData, PlusDomain.ServiceID.PAM_MonthlyMonitor, oArgs)
+            f.Show()
+            Application.DoEvents()
+            ' Three months of the 120.00 monthly fee, taxed at 6.25%.
+            CType(Find(f, "dgvDetail"), DataGridView).Rows(0).Cells(1).Value = CShort(3)
+            Find(f, "txtPaymentAmt").Text = "30"
+            Click(Find(f, "butAddPayment"))
+            Click(Find(f, "butSave"))
+        End Using
+        Dim oInvoice As JObject = m_f.Rows("Invoices").Single(Function(x) CInt(x("AppointmentID")) = oArgs.AppointmentID)
+        Assert.Equal(360D, CDec(oInvoice("TaxableAmt")))
+        Assert.Equal(382.5D, CDec(oInvoice("InvoiceAmt")))
+        oMain.Dispose()
+    End Sub
+
+    ''' <summary>What fHMU_ConnectPrompt hands the invoice after an MMU monitor of client 5002's vehicle.</summary>
+    Private Shared Function MmuMonitorArgs(ByVal oClientData As PlusClientData.cClientData) As PlusDeviceHandler.Device.MMUServiceArgs
+        Return New PlusDeviceHandler.Device.MMUServiceArgs With {
+            .ServiceID = PlusDomain.ServiceID.PAM_MonthlyMonitor, .ClientID = 5002, .VehicleID = 500201, .LocationID = 12, .JurisdictionID = 1,
+            .WebUserID = 101, .FeeGroupID = 1, .MMU_MonitorInterval = 30, .MMU_MonitorIntervalUnit = "D", .MMU_BaseSerial = "0250126",
+            .AppointmentID = oClientData.LSWebService.QS_CreateInstantAppointment(oClientData.DataWebSession, 1, 500201, Date.Now, PlusDomain.ServiceID.PAM_MonthlyMonitor, 12, 101)}
+    End Function
 
     <Fact>
     Public Sub MmuMonitorOfAnInstalledUnitChecksTheClientOfItsVehicle()
