@@ -9,7 +9,7 @@ namespace PlusDataTransfer
         public string EvtDesc { get; set; }
         public string EvtVal { get; set; }
         public int EventLogCodeID { get; set; }
-        public int AlertEventLogCodeID { get; set; }
+        public int AlertEventLogCodeID { get; set; } = -1;
         public string Alert { get; set; }
         public string PhotoFile { get; set; }
     }

@@ -120,7 +120,7 @@ namespace PlusDomain
         [EnumMember] EngineStopLong = 2030,
         [EnumMember] EngineStopped = 2031,
         [EnumMember] EngineStopUnexpected = 2032,
-        [EnumMember] FeatureLLFErrorBeg = 2033,
+        [EnumMember] FeatureLLFErrorBeg = 24, // EVENT_TEMPORARY_LOCKOUT
         [EnumMember] FeatureLLFErrorEnd = 533, // EVENT_HS_TEMPORARY_LOCKOUT_ENDS
         [EnumMember] FSAStartFail = 2035,
         [EnumMember] FSAStartPass = 2036,

@@ -87,6 +87,24 @@ namespace Enterprise.Tests
         }
 
         [Fact]
+        public void EventLogSummary_ListsATemporaryLockoutsStartAndEnd()
+        {
+            var oLog = new cEventLogSerializable { HandsetSerialNumber = "FC1001", RelaySerialNumber = "R7", HandsetFirmwareVersion = "2.1", ServiceDate = DateTimeOffset.Now };
+            var dt = new DateTimeOffset(2024, 5, 6, 8, 0, 0, TimeSpan.Zero);
+            oLog.Events.Add(new SerializableEventLogDetailItem { EventCode = (int)L250_DLL.Protocol.Events.EVENT_TEMPORARY_LOCKOUT, EventDate = dt });
+            oLog.Events.Add(new SerializableEventLogDetailItem { EventCode = (int)L250_DLL.Protocol.Events.EVENT_HS_TEMPORARY_LOCKOUT_ENDS, EventDate = dt.AddMinutes(5) });
+
+            using (var f = new fSSRS_ReportViewer(true, false) { client = NewClientData(), eventlog = oLog, odometer = 1234 })
+            {
+                f.Show();
+                Application.DoEvents();
+
+                DataGridView oRows = ReportGrid(f, "usp_Rpt_VA_Summary_Details");
+                Assert.Equal(new[] { "Temporary lockouts", "Temporary lockouts" }, oRows.Rows.Cast<DataGridViewRow>().Select(r => r.Cells["summarydesc"].Value));
+            }
+        }
+
+        [Fact]
         public void MergeDocs_WritesOneFileWithEachCopyOfTheServiceTemplates()
         {
             cClientData oClientData = NewClientData();
@@ -162,6 +180,30 @@ namespace Enterprise.Tests
 
             using (PdfDocument oPdf = PdfDocument.Open(sPdf))
                 Assert.Contains("TotalEvents: 5 TotalTests: 2 TotalWarns: 1 TotalFails: 1", string.Join(" ", oPdf.GetPage(1).GetWords().Select(w => w.Text)));
+        }
+
+        [Fact]
+        public void ReportClient_EventlogSummarySectionsHoldTheRowsAroundTheirEventsOnce()
+        {
+            cClientData oClientData = NewClientData();
+            var oLog = new cEventLogSerializable { HandsetSerialNumber = "0250123", ServiceDate = DateTimeOffset.Now };
+            var dt = new DateTimeOffset(2024, 5, 6, 8, 0, 0, TimeSpan.Zero);
+            // warnings at 0 and 4 among passes, a power disconnect (None) at 12; row 8 is near neither
+            for (int i = 0; i < 13; i++)
+                oLog.Events.Add(new SerializableEventLogDetailItem { EventCode = (int)(i % 4 == 0 && i < 8 ? L250_DLL.Protocol.Events.EVENT_HS_BAC_WARN : i == 12 ? L250_DLL.Protocol.Events.EVENT_POWER_DISCONNECT : L250_DLL.Protocol.Events.EVENT_HS_BAC_PASS), EventDate = dt.AddHours(i) });
+            string sLogFile = Path.Combine(m_sDir, "log.ev2");
+            cEventLogSerializable.EncryptEventlog(oLog, sLogFile);
+
+            new cReportClient(oClientData).GetEventlogSummaryPDF(sLogFile, 1500);
+
+            Func<EventLogCodeID, List<cRptEventLogDetailDR>> fSection = n => {
+                using (var oReader = new StreamReader(oClientData.GetPath("eventlogdetails_" + (int)n + ".xml")))
+                    return (List<cRptEventLogDetailDR>)new System.Xml.Serialization.XmlSerializer(typeof(List<cRptEventLogDetailDR>)).Deserialize(oReader);
+            };
+            List<cRptEventLogDetailDR> colWarn = fSection(EventLogCodeID.AlcoholWarning), colNone = fSection(EventLogCodeID.None);
+            Assert.Equal(8, colWarn.Select(r => r.EvtDT).Distinct().Count());
+            Assert.Equal(8, colWarn.Count);
+            Assert.Equal(new[] { "", "", "", "**" }, colNone.Select(r => r.Alert ?? ""));
         }
 
         [Fact]
