@@ -272,7 +272,7 @@ namespace PlusClientData {
         /// login of that user kept on disk. null when refused.
         /// </summary>
         public cSecurityLocalLoginDR Login(string sUserName, string sPassword) {
-            string sCache = GetPath(k_LoginCache);
+            string sCache = GetPath(sUserName.ToLowerInvariant() + "_" + k_LoginCache);
             if (OnlineCheck()) {
                 cSecurityLocalLoginDR oDR = LSWebService.IID_Login(sUserName, sPassword);
                 if (oDR == null) return null;

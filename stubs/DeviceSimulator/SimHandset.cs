@@ -37,7 +37,7 @@ namespace DeviceSimulator
         public byte[] FirmwareImage { get; private set; }
         public uint FirmwareChecksum { get; private set; }
 
-        public SimHandset(Simulator sim, uint serial, ushort firmware, float brac, bool sampler = false)
+        public SimHandset(Simulator sim, uint serial, ushort firmware, float brac, bool sampler = false, ulong vehicle = 0)
             : base(sim, sampler ? Protocol.DeviceType.PRO_PAMV3_SAMPLER_DEVICE : Protocol.DeviceType.PRO_FC250_HANDSET_DEVICE, serial, firmware)
         {
             m_brac = brac;
@@ -72,7 +72,7 @@ namespace DeviceSimulator
             Reads[Protocol.Commands.PRO_CMD_READ_CALIBRATION_PKT] = Protocol.PacketType.PRO_PKT_TYPE_HANDSET_CALIBRATION;
             Reads[Protocol.Commands.PRO_CMD_READ_SERVICE_PROVIDER_PKT] = Protocol.PacketType.PRO_PKT_TYPE_SERVICE_PROVIDER;
             Blocks[Protocol.PacketType.PRO_PKT_TYPE_SERVICE_PROVIDER] = Preamble(Protocol.MagicNumber.PRO_MAGIC_NUMBER_SERVICE_PROVIDER, 0, 363);
-            SeedOptions();
+            SeedOptions(vehicle);
             Blocks[Protocol.PacketType.PRO_PKT_TYPE_BLOW] = Preamble(Protocol.MagicNumber.PRO_MAGIC_NUMBER_BLOW_BLOCK, 0, 100);
             Blocks[Protocol.PacketType.PRO_PKT_TYPE_FC_ANALYSIS] = Preamble(Protocol.MagicNumber.PRO_MAGIC_NUMBER_ANALYSIS_METHOD, 0, 100);
             Blocks[Protocol.PacketType.PRO_PKT_TYPE_HANDSET_CALIBRATION] = Preamble(Protocol.MagicNumber.PRO_MAGIC_NUMBER_CALIBRATION, 0, 300);
@@ -107,12 +107,14 @@ namespace DeviceSimulator
             throw new InvalidOperationException("field not found");
         }
 
-        void SeedOptions()
+        /// <summary>Blank options (as a zap leaves them) but for the vehicle the handset is installed on.</summary>
+        void SeedOptions(ulong vehicle = 0)
         {
             int trim = m_appFirmware / 10;
             Protocol.HandsetOptions hs = new Protocol.HandsetOptions();
             hs.preamble.layout = (byte)(trim >= 1118 ? 22 : trim == 111 ? 21 : trim >= 109 ? 20 : trim == 108 ? 19 : 18);
             hs.preamble.length = (ushort)(trim >= 1118 ? 823 : trim == 111 ? 791 : trim >= 109 ? 709 : trim == 108 ? 673 : 655);
+            hs.vehicleId = vehicle;
             Blocks[Protocol.PacketType.PRO_PKT_TYPE_HANDSET_OPTIONS] = Fit(hs.ToByteArray(), hs.preamble.length);
             Protocol.Engineering eng = new Protocol.Engineering();
             if (trim >= 107 && trim <= 109)

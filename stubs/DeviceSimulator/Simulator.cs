@@ -1,6 +1,7 @@
 // Stand-in for the L250 interlock hardware behind the FTDI USB link: a handset (with a relay and a camera when
 // asked for) speaking the packet protocol of L250_DLL, over TCP on 127.0.0.1 (stubs/FTD2XX_NET dials it).
-// Usage: DeviceSimulator [--port 9250] [--serial 250123] [--fw 1115] [--relay] [--camera] [--mmu] [--brac 0.080]
+// Usage: DeviceSimulator [--port 9250] [--serial 250123] [--vehicle 0] [--fw 1115] [--relay] [--camera] [--mmu] [--brac 0.080]
+// --vehicle: the vehicle the handset is installed on (its options' vehicle id).
 // --mmu: an MMU (PAMv3 controller base and its sampler board, firmware 1005) in place of the handset.
 using System;
 using System.Collections.Generic;
@@ -25,10 +26,10 @@ namespace DeviceSimulator
 
         const ushort PAMV3_FIRMWARE = 1005;
 
-        public Simulator(int port, uint serial, ushort firmware, bool relay, bool camera, float brac, bool mmu = false)
+        public Simulator(int port, uint serial, ushort firmware, bool relay, bool camera, float brac, bool mmu = false, ulong vehicle = 0)
         {
             m_listener = new TcpListener(IPAddress.Loopback, port);
-            Handset = new SimHandset(this, serial, mmu ? PAMV3_FIRMWARE : firmware, brac, mmu);
+            Handset = new SimHandset(this, serial, mmu ? PAMV3_FIRMWARE : firmware, brac, mmu, vehicle);
             m_units.Add(Handset);
             if (mmu)
                 m_units.Add(new SimUnit(this, Protocol.DeviceType.PRO_MMU_BASE_DEVICE, serial + 3, PAMV3_FIRMWARE) { OptionsPeer = Handset });
@@ -42,6 +43,7 @@ namespace DeviceSimulator
         {
             int port = 9250;
             uint serial = 250123;
+            ulong vehicle = 0;
             ushort fw = 1115;
             float brac = 0.080f;
             bool relay = false, camera = false, mmu = false;
@@ -51,6 +53,7 @@ namespace DeviceSimulator
                 {
                     case "--port": port = int.Parse(args[++i]); break;
                     case "--serial": serial = uint.Parse(args[++i]); break;
+                    case "--vehicle": vehicle = ulong.Parse(args[++i]); break;
                     case "--fw": fw = ushort.Parse(args[++i]); break;
                     case "--brac": brac = float.Parse(args[++i], System.Globalization.CultureInfo.InvariantCulture); break;
                     case "--relay": relay = true; break;
@@ -58,7 +61,7 @@ namespace DeviceSimulator
                     case "--mmu": mmu = true; break;
                 }
             }
-            Simulator sim = new Simulator(port, serial, fw, relay, camera, brac, mmu);
+            Simulator sim = new Simulator(port, serial, fw, relay, camera, brac, mmu, vehicle);
             sim.Start();
             Console.WriteLine("Device simulator: " + (mmu ? "MMU base " + (serial + 3) + ", sampler " : "handset ") + serial + " on 127.0.0.1:" + sim.Port);
             Thread.Sleep(Timeout.Infinite);

@@ -85,6 +85,20 @@ namespace Enterprise.Tests
         }
 
         [Fact]
+        public void Login_OfflineTakesEachUsersLastOnlineLogin()
+        {
+            var oClientData = new cClientData("1.0");
+            Assert.NotNull(oClientData.Login("tech", "tech123"));
+            Assert.NotNull(oClientData.Login("admin", "admin123"));
+
+            var oOffline = new cClientData("1.0");
+            oOffline.m_oAppConfig.Config.AppSettings.Settings[cClientData.k_Cfg_WebServicesURL].Value = "http://127.0.0.1:1/LSWebService.svc"; // the back end is gone
+            Assert.Equal("tech", oOffline.Login("tech", "tech123")?.UserName);
+            Assert.Equal("admin", oOffline.Login("admin", "admin123")?.UserName);
+            Assert.False(oOffline.IsOnline());
+        }
+
+        [Fact]
         public void StaticData_IsDownloadedAndReadBack()
         {
             cClientData oClientData = m_oBackEnd.LoggedInClient();
