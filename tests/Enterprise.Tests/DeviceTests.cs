@@ -205,6 +205,31 @@ namespace Enterprise.Tests
         }
 
         [Fact]
+        public void Keep_awake_leaves_commands_and_event_log_downloads_whole()
+        {
+            // The keep-awake timer's status reads, fired again and again while commands go and the log comes down.
+            MethodInfo keepAwake = typeof(L250).GetMethod("KeepDevicesAwake", BindingFlags.Instance | BindingFlags.NonPublic);
+            string file = Path.Combine(Path.GetTempPath(), "devtest_" + Guid.NewGuid().ToString("N") + ".ev2");
+            bool downloading = true;
+            Thread tick = new Thread(() => { while (downloading) { keepAwake.Invoke(m_f.Device.m_oDevice, new object[] { null, null }); Thread.Sleep(5); } });
+            tick.Start();
+            try
+            {
+                for (int i = 0; i < 5; i++)
+                {
+                    Assert.Equal(1, m_f.Device.m_oDevice.HandsetPlayTune(Protocol.HandsetTunes.TUNE_SOUND_OF_SILENCE));
+                    Assert.Equal(PlusDeviceHandler.Device.eEventLogDownloadResult.Success, m_f.Device.DownloadEventLog(PlusDomain.EventLogServiceID.Calibration, false, ref file, false, true, true, false, null, false, false, false).result);
+                }
+            }
+            finally
+            {
+                downloading = false;
+                tick.Join();
+                File.Delete(file);
+            }
+        }
+
+        [Fact]
         public void Clock_sync_sets_the_units_clock()
         {
             Assert.True(m_f.Device.m_oDevice.SetCurrentTime(new DateTime(2030, 1, 2, 3, 4, 5)) > 0);

@@ -618,24 +618,28 @@ namespace L250_DLL
                 Log(LogLevel.DEBUG, "Sending " + command.ToString() + "(" + ((UInt16)command).ToString() + ") to " + device.ToString() + "detai1: " + detail1.ToString());
 
             //Send the packet
-            SendPacket(ref pkt, immediate);
-
-            // Reset before waiting, so the ack check reads a fresh packet and never an earlier
-            // command's.
-            m_CommandIn = new Protocol.CommandPacket();
-            //Wait for a response packet
-            if (waitForAck && command != Protocol.Commands.PRO_CAM_CMD_ACK_LAST_PACKET && command != Protocol.Commands.PRO_CMD_HS_ACK_LAST_PACKET && command != Protocol.Commands.PRO_CMD_ACK_PC_COMMAND && command != Protocol.Commands.PRO_CMD_REQUEST_FIRMWARE && CommandAckExpected(device))
+            // One command at a time awaits its ack: the keep-awake timer's status reads wait their turn.
+            lock (m_commandLock)
             {
-                if (WaitForRxPacket(Protocol.PacketType.PRO_PKT_TYPE_COMMAND, device, 2000))
+                SendPacket(ref pkt, immediate);
+
+                // Reset before waiting, so the ack check reads a fresh packet and never an earlier
+                // command's.
+                m_CommandIn = new Protocol.CommandPacket();
+                //Wait for a response packet
+                if (waitForAck && command != Protocol.Commands.PRO_CAM_CMD_ACK_LAST_PACKET && command != Protocol.Commands.PRO_CMD_HS_ACK_LAST_PACKET && command != Protocol.Commands.PRO_CMD_ACK_PC_COMMAND && command != Protocol.Commands.PRO_CMD_REQUEST_FIRMWARE && CommandAckExpected(device))
                 {
-                    // detail1 of the ack must echo the command code, so an ack meant for another
-                    // command is rejected.
-                    if (m_CommandIn.command != Protocol.Commands.PRO_CMD_ACK_PC_COMMAND || m_CommandIn.detail1 != (uint)command)
-                        return -1; //Kind of makes sense
-                }
-                else
-                {
-                    return 0;
+                    if (WaitForRxPacket(Protocol.PacketType.PRO_PKT_TYPE_COMMAND, device, 2000))
+                    {
+                        // detail1 of the ack must echo the command code, so an ack meant for another
+                        // command is rejected.
+                        if (m_CommandIn.command != Protocol.Commands.PRO_CMD_ACK_PC_COMMAND || m_CommandIn.detail1 != (uint)command)
+                            return -1; //Kind of makes sense
+                    }
+                    else
+                    {
+                        return 0;
+                    }
                 }
             }
             return 1;

@@ -14,6 +14,8 @@ namespace L250_DLL
         /// <summary>A device that sent nothing for this long (two keep-awake periods and a margin) is dropped.</summary>
         private const int DEVICE_SILENT_TIMEOUT_MS = 65000;
         private const int MASTER_POLL_MS = 500;
+        /// <summary>Held by a command from its send until its ack is in (SendCommand), and by the keep-awake round.</summary>
+        private readonly object m_commandLock = new object();
 
         /// <summary>
         /// Builds the wire frame of a packet: preamble, blockLength bytes of block, the 16-bit wrapping sum
@@ -435,18 +437,25 @@ namespace L250_DLL
         /// <summary>Asks every connected unit for its status so none of them goes to sleep.</summary>
         private void KeepDevicesAwake(object sender, ElapsedEventArgs e)
         {
-            if (handsetInfo.isConnected)
-                SendCommand(Protocol.DeviceType.PRO_FC250_HANDSET_DEVICE, Protocol.Commands.PRO_CMD_READ_HANDSET_STATUS_PKT, false, 0, 0, 0, false, false);
-            if (relayInfo.isConnected)
-                SendCommand(Protocol.DeviceType.PRO_FC250_RELAY_DEVICE, Protocol.Commands.PRO_REL_CMD_READ_RELAY_STATUS_PKT, false, 0, 0, 0, false, false);
-            if (cameraInfo.isConnected)
-                SendCommand(Protocol.DeviceType.PRO_FC250_CAMERA_DEVICE, Protocol.Commands.PRO_CAM_CMD_READ_CAMERA_STATUS_PKT, false, 0, 0, 0, false, false);
-            if (rtuInfo.isConnected)
-                SendCommand(Protocol.DeviceType.PRO_FC250_RTU_DEVICE, Protocol.Commands.PRO_CAM_CMD_READ_CAMERA_STATUS_PKT, false, 0, 0, 0, false, false);
-            if (pamV3ControllerInfo.isConnected)
-                SendCommand(Protocol.DeviceType.PRO_MMU_BASE_DEVICE, Protocol.Commands.PRO_HMB_CMD_READ_STATUS_PKT, false, 0, 0, 0, false, false);
-            if (pamV3SamplerInfo.isConnected)
-                SendCommand(Protocol.DeviceType.PRO_PAMV3_SAMPLER_DEVICE, Protocol.Commands.PRO_CMD_READ_HANDSET_STATUS_PKT, false, 0, 0, 0, false, false);
+            // Waits out a command awaiting its ack and skips a running log download, whose waits would take
+            // the status reads' acks for their own; these acks are awaited before the next command goes.
+            lock (m_commandLock)
+            {
+                if (m_downloadingEventLog || m_downloadingPhotoLog)
+                    return;
+                if (handsetInfo.isConnected)
+                    SendCommand(Protocol.DeviceType.PRO_FC250_HANDSET_DEVICE, Protocol.Commands.PRO_CMD_READ_HANDSET_STATUS_PKT, false, 0, 0, 0, false, true);
+                if (relayInfo.isConnected)
+                    SendCommand(Protocol.DeviceType.PRO_FC250_RELAY_DEVICE, Protocol.Commands.PRO_REL_CMD_READ_RELAY_STATUS_PKT, false, 0, 0, 0, false, true);
+                if (cameraInfo.isConnected)
+                    SendCommand(Protocol.DeviceType.PRO_FC250_CAMERA_DEVICE, Protocol.Commands.PRO_CAM_CMD_READ_CAMERA_STATUS_PKT, false, 0, 0, 0, false, true);
+                if (rtuInfo.isConnected)
+                    SendCommand(Protocol.DeviceType.PRO_FC250_RTU_DEVICE, Protocol.Commands.PRO_CAM_CMD_READ_CAMERA_STATUS_PKT, false, 0, 0, 0, false, true);
+                if (pamV3ControllerInfo.isConnected)
+                    SendCommand(Protocol.DeviceType.PRO_MMU_BASE_DEVICE, Protocol.Commands.PRO_HMB_CMD_READ_STATUS_PKT, false, 0, 0, 0, false, true);
+                if (pamV3SamplerInfo.isConnected)
+                    SendCommand(Protocol.DeviceType.PRO_PAMV3_SAMPLER_DEVICE, Protocol.Commands.PRO_CMD_READ_HANDSET_STATUS_PKT, false, 0, 0, 0, false, true);
+            }
         }
         #endregion
 
