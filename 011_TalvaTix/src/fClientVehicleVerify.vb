@@ -160,8 +160,9 @@ Public Class fClientVehicleVerify
         Try
             Dim oDataLocation As PlusClientData.cDataLocation = m_oClientData.GetDataLocation(m_oClientData.GetLocationIDCur())
             m_rSnapshots = oDataLocation.GetSnapshotsForClient(m_lClientID)
-            ' A client of another location is fetched from the back end while online.
-            If m_rSnapshots.Count = 0 AndAlso m_oClientData.IsOnline() Then
+            ' Online, the client's snapshot is read again from the back end (as fServiceR's connect refreshes it): a service
+            ' earlier in the session may have moved the paid-to date or odometer, and a client of another location is fetched.
+            If m_oClientData.IsOnline() Then
                 oDataLocation.UpdateSnapshotsForeign(m_lClientID)
                 m_rSnapshots = oDataLocation.GetSnapshotsForClient(m_lClientID)
             End If

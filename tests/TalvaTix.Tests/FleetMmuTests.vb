@@ -9,8 +9,9 @@ Public Class FleetMmuTests
     ''' <summary>Message boxes shown while a test runs: their text; each is closed so that the run goes on.</summary>
     Private ReadOnly m_rMessages As New List(Of String)
     Private WithEvents m_tMessages As New Timer With {.Interval = 250, .Enabled = True}
-    ''' <summary>The client and vehicle each client/vehicle check showed; the check is then declined.</summary>
+    ''' <summary>The client and vehicle each client/vehicle check showed; the check is then declined (confirmed while m_bConfirm).</summary>
     Private ReadOnly m_rVerified As New List(Of Long())
+    Private m_bConfirm As Boolean
 
     Public Sub New(ByVal f As ServiceFixture)
         m_f = f
@@ -30,7 +31,7 @@ Public Class FleetMmuTests
         Next
         For Each f As TalvaTix.fClientVehicleVerify In Application.OpenForms.OfType(Of TalvaTix.fClientVehicleVerify)().Where(Function(x) x.Visible).ToList()
             m_rVerified.Add({f.ClientID, f.VehicleID})
-            Click(Find(f, "butNotCorrect"))
+            Click(Find(f, If(m_bConfirm, "butCorrect", "butNotCorrect")))
         Next
         ' A client not on file makes the check open the client selection: it is left unanswered.
         For Each f As TalvaTix.fClientSelection In Application.OpenForms.OfType(Of TalvaTix.fClientSelection)().ToList()
@@ -83,17 +84,22 @@ Public Class FleetMmuTests
         oMain.Dispose()
     End Sub
 
-    <Fact>
-    Public Sub MmuMonitorOfAnInstalledUnitChecksTheClientOfItsVehicle()
+    ''' <summary>A client logged in after client 5002's vehicle 770001 (a number not made of the client's, paid to 1/31/2030) got the MMU's sampler 0250123.</summary>
+    Private Function LoggedInWithTheSamplerInstalled() As PlusClientData.cClientData
         Dim oClientData As PlusClientData.cClientData = m_f.LoggedInClient()
-        ' Client 5002's vehicle 770001 (a number not made of the client's) holds the MMU's sampler 0250123.
         Dim oVehicle As PlusBusi.cVehicle = PlusBusi.cPlusBusiBase.Create(Of PlusBusi.cVehicle)(oClientData.GetJurInfo())
-        oVehicle.VehicleID = 770001L : oVehicle.ClientID = 5002L : oVehicle.VehYear = "2021" : oVehicle.Model = "Escape"
+        oVehicle.VehicleID = 770001L : oVehicle.ClientID = 5002L : oVehicle.VehYear = "2021" : oVehicle.Model = "Escape" : oVehicle.PaidToDt = #1/31/2030#
         oClientData.GetManifestWork().SaveManifestObject(PlusBusi.ManifestItemType.Vehicle, oVehicle)
         oClientData.GetManifestWork().CompleteManifestAndSync()
         oClientData.LSWebService.RecordInstallChange(oClientData.DataWebSession, oClientData.GetJurisdictionID(), New PlusDataTransfer.cInstallChangeDR With {
             .Action = PlusDataTransfer.eInstallChangeType.INSTALL, .ClientID = 5002, .VehicleID = 770001, .Serial = "0250123", .LocationID = 12, .WebUserID = 101, .dtChangeDate = Date.Now})
         oClientData.GetDataLocation(ServiceFixture.k_Location).UpdateSnapshot()
+        Return oClientData
+    End Function
+
+    <Fact>
+    Public Sub MmuMonitorOfAnInstalledUnitChecksTheClientOfItsVehicle()
+        Dim oClientData As PlusClientData.cClientData = LoggedInWithTheSamplerInstalled()
         Dim oSim As New DeviceSimulator.Simulator(0, 250123, 0, False, False, 0.08F, True)
         oSim.Start()
         Environment.SetEnvironmentVariable("DEVICE_SIMULATOR", "127.0.0.1:" & oSim.Port)
@@ -107,6 +113,39 @@ Public Class FleetMmuTests
             Assert.Equal({5002L, 770001L}, m_rVerified.Single())
             f.Close()
         Finally
+            oMain.Dispose()
+            oSim.Stop()
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub MmuServiceAfterAnMmuInvoiceOfTheSessionStartsFromTheVehiclesNewPaidToDate()
+        Dim oClientData As PlusClientData.cClientData = LoggedInWithTheSamplerInstalled()
+        Dim oSim As New DeviceSimulator.Simulator(0, 250123, 0, False, False, 0.08F, True)
+        oSim.Start()
+        Environment.SetEnvironmentVariable("DEVICE_SIMULATOR", "127.0.0.1:" & oSim.Port)
+        Dim oMain As New TalvaTix.fMain()
+        oMain.m_oClientData = oClientData
+        m_bConfirm = True
+        Try
+            Dim f As New TalvaTix.fHMU_ConnectPrompt(oMain, oClientData, oClientData.LSWebService)
+            Assert.True(f.Connect())
+            Dim oServiceArgs As Reflection.MethodInfo = GetType(TalvaTix.fHMU_ConnectPrompt).GetMethod("GetServiceArgs", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+            ' A monitor's invoice, one month paid, moves the vehicle's paid-to date in the back end.
+            Dim oArgs = CType(oServiceArgs.Invoke(f, New Object() {PlusDomain.ServiceID.PAM_MonthlyMonitor}), PlusDeviceHandler.Device.MMUServiceArgs)
+            Using fInvoice As New TalvaTix.fHmuInvoice(oMain, oClientData, PlusDomain.ServiceID.PAM_MonthlyMonitor, oArgs)
+                fInvoice.Show()
+                Application.DoEvents()
+                Find(fInvoice, "txtPaymentAmt").Text = "30"
+                Click(Find(fInvoice, "butAddPayment"))
+                Click(Find(fInvoice, "butSave"))
+            End Using
+            ' The de-install that follows in the session starts from that date, not from the one read at login.
+            oArgs = CType(oServiceArgs.Invoke(f, New Object() {PlusDomain.ServiceID.PAM_Deinstall}), PlusDeviceHandler.Device.MMUServiceArgs)
+            Assert.Equal(CDate(m_f.Rows("Vehicles").Single(Function(x) CLng(x("VehicleID")) = 770001)("PaidToDT")), oArgs.MMU_PaidToDate.Value)
+            f.Close()
+        Finally
+            m_bConfirm = False
             oMain.Dispose()
             oSim.Stop()
         End Try

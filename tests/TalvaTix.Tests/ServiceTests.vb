@@ -129,6 +129,8 @@ Public Class ServiceTests
             ElseIf TypeOf f Is TalvaTix.fErrorMessage Then
                 m_rMessages.Add(Find(f, "txtFullError").Text)
                 f.Close()
+            ElseIf TypeOf f Is TalvaTix.fClientVehicleVerify AndAlso f.Visible Then
+                Click(Find(f, "butCorrect"))
             ElseIf TypeOf f Is MelmeVan.fSSRS_ReportViewer Then
                 m_sReportTotalEvents = CStr(ReportGrid(f, "usp_Rpt_EvtLogDetail_Client").Rows(0).Cells("TotalEvents").Value)
                 f.Close()
@@ -381,6 +383,26 @@ Public Class ServiceTests
                     oForm.GetMethod("SaveClientOption", eMember).Invoke(f, Nothing)
                     ' The unified option set's breath volume, 1.5 L, stays on the unit.
                     Assert.Equal(15, CInt(oDevice.DownloadClientOptions().FlowAmount))
+                End Using
+            End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub ConsoleServiceAfterAnotherOfTheSessionTakesTheVehiclesNewOdometerAsThePreviousReading()
+        OnFormsThread(
+            Sub()
+                Dim oClientData As PlusClientData.cClientData = m_f.LoggedInClient()
+                ' A service after the login leaves reading 41250 on the vehicle (the vehicle as fInvoice saves it for a swap).
+                Dim oVehicle As PlusBusi.cVehicle = oClientData.GetVehicleLocal(500201, ServiceFixture.k_Location)
+                oVehicle.Odometer = "41250"
+                oClientData.GetManifestWork().SaveManifestObject(PlusBusi.ManifestItemType.Vehicle, oVehicle)
+                oClientData.GetManifestWork().CompleteManifestAndSync()
+                Using f As TalvaTix.fServiceR = ServiceConsole(oClientData)
+                    Const eMember As Reflection.BindingFlags = Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance
+                    GetType(TalvaTix.fServiceR).GetField("m_iClientID", eMember).SetValue(f, 5002L)
+                    ' The next service's client and vehicle check, confirmed, gives the reading the invoice checks the new one against.
+                    Assert.True(CBool(GetType(TalvaTix.fServiceR).GetMethod("VerifyClientDlg", eMember).Invoke(f, New Object() {500201L})))
+                    Assert.Equal(41250, CInt(GetType(TalvaTix.fServiceR).GetField("m_iOdometer", eMember).GetValue(f)))
                 End Using
             End Sub)
     End Sub
