@@ -44,9 +44,9 @@ namespace SELRILIN
         {
             List<cValidationErrorMulti> oErrList;
             oErrList = base.SaveInvoice(AuditID, bAutoCreateAppointment, dtVehiclePTD);
-            // The report is saved even when the base save returned errors, so a failed invoice
-            // save can still write the jurisdiction report; the base list is never checked first.
-            if (this.JurReportGeneric != null)
+            // The report is saved only when the base save returned no errors, so a failed invoice
+            // save does not write the jurisdiction report; the base list is checked first.
+            if (this.JurReportGeneric != null && oErrList.Count == 0)
             {
                 try
                 {
