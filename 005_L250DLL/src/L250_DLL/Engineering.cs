@@ -627,11 +627,11 @@ namespace L250_DLL
             /// </summary>
             public Dates(Dates dates)
             {
-                preamble = dates.preamble;
-                currentDate = dates.currentDate;
-                serviceDate = dates.serviceDate;
+                preamble = new BlockPreamble { magicNumber = dates.preamble.magicNumber, layout = dates.preamble.layout, length = dates.preamble.length };
+                currentDate = new DateTime250(dates.currentDate);
+                serviceDate = new DateTime250(dates.serviceDate);
                 transferDates = dates.transferDates;
-                nextAppointmentDate = dates.nextAppointmentDate;
+                nextAppointmentDate = new DateTime250(dates.nextAppointmentDate);
             }
 
             public void ParseBlock(ref GenericPkt pkt)
