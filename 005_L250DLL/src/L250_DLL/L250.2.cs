@@ -758,10 +758,10 @@ namespace L250_DLL
             }
             
             // Allow a few seconds variation in time to accomodate the delays through USB bridge.
-            System.DateTime dt = checkDate.currentDate.ToSystemDateTime();
+            System.DateTime dt = dates.currentDate.ToSystemDateTime();
             // The read-back clock has moved on since the write, so the check shifts the sent
-            // current date by 0 to 5 seconds from the clock read back and compares each time. For
-            // example, if the device reads back 10:00:03, the sent date is tried as 10:00:03,
+            // current date by 0 to 5 seconds and compares each time with the read-back. For
+            // example, if 10:00:03 was sent, the sent date is tried as 10:00:03,
             // 10:00:04 and so on up to 10:00:08. The first match counts as verified. This
             // overwrites dates.currentDate, so the caller's Dates no longer holds the time it
             // passed in.
