@@ -93,7 +93,7 @@ namespace L250_DLL
             if (!Info.isBootUpdater)
                 return -5;
 
-            if (0 > SendCommand(m_fwUpdateDevice, Protocol.Commands.PRO_CMD_ERASE_APPLICATION, true, 0, 0, 0, false, true))
+            if (0 > SendCommand(device, Protocol.Commands.PRO_CMD_ERASE_APPLICATION, true, 0, 0, 0, false, true))
                 return -4;
 
             m_bootBinaryImage = binaryImage.ToArray();
@@ -530,7 +530,10 @@ namespace L250_DLL
                                     rx.ParseBlock(ref comparePkt);
 
                                     if (!tx.Equals(rx))
+                                    {
+                                        SendMasterPacket(device, false);
                                         return LogReturn(-2, "Failed to set " + pkt.pktPreamble.pktType.ToString() + " to " + pkt.pktPreamble.destDevice.ToString() + " " + pkt.pktPreamble.destSerial.ToString());
+                                    }
                                 }
                                 else if (pktType == Protocol.PacketType.PRO_PKT_TYPE_VMS_OVERRIDE_LIMITS)
                                 {
@@ -540,7 +543,10 @@ namespace L250_DLL
                                     rx.ParseBlock(ref comparePkt);
                                     
                                     if (!tx.LimitsMatch(rx))
+                                    {
+                                        SendMasterPacket(device, false);
                                         return LogReturn(-2, "Failed to set " + pkt.pktPreamble.pktType.ToString() + " to " + pkt.pktPreamble.destDevice.ToString() + " " + pkt.pktPreamble.destSerial.ToString());
+                                    }
                                 }
                                 else
                                 {
