@@ -697,6 +697,9 @@ namespace L250_DLL
             while (resend)
             {
                 resend = false;
+                pkt.pktPreamble.expectMorePackets = 1;
+                binImage.isLastBlock = false;
+                binImage.binaryLength = 512;
                 // The address and idx reset on each pass so a restart begins at the first block.
                 binImage.address = m_remoteBinaryStartAddress;
                 int idx = 0;
@@ -871,15 +874,16 @@ namespace L250_DLL
             bool done = false;
             bwWaveFileUpload.ReportProgress(0);
 
-            // For a file longer than one packet, this is the number of the last packet, counted
-            // from 0. If WaveDataSize() is 256, 1000 bytes gives 3 - 1 = 2, raised to 3 by the
-            // check below, so packets 0 to 3 go out.
-            packgetcount = (ushort)((m_waveFile.Length / waveData.WaveDataSize()) - 1);
+            // This ends as the number of the last packet, counted from 0. If WaveDataSize() is
+            // 256, 1000 bytes gives 3, raised to 4 by the check below and lowered to 3, so
+            // packets 0 to 3 go out.
+            packgetcount = (ushort)(m_waveFile.Length / waveData.WaveDataSize());
 
             if (m_waveFile.Length > (packgetcount * waveData.WaveDataSize()))
             {
                 packgetcount++;
             }
+            packgetcount--;
 
             curpacket = 0;
             pkt.pktPreamble.destDevice = m_waveFileUploadDevice;
@@ -943,6 +947,7 @@ namespace L250_DLL
                 if (WaitForRxPacket(PacketType.PRO_PKT_TYPE_COMMAND, m_waveFileUploadDevice, 900) == false)
                 {
                     Log(LogLevel.DEBUG, "Failed to recieve wave data ack " + curpacket.ToString());
+                    i -= dc;
                     // retries resets to 5 on every ack, so the sixth missed ack in a row ends the
                     // upload with result 0.
                     if (retries-- <= 0)
