@@ -252,11 +252,9 @@ namespace L250_DLL
                 lock (_lock)
                 {
                     rxPackets[typeIndex] = true;
-                    // desiredDevice is overwritten with the source of every received packet before
-                    // the match test, so the test below always compares the source with itself and
-                    // passes; any device filter set through SetDesiredPacket does not limit which
-                    // packet is accepted.
-                    desiredDevice[typeIndex] = prmbl.sourceDevice;
+                    // desiredDevice is set to the source of a received packet only after the match
+                    // test and only when no wait is still armed, so a device filter set through
+                    // SetDesiredPacket limits which packet is accepted.
                     if (desiredPackets[typeIndex]) //check if we are looking for this packet
                     {
                         if (
@@ -272,6 +270,10 @@ namespace L250_DLL
                             desiredPkts[typeIndex] = new Protocol.GenericPkt(pkt);
                             desiredPktGoodRx = true;
                         }
+                    }
+                    if (!desiredPackets[typeIndex])
+                    {
+                        desiredDevice[typeIndex] = prmbl.sourceDevice;
                     }
                 }
                 // Set and the event callback run after the lock is released, so a handler or a
@@ -289,9 +291,9 @@ namespace L250_DLL
                 int typeIndex = (int)pktType;
                 lock (_lock)
                 {
-                    // Because SetPacketReceived records the last source device, this checks the
-                    // device of the most recent packet of that type, not the device that was
-                    // requested. PRO_NULL_DEVICE matches any source.
+                    // SetPacketReceived records the source device of a packet received while no
+                    // wait is armed, so this checks the device of that packet; while a wait is
+                    // armed it holds the requested device. PRO_NULL_DEVICE matches any source.
                     if ((rxPackets[typeIndex]) && ((device == desiredDevice[typeIndex]) || (device == Protocol.DeviceType.PRO_NULL_DEVICE)))
                     {
                         return true;
@@ -508,8 +510,6 @@ namespace L250_DLL
                     pValue = System.Text.Encoding.ASCII.GetString(pi.Value).TrimEnd('\0');
                     if (pValue != null)
                     {
-                        //remove leftover letters
-                        pValue = System.Text.RegularExpressions.Regex.Replace(pValue, "[A-Za-z]", "");
                         string[] serials = pValue.Split(' ');
 
                         // The inner catch stops a token shorter than two characters or a
@@ -519,19 +519,21 @@ namespace L250_DLL
                         {
                             foreach (string s in serials)
                             {
+                                //remove leftover letters
+                                string digits = System.Text.RegularExpressions.Regex.Replace(s, "[A-Za-z]", "");
                                 switch (s.Substring(0, 2))
                                 {
                                     case "FK":
-                                        handsetSerial = Convert.ToUInt32(s);
+                                        handsetSerial = Convert.ToUInt32(digits);
                                         break;
                                     case "RE":
-                                        relaySerial = Convert.ToUInt32(s);
+                                        relaySerial = Convert.ToUInt32(digits);
                                         break;
                                     case "CA":
-                                        cameraSerial = Convert.ToUInt32(s);
+                                        cameraSerial = Convert.ToUInt32(digits);
                                         break;
                                     case "MU":
-                                        mmuSerial = Convert.ToUInt32(s);
+                                        mmuSerial = Convert.ToUInt32(digits);
                                         break;
                                     default:
                                         break;
