@@ -504,7 +504,7 @@ namespace L250_DLL
         {
             if (forceNew
                 && !WaitForRxPacket(Protocol.PacketType.PRO_PKT_TYPE_MMU_STATUS, Protocol.DeviceType.PRO_NULL_DEVICE, waitTime)
-                && GetCommandedPacket(Protocol.DeviceType.PRO_MMU_BASE_DEVICE, Protocol.Commands.PRO_CMD_READ_HANDSET_STATUS_PKT, Protocol.PacketType.PRO_PKT_TYPE_PAMV3_SAMPLER_STATUS, 0, 0, 0) <= 0)
+                && GetCommandedPacket(Protocol.DeviceType.PRO_MMU_BASE_DEVICE, Protocol.Commands.PRO_CMD_READ_HANDSET_STATUS_PKT, Protocol.PacketType.PRO_PKT_TYPE_MMU_STATUS, 0, 0, 0) <= 0)
                 return null;
 
             if (!m_pktMonitor.DesiredPacketRecieved(Protocol.PacketType.PRO_PKT_TYPE_MMU_STATUS, Protocol.DeviceType.PRO_NULL_DEVICE))
