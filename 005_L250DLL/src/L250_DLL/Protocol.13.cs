@@ -1031,7 +1031,7 @@ namespace L250_DLL
 
 
             public const int EVENTS_PER_BLOCK = 20;
-            private const ushort blockSize = 37;
+            private const ushort blockSize = EVENTS_PER_BLOCK * 16 + 4 + 4;
 
             public Event[] events { get; set; }
             public UInt32 numberOfFirstEvent { get; set; }
