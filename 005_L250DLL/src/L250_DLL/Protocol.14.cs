@@ -281,8 +281,9 @@ namespace L250_DLL
             public VmsHello(VmsHello hello)
             {
                 // The preamble reference is shared, not copied, so changing it through either
-                // object affects both. deviceId is not copied and stays at its default.
+                // object affects both. deviceId is copied by value.
                 preamble = hello.preamble;
+                deviceId = hello.deviceId;
                 version = hello.version;
 
                 needHello = hello.needHello;
