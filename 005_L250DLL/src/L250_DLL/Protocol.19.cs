@@ -789,11 +789,11 @@ namespace L250_DLL
 
             public byte[] ToBytes()
             {
-                // This array has 7 bytes and leaves out MsgChecksum, while FromBytes reads 8.
+                // This array has 8 bytes, matching what FromBytes reads.
                 return new byte[]
                 {
             StartByte, Length, EncryptionKey, IDByte, MsgType,
-            ExtendedMode, DataChecksum
+            ExtendedMode, DataChecksum, MsgChecksum
                 };
             }
 
@@ -1092,6 +1092,11 @@ namespace L250_DLL
             ParamData[2],
             ParamData[3],
         };
+                if (includeChecksums)
+                {
+                    list.Add(DataChecksum);
+                    list.Add(MsgChecksum);
+                }
 
                 return list.ToArray();
             }
