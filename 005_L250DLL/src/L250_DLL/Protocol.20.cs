@@ -190,13 +190,13 @@ namespace L250_DLL
             }
 
             /// <summary>
-            /// Requires exactly 32 bytes and throws otherwise. The fields are read from fixed
+            /// Requires 31 or 32 bytes and throws otherwise. The fields are read from fixed
             /// offsets 0–30.
             /// </summary>
             public static VMS_HMI_Type2 FromBytes(byte[] bytes)
             {
-                if (bytes == null || bytes.Length != 32)
-                    throw new ArgumentException("Type2 must be 32 bytes");
+                if (bytes == null || (bytes.Length != 31 && bytes.Length != 32))
+                    throw new ArgumentException("Type2 must be 31 or 32 bytes");
 
                 var dto = new VMS_HMI_Type2();
 
