@@ -396,7 +396,7 @@ namespace L250_DLL
                 this.maxVioWarnRetest = opt.maxVioWarnRetest;
                 this.vioWarnRetestCountToOverall = opt.vioWarnRetestCountToOverall;
                 this.alertRecordedWarnRetest = opt.alertRecordedWarnRetest;
-                this.gracePeriodWarnRetest = opt.gracePeriodWarnRetest;
+                this.gracePeriodWarnRetest = new DateTime250(opt.gracePeriodWarnRetest);
                 this.powerDisconnectedVioTimeMinutes = opt.powerDisconnectedVioTimeMinutes;
                 this.soundHornOnOverrideExpire = opt.soundHornOnOverrideExpire;
                 // Last field copied. New settings belong below this line and must also be mirrored
