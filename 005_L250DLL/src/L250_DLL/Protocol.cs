@@ -63,10 +63,10 @@ namespace L250_DLL
 
             public Byte GetByteAtIndex(uint index)
             {
-                // The bound is LARGEST_BLOCK_SIZE, not block.Length. An index at or past 1200
+                // The bound is LARGEST_BLOCK_SIZE and also block.Length. An index at or past either
                 // reads as 0 instead of throwing, so a returned 0 does not show whether the index
                 // was in range.
-                if (index < LARGEST_BLOCK_SIZE)
+                if (index < LARGEST_BLOCK_SIZE && index < block.Length)
                 {
                     return block[index];
                 }
@@ -75,11 +75,11 @@ namespace L250_DLL
 
             /// <summary>
             /// Returns 1 when the byte is stored and -1 when index is at or past
-            /// LARGEST_BLOCK_SIZE. Out-of-range writes are dropped without an exception.
+            /// LARGEST_BLOCK_SIZE or the block length. Out-of-range writes are dropped without an exception.
             /// </summary>
             public Int32 SetByteAtIndex(byte c, uint index)
             {
-                if (index < LARGEST_BLOCK_SIZE)
+                if (index < LARGEST_BLOCK_SIZE && index < block.Length)
                 {
                     block[index] = c;
                     return 1;
