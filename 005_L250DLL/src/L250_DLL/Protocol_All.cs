@@ -5,6 +5,7 @@ using System.Reflection;
 using System.Text;
 using Newtonsoft.Json;
 using System.Linq;
+using System.Globalization;
 
 namespace L250_DLL
 {
@@ -1180,12 +1181,12 @@ namespace L250_DLL
                 // The fraction is joined to the whole part as text, so whole -33 and fraction
                 // 12345 give -33.12345, with the sign of the whole part applying to both. A string
                 // TryParse rejects gives -1.
-                if (double.TryParse(this.latitudeWhole.ToString() + "." + this.latitudeFraction.ToString(), out d))
+                if (double.TryParse(this.latitudeWhole.ToString(CultureInfo.InvariantCulture) + "." + this.latitudeFraction.ToString("D5", CultureInfo.InvariantCulture), NumberStyles.Float, CultureInfo.InvariantCulture, out d))
                     this.latitude = d;
                 else
                     this.latitude = -1;
 
-                if (double.TryParse(this.longitudeWhole.ToString() + "." + this.longitudeFraction.ToString(), out d))
+                if (double.TryParse(this.longitudeWhole.ToString(CultureInfo.InvariantCulture) + "." + this.longitudeFraction.ToString("D5", CultureInfo.InvariantCulture), NumberStyles.Float, CultureInfo.InvariantCulture, out d))
                     this.longitude = d;
                 else
                     this.longitude = -1;
@@ -1208,13 +1209,13 @@ namespace L250_DLL
 
                 double d;
 
-                if (double.TryParse(this.latitudeWhole.ToString() + "." + this.latitudeFraction.ToString(), out d))
+                if (double.TryParse(this.latitudeWhole.ToString(CultureInfo.InvariantCulture) + "." + this.latitudeFraction.ToString("D5", CultureInfo.InvariantCulture), NumberStyles.Float, CultureInfo.InvariantCulture, out d))
                     this.latitude = d;
                 else
                     this.latitude = -1;
 
 
-                if (double.TryParse(this.longitudeWhole.ToString() + "." + this.longitudeFraction.ToString(), out d))
+                if (double.TryParse(this.longitudeWhole.ToString(CultureInfo.InvariantCulture) + "." + this.longitudeFraction.ToString("D5", CultureInfo.InvariantCulture), NumberStyles.Float, CultureInfo.InvariantCulture, out d))
                     this.longitude = d;
                 else
                     this.longitude = -1;
