@@ -426,7 +426,7 @@ namespace L250_DLL
 
             /// <summary>
             /// Copy constructor. Reference members such as arrays, events and gpsData are assigned,
-            /// not cloned, so both objects share them; cellIdArray is left unset.
+            /// not cloned, so both objects share them, cellIdArray included.
             /// </summary>
             public CameraStatus(CameraStatus stat)
             {
@@ -489,6 +489,7 @@ namespace L250_DLL
                 this.numImages32 = stat.numImages32;
                 this.baseAddress = stat.baseAddress;
                 this.bootVersion = stat.bootVersion;
+                this.cellIdArray = stat.cellIdArray;
                 this.cellIdentifier = stat.cellIdentifier;
                 this.newEventForRtu = stat.newEventForRtu;
                 this.ackEventForRtu = stat.ackEventForRtu;
