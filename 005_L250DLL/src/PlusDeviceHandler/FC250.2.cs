@@ -253,14 +253,15 @@ namespace PlusDeviceHandler
                     else
                     {
                         WriteLLF("DBG - Not currently DST.", true);
-                        // When DST is not active in the south, the end date is read from the same
-                        // year as the start. Both calls use the same adjustment rule for that
-                        // year.
+                        // When DST is not active in the south, the first period begins this year
+                        // and ends next year. The second period begins next year and ends the
+                        // year after.
                         now = new DateTime(DateTime.Now.Year, 6, 1);
                         startStart = GetDstStart(now, tz);
-                        endStart = GetDstEnd(now, tz);
                         now = now.AddYears(1);
+                        endStart = GetDstEnd(now, tz);
                         startEnd = GetDstStart(now, tz);
+                        now = now.AddYears(1);
                         endEnd = GetDstEnd(now, tz);
                     }
                 }
@@ -578,7 +579,7 @@ namespace PlusDeviceHandler
                 if (fwRevision.ToString().Length == 5) //Converting the integer into a decimal formatted string
                     return String.Format("{0:f2}", decimal.Divide(Math.Truncate(decimal.Divide(fwRevision, 100)), 100));
                 else
-                    return String.Format("{0:f2}", decimal.Divide(Math.Truncate(decimal.Divide(fwRevision, IMAGE_ALERT_THRESHOLD)), 100));
+                    return String.Format("{0:f2}", decimal.Divide(Math.Truncate(decimal.Divide(fwRevision, 10)), 100));
             }
         }
 
@@ -708,12 +709,19 @@ namespace PlusDeviceHandler
                 // Only the text from the first '{' to the first '}' after it is kept. For example,
                 // "{...}123" keeps "{...}" and drops the trailing digits.
                 int indexOut = sJSON.IndexOf('{');
-                int indexIn = sJSON.IndexOf('}', indexOut);
+                int indexIn = indexOut == -1 ? -1 : sJSON.IndexOf('}', indexOut);
                 string sSanitizedString = (indexOut != -1 && indexIn != -1 && indexIn > indexOut) ? sJSON.Substring(indexOut, (indexIn - indexOut + 1)) : string.Empty;
                 WriteLLF("DBG - Flex field after sanitizing:" + sSanitizedString);
                 // Text that is empty or unparsable deserializes to null. In that case the cache is
                 // reset to a default FlexField and the method returns false.
-                m_oFlexFieldCache = JsonConvert.DeserializeObject<Utils.FlexField>(sSanitizedString);
+                try
+                {
+                    m_oFlexFieldCache = JsonConvert.DeserializeObject<Utils.FlexField>(sSanitizedString);
+                }
+                catch (JsonException)
+                {
+                    m_oFlexFieldCache = null;
+                }
                 if (m_oFlexFieldCache == null)
                 {
                     m_oFlexFieldCache = new Utils.FlexField();
