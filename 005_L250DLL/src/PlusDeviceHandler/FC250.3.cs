@@ -337,10 +337,11 @@ namespace PlusDeviceHandler
 
             // The zone is encoded again here from the location record, so it replaces whatever
             // buildOptions put in timeZone. On the pre-1110 path tmzone is reduced to its absolute
-            // value but never written into hsOptions, so timeZone keeps the value it came in with.
+            // value before it is written into hsOptions.
             if (HandsetFirmwareVersion < 1110 && !SamplerBoardConnected)  // pre-1110 is absolute value
             {
                 tmzone = Math.Abs(tmzone);
+                hsOptions.timeZone = Convert.ToByte(tmzone);
             }
             else
             {
