@@ -66,10 +66,12 @@ namespace PlusDeviceHandler
             // device Comm setting if USB setting if available.
             if (oClientData.SettingsGeneral.HandsetComm == "USB")
             {
-                // In USB mode the first listed port name is used. If no ports are listed, indexing
-                // the empty array throws IndexOutOfRangeException, which is not caught here.
-                sucess = _oSerialDevice.Connect(new SerDeviceComm.cFtdiSerialPort(System.IO.Ports.SerialPort.GetPortNames()[0]),
-                                                "AM", oClientData.SettingsGeneral.LLFDirectory, false, false, true);
+                // In USB mode the first listed port name is used. If no ports are listed, no
+                // connection is attempted.
+                string[] portNames = System.IO.Ports.SerialPort.GetPortNames();
+                if (portNames.Length > 0)
+                    sucess = _oSerialDevice.Connect(new SerDeviceComm.cFtdiSerialPort(portNames[0]),
+                                                    "AM", oClientData.SettingsGeneral.LLFDirectory, false, false, true);
             }
             else
             {
