@@ -28,7 +28,7 @@ namespace BRIROZO {
         }
 
         public override void LoadRequiredServiceClientFields() {
-            base.LoadRequiredClientFields();
+            base.LoadRequiredServiceClientFields();
             // The same eligibility date requirement also applies when the service client field set
             // is loaded.
             SetRequiredField("ProgEOPEligibleDate", true);
