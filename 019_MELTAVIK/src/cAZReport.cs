@@ -449,7 +449,7 @@ namespace MELTAVIK
                     ( crit.ClientID <= 0 || x.ClientID == (Int64?) crit.ClientID )
                    );
             iCurrentPage--;
-            return itmp.Skip(iCurrentPage * iPageSize).Take(iPageSize)
+            return itmp.OrderBy(x => x.AZReportID).Skip(iCurrentPage * iPageSize).Take(iPageSize)
                 .Select(x => new cAZReportGridData()
                 {
                     AZReportID = x.AZReportID,
