@@ -45,12 +45,12 @@ namespace SELLEVEX
         {
             List<PlusCommon.cValidationErrorMulti> errors = base.SaveInvoice(AuditID, bAutoCreateAppointment, dtVehiclePTD);
 
-            if (base.JurReportGeneric != null)
+            int iViolationType;
+            if (base.JurReportGeneric != null && errors.Count == 0 && int.TryParse(base.JurReportGeneric.ViolationType, out iViolationType))
             {
-                // The report record is added even when the base save returned validation errors.
-                // int.Parse throws on a null or non-numeric ViolationType, after the invoice is
-                // already saved.
-                this.AddAKReport(AuditID, Convert.ToInt32((object)base.AppointmentID), int.Parse(base.JurReportGeneric.ViolationType));
+                // The report record is added only when the base save returned no validation errors
+                // and the ViolationType is numeric.
+                this.AddAKReport(AuditID, Convert.ToInt32((object)base.AppointmentID), iViolationType);
             }
 
             return errors;
