@@ -31,7 +31,7 @@ namespace FENNEVIK
 
         public override cClientHeaderInfo GetClientHeaderInfo(long iClientID, bool bGetAdditionalInfo = false, int iWebUserID = 1)
         {
-            cClientHeaderInfo ClientHeaderInfo = base.GetClientHeaderInfo(iClientID, bGetAdditionalInfo, 1);
+            cClientHeaderInfo ClientHeaderInfo = base.GetClientHeaderInfo(iClientID, bGetAdditionalInfo, iWebUserID);
 
             cFLReport oFLBusi = Create<cFLReport>();
             DHSMVReturnCodeID eDHSMVReturnCodeID = oFLBusi.GetDHSMVReturnCodeID(iClientID);
