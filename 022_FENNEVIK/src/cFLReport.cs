@@ -283,7 +283,10 @@ namespace FENNEVIK
 
             colData = DataMgr().GetDHSMVReportData_ClientSwap(iOldClientID, iNewClientID);
 
-            // colData[0] throws if the swap query returns no rows. bDoNotSend is true and
+            if (colData.Count == 0)
+                return;
+
+            // An empty swap query returns before this point. bDoNotSend is true and
             // bMarkApprove is false, so swap reports are always stored unapproved.
             List<cDHSMVData_InsertDR> colReportData = BuildExport(colData, DHSMVReportTypeID.Swap, 0, iNewClientID, 0, true, false, colData[0].VIN, true, false);
             DataMgr().DHSMVData_InsertCollection(colReportData);
