@@ -209,11 +209,15 @@ namespace SELTEZA
         {
             // Grant balances are drawn down only after the base save reports no errors, so a
             // failed save leaves the enrollments untouched.
+            // A grant payment that already has a stored ID was drawn down when it was first saved.
+            cPayment oPriorGrant = Payments.FirstOrDefault(x => cNull.ToSysInt32(x.PaymentTypeID, -1) == (int)GrantPaymentTypeID);
+            bool bGrantAlreadySaved = (oPriorGrant != null) && (cNull.ToSysInt32(oPriorGrant.PaymentID, -1) > 0);
+
             List<cValidationErrorMulti> oErrors = base.SaveInvoice(AuditID, bAutoCreateAppointment, dtVehiclePTD);
             if (oErrors.Count > 0) return oErrors;
 
             cPayment oPayment = Payments.FirstOrDefault(x => cNull.ToSysInt32(x.PaymentTypeID, -1) == (int)GrantPaymentTypeID);
-            if (oPayment != null)
+            if (oPayment != null && !bGrantAlreadySaved)
             {
                 if ((RepoJur() != null) && (RepoJur().GetDatabase() != null))
                 {
