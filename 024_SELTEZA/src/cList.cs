@@ -185,10 +185,12 @@ namespace SELTEZA
             {
                 var oToday = DateTime.Today;
 
-                // Takes the first grant that is active today and still has money left. When more
-                // than one grant qualifies, the query sets no order between them.
+                // Takes the first grant that is active today and still has enough money left for a
+                // full per-client amount. When more than one grant qualifies, the query sets no
+                // order between them.
                 var oGrant = RepoJur().MNHennepinCountyGrants.FirstOrDefault(
-                    x => x.GrantAmountRemaining > 0 && x.StartDate <= oToday && x.EndDate >= oToday);
+                    x => x.GrantAmountRemaining > 0 && x.GrantAmountRemaining >= x.GrantAmountPerClient &&
+                         x.StartDate <= oToday && x.EndDate >= oToday);
 
                 // If there is no open grant or the client already exists in it
                 if (oGrant == null || oGrant.MNClientGrantEnrolls.Any(x => x.ClientID == iClientID))
@@ -348,9 +350,10 @@ namespace SELTEZA
 
             // Enroll client in approriate grant.
             var nClientID = cNull.ToSysInt64(ClientID);
-            // Enrollment runs only after the base save, for a saved client who asked for a grant.
-            // A caller that passes no warnings list never triggers enrollment.
-            if (nClientID > 0 && cNull.ToSysBoolean(GrantEnroll) && oWarnings != null)
+            // Enrollment runs only after a base save that returned no errors, for a saved client who
+            // asked for a grant. A caller that passes no warnings list never triggers enrollment.
+            if (nClientID > 0 && cNull.ToSysBoolean(GrantEnroll) && oWarnings != null &&
+                (cErrs == null || cErrs.Count == 0))
             {
                 // A separate client object does the enrollment. Its result text goes into the
                 // warnings list, not the returned errors, so it never blocks the save.
