@@ -53,7 +53,7 @@ namespace MELTEVIK {
             // and LastName in place, so those properties are changed by this call.
             string sNewDL = GetDriversLicense();
 
-            // An empty result means FirstName or LastName was empty. The comparison below then has
+            // An empty result means FirstName or LastName was empty or a name could not be coded. The comparison below then has
             // nothing to compare against.
             if (string.IsNullOrEmpty(sNewDL))
                 return false;
@@ -88,8 +88,8 @@ namespace MELTEVIK {
         /// <summary>
         /// Builds the number as "L DDD DDD DDD DDD" in upper case. The parts are the last-name
         /// letter and its three digits, the first-name code, the middle-name code, and the birth
-        /// month-and-day code. Returns an empty string when FirstName or LastName is empty. MidName
-        /// may be empty.
+        /// month-and-day code. Returns an empty string when FirstName or LastName is empty or a
+        /// name cannot be coded from the tables. MidName may be empty.
         /// </summary>
         public string GetDriversLicense() {
             if (string.IsNullOrEmpty(FirstName) || string.IsNullOrEmpty(LastName))
@@ -103,12 +103,19 @@ namespace MELTEVIK {
             MidName = cFormatter.GetAlphaNumericOnly(MidName);
             LastName = cFormatter.GetAlphaNumericOnly(LastName);            
 
+            if (string.IsNullOrEmpty(FirstName) || string.IsNullOrEmpty(LastName))
+                return string.Empty;
+
             string sLastName = EncodeLastName();
             // The first-name prefix is also passed to EncodeMidName, which needs its length when
             // there is no middle name.
             PrefixCode oFirstNamePrefix = FindBestNamePrefix(FirstName);
+            if (oFirstNamePrefix == null)
+                return string.Empty;
             string sMidName = EncodeMidName(MidName, oFirstNamePrefix);            
             string sDOB = EncodeDOB();
+            if (sMidName == null)
+                return string.Empty;
 
             // Substring(0, 1) and Substring(1) split the four-character last-name code into its
             // letter and its three digits. For example, "S530" becomes "S 530".
@@ -129,7 +136,7 @@ namespace MELTEVIK {
             // the same value as the method is called from GetDriversLicense.
             if (!string.IsNullOrEmpty(MidName)) {                
                 oEncodingCode = FindBestNamePrefix(sMidName);
-                return oEncodingCode.Code;
+                return oEncodingCode == null ? null : oEncodingCode.Code;
             }
             else {
                 //If the first name has a value 027-999 (the second character was used in #4), no multiple 
@@ -143,7 +150,7 @@ namespace MELTEVIK {
                 // reads it.
                 m_sSearchValue = FirstName.Substring(oFirstNamePrefix.Prefix.Length, 1);
                 oEncodingCode = MDMidNameCode.Find(this.FindPrefixCode);
-                return oEncodingCode.Code;
+                return oEncodingCode == null ? null : oEncodingCode.Code;
             }                      
         }
 
