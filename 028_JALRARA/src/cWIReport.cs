@@ -413,7 +413,7 @@ namespace JALRARA
                     if (m_arrDirtyFields.Contains("LastName"))
                         oClient.LastName = this.LastName;
                     if (m_arrDirtyFields.Contains("Sex"))
-                        oClient.Sex = this.Sex.ToUpper();
+                        oClient.Sex = this.Sex == null ? null : this.Sex.ToUpper();
                     if (m_arrDirtyFields.Contains("DOB"))
                         oClient.DOB = this.DOB;
                     if (m_arrDirtyFields.Contains("Address"))
