@@ -136,9 +136,9 @@ namespace PlusBusi
         {
             int iUnits = -1;
             // On a parse failure int.TryParse sets iUnits to 0, which lies inside 0..2, so only
-            // numeric values outside that range are reported here. A null Units throws on
-            // ToString.
-            int.TryParse(Units.ToString(), out iUnits);
+            // numeric values outside that range are reported here. A null Units leaves -1 and
+            // is reported.
+            if (Units != null) int.TryParse(Units.ToString(), out iUnits);
 
             if (iUnits < 0 || iUnits > 2)
             {
@@ -189,7 +189,7 @@ namespace PlusBusi
                 {
                     int iUnits = -1;
                     int iCodeType = -1;
-                    int.TryParse(Units.ToString(), out iUnits);
+                    if (Units != null) int.TryParse(Units.ToString(), out iUnits);
                     int.TryParse(CodeType.ToString(), out iCodeType);
 
 
