@@ -65,6 +65,10 @@ namespace PlusClientHelper
                 // The ReportID comes from the list passed in; the lookup can return null if no
                 // report of that ID exists for the current location.
                 cReport_OfflineListDR oRpt = GetOfflineReport((ReportID)oDoc.ReportID);
+                if (oRpt == null)
+                {
+                    continue;
+                }
                 string sRptFile = System.IO.Path.Combine(m_oClientData.GetOfflinePath(k_Dir_OfflineReports), oRpt.RptFile);
                 string sFile = PlusCommon.FileUtil.ReadFileToString(sRptFile);
 
