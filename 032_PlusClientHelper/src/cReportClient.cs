@@ -63,7 +63,7 @@ namespace PlusClientHelper
             // first pass, use what's in the manifest if available, but don't create it there if not
             cOfflineSnapshotDR oSnapshotVehicle = m_oClientData.GetVehicleSnapshotFromManifest(cNull.ToSysInt64(oInvoice.VehicleID));
             // A VehicleID of 0 means the manifest had no snapshot. The snapshot may still come
-            // back null from regular storage, and the fields read from it later assume it is not.
+            // back null from regular storage, in which case no report is built.
             if (oSnapshotVehicle.VehicleID == 0)
             {
                 // if we don't find it in the manifest then try regular snapshot storage
@@ -72,6 +72,7 @@ namespace PlusClientHelper
                 if (oSnapshotVehicle == null)
                 {
                     this.Interaction_MsgBox(m_oClientData.LangResource.GetTextC(ResTextClient.msgNoVehicleSnapshotForInvoice));
+                    return null;
                 }
             }
 
@@ -301,7 +302,7 @@ namespace PlusClientHelper
             {
                 this.m_oClientData.LogException(ex, false);
 
-                return sFileName;
+                return null;
             }
         }
  
