@@ -725,7 +725,7 @@ namespace PlusDomain
             // Each failed login adds one to the counter, which is the only state this method keeps
             // across attempts. Nothing here resets the counter or clears Locked, so a successful
             // login must be handled elsewhere.
-            InvalidAttempts = (short?)(InvalidAttempts + 1);
+            InvalidAttempts = (short?)((InvalidAttempts ?? 0) + 1);
 
             // Three is the lockout threshold. The count runs 1 -> Failed, 2 -> WarningNextLock,
             // and 3 or more -> Locked. Any later attempt also returns Locked and sets Locked
