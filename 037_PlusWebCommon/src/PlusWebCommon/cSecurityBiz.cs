@@ -296,7 +296,8 @@ namespace PlusWebCommon
         // IT: used by ForgotPasswordController.ForgotPasswordConfirm
         public string ResetUserPassword(string sUserName, LanguageID eLanguage)
         {
-            string sReturnData = this.SendPasswordLink(sUserName, null, eLanguage);
+            string sEmail = this.RepoBase().WebUsers.Where(x => x.UserName == sUserName).Select(x => x.EmailAddress).FirstOrDefault();
+            string sReturnData = this.SendPasswordLink(sUserName, sEmail, eLanguage);
             return sReturnData;
         }
 
