@@ -148,7 +148,7 @@ namespace L250_DLL
                 this.periodLockout4 = new DateTime250(opt.periodLockout4);
                 this.periodServiceReminder = new DateTime250(opt.periodServiceReminder);
                 this.immobilizationEnabled = opt.immobilizationEnabled;
-                this.immobilizationEndTime = opt.immobilizationEndTime;
+                this.immobilizationEndTime = new DateTime250(opt.immobilizationEndTime);
                 this.restrictedServiceSetting = new DateTime250(opt.restrictedServiceSetting);
                 this.restrictedEnabled = opt.restrictedEnabled;
                 // There are eight restricted-driving on times and eight off times, matched by
@@ -351,10 +351,10 @@ namespace L250_DLL
                 // DST boundaries for the current and next period are copied as stored values, not
                 // recalculated. A copy therefore carries the source's dates even if they no longer
                 // apply.
-                this.dstStartCurrent = opt.dstStartCurrent;
-                this.dstEndCurrent = opt.dstEndCurrent;
-                this.dstStartNext = opt.dstStartNext;
-                this.dstEndNext = opt.dstEndNext;
+                this.dstStartCurrent = new DateTime250(opt.dstStartCurrent);
+                this.dstEndCurrent = new DateTime250(opt.dstEndCurrent);
+                this.dstStartNext = new DateTime250(opt.dstStartNext);
+                this.dstEndNext = new DateTime250(opt.dstEndNext);
                 this.timeZoneMinutes = opt.timeZoneMinutes;
                 // The ten repeated-event recall slots each pair an event with a per-minute count
                 // under the same index. Copy both members of a slot together.
