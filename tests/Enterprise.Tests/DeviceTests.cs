@@ -1,5 +1,6 @@
 using System;
 using System.Configuration;
+using System.Globalization;
 using System.IO;
 using System.Linq;
 using System.Net;
@@ -227,6 +228,27 @@ namespace Enterprise.Tests
                 tick.Join();
                 File.Delete(file);
             }
+        }
+
+        [Fact]
+        public void Gps_position_reads_the_same_under_a_comma_decimal_culture()
+        {
+            Protocol.GpsData sent = new Protocol.GpsData { latitudeWhole = -33, latitudeFraction = 12345, longitudeWhole = 151, longitudeFraction = 20931 };
+            byte[] block = sent.ToByteArray();
+            int index = 0;
+            Protocol.GpsData got = new Protocol.GpsData();
+            CultureInfo saved = Thread.CurrentThread.CurrentCulture;
+            Thread.CurrentThread.CurrentCulture = new CultureInfo("de-DE");
+            try
+            {
+                got.Parse(ref block, ref index);
+            }
+            finally
+            {
+                Thread.CurrentThread.CurrentCulture = saved;
+            }
+            Assert.Equal(-33.12345, got.latitude);
+            Assert.Equal(151.20931, got.longitude);
         }
 
         [Fact]
