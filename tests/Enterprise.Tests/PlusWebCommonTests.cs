@@ -37,6 +37,24 @@ namespace Enterprise.Tests
         }
 
         [Fact]
+        public void ResetUserPassword_ByUserName_CreatesTheResetLink()
+        {
+            string sUser = "web" + Guid.NewGuid().ToString("N").Substring(0, 10);
+            m_oDb.Sql("INSERT INTO webuser (username, password, active, firstname, lastname, emailaddress, brandid) VALUES (@p0, 'right', true, 'Ann', 'Lee', 'ann@example.org', 1)", sUser);
+
+            // System.Web takes over the program's configuration while it runs (Mono): it is given back after.
+            FieldInfo oConfigSystem = typeof(ConfigurationManager).GetField("configSystem", BindingFlags.Static | BindingFlags.NonPublic);
+            object oProgramConfig = oConfigSystem.GetValue(null);
+            HttpContext.Current = new HttpContext(new HttpRequest("", "http://127.0.0.1/", ""), new HttpResponse(new StringWriter()));
+            SessionStateUtility.AddHttpSessionStateToContext(HttpContext.Current, new HttpSessionStateContainer("reset", new SessionStateItemCollection(),
+                new HttpStaticObjectsCollection(), 20, true, HttpCookieMode.UseCookies, SessionStateMode.InProc, false));
+            try { new cSecurityBiz(new TestConfig()).ResetUserPassword(sUser, PlusCommon.LanguageID.English); }
+            finally { HttpContext.Current = null; oConfigSystem.SetValue(null, oProgramConfig); }
+
+            Assert.Equal(1L, Convert.ToInt64(m_oDb.Sql("SELECT count(*) FROM passwordresetrequest r JOIN webuser w ON w.webuserid = r.webuserid WHERE w.username = @p0", sUser)));
+        }
+
+        [Fact]
         public void SiteMenu_OfTheSeededWebUser_NestsItsRowsAndLeavesOutTheOneWithoutItsRight()
         {
             // System.Web takes over the program's configuration while it runs (Mono): it is given back after.
