@@ -198,7 +198,7 @@ namespace SELTEZA
                     var nRemainingGrantSumNotDismissed = RepoJur().MNClientGrantEnrolls.Where(
                         x => x.ClientID == iClientID
                              && x.GrantAmountRemaining > 0).Select(x => x.GrantAmountRemaining)
-                        .DefaultIfEmpty(0).Sum();
+                        .Sum();
 
                     if (nRemainingGrantSumNotDismissed > 0)
                     {
