@@ -70,7 +70,6 @@ namespace SELTEZA
             return RepoJur().MNClientGrantEnrolls
                 .Where(x => x.ClientID == iClientID && x.GrantAmountRemaining > 0)
                 .Select(x => x.GrantAmountRemaining)
-                .DefaultIfEmpty(0)
                 .Sum();
         }
 
