@@ -139,6 +139,22 @@ namespace Enterprise.Tests
         }
 
         [Fact]
+        public void MN_InvoiceSavedTwice_DrawsItsGrantPaymentDownOnce()
+        {
+            long lClientID = NewClient();
+            int iGrantID = Convert.ToInt32(m_oDb.Sql("INSERT INTO mnhennepincountygrant (grantamountremaining, grantamountperclient, enddate) VALUES (0, 100, now() - interval '1 day') RETURNING hennepincountygrantid"));
+            m_oDb.Sql("INSERT INTO mnclientgrantenroll (hennepincountygrantid, clientid, grantamountremaining) VALUES (@p0, @p1, 100)", iGrantID, lClientID);
+            var oInvoice = new SELTEZA.cInvoice(Jur(JurisdictionID.MN), m_oConfig) { ClientID = lClientID, InvoiceDate = DateTime.Today };
+            oInvoice.DetailItems.Add(new cInvoiceDetail(new cInvoiceDetailDR { Description = "Title", Qty = 1, UnitPrice = 30m, ServiceID = (int)ServiceID.OH_TITLE }));
+            oInvoice.Payments.Add(new cPayment(-1, SELTEZA.cInvoice.s_sGrantPaymentType, (int)PaymentTypeID.PLUSGRANT, DateTime.Now, "", 30m));
+
+            Assert.Empty(oInvoice.SaveInvoice((WebUserID)1, false));
+            Assert.Empty(oInvoice.SaveInvoice((WebUserID)1, false));
+
+            Assert.Equal(70m, m_oDb.Sql("SELECT grantamountremaining FROM mnclientgrantenroll WHERE clientid = @p0", lClientID));
+        }
+
+        [Fact]
         public void Invoice_LoadedByItsID_KeepsTheTaxItWasSavedWith()
         {
             var oInvoice = new PlusBusi.cInvoice(Jur(JurisdictionID.TEST), m_oConfig) { ClientID = NewClient(), InvoiceDate = DateTime.Today };
