@@ -155,6 +155,18 @@ namespace Enterprise.Tests
         }
 
         [Fact]
+        public void MN_GrantWithLessLeftThanItsPerClientAmount_IsNotTaken()
+        {
+            long lClientID = NewClient();
+            int iGrantID = Convert.ToInt32(m_oDb.Sql("INSERT INTO mnhennepincountygrant (grantamountremaining, grantamountperclient, startdate, enddate) VALUES (50, 100, now() - interval '1 day', now() + interval '1 day') RETURNING hennepincountygrantid"));
+
+            new SELTEZA.cClient(Jur(JurisdictionID.MN), m_oConfig).SetGrantEnrollStatus(lClientID, true);
+
+            Assert.Equal(50, m_oDb.Sql("SELECT grantamountremaining FROM mnhennepincountygrant WHERE hennepincountygrantid = @p0", iGrantID));
+            Assert.Equal(0L, m_oDb.Sql("SELECT count(*) FROM mnclientgrantenroll WHERE clientid = @p0", lClientID));
+        }
+
+        [Fact]
         public void Invoice_LoadedByItsID_KeepsTheTaxItWasSavedWith()
         {
             var oInvoice = new PlusBusi.cInvoice(Jur(JurisdictionID.TEST), m_oConfig) { ClientID = NewClient(), InvoiceDate = DateTime.Today };
