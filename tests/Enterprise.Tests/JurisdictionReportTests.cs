@@ -167,6 +167,30 @@ namespace Enterprise.Tests
         }
 
         [Fact]
+        public void CT_InvoiceThatFailsValidation_SavesNoReport()
+        {
+            long lClientID = NewClient();
+            var oInvoice = new SELRILIN.cInvoice(Jur(JurisdictionID.CT), m_oConfig) { ClientID = lClientID,
+                JurReportGeneric = new cInvoiceReportRecordGeneric { ClientID = lClientID, ViolationDate = DateTime.Now, ViolationType = "A" } };
+
+            Assert.NotEmpty(oInvoice.SaveInvoice((WebUserID)1, false));
+
+            Assert.Equal(0L, m_oDb.Sql("SELECT count(*) FROM ctreport WHERE clientid = @p0", lClientID));
+        }
+
+        [Fact]
+        public void AK_InvoiceThatFailsValidation_SavesNoReport()
+        {
+            long lClientID = NewClient();
+            var oInvoice = new SELLEVEX.cInvoice(Jur(JurisdictionID.AK), m_oConfig) { ClientID = lClientID,
+                JurReportGeneric = new cInvoiceReportRecordGeneric { ClientID = lClientID, ViolationDate = DateTime.Now, ViolationType = lClientID.ToString() } };
+
+            Assert.NotEmpty(oInvoice.SaveInvoice((WebUserID)1, false));
+
+            Assert.Equal(0L, m_oDb.Sql("SELECT count(*) FROM akreport WHERE emailreportid = @p0", (int)lClientID));
+        }
+
+        [Fact]
         public void Invoice_LoadedByItsID_KeepsTheTaxItWasSavedWith()
         {
             var oInvoice = new PlusBusi.cInvoice(Jur(JurisdictionID.TEST), m_oConfig) { ClientID = NewClient(), InvoiceDate = DateTime.Today };
