@@ -186,6 +186,49 @@ namespace Enterprise.Tests
         }
 
         [Fact]
+        public void Options_upload_to_a_handset_below_1110_writes_the_locations_zone()
+        {
+            Simulator sim = new Simulator(0, 250902, 1100, false, false, 0.080f);
+            sim.Start();
+            string saved = Environment.GetEnvironmentVariable("DEVICE_SIMULATOR");
+            Environment.SetEnvironmentVariable("DEVICE_SIMULATOR", "127.0.0.1:" + sim.Port);
+            PlusClientData.cClientData oClientData = new PlusClientData.cClientData("1.0");
+            oClientData.SettingsGeneral.LocationID = (PlusDomain.LocationID)902;
+            File.WriteAllText(Path.Combine(oClientData.GetOfflinePath("902\\static\\"), "Location.json"),
+                Newtonsoft.Json.JsonConvert.SerializeObject(new[] { new PlusDataTransfer.cLocationDR { LocationID = 902, TimeZoneAdjust = -6 } }));
+            FC250 unit = (FC250)cDeviceFactory.GetFC250(oClientData, false);
+            try
+            {
+                Assert.True(unit.Connect("", "", false, true, true, false));
+                unit.VehicleID = 4711;   // the vehicle the unit is serviced for
+                Assert.True(unit.UploadDeviceOptions());
+                Assert.Equal(6, unit.m_oDevice.GetHandsetOptions().timeZone);   // an older handset holds the hour count alone
+            }
+            finally
+            {
+                unit.Disconnect();
+                unit.StopLLFWriter();
+                sim.Stop();
+                Environment.SetEnvironmentVariable("DEVICE_SIMULATOR", saved);
+            }
+        }
+
+        [Fact]
+        public void Flex_field_of_digits_alone_reads_as_the_default()
+        {
+            string digits = "123";
+            try
+            {
+                Assert.Equal(1, m_f.Device.m_oDevice.SetFlexField(ref digits));
+                Assert.False(m_f.Device.RefreshFlexField());
+            }
+            finally
+            {
+                m_f.Device.m_oDevice.ZapFlexField();
+            }
+        }
+
+        [Fact]
         public void Event_log_download_writes_the_units_events()
         {
             string file = Path.Combine(Path.GetTempPath(), "devtest_" + Guid.NewGuid().ToString("N") + ".ev2");
