@@ -381,6 +381,34 @@ namespace Enterprise.Tests
         }
 
         [Fact]
+        public void Wave_file_shorter_than_a_packet_goes_in_one_packet()
+        {
+            Simulator sim = new Simulator(0, 250902, 1115, false, true, 0.080f);
+            sim.Start();
+            string saved = Environment.GetEnvironmentVariable("DEVICE_SIMULATOR");
+            Environment.SetEnvironmentVariable("DEVICE_SIMULATOR", "127.0.0.1:" + sim.Port);
+            FC250 unit = (FC250)cDeviceFactory.GetFC250(new PlusClientData.cClientData("1.0"), false);
+            var result = new System.Collections.Concurrent.BlockingCollection<L250.WaveFileUploadResults>();
+            unit.m_oDevice.WaveFileUploadResult += (s, e) => result.Add(e.result);
+            try
+            {
+                Assert.True(unit.Connect("", "", false, true, true, false));
+                byte[] wave = new byte[100];
+                Assert.Equal(1, unit.m_oDevice.StartWaveFileUpload(ref wave, "SHORT.wav"));
+                L250.WaveFileUploadResults got;
+                Assert.True(result.TryTake(out got, 10000));
+                Assert.Equal(L250.WaveFileUploadResults.SUCCESS, got);
+            }
+            finally
+            {
+                unit.Disconnect();
+                unit.StopLLFWriter();
+                sim.Stop();
+                Environment.SetEnvironmentVariable("DEVICE_SIMULATOR", saved);
+            }
+        }
+
+        [Fact]
         public void Calibration_passes_within_tolerance_and_fails_outside()
         {
             PlusDeviceHandler.Device.CalibrateResultArgs reported = null;
