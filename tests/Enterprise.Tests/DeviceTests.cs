@@ -409,6 +409,28 @@ namespace Enterprise.Tests
         }
 
         [Fact]
+        public void Mmu_base_status_is_read_on_demand()
+        {
+            Simulator sim = new Simulator(0, 250910, 1115, false, false, 0.080f, true);
+            sim.Start();
+            string saved = Environment.GetEnvironmentVariable("DEVICE_SIMULATOR");
+            Environment.SetEnvironmentVariable("DEVICE_SIMULATOR", "127.0.0.1:" + sim.Port);
+            FC250 unit = (FC250)cDeviceFactory.GetFC250(new PlusClientData.cClientData("1.0"), false);
+            try
+            {
+                Assert.True(unit.Connect("", "", false, true, true, false));
+                Assert.NotNull(unit.m_oDevice.GetPamv3ControllerStatus(true, 0));
+            }
+            finally
+            {
+                unit.Disconnect();
+                unit.StopLLFWriter();
+                sim.Stop();
+                Environment.SetEnvironmentVariable("DEVICE_SIMULATOR", saved);
+            }
+        }
+
+        [Fact]
         public void Calibration_passes_within_tolerance_and_fails_outside()
         {
             PlusDeviceHandler.Device.CalibrateResultArgs reported = null;
