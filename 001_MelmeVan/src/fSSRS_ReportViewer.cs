@@ -1319,13 +1319,13 @@ namespace MelmeVan
                 {
                     // If both dates are unset, this gives "NOT SCHEDULED" at once. When only the
                     // appointment is unset, it falls to the snapshot check two branches down.
-                    if ((DateTime)oNextAppointment.BeginDT == System.DateTime.MinValue && snapshot.NextApptDT == System.DateTime.MinValue)
+                    if (oNextAppointment.BeginDT == System.DateTime.MinValue && snapshot.NextApptDT == System.DateTime.MinValue)
                     {
                         serviceDate = "NOT SCHEDULED";
                     }
-                    else if ((DateTime)oNextAppointment.BeginDT != System.DateTime.MinValue)
+                    else if (oNextAppointment.BeginDT != System.DateTime.MinValue)
                     {
-                        DateTime date = (DateTime)oNextAppointment.BeginDT;
+                        DateTime date = oNextAppointment.BeginDT;
                         if (m_oClientData.m_oAppConfig.isConfigModeAUSProd() ||
                             m_oClientData.m_oAppConfig.isConfigModeAUSTest() ||
                             m_oClientData.m_oAppConfig.isConfigModeEUProd() ||
@@ -1638,8 +1638,8 @@ namespace MelmeVan
                     snapshot.ClientTypeID, // cClientTypeID
                     snapshot.LanguageID, // cLanguageID
                     inv.BrandID == null ? 1 : (int)inv.BrandID, // BrandID
-                    inv.InvoiceAmt == null ? "" : "$" + Convert.ToDecimal((decimal)inv.InvoiceAmt + decimal.Round(Convert.ToDecimal(inv.PrevBal), 2, MidpointRounding.AwayFromZero)).ToString("F2"), // InvTotal
-                    inv.InvoiceAmt == null ? "" : "$" + Convert.ToDecimal((decimal)inv.InvoiceAmt + decimal.Round(Convert.ToDecimal(inv.PrevBal), 2, MidpointRounding.AwayFromZero) - inv.TotalPayment + inv.TotalAdjustment).ToString("F2"), // BalDue
+                    inv.InvoiceAmt == null ? "" : "$" + Convert.ToDecimal(inv.InvoiceAmt + decimal.Round(Convert.ToDecimal(inv.PrevBal), 2, MidpointRounding.AwayFromZero)).ToString("F2"), // InvTotal
+                    inv.InvoiceAmt == null ? "" : "$" + Convert.ToDecimal(inv.InvoiceAmt + decimal.Round(Convert.ToDecimal(inv.PrevBal), 2, MidpointRounding.AwayFromZero) - inv.TotalPayment + inv.TotalAdjustment).ToString("F2"), // BalDue
                     franchiseInfo, // URL
                     PhoneNumberwithPhone, // PhoneNumber
                     logo, // Image
@@ -1885,13 +1885,13 @@ namespace MelmeVan
 
                 if (oNextAppointment != null && oNextAppointment.BeginDT != null)
                 {
-                    if ((DateTime)oNextAppointment.BeginDT == System.DateTime.MinValue && snapshot.NextApptDT == System.DateTime.MinValue)
+                    if (oNextAppointment.BeginDT == System.DateTime.MinValue && snapshot.NextApptDT == System.DateTime.MinValue)
                     {
                         serviceDate = "NOT SCHEDULED";
                     }
-                    else if ((DateTime)oNextAppointment.BeginDT != System.DateTime.MinValue)
+                    else if (oNextAppointment.BeginDT != System.DateTime.MinValue)
                     {
-                        DateTime date = (DateTime)oNextAppointment.BeginDT;
+                        DateTime date = oNextAppointment.BeginDT;
                         if (m_oClientData.m_oAppConfig.isConfigModeAUSProd() ||
                             m_oClientData.m_oAppConfig.isConfigModeAUSTest() ||
                             m_oClientData.m_oAppConfig.isConfigModeEUProd() ||
@@ -2183,8 +2183,8 @@ namespace MelmeVan
                     snapshot.ClientTypeID, // cClientTypeID
                     snapshot.LanguageID, // cLanguageID
                     inv.BrandID == null ? 1 : (int)inv.BrandID, // BrandID
-                    inv.InvoiceAmt == null ? "" : "$" + Convert.ToDecimal((decimal)inv.InvoiceAmt + decimal.Round(Convert.ToDecimal(inv.PrevBal), 2, MidpointRounding.AwayFromZero)).ToString("F2"), // InvTotal
-                    inv.InvoiceAmt == null ? "" : "$" + Convert.ToDecimal((decimal)inv.InvoiceAmt + decimal.Round(Convert.ToDecimal(inv.PrevBal), 2, MidpointRounding.AwayFromZero) - inv.TotalPayment + inv.TotalAdjustment).ToString("F2"), // BalDue
+                    inv.InvoiceAmt == null ? "" : "$" + Convert.ToDecimal(inv.InvoiceAmt + decimal.Round(Convert.ToDecimal(inv.PrevBal), 2, MidpointRounding.AwayFromZero)).ToString("F2"), // InvTotal
+                    inv.InvoiceAmt == null ? "" : "$" + Convert.ToDecimal(inv.InvoiceAmt + decimal.Round(Convert.ToDecimal(inv.PrevBal), 2, MidpointRounding.AwayFromZero) - inv.TotalPayment + inv.TotalAdjustment).ToString("F2"), // BalDue
                     franchiseInfo, // URL
                     PhoneNumberwithPhone, // PhoneNumber
                     logo, // Image

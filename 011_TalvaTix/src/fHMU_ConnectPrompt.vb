@@ -206,11 +206,11 @@ Public Class fHMU_ConnectPrompt
         Dim oCalProps As New SerDeviceComm.cCalibrationProperties
         If oLocation Is Nothing Then oLocation = New PlusDataTransfer.cLocationDR
         With oCalProps
-            .Solution = CDec(m_oClientData.SettingsGeneral.SolutionValue / 1000)
+            .Solution = m_oClientData.SettingsGeneral.SolutionValue / 1000
             .Tolerance = If(oLocation.CalTolerance.GetValueOrDefault() = 0, 0.005D, oLocation.CalTolerance.Value)
             .DryGasBlowTime = oLocation.DryGasBlowTime
             .DryGasPurgeTime = oLocation.DryGasPurgeTime
-            .AdjustedSolution = CDec(PlusDeviceHandler.Device.getAltitudeAdjustedSolutionValue(oLocation.Elevation, .Solution))
+            .AdjustedSolution = PlusDeviceHandler.Device.getAltitudeAdjustedSolutionValue(oLocation.Elevation, .Solution)
             .DryGasEnable = oLocation.DryGas
             .Altitude = oLocation.Elevation
             .MinRise = 25

@@ -489,7 +489,7 @@ Partial Public Class fQSInvoice
             .AutoGenerateColumns = False
             .AutoSize = False
             ' Unpaid and uninvoiced items of the client are added to the invoice as past due.
-            Dim colUnInvoiced As List(Of cInvoiceDetail) = Newtonsoft.Json.JsonConvert.DeserializeObject(Of List(Of cInvoiceDetail))(m_oClientData.LSWebService.CheckForUnInvoicedItems(m_oClientData.DataWebSession, m_iClientID, CType(Me.ServiceID, PlusDomain.ServiceID), m_oClientData.GetJurisdictionID, m_oClientData.LoginDR.WebUserID))
+            Dim colUnInvoiced As List(Of cInvoiceDetail) = Newtonsoft.Json.JsonConvert.DeserializeObject(Of List(Of cInvoiceDetail))(m_oClientData.LSWebService.CheckForUnInvoicedItems(m_oClientData.DataWebSession, m_iClientID, Me.ServiceID, m_oClientData.GetJurisdictionID, m_oClientData.LoginDR.WebUserID))
             If colUnInvoiced IsNot Nothing Then
                 For Each oItem As cInvoiceDetail In colUnInvoiced
                     If oItem.Description = "Daily Monitoring FC100" OrElse oItem.Description = "Daily Loss Protection Plan" Then
@@ -730,7 +730,7 @@ Partial Public Class fQSInvoice
 
         ' Online, at least the location's minimum payment (or the total, if less) must be paid,
         ' counting payments of the last three days.
-        Dim dTotal As Decimal = Math.Round(CDec(m_oBusi.InvoiceAmt + m_oBusi.PrevBal + m_oBusi.TotalAdjustment), 2, MidpointRounding.AwayFromZero)
+        Dim dTotal As Decimal = Math.Round(m_oBusi.InvoiceAmt + m_oBusi.PrevBal + m_oBusi.TotalAdjustment, 2, MidpointRounding.AwayFromZero)
         If dTotal > 0 AndAlso m_oClientData.IsOnline Then
             Dim dPaymentsTotal As Decimal = 0
             For Each oRow As DataGridViewRow In dgvPayment.Rows
@@ -875,7 +875,7 @@ Partial Public Class fQSInvoice
         fAppt.ShowDialog(Me)
         If fAppt.Appointment IsNot Nothing Then
             m_oNextAppointment = fAppt.Appointment
-            m_oBusi.NextAppointmentDT = CType(Me.m_oNextAppointment.BeginDT, DateTime)
+            m_oBusi.NextAppointmentDT = Me.m_oNextAppointment.BeginDT
             butNextAppt.Text = m_oClientData.LangResource.GetTextC(ResTextClient.Update)
         End If
     End Sub

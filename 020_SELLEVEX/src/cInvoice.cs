@@ -34,7 +34,7 @@ namespace SELLEVEX
             // Adding and saving here commits the report separately from the invoice save, so one
             // can persist without the other.
             base.RepoJur().AKReports.Add(oAKReport);
-            ((IRepositoryBase)base.RepoJur()).SaveChanges();
+            base.RepoJur().SaveChanges();
         }
 
         /// <summary>

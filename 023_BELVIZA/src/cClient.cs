@@ -125,7 +125,7 @@ namespace BELVIZA
             repo.SaveChanges();
 
             // Update Client User Entered
-            ProgramTypeID = res.GetProgramTypeID((PlusDomain.ProgramTypeID)cNull.ToSysInt32((object) ProgramTypeID, -1));
+            ProgramTypeID = res.GetProgramTypeID((PlusDomain.ProgramTypeID)cNull.ToSysInt32(ProgramTypeID, -1));
 
             if(res.LicenseStatus == "+SUSPENDED" ) 
                 ProgSuspendDT = SQLHelper.ToValidSqlSmallDateTime(req.RequestDT);

@@ -52,7 +52,7 @@ namespace SELTEZA
         public bool HasGrantInfo()
         {
             // True when this invoice uses the grant or the client still has some balance left.
-            return (GrantTotalPaymentAmount > (decimal)0) || (GrantBalance > (decimal)0);
+            return (GrantTotalPaymentAmount > 0) || (GrantBalance > 0);
         }
 
         /// <summary>Enhanced to copy the grant balance from the snapshot.</summary>
@@ -143,7 +143,7 @@ namespace SELTEZA
 
             // The grant total is rebuilt from the current detail lines on every call, never
             // accumulated.
-            GrantTotalPaymentAmount = (decimal)0;
+            GrantTotalPaymentAmount = 0;
             foreach (cInvoiceDetail oID in DetailItems)
             {
                 // Detail lines without a service ID map to -1, which is not in the eligible list.

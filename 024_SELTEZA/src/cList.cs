@@ -219,7 +219,7 @@ namespace SELTEZA
                 // The enrollment starts at the full per-client amount. The grant's pool is lowered
                 // by the same amount, and both changes are committed together by the single
                 // SaveChanges call.
-                oNew.GrantAmountRemaining = (decimal)oGrant.GrantAmountPerClient;
+                oNew.GrantAmountRemaining = oGrant.GrantAmountPerClient;
                 oNew.EnrollDate = oToday;
                 RepoJur().MNClientGrantEnrolls.Add(oNew);
                 oGrant.GrantAmountRemaining -= oGrant.GrantAmountPerClient;

@@ -67,7 +67,7 @@ namespace MELTEVIK
 
       try
       {
-        if (!this.ValidateString((Object)this.DLNum, "DLNum", oValErrCol, 0, 17))
+        if (!this.ValidateString(this.DLNum, "DLNum", oValErrCol, 0, 17))
         {
           return;
         }

@@ -77,7 +77,7 @@ namespace MELTEVIK
             if (this.m_arrDirtyFields.Contains("TitleNum")) { oVehicle.TitleNum = this.TitleNum; }
             if (this.m_arrDirtyFields.Contains("IssuingState")) { oVehicle.IssuingState = this.IssuingState; }
             if (this.m_arrDirtyFields.Contains("Odometer")) { oVehicle.Odometer =  this.Odometer; }
-                cValidationError.JoinCollections((ICollection<cValidationError>)oValErrCol, (IEnumerable<cValidationError>)oVehicle.ValidateVehicle(SkipTheseFields));
+                cValidationError.JoinCollections(oValErrCol, oVehicle.ValidateVehicle(SkipTheseFields));
           }
         }
       }

@@ -78,35 +78,35 @@ namespace MELTEVIK
       }
       if (!SkipFields.Contains("DLState"))
       {
-        this.ValidateString((Object)this.DLState, "DLState", oValErrCol, 0, 2);
+        this.ValidateString(this.DLState, "DLState", oValErrCol, 0, 2);
       }
       if (!SkipFields.Contains("FirstName"))
       {
-        this.ValidateString((Object)this.FirstName, "FirstName", oValErrCol, 0, 20);
+        this.ValidateString(this.FirstName, "FirstName", oValErrCol, 0, 20);
       }
       if (!SkipFields.Contains("MidInitial"))
       {
-        this.ValidateString((Object)this.MidInitial, "MidInitial", oValErrCol, 0, 1);
+        this.ValidateString(this.MidInitial, "MidInitial", oValErrCol, 0, 1);
       }
       if (!SkipFields.Contains("LastName"))
       {
-        this.ValidateString((Object)this.LastName, "LastName", oValErrCol, 0, 30);
+        this.ValidateString(this.LastName, "LastName", oValErrCol, 0, 30);
       }
       if (!SkipFields.Contains("HomeAddr1"))
       {
-        this.ValidateString((Object)this.HomeAddr1, "HomeAddr1", oValErrCol, 0, 50);
+        this.ValidateString(this.HomeAddr1, "HomeAddr1", oValErrCol, 0, 50);
       }
       if (!SkipFields.Contains("City"))
       {
-        this.ValidateString((Object)this.City, "City", oValErrCol, 0, 20);
+        this.ValidateString(this.City, "City", oValErrCol, 0, 20);
       }
       if (!SkipFields.Contains("State"))
       {
-        this.ValidateString((Object)this.State, "State", oValErrCol, 0, 2);
+        this.ValidateString(this.State, "State", oValErrCol, 0, 2);
       }
       if (!SkipFields.Contains("Zip"))
       {
-        this.ValidateString((Object)this.Zip, "Zip", oValErrCol, 0, 5);
+        this.ValidateString(this.Zip, "Zip", oValErrCol, 0, 5);
       }
       if (!SkipFields.Contains("DOB"))
       {
@@ -116,15 +116,15 @@ namespace MELTEVIK
       }
       if (!SkipFields.Contains("TitleNum"))
       {
-        this.ValidateString((Object)this.TitleNum, "TitleNum", oValErrCol, 0, 8);
+        this.ValidateString(this.TitleNum, "TitleNum", oValErrCol, 0, 8);
       }
       if (!SkipFields.Contains("IssuingState"))
       {
-        this.ValidateString((Object)this.IssuingState, "IssuingState", oValErrCol, 0, 2);
+        this.ValidateString(this.IssuingState, "IssuingState", oValErrCol, 0, 2);
       }
       if (!SkipFields.Contains("Odometer"))
       {
-        this.ValidateString((Object)this.Odometer, "Odometer", oValErrCol, 0, 6);
+        this.ValidateString(this.Odometer, "Odometer", oValErrCol, 0, 6);
       }
       if (!SkipFields.Contains("ServiceDT"))
       {
@@ -132,11 +132,11 @@ namespace MELTEVIK
       }
       if (!SkipFields.Contains("MDServiceTypeCode"))
       {
-        this.ValidateString((Object)this.MDServiceTypeCode, "MDServiceTypeCode", oValErrCol, 0, 1);
+        this.ValidateString(this.MDServiceTypeCode, "MDServiceTypeCode", oValErrCol, 0, 1);
       }
       if (!SkipFields.Contains("SerialNumber"))
       {
-        this.ValidateString((Object)this.SerialNumber, "SerialNumber", oValErrCol, 0, 8);
+        this.ValidateString(this.SerialNumber, "SerialNumber", oValErrCol, 0, 8);
       }
       if (!SkipFields.Contains("LogBeginDT"))
       {
@@ -149,11 +149,11 @@ namespace MELTEVIK
       if (!SkipFields.Contains("Comment1"))
       {
         // Length limits here are maximum characters with zero as minimum, so empty values pass.
-        this.ValidateString((Object)this.Comment1, "Comment1", oValErrCol, 0, 1024);
+        this.ValidateString(this.Comment1, "Comment1", oValErrCol, 0, 1024);
       }
       if (!SkipFields.Contains("Comment2"))
       {
-        this.ValidateString((Object)this.Comment2, "Comment2", oValErrCol, 0, 1024);
+        this.ValidateString(this.Comment2, "Comment2", oValErrCol, 0, 1024);
       }
       if (!SkipFields.Contains("ExceptionID"))
       {
@@ -161,7 +161,7 @@ namespace MELTEVIK
       }
       if (!SkipFields.Contains("ExceptionFile"))
       {
-        this.ValidateString((Object)this.ExceptionFile, "ExceptionFile", oValErrCol, 0, 24);
+        this.ValidateString(this.ExceptionFile, "ExceptionFile", oValErrCol, 0, 24);
       }
       if (!SkipFields.Contains("ReplacesMDClientRecordID"))
       {
@@ -186,7 +186,7 @@ namespace MELTEVIK
     /// </summary>
     private void Val_Check_DLNum ( List<cValidationError> oValErrs, Boolean bSkipDLNumSoundex )
     {
-      if (!this.ValidateString((object)this.m_osDLNum, "DLNum", oValErrs, 0, 16))
+      if (!this.ValidateString(this.m_osDLNum, "DLNum", oValErrs, 0, 16))
       {
         return;
       }

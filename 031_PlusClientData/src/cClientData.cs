@@ -291,8 +291,8 @@ namespace PlusClientData {
         public string SetLogin(cSecurityLocalLoginDR oLoginDR) {
             if (oLoginDR == null || oLoginDR.LocationList == null || oLoginDR.LocationList.Count == 0)
                 return "The user has no location.";
-            if (!oLoginDR.LocationList.Any(x => (int)x.LocationID == (int)SettingsGeneral.LocationID)) {
-                SettingsGeneral.LocationID = (LocationID)(int)oLoginDR.LocationList[0].LocationID;
+            if (!oLoginDR.LocationList.Any(x => x.LocationID == (int)SettingsGeneral.LocationID)) {
+                SettingsGeneral.LocationID = (LocationID)oLoginDR.LocationList[0].LocationID;
                 SettingsGeneral.SaveSettingsGen();
             }
             m_oLoginDR = oLoginDR;
@@ -338,13 +338,13 @@ namespace PlusClientData {
         }
 
         public string GetLocationName(LocationID iLocationID) {
-            cLocation_ListWebUserDR oLoc = m_oLoginDR?.LocationList.FirstOrDefault(x => (int)x.LocationID == (int)iLocationID);
+            cLocation_ListWebUserDR oLoc = m_oLoginDR?.LocationList.FirstOrDefault(x => x.LocationID == (int)iLocationID);
             return oLoc != null ? oLoc.Name : GetLocationDR(iLocationID)?.Name ?? "";
         }
 
         public JurisdictionID GetJurisdictionID() {
-            cLocation_ListWebUserDR oLoc = m_oLoginDR?.LocationList.FirstOrDefault(x => (int)x.LocationID == (int)GetLocationIDCur());
-            if (oLoc != null) return (JurisdictionID)(int)oLoc.JurisdictionID;
+            cLocation_ListWebUserDR oLoc = m_oLoginDR?.LocationList.FirstOrDefault(x => x.LocationID == (int)GetLocationIDCur());
+            if (oLoc != null) return (JurisdictionID)oLoc.JurisdictionID;
             JurisdictionDO oJur = GetDataStatic().ReadLocation<JurisdictionDO>(GetLocationIDCur(), StaticDataGroup.Jurisdiction).FirstOrDefault();
             return oJur != null ? (JurisdictionID)oJur.JurisdictionID : JurisdictionID.NONE;
         }

@@ -387,11 +387,11 @@ namespace PlusClientHelper
             oRptEventlog.Mileage = iTodaysMileage;
             // A lower odometer on the log than today's mileage gives a positive distance. A log
             // odometer above today's mileage gives a negative one.
-            oRptEventlog.MilesSinceLastMonitor = iTodaysMileage - (int)oEventlogDR.Odometer;
+            oRptEventlog.MilesSinceLastMonitor = iTodaysMileage - oEventlogDR.Odometer;
             oRptEventlog.relayserial = oEventlogDR.RelayNumber;
             oRptEventlog.serialnumber = oEventlogDR.SerialNumber;
             oRptEventlog.ServiceDate = oEventlogDR.LogDownloadDT.ToString();
-            oRptEventlog.TotalEvents = (int)oEventlogDR.EventCount;
+            oRptEventlog.TotalEvents = oEventlogDR.EventCount;
             oRptEventlog.FirmwareDisplayDescription = oEventlogDR.FirmwareVersion;
             oRptEventlog.FirstName = oEventlogDR.FirstName;
             oRptEventlog.MidName = oEventlogDR.MiddleName;
@@ -419,7 +419,7 @@ namespace PlusClientHelper
                 for (int i = 0; i < oEventlogDR.EventCount; i++)
                 {
                     cEventlogFileDetailDR oEventlogDetailDR = oEventlogDR.EventLogDetails[i];
-                    int n = (int)oEventlogDetailDR.EventType;
+                    int n = oEventlogDetailDR.EventType;
                     // The raw device event type is converted with the previous converted code as
                     // context, so the same raw value can map to different codes depending on the
                     // event before it. That is why sLastEvtCode has to carry over between
@@ -556,11 +556,11 @@ namespace PlusClientHelper
 
 
             // calculated values
-            oRptEventlog.EngineStarts = (int)nStarts;
-            oRptEventlog.TotalTests = (int)nAlcoholTestsDone;
-            oRptEventlog.TotalWarns = (int)nWarns;
-            oRptEventlog.TotalFails = (int)nFails;
-            oRptEventlog.TotalViolations = (int)nInvalidSamples;
+            oRptEventlog.EngineStarts = nStarts;
+            oRptEventlog.TotalTests = nAlcoholTestsDone;
+            oRptEventlog.TotalWarns = nWarns;
+            oRptEventlog.TotalFails = nFails;
+            oRptEventlog.TotalViolations = nInvalidSamples;
         }
 
         private void BuildELSummaryValues(ref List<cRptEventLogDetailDR> colRptEventlogDetail)

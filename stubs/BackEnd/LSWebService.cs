@@ -453,7 +453,7 @@ namespace BackEnd {
         public void QS_StartRequest(DataWebSession session, ref PlusBusi.cQuickService.QuickServiceStartResponse response, PlusBusi.cQuickService.QuickServiceStartRequest request) {
             Write(() => S.Add("QSLog", new JObject { ["Event"] = "StartRequest", ["Request"] = JObject.FromObject(request), ["AddDT"] = DateTime.Now }));
             response = QS_QuickServiceStart(session, new[] { request.HandsetSerial, request.RelaySerial, request.CameraSerial }.FirstOrDefault(s => !string.IsNullOrEmpty(s)) ?? "");
-            long? lClientID = (long?)response.oClient?.ClientID;
+            long? lClientID = response.oClient?.ClientID;
             response.ClientsOptions = lClientID == null ? null : Read(() => Store.As<BRIDEVEL_DeviceCommon.cClientOptionDR>(S.Find("ClientOptions", "ClientID", lClientID)));
         }
         public void QS_LogEvent(DataWebSession session, string eventName) { Write(() => S.Add("QSLog", new JObject { ["Event"] = eventName, ["WebUserID"] = session?.WebUserID, ["AddDT"] = DateTime.Now })); }

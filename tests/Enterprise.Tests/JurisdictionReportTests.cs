@@ -86,7 +86,7 @@ namespace Enterprise.Tests
         {
             var oNM = new PRITERIX.cNMClient(Jur(JurisdictionID.NM), m_oConfig) { NMClientRecordID = 0, LastName = "Lee", DLNum = "NM" + Guid.NewGuid().ToString("N").Substring(0, 8) };
             Func<int, int> Count = iStatus => oNM.GetNMClientListSearch((NMReportStatusID)iStatus, 1, 0, new cNMSearchCriteria())
-                .FindAll(x => x.DLNum == (string)oNM.DLNum).Count;
+                .FindAll(x => x.DLNum == oNM.DLNum).Count;
 
             Assert.Empty(oNM.SaveNMClient());
 

@@ -19,7 +19,7 @@ namespace Enterprise.Tests
             Assert.True(oItem.IsValid);
 
             // The save hands the new ID back as the parameter's object value.
-            oItem.InvoiceDetailID = (object)31;
+            oItem.InvoiceDetailID = 31;
             cInvoiceDetailDR oSaved = oItem.GetInvoiceDetailDR();
             Assert.Equal(31, oSaved.InvoiceDetailID);
             Assert.Equal(14, oSaved.FeeServiceID);

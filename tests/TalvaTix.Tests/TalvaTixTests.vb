@@ -23,10 +23,10 @@ Public Class TalvaTixTests
         Using f As TalvaTix.fOptions = NewOptionsForm(oDevice, New BRIDEVEL_DeviceCommon.cClientOptionDR())
             Dim chk As CheckBox = Find(f, "chkSanctionTone")
             chk.Checked = True
-            Assert.True(CType(oDevice.Settings, PlusDomain.OptionSettingDO).SanctionTone)
+            Assert.True(oDevice.Settings.SanctionTone)
             Assert.True(Find(f, "txtRelaySanctionTone").Enabled)
             chk.Checked = False
-            Assert.False(CType(oDevice.Settings, PlusDomain.OptionSettingDO).SanctionTone)
+            Assert.False(oDevice.Settings.SanctionTone)
             Assert.False(Find(f, "txtRelaySanctionTone").Enabled)
         End Using
     End Sub

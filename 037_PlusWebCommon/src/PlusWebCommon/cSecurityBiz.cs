@@ -107,7 +107,7 @@ namespace PlusWebCommon
             if (oUser.Locked == true)
             {
                 clsReturnData.ReturnCode = LoginReturnType.Inactive;
-                oUser.InvalidAttempts = (short?)(oUser.InvalidAttempts == null ? (short?)null : (short)(oUser.InvalidAttempts + 1));
+                oUser.InvalidAttempts = oUser.InvalidAttempts == null ? (short?)null : (short)(oUser.InvalidAttempts + 1);
                 oDB.SaveChanges();
                 return clsReturnData;
             }
