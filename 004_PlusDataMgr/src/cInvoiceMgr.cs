@@ -227,7 +227,7 @@ namespace PlusDataMgr
                                         oCmd.Parameters["@NextServiceDate"].Direction = ParameterDirection.Input;
                                         oCmd.Parameters["@NextServiceDate"].Value = cNull.ToDB(oInvoice.NextServiceDate);
 
-                                        var lalala = oCmd.ExecuteNonQuery();
+                                        oCmd.ExecuteNonQuery();
                                     }
                                 }
                                 catch (Exception ex)
@@ -299,7 +299,7 @@ namespace PlusDataMgr
                         oCmd.Parameters["@NextServiceDate"].Direction = ParameterDirection.Input;
                         oCmd.Parameters["@NextServiceDate"].Value = cNull.ToDB(NSD);
 
-                        var lalala = oCmd.ExecuteNonQuery();
+                        oCmd.ExecuteNonQuery();
                     }
                 }
             }

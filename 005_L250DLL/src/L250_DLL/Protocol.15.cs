@@ -482,8 +482,7 @@ namespace L250_DLL
                 }
 
                 StringBuilder stringBuilder = new StringBuilder();
-                PropertyInfo[] propertyInfos = _PropertyInfos;
-                foreach (PropertyInfo propertyInfo in propertyInfos)
+                foreach (PropertyInfo propertyInfo in _PropertyInfos)
                 {
                     // A null property prints as "(null)" instead of throwing.
                     object value = propertyInfo.GetValue(this, null) ?? "(null)";
@@ -492,13 +491,10 @@ namespace L250_DLL
                     // character per line.
                     if (value is IEnumerable && propertyInfo.PropertyType != typeof(string))
                     {
-                        int num = 0;
+                        int index = 0;
                         foreach (object item in value as IEnumerable)
                         {
-                            StringBuilder stringBuilder2 = stringBuilder;
-                            int num2 = num;
-                            num = num2 + 1;
-                            stringBuilder2.AppendLine(num2 + ": " + item.ToString());
+                            stringBuilder.AppendLine(index++ + ": " + item.ToString());
                         }
                     }
                 }
@@ -594,20 +590,16 @@ namespace L250_DLL
                 }
 
                 StringBuilder stringBuilder = new StringBuilder();
-                PropertyInfo[] propertyInfos = _PropertyInfos;
-                foreach (PropertyInfo propertyInfo in propertyInfos)
+                foreach (PropertyInfo propertyInfo in _PropertyInfos)
                 {
                     object value = propertyInfo.GetValue(this, null) ?? "(null)";
                     stringBuilder.AppendLine(propertyInfo.Name + ": " + value.ToString());
                     if (value is IEnumerable && propertyInfo.PropertyType != typeof(string))
                     {
-                        int num = 0;
+                        int index = 0;
                         foreach (object item in value as IEnumerable)
                         {
-                            StringBuilder stringBuilder2 = stringBuilder;
-                            int num2 = num;
-                            num = num2 + 1;
-                            stringBuilder2.AppendLine(num2 + ": " + item.ToString());
+                            stringBuilder.AppendLine(index++ + ": " + item.ToString());
                         }
                     }
                 }
