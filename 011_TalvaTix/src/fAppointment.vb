@@ -1050,8 +1050,8 @@ Public Class fAppointment
                 End If
             End If
 
-            ' Client type 2 books without a vehicle choice.
-            If m_iClientTypeId = 2 Then
+            ' An HMU client books without a vehicle choice.
+            If m_iClientTypeId = PlusDomain.ClientTypeID.HMU Then
                 cbVehicle.Visible = False
                 lblVehicle.Visible = False
             End If

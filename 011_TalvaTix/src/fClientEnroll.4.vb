@@ -115,7 +115,7 @@ Partial Public Class fClientEnroll
             SetupField(oClient.ProgEOPEligibleDate, dtProgEOPEligibleDate, "ProgEOPEligibleDate", oClient.IsShowField("ProgEOPEligibleDate"), m_bAllowOfflineClientEnroll, lblProgEOPEligibleDate, oClient.IsRequiredField("ProgEOPEligibleDate"))
 
             ' The status is set only when a client object was created.
-            m_iClientStatusID = 1 'LOI-4334
+            m_iClientStatusID = PlusDomain.ClientStatusID.Enrolled
         End If
 
         '--------------------------------------

@@ -321,9 +321,9 @@ Partial Public Class fHmuInvoice
                 'Disabling these even handlers so they don't go off while the user clicks remove.
                 RemoveHandler dgvPayment.RowValidated, AddressOf dgvPayment_RowValidated
 
-                ' For payment type 24, a click on the column named with the masked-reference text
+                ' For a TaldeTo card payment, a click on the column named with the masked-reference text
                 ' shows a message and keeps the row.
-                If payment.PaymentTypeID = 24 AndAlso dgvPayment.Columns(e.ColumnIndex).Name = m_oClientData.LangResource.GetTextC(ResTextClient.MMU_PaymentMaskedRef) Then
+                If payment.PaymentTypeID = PlusDomain.PaymentTypeID.TaldeTo_CreditCardPayment AndAlso dgvPayment.Columns(e.ColumnIndex).Name = m_oClientData.LangResource.GetTextC(ResTextClient.MMU_PaymentMaskedRef) Then
                     MsgBox(m_oClientData.LangResource.GetTextC(ResTextClient.MMU_CheckRequiresEntry))
                 Else
                     CType(dgvPayment.DataSource, System.Collections.IList).RemoveAt(e.RowIndex)

@@ -583,7 +583,7 @@ Partial Public Class fHmuInvoice
                 Else
                     .Amt = 0
                 End If
-                .PaymentTypeID = 24 'need to make sure this is a static value.
+                .PaymentTypeID = PlusDomain.PaymentTypeID.TaldeTo_CreditCardPayment
                 .Description = "TaldeTo Credit Card Payment"
                 .RefNo = sReferenceNumber
             End With

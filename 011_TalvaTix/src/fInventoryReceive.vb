@@ -179,7 +179,7 @@ Public Class fInventoryReceive
 			' accepts at most 8 characters.
 			m_oUnitLocDR.Serial = txtSerialNumData.Text.Trim().ToString()
 			m_oUnitLocDR.LocationID = m_oClientData.GetLocationIDCur()
-			m_oUnitLocDR.UnitStatusID = 1
+			m_oUnitLocDR.UnitStatusID = PlusDomain.UnitStatusID.Available
 
 			' Any service failure switches the client offline. The check below then adds the
 			' "unable to receive" message.

@@ -49,9 +49,9 @@ Partial Public Class fInvoice
                     ' again after either branch.
                     RemoveHandler Me.dgvPayment.RowValidated, AddressOf Me.dgvPayment_RowValidated
 
-                    ' A payment with type ID 24 is never removed here; the user only sees the
+                    ' A TaldeTo card payment is never removed here; the user only sees the
                     ' calibration message.
-                    If oPayment.PaymentTypeID = 24 AndAlso Me.dgvPayment.Columns(e.ColumnIndex).Name = m_oClientData.LangResource.GetTextC(ResTextClient.Remove) Then
+                    If oPayment.PaymentTypeID = PlusDomain.PaymentTypeID.TaldeTo_CreditCardPayment AndAlso Me.dgvPayment.Columns(e.ColumnIndex).Name = m_oClientData.LangResource.GetTextC(ResTextClient.Remove) Then
                         MsgBox(m_oClientData.LangResource.GetTextC(ResTextClient.ErrorCannotRemoveCalibration))
                     Else
                         CType(Me.dgvPayment.DataSource, System.Collections.IList).RemoveAt(e.RowIndex)

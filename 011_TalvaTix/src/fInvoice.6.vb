@@ -476,7 +476,7 @@ Partial Public Class fInvoice
 
             ' Cannot open file to read invoice - attempting to fix
             ' Use LanguageID to check which report to call
-            If SnapshotDR.LanguageID = 2 Then
+            If SnapshotDR.LanguageID = PlusCommon.LanguageID.Spanish Then
                 ' These file checks only write to the log. The report is loaded and shown whether
                 ' or not the file was found or readable.
                 If Not File.Exists(Path.Combine(m_oClientData.GetSSRSDir, "Invoice_ES_Client.rdl")) Then

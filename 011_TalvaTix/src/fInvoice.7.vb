@@ -86,7 +86,7 @@ Partial Public Class fInvoice
         butShowAdjustment.Text = m_oClientData.LangResource.GetTextC(ResTextClient.Show_All)
         butCalendar.Text = m_oClientData.LangResource.GetTextC(ResTextClient.Calendar)
 
-        If m_iClientTypeID = 2 Then
+        If m_iClientTypeID = PlusDomain.ClientTypeID.HMU Then
             lblOdometer.Visible = False
             txtOdometer.Visible = False
         Else
@@ -94,8 +94,8 @@ Partial Public Class fInvoice
             txtOdometer.Visible = True
         End If
 
-        ' Swap-to odometer appears only for gas swaps by clients that are not type 2.
-        If m_iClientTypeID <> 2 AndAlso m_iServiceID = PlusDomain.ServiceID.SWAP_GAS Then
+        ' Swap-to odometer appears only for gas swaps by clients that are not HMU clients.
+        If m_iClientTypeID <> PlusDomain.ClientTypeID.HMU AndAlso m_iServiceID = PlusDomain.ServiceID.SWAP_GAS Then
             lblSwapToOdometer.Visible = True
             txtSwapToOdometer.Visible = True
         Else
@@ -103,8 +103,8 @@ Partial Public Class fInvoice
             txtSwapToOdometer.Visible = False
         End If
 
-        If m_iClientTypeID = 2 Then
-            ' Type 2 clients have the odometer hidden. Seeding "1" lets CheckForMileageEntry's
+        If m_iClientTypeID = PlusDomain.ClientTypeID.HMU Then
+            ' HMU clients have the odometer hidden. Seeding "1" lets CheckForMileageEntry's
             ' IsNumeric test pass for them.
             txtOdometer.Text = 1
         End If
@@ -512,7 +512,7 @@ Partial Public Class fInvoice
             Else
                 .Amt = 0D
             End If
-            .PaymentTypeID = 24
+            .PaymentTypeID = PlusDomain.PaymentTypeID.TaldeTo_CreditCardPayment
             .Description = "TaldeTo Credit Card Payment"
             .RefNo = sReferenceNumber
         End With
@@ -567,7 +567,7 @@ Partial Public Class fInvoice
             Else
                 .Amt = 0D
             End If
-            .PaymentTypeID = 24
+            .PaymentTypeID = PlusDomain.PaymentTypeID.TaldeTo_CreditCardPayment
             .Description = "TaldeTo Credit Card Payment"
             .RefNo = sReferenceNumber
         End With

@@ -278,12 +278,12 @@ Partial Public Class fQSInvoice
         butShowAdjustment.Text = m_oClientData.LangResource.GetTextC(ResTextClient.Show_All)
         butCalendar.Text = m_oClientData.LangResource.GetTextC(ResTextClient.Calendar)
 
-        ' Type 2 clients have the odometer hidden; "1" lets CheckForMileageEntry pass for them.
-        lblOdometer.Visible = (m_iClientTypeID <> 2)
+        ' HMU clients have the odometer hidden; "1" lets CheckForMileageEntry pass for them.
+        lblOdometer.Visible = (m_iClientTypeID <> PlusDomain.ClientTypeID.HMU)
         txtOdometer.Visible = lblOdometer.Visible
-        If m_iClientTypeID = 2 Then txtOdometer.Text = 1
-        ' Swap-to odometer appears only for gas swaps by clients that are not type 2.
-        lblSwapToOdometer.Visible = (m_iClientTypeID <> 2 AndAlso m_iServiceID = PlusDomain.ServiceID.SWAP_GAS)
+        If m_iClientTypeID = PlusDomain.ClientTypeID.HMU Then txtOdometer.Text = 1
+        ' Swap-to odometer appears only for gas swaps by clients that are not HMU clients.
+        lblSwapToOdometer.Visible = (m_iClientTypeID <> PlusDomain.ClientTypeID.HMU AndAlso m_iServiceID = PlusDomain.ServiceID.SWAP_GAS)
         txtSwapToOdometer.Visible = lblSwapToOdometer.Visible
         lblAlertText.Text = ""
         grpTaldeTo.Visible = m_bAllowTaldeToPayment
@@ -602,7 +602,7 @@ Partial Public Class fQSInvoice
                     End If
                 End If
                 RemoveHandler Me.dgvPayment.RowValidated, AddressOf Me.dgvPayment_RowValidated
-                If oPayment.PaymentTypeID = 24 Then
+                If oPayment.PaymentTypeID = PlusDomain.PaymentTypeID.TaldeTo_CreditCardPayment Then
                     MsgBox(m_oClientData.LangResource.GetTextC(ResTextClient.ErrorCannotRemoveCalibration))
                 Else
                     CType(Me.dgvPayment.DataSource, System.Collections.IList).RemoveAt(e.RowIndex)

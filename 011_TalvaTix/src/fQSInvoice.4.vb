@@ -193,8 +193,8 @@ Partial Public Class fQSInvoice
     ''' </summary>
     Private Function IsCreditCard(iPaymentTypeID As PaymentTypeID) As Boolean
         Dim bCreditCard As Boolean = False
-        If iPaymentTypeID = 14 OrElse iPaymentTypeID = 5 OrElse iPaymentTypeID = 8 OrElse iPaymentTypeID = 21 OrElse
-            iPaymentTypeID = 4 OrElse iPaymentTypeID = 9 OrElse iPaymentTypeID = 27 Then
+        If iPaymentTypeID = PaymentTypeID.AMERICAN_EXPRESS OrElse iPaymentTypeID = PaymentTypeID.DEBIT_CARD OrElse iPaymentTypeID = PaymentTypeID.MASTERCARD OrElse iPaymentTypeID = PaymentTypeID.CONTRACTOR_CARD OrElse
+            iPaymentTypeID = PaymentTypeID.OTHER_CREDIT_CARD OrElse iPaymentTypeID = PaymentTypeID.VISA OrElse iPaymentTypeID = PaymentTypeID.CREDIT_CARD Then
             bCreditCard = True
         End If
         Return bCreditCard

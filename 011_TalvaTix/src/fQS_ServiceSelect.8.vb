@@ -134,7 +134,7 @@ Partial Public Class fQS_ServiceSelect
         nlog.Serial = m_oDevice.HandsetSerialNumber
         Me.UploadQSLog(nlog)
         m_oServiceItems.ServiceID = ServiceID.QSEarlyRecall
-        m_oServiceItems.EventLogServiceID = 4
+        m_oServiceItems.EventLogServiceID = EventLogServiceID.EarlyRecall
 
         ' On failure the message is shown but the device stays connected and the form stays open.
         If Not Me.FindAndValidateAppointmentForMonitorOrRecall(EventLogServiceID.Recall) Then

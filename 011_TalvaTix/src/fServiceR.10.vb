@@ -165,13 +165,13 @@ Partial Public Class fServiceR
         If m_oClientData.IsOnline() AndAlso TypeOf m_oInterlock Is FC250 Then
             Dim iClientBrandID As Integer = m_oClientData.LSWebService.QS_GetClientBrandID(m_oClientData.DataWebSession, m_iClientID, CInt(m_oClientData.GetJurisdictionID()))
             Dim iManufacturerID As Integer = 0
-            If iClientBrandID = 3 Then
-                ' Re-reads the manufacturer ID on each pass until it equals 2. Answering Yes
+            If iClientBrandID = BrandID.Alremex Then
+                ' Re-reads the manufacturer ID on each pass until it is ALREMEX. Answering Yes
                 ' disconnects and leaves the method. Answering No asks for the correct device and
                 ' reads again.
-                While iManufacturerID <> 2
+                While iManufacturerID <> L250_DLL.Protocol.Engineering.ManufacturingConfig.ALREMEX
                     iManufacturerID = CInt(CType(m_oInterlock, FC250).manufacturerID)
-                    If iManufacturerID <> 2 Then
+                    If iManufacturerID <> L250_DLL.Protocol.Engineering.ManufacturingConfig.ALREMEX Then
                         If MessageBox.Show(m_oClientData.LangResource.GetTextC(ResTextClient.WrongManufacturerPrompt), m_oClientData.LangResource.GetTextC(ResTextClient.WrongManufacturerTitle), MessageBoxButtons.YesNo) = DialogResult.Yes Then
                             m_oInterlock.Disconnect()
                             Exit Sub

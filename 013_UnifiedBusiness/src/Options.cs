@@ -308,7 +308,7 @@ namespace UnifiedBusiness
         /// </summary>
         public LocationLocalRepository GetLocationLocalRepository(int locationId_Plus)
         {
-            Location loc = _Context.Locations.Where(l => l.LocationExtended.OrgDatabaseId == locationId_Plus).Where(l => l.Jurisdiction.CompanyId == 2).FirstOrDefault();
+            Location loc = _Context.Locations.Where(l => l.LocationExtended.OrgDatabaseId == locationId_Plus).Where(l => l.Jurisdiction.CompanyId == (int)Enums.Company.Provision).FirstOrDefault();
 
             Options o = new Options();
             int defSetID = o.GetDefaultUnitOptionSetJur(loc.JurisdictionId);
@@ -799,7 +799,7 @@ namespace UnifiedBusiness
         {
             UnifiedContext _Context2 = new UnifiedContext("UnifiedContext");
             SortedDictionary<string, object> retval = new SortedDictionary<string, object>();
-            Location loc = _Context2.Locations.Where(l => l.LocationExtended.OrgDatabaseId == locationId_Plus).Where(l => l.Jurisdiction.CompanyId == 2).FirstOrDefault();
+            Location loc = _Context2.Locations.Where(l => l.LocationExtended.OrgDatabaseId == locationId_Plus).Where(l => l.Jurisdiction.CompanyId == (int)Enums.Company.Provision).FirstOrDefault();
             if (loc == null) return retval;
             Jurisdiction jur = loc.Jurisdiction;
 

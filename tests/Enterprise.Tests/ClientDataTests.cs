@@ -76,7 +76,7 @@ namespace Enterprise.Tests
 
     public class ClientDataTests : IClassFixture<BackEndFixture>, IClassFixture<DatabaseFixture>
     {
-        private const LocationID k_Location = (LocationID)12;
+        private const LocationID k_Location = LocationID.NEMA_Attleboro;
         private readonly BackEndFixture m_oBackEnd;
 
         public ClientDataTests(BackEndFixture oBackEnd, DatabaseFixture oDatabase)

@@ -108,7 +108,7 @@ namespace Enterprise.Tests
         public void MergeDocs_WritesOneFileWithEachCopyOfTheServiceTemplates()
         {
             cClientData oClientData = NewClientData();
-            oClientData.SettingsGeneral.LocationID = (LocationID)12;
+            oClientData.SettingsGeneral.LocationID = LocationID.NEMA_Attleboro;
             string sStatic = oClientData.GetOfflinePath("12\\static\\");
             int iInstall = (int)ReportTypeID.Installation;
             File.WriteAllText(Path.Combine(sStatic, "OfflineReports.json"), JsonConvert.SerializeObject(new[] {

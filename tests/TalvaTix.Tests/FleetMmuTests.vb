@@ -104,7 +104,7 @@ Public Class FleetMmuTests
     ''' <summary>What fHMU_ConnectPrompt hands the invoice after an MMU monitor of client 5002's vehicle.</summary>
     Private Shared Function MmuMonitorArgs(ByVal oClientData As PlusClientData.cClientData) As PlusDeviceHandler.Device.MMUServiceArgs
         Return New PlusDeviceHandler.Device.MMUServiceArgs With {
-            .ServiceID = PlusDomain.ServiceID.PAM_MonthlyMonitor, .ClientID = 5002, .VehicleID = 500201, .LocationID = 12, .JurisdictionID = 1,
+            .ServiceID = PlusDomain.ServiceID.PAM_MonthlyMonitor, .ClientID = 5002, .VehicleID = 500201, .LocationID = ServiceFixture.k_Location, .JurisdictionID = 1,
             .WebUserID = 101, .FeeGroupID = 1, .MMU_MonitorInterval = 30, .MMU_MonitorIntervalUnit = "D", .MMU_BaseSerial = "0250126",
             .AppointmentID = oClientData.LSWebService.QS_CreateInstantAppointment(oClientData.DataWebSession, 1, 500201, Date.Now, PlusDomain.ServiceID.PAM_MonthlyMonitor, 12, 101)}
     End Function
@@ -117,7 +117,7 @@ Public Class FleetMmuTests
         oClientData.GetManifestWork().SaveManifestObject(PlusBusi.ManifestItemType.Vehicle, oVehicle)
         oClientData.GetManifestWork().CompleteManifestAndSync()
         oClientData.LSWebService.RecordInstallChange(oClientData.DataWebSession, oClientData.GetJurisdictionID(), New PlusDataTransfer.cInstallChangeDR With {
-            .Action = PlusDataTransfer.eInstallChangeType.INSTALL, .ClientID = 5002, .VehicleID = 770001, .Serial = "0250123", .LocationID = 12, .WebUserID = 101, .dtChangeDate = Date.Now})
+            .Action = PlusDataTransfer.eInstallChangeType.INSTALL, .ClientID = 5002, .VehicleID = 770001, .Serial = "0250123", .LocationID = ServiceFixture.k_Location, .WebUserID = 101, .dtChangeDate = Date.Now})
         oClientData.GetDataLocation(ServiceFixture.k_Location).UpdateSnapshot()
         Return oClientData
     End Function

@@ -201,7 +201,7 @@ Public Class MenuJobTests
                 ' A log of the seeded unit installed in client 5001's vehicle, as a service writes it.
                 Dim sLog As String = IO.Path.Combine(IO.Path.GetTempPath(), "manual_" & Guid.NewGuid().ToString("N") & ".evt")
                 Dim oLog As New LSA_DeviceCommon.cEventLogSerializable With {.HandsetSerialNumber = "0250130", .RelaySerialNumber = "R200001", .ClientID = 5001,
-                    .VehicleID = 500101, .Odometer = 48210, .LocationID = 12, .ClientFirstName = "Dana", .ClientLastName = "Driver", .ServiceDate = DateTimeOffset.Now}
+                    .VehicleID = 500101, .Odometer = 48210, .LocationID = ServiceFixture.k_Location, .ClientFirstName = "Dana", .ClientLastName = "Driver", .ServiceDate = DateTimeOffset.Now}
                 oLog.Events.Add(New LSA_DeviceCommon.SerializableEventLogDetailItem With {.EventCode = CInt(PlusDomain.EventLogCodeID.PwrOn), .EventDate = DateTimeOffset.Now.AddHours(-1)})
                 LSA_DeviceCommon.cEventLogSerializable.EncryptEventlog(oLog, sLog)
                 Dim sShown As String = Nothing

@@ -5,7 +5,7 @@
 Public Class ServiceFixture
     Implements IDisposable
 
-    Public Const k_Location As PlusDomain.LocationID = CType(12, PlusDomain.LocationID)
+    Public Const k_Location As PlusDomain.LocationID = PlusDomain.LocationID.NEMA_Attleboro
     Public ReadOnly DataDir As String = IO.Path.Combine(IO.Path.GetTempPath(), "svcbackend_" & Guid.NewGuid().ToString("N"))
     Private ReadOnly m_oBackEnd As Process
 
@@ -173,7 +173,7 @@ Public Class ServiceTests
                 Dim oItems As New PlusBusi.cQuickService.QSInvoiceItems With {.ClientID = lClientID, .PaidToDT = Date.Today, .MonIntvl = 30, .FeeGroupID = 1}
                 Using fInvoice As New TalvaTix.fQSInvoice(Nothing, oClientData, PlusDomain.ServiceID.Install, oItems)
                     fInvoice.AppointmentID = iAppointmentID
-                    fInvoice.ClientLocationID = 12
+                    fInvoice.ClientLocationID = ServiceFixture.k_Location
                     fInvoice.SerialNumber = oDevice.HandsetSerialNumber
                     fInvoice.ClientID = lClientID
                     fInvoice.VehicleID = lVehicleID
@@ -202,7 +202,7 @@ Public Class ServiceTests
                     .location_address1 = oLocation.Address1, .location_address2 = oLocation.Address2, .location_cityStateZip = oLocation.City & ", " & oLocation.State & " " & oLocation.Zip,
                     .location_phone = oLocation.Phone2, .ClientBrandID = PlusDomain.BrandID.CydeZo, .FirmwareRepo = oClientData.LoginDR.FWRepo,
                     .Options = Newtonsoft.Json.JsonConvert.DeserializeObject(Of SortedDictionary(Of String, Object))(oClientData.LSWebService.QS_GetUnifiedOptionFileForClient(oClientData.DataWebSession, lClientID, 1)),
-                    .ServiceID = PlusDomain.ServiceID.Install, .ClientID = lClientID, .VehicleID = lVehicleID, .AppointmentID = iAppointmentID, .JurisdictionID = 1, .LocationID = 12,
+                    .ServiceID = PlusDomain.ServiceID.Install, .ClientID = lClientID, .VehicleID = lVehicleID, .AppointmentID = iAppointmentID, .JurisdictionID = 1, .LocationID = ServiceFixture.k_Location,
                     .WebUserID = 101, .ClientFirstName = "Sam", .ClientLastName = "Sober", .HandsetSerial = oDevice.HandsetSerialNumber, .RelaySerial = oDevice.RelaySerialNumber,
                     .CameraSerial = oDevice.CameraSerialNumber, .IsHandsetOnlyService = True, .ForceCalibration = True, .NextServiceDate = Date.Today.AddDays(30),
                     .CalibrationInfo = New SerDeviceComm.cCalibrationProperties With {.Solution = 0.08D, .Tolerance = 0.005D, .DryGasEnable = True}}
@@ -243,7 +243,7 @@ Public Class ServiceTests
                 Dim oArgs As New PlusDeviceHandler.Device.QuickServiceArgs With {
                     .location_address1 = oLocation.Address1, .location_address2 = oLocation.Address2, .location_cityStateZip = oLocation.City, .location_phone = oLocation.Phone2,
                     .Options = Newtonsoft.Json.JsonConvert.DeserializeObject(Of SortedDictionary(Of String, Object))(oClientData.LSWebService.QS_GetUnifiedOptionFileForClient(oClientData.DataWebSession, 5002, 1)),
-                    .ClientBrandID = PlusDomain.BrandID.CydeZo, .ClientFirstName = "Sam", .ClientLastName = "Sober", .ServiceID = PlusDomain.ServiceID.Interlock_Exchange, .ClientID = 5002, .VehicleID = lVehicleID, .JurisdictionID = 1, .LocationID = 12, .WebUserID = 101,
+                    .ClientBrandID = PlusDomain.BrandID.CydeZo, .ClientFirstName = "Sam", .ClientLastName = "Sober", .ServiceID = PlusDomain.ServiceID.Interlock_Exchange, .ClientID = 5002, .VehicleID = lVehicleID, .JurisdictionID = 1, .LocationID = ServiceFixture.k_Location, .WebUserID = 101,
                     .AppointmentID = oClientData.LSWebService.QS_CreateApp(lVehicleID, PlusDomain.ServiceID.Interlock_Exchange, oClientData.DataWebSession), .EventLogServiceID = 3,
                     .HandsetSerial = "0250123", .RelaySerial = "0250124", .CameraSerial = oDevice.CameraSerialNumber, .NextServiceDate = Date.Today.AddDays(30),
                     .CalibrationInfo = New SerDeviceComm.cCalibrationProperties With {.Solution = 0.08D, .Tolerance = 0.005D, .DryGasEnable = True}}
@@ -275,7 +275,7 @@ Public Class ServiceTests
                 Dim oItems As New PlusBusi.cQuickService.QSInvoiceItems With {.ClientID = 5002, .PaidToDT = Date.Today, .MonIntvl = 30, .FeeGroupID = 1}
                 Using fInvoice As New TalvaTix.fQSInvoice(Nothing, oClientData, PlusDomain.ServiceID.Install, oItems)
                     fInvoice.AppointmentID = iAppointmentID
-                    fInvoice.ClientLocationID = 12
+                    fInvoice.ClientLocationID = ServiceFixture.k_Location
                     fInvoice.SerialNumber = "0250779"
                     fInvoice.ClientID = 5002
                     fInvoice.VehicleID = 500201
@@ -307,7 +307,7 @@ Public Class ServiceTests
                 ' The Quick Service monitor's invoice is a scheduled calibration (fQS_ServiceSelect.btnMonitor_Click).
                 Using fInvoice As New TalvaTix.fQSInvoice(Nothing, oClientData, PlusDomain.ServiceID.SCHEDULED_CAL, oItems)
                     fInvoice.AppointmentID = oClientData.LSWebService.QS_CreateApp(500101, PlusDomain.ServiceID.SCHEDULED_CAL, oClientData.DataWebSession)
-                    fInvoice.ClientLocationID = 12
+                    fInvoice.ClientLocationID = ServiceFixture.k_Location
                     fInvoice.SerialNumber = "0250130"
                     fInvoice.ClientID = 5001
                     fInvoice.VehicleID = 500101
