@@ -733,12 +733,12 @@ Partial Public Class fServiceR
 
                         ' OnEventlogViewComplete runs here only when ViewEventlog returns
                         ' False.
-                        If Not ViewEventlog(False, True, False, False) Then 'disabling eventlogs - Issue #8
+                        If Not ViewEventlog(False, True, False, False) Then 'without photos or the last image
                             OnEventlogViewComplete()
                         End If
 
                     ElseIf m_oInterlock.DeviceType = eDeviceType.C5X Then
-                        If Not ViewEventlog(False, True, False, False) Then 'disabling eventlogs - Issue #8
+                        If Not ViewEventlog(False, True, False, False) Then 'without photos or the last image
                             OnEventlogViewComplete()
                         End If
                     Else
