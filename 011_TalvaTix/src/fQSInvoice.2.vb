@@ -278,12 +278,12 @@ Partial Public Class fQSInvoice
         butShowAdjustment.Text = m_oClientData.LangResource.GetTextC(ResTextClient.Show_All)
         butCalendar.Text = m_oClientData.LangResource.GetTextC(ResTextClient.Calendar)
 
-        ' Type 2 clients have the odometer hidden; "1" lets CheckForMileageEntry pass for them.
-        lblOdometer.Visible = (m_iClientTypeID <> 2)
+        ' HMU clients have the odometer hidden; "1" lets CheckForMileageEntry pass for them.
+        lblOdometer.Visible = (m_iClientTypeID <> PlusDomain.ClientTypeID.HMU)
         txtOdometer.Visible = lblOdometer.Visible
-        If m_iClientTypeID = 2 Then txtOdometer.Text = 1
-        ' Swap-to odometer appears only for gas swaps by clients that are not type 2.
-        lblSwapToOdometer.Visible = (m_iClientTypeID <> 2 AndAlso m_iServiceID = PlusDomain.ServiceID.SWAP_GAS)
+        If m_iClientTypeID = PlusDomain.ClientTypeID.HMU Then txtOdometer.Text = 1
+        ' Swap-to odometer appears only for gas swaps by clients that are not HMU clients.
+        lblSwapToOdometer.Visible = (m_iClientTypeID <> PlusDomain.ClientTypeID.HMU AndAlso m_iServiceID = PlusDomain.ServiceID.SWAP_GAS)
         txtSwapToOdometer.Visible = lblSwapToOdometer.Visible
         lblAlertText.Text = ""
         grpTaldeTo.Visible = m_bAllowTaldeToPayment
@@ -489,7 +489,7 @@ Partial Public Class fQSInvoice
             .AutoGenerateColumns = False
             .AutoSize = False
             ' Unpaid and uninvoiced items of the client are added to the invoice as past due.
-            Dim colUnInvoiced As List(Of cInvoiceDetail) = Newtonsoft.Json.JsonConvert.DeserializeObject(Of List(Of cInvoiceDetail))(m_oClientData.LSWebService.CheckForUnInvoicedItems(m_oClientData.DataWebSession, m_iClientID, CType(Me.ServiceID, PlusDomain.ServiceID), m_oClientData.GetJurisdictionID, m_oClientData.LoginDR.WebUserID))
+            Dim colUnInvoiced As List(Of cInvoiceDetail) = Newtonsoft.Json.JsonConvert.DeserializeObject(Of List(Of cInvoiceDetail))(m_oClientData.LSWebService.CheckForUnInvoicedItems(m_oClientData.DataWebSession, m_iClientID, Me.ServiceID, m_oClientData.GetJurisdictionID, m_oClientData.LoginDR.WebUserID))
             If colUnInvoiced IsNot Nothing Then
                 For Each oItem As cInvoiceDetail In colUnInvoiced
                     If oItem.Description = "Daily Monitoring FC100" OrElse oItem.Description = "Daily Loss Protection Plan" Then
@@ -602,7 +602,7 @@ Partial Public Class fQSInvoice
                     End If
                 End If
                 RemoveHandler Me.dgvPayment.RowValidated, AddressOf Me.dgvPayment_RowValidated
-                If oPayment.PaymentTypeID = 24 Then
+                If oPayment.PaymentTypeID = PlusDomain.PaymentTypeID.TaldeTo_CreditCardPayment Then
                     MsgBox(m_oClientData.LangResource.GetTextC(ResTextClient.ErrorCannotRemoveCalibration))
                 Else
                     CType(Me.dgvPayment.DataSource, System.Collections.IList).RemoveAt(e.RowIndex)
@@ -730,7 +730,7 @@ Partial Public Class fQSInvoice
 
         ' Online, at least the location's minimum payment (or the total, if less) must be paid,
         ' counting payments of the last three days.
-        Dim dTotal As Decimal = Math.Round(CDec(m_oBusi.InvoiceAmt + m_oBusi.PrevBal + m_oBusi.TotalAdjustment), 2, MidpointRounding.AwayFromZero)
+        Dim dTotal As Decimal = Math.Round(m_oBusi.InvoiceAmt + m_oBusi.PrevBal + m_oBusi.TotalAdjustment, 2, MidpointRounding.AwayFromZero)
         If dTotal > 0 AndAlso m_oClientData.IsOnline Then
             Dim dPaymentsTotal As Decimal = 0
             For Each oRow As DataGridViewRow In dgvPayment.Rows
@@ -875,7 +875,7 @@ Partial Public Class fQSInvoice
         fAppt.ShowDialog(Me)
         If fAppt.Appointment IsNot Nothing Then
             m_oNextAppointment = fAppt.Appointment
-            m_oBusi.NextAppointmentDT = CType(Me.m_oNextAppointment.BeginDT, DateTime)
+            m_oBusi.NextAppointmentDT = Me.m_oNextAppointment.BeginDT
             butNextAppt.Text = m_oClientData.LangResource.GetTextC(ResTextClient.Update)
         End If
     End Sub
