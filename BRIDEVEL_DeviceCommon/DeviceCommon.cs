@@ -40,7 +40,7 @@ namespace BRIDEVEL_DeviceCommon
         Phoenix = 23,
         R250 = 24,
         R500 = 25,
-        SL190 = FC250,   // the 250 series under the name fServiceR.19 checks it by
+        SL190 = FC250,   // the 250 series under the name fServiceR.ForceSwap checks it by
         Thor = 27,
         UnifyIII = 28,
         UnifyIV = 29
