@@ -28,5 +28,5 @@ trap 'kill "${pids[@]}" 2>/dev/null' EXIT
 mono "stubs/BackEnd/$out/BackEnd.exe" --port 8090 & pids+=($!)
 mono "stubs/DeviceSimulator/$out/DeviceSimulator.exe" --port 9250 & pids+=($!)
 sleep 2
-client="011_TalvaTix/src/$out/TalvaTix.exe"
+client="TalvaTix/$out/TalvaTix.exe"
 if [ -n "${DISPLAY:-}" ]; then mono "$client" "$@"; else xvfb-run -a -s "-screen 0 1600x1000x24" mono "$client" "$@"; fi
