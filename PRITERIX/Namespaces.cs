@@ -1,2 +1,2 @@
-// The data managers' base class is ALRIREX.cDataMgrBase (017_ALRIREX), as in PlusDataMgr.
+// The data managers' base class is ALRIREX.cDataMgrBase (ALRIREX/), as in PlusDataMgr.
 global using ALRIREX;

@@ -1,4 +1,4 @@
-// The managers' base class is ALRIREX.cDataMgrBase (017_ALRIREX), the one base of every data manager.
+// The managers' base class is ALRIREX.cDataMgrBase (ALRIREX/), the one base of every data manager.
 global using ALRIREX;
 
 // Namespaces some managers import without using anything from them; they hold no types.

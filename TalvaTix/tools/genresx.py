@@ -1,5 +1,5 @@
 #!/usr/bin/env python3
-# Run: python3 011_TalvaTix/tools/genresx.py 011_TalvaTix/src
+# Run: python3 TalvaTix/tools/genresx.py TalvaTix
 # Writes a .resx beside each form whose designer reads resources (resources.GetObject/GetString("X")),
 # and My Project/Resources.resx, with blank 1x1 placeholder art under the names asked for.
 import base64, re, struct, zlib, glob, os, sys
