@@ -1,2 +1,0 @@
-// The data managers' base class is ALRIREX.cDataMgrBase (017_ALRIREX), as in PlusDataMgr.
-global using ALRIREX;
