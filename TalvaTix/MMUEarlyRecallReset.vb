@@ -135,12 +135,14 @@ Public Class MMUEarlyRecallReset
         If m_stabilityFailed = False Then Return New ServiceStepResult(eServiceStepResult.Skip, Nothing)
         ' The lambda returns True only on Success. Aborted and all other results both return
         ' False. The no-signal note is shown only while attemptsLeft is above zero.
+        Dim aborted As Boolean = False
         Dim result As Boolean = PlusDeviceHandler.Utils.Retry(Function(attemptsLeft As Integer) As Boolean
+                                                If aborted Then Return False
                                                 Dim calResult As eCalibrationResult = m_oDevice.Calibrate(m_oServiceItems.CalibrationInfo)
                                                 If calResult = eCalibrationResult.Success Then
                                                     Return True
                                                 ElseIf calResult = eCalibrationResult.Aborted Then
-                                                    attemptsLeft = 0
+                                                    aborted = True
                                                     Return False
                                                 Else
                                                     If attemptsLeft > 0 Then m_view.SetDeviceStateText(m_oClientData.LangResource.GetTextC(ResTextClient.NO_SIGNAL) & ", " & m_oClientData.LangResource.GetTextC(ResTextClient.MMU_INTERLOCK_NOTE))
