@@ -31,11 +31,9 @@ Public Class MMUInterlockExchange
             Dim savedProgramTestTimes = m_oServiceItems.ProgramTestTimes
             Dim form = m_oDevice.ParentForm
             Dim evlogPath As String = Path.Combine(Path.GetTempPath(), "EventLog.ev2")
-            ' ProgramTestTimes is replaced with an empty list while the steps are assembled. The
-            ' saved list is put back, and ParentForm reassigned, once the connect step has been
-            ' added and before the getter returns. Both changes happen when the list is built, not
-            ' when the steps run.
-            m_oServiceItems.ProgramTestTimes = programTestTimes
+            ' ProgramTestTimes is replaced with an empty list while the connect step runs. The
+            ' saved list is put back, and ParentForm reassigned, once that step has finished.
+            ' Both changes happen when the steps run, not when the list is built.
 
             slist.Add(New ServiceStep(m_oClientData.LangResource.GetTextC(ResTextClient.MMU_SYNC_TIME), m_oClientData.LangResource.GetTextC(ResTextClient.MMU_SYNC_TIME), AddressOf SyncClock))
             If m_oServiceItems.CalibrationRequired Then
@@ -80,11 +78,17 @@ Public Class MMUInterlockExchange
                                                                                                                                                                                                           End Function))
             ' Steps added after this one come after the connect-new-device step. The clock, client
             ' info, options and service dates are therefore written after the clear steps above.
-            slist.Add(New ServiceStep(m_oClientData.LangResource.GetTextC(ResTextClient.STR_CONNECT_NEW_DEVICE), m_oClientData.LangResource.GetTextC(ResTextClient.STR_CONNECT_NEW_DEVICE_NOTE), True, AddressOf ConnectNewDevice))
-            'Now that we are away from the old device, set the program test times back
-            m_oServiceItems.ProgramTestTimes = savedProgramTestTimes
-            'and the form's parent is this original unit
-            m_oDevice.ParentForm = form
+            slist.Add(New ServiceStep(m_oClientData.LangResource.GetTextC(ResTextClient.STR_CONNECT_NEW_DEVICE), m_oClientData.LangResource.GetTextC(ResTextClient.STR_CONNECT_NEW_DEVICE_NOTE), True, Function()
+                                                                                                                                                                                                     m_oServiceItems.ProgramTestTimes = programTestTimes
+                                                                                                                                                                                                     Try
+                                                                                                                                                                                                         Return ConnectNewDevice()
+                                                                                                                                                                                                     Finally
+                                                                                                                                                                                                         'Now that we are away from the old device, set the program test times back
+                                                                                                                                                                                                         m_oServiceItems.ProgramTestTimes = savedProgramTestTimes
+                                                                                                                                                                                                         'and the form's parent is this original unit
+                                                                                                                                                                                                         m_oDevice.ParentForm = form
+                                                                                                                                                                                                     End Try
+                                                                                                                                                                                                 End Function))
 
 
             slist.Add(New ServiceStep(m_oClientData.LangResource.GetTextC(ResTextClient.WDMS), AddressOf StartWdmsConnection))
