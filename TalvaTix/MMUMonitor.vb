@@ -81,8 +81,8 @@ Public Class MMUMonitor
     ''' example, the byte 0xFF becomes "FF".
     ''' </summary>
     Function GetFileHash(filename As String) As String
-        Dim md5 As New System.Security.Cryptography.MD5CryptoServiceProvider
-        Dim fs As New IO.FileStream(filename, IO.FileMode.Open,
+        Using md5 As New System.Security.Cryptography.MD5CryptoServiceProvider
+        Using fs As New IO.FileStream(filename, IO.FileMode.Open,
                                     IO.FileAccess.Read,
                                     IO.FileShare.Read, 8192)
         md5.ComputeHash(fs)
@@ -93,6 +93,8 @@ Public Class MMUMonitor
         Next
         fs.Close()
         Return sb.ToString
+        End Using
+        End Using
     End Function
 
     ''' <summary>
@@ -130,7 +132,7 @@ Public Class MMUMonitor
                                                     Return False
                                                 Else
                                                     If attemptsLeft > 0 Then
-                                                        m_view.SetDeviceStateText(CStr(2399) & ", " & CStr(2449))
+                                                        m_view.SetDeviceStateText(m_oClientData.LangResource.GetTextC(2399) & ", " & m_oClientData.LangResource.GetTextC(2449))
                                                     End If
                                                     Return False
                                                 End If
