@@ -87,6 +87,7 @@ Module basGeneral
                 width = newWidth
             End If
         Next
+        g.Dispose()
         senderComboBox.DropDownWidth = width
     End Sub
 
@@ -306,6 +307,7 @@ Module basGeneral
                 width = newWidth
             End If
         Next
+        g.Dispose()
         senderComboBox.DropDownWidth = width
     End Sub
 
