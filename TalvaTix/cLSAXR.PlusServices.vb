@@ -177,6 +177,9 @@ Partial Public Class cLSAXR
                 PlusSwapOut(True, False)
                 Return eLSAXReturn.ForceSwapIn
             Else
+                If bDay31NeedsFixing Then
+                    FixDeathClock()
+                End If
                 m_oDevice.ClearEventLog()
             End If
         End If
