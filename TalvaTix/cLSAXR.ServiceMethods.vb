@@ -333,7 +333,10 @@ Partial Public Class cLSAXR
 
                 ' Only a failed camera update aborts relay setup. Relay and handset update results
                 ' do not.
-                If CheckForFirmwareUpdate(oDeviceOptions, oClientOptions, sRelaySerial) = "FAILED" Then Return False
+                If CheckForFirmwareUpdate(oDeviceOptions, oClientOptions, sRelaySerial) = "FAILED" Then
+                    SwitchDeviceCommunications(False)
+                    Return False
+                End If
 
                 ' This runs while communications are switched to the relay.
                 m_oDevice.ClearEventLog()
@@ -372,7 +375,7 @@ Partial Public Class cLSAXR
                 End If
 
                 FixDisposedDevice()
-                Return True
+                Return bSuccess
 
         End Select
 
@@ -609,6 +612,7 @@ Partial Public Class cLSAXR
         If Not SetServiceDate(dtNextServiceDate) Then
             m_oDevice.DeviceStatus("Failed to set service date")
             m_oDevice.ClearClientInfo()
+            Return eLSAXReturn.Cancel
         End If
 
         m_oDevice.DeviceStatus("SendMail Complete")
