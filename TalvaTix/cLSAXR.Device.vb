@@ -342,6 +342,7 @@ Partial Public Class cLSAXR
             ' PASSED message and ClearFailFlags.
             If iLedValue > 20 Then
                 m_oDevice.DeviceStatus("Pump Test FAILED(ON): " & iLedValue)
+                m_oDevice.IrLed = False
                 Return False
             End If
 
@@ -363,6 +364,7 @@ Partial Public Class cLSAXR
             ' 180 passes.
             If iLedValue < 180 Then
                 m_oDevice.DeviceStatus("Pump Test FAILED(OFF): " & iLedValue)
+                m_oDevice.IrLed = False
                 Return False
             Else
                 m_oDevice.IrLed = False
@@ -662,6 +664,7 @@ Partial Public Class cLSAXR
             fClient.ShowDialog()
 
         End If
+        fClient.Dispose()
     End Sub
 
     Public Function SetCameraSerialNumber(ByVal sSerial As String) As Boolean
@@ -1045,8 +1048,7 @@ Partial Public Class cLSAXR
     Private Function UploadRelayOptionsFirmwareUpdate(oDeviceSetting As cDeviceOptionDR, oClientSetting As cClientOptionDR, ByRef sRelaySerial As String) As Boolean
         'check to see if Relay is attached.
         If RelayConnected Then
-            UploadDeviceOptions(oDeviceSetting)
-            UploadClientOptions(oClientSetting)
+            If Not (UploadDeviceOptions(oDeviceSetting) And UploadClientOptions(oClientSetting)) Then Return False
         Else
             Return False
         End If
@@ -1085,8 +1087,7 @@ Partial Public Class cLSAXR
 
         ' These uploads go to whatever device the first loop reached, which is taken to be the
         ' relay.
-        UploadDeviceOptions(oDeviceSetting)
-        UploadClientOptions(oClientSetting)
+        Dim bUploaded As Boolean = UploadDeviceOptions(oDeviceSetting) And UploadClientOptions(oClientSetting)
 
         'reconnected at the Handset coil cord.
         m_oDevice.SyncClock()
@@ -1115,7 +1116,7 @@ Partial Public Class cLSAXR
 
         FixDisposedDevice()
 
-        Return True
+        Return bUploaded
 
 
     End Function
