@@ -15,6 +15,7 @@ Partial Public Class cLSAXR
     Private m_sEventLogDirAppData As String
     Private m_sLogFilePath As String
     Private m_bFailedCalibration As Boolean
+    Private m_bDeathClockSynced As Boolean
     Public Event Peak As PeakEventHandler
     Public Event CalibrateBlow As CalibrateBlowEventHandler
     Public Event DeviceStatus As DeviceStatusEventHandler
@@ -58,6 +59,7 @@ Partial Public Class cLSAXR
         Dim sVehicleID As String
         Dim iCounter As Integer
 
+        m_bDeathClockSynced = True
         eFwrev = m_oDevice.GetHandsetFirmwareRevisionID
         If eFwrev = LSA_DeviceCommon.eFirmwareRevisionID.eLSA_Firmware_Rev_15 _
         Or eFwrev = LSA_DeviceCommon.eFirmwareRevisionID.eLSA_Firmware_Rev_16 _
@@ -79,8 +81,8 @@ Partial Public Class cLSAXR
             m_oDevice.PerformSelfTest(New ArrayList)
             m_oDevice.SerialNumber = sPrevSN
             m_oDevice.VehicleID = sVehicleID
-            ' This clock sync result is not checked, so a failed repair goes unreported here.
-            m_oDevice.SyncClock()
+            ' This clock sync result is kept so the caller can report a failed repair.
+            m_bDeathClockSynced = m_oDevice.SyncClock()
         End If
     End Sub
     ''' <summary>
@@ -126,6 +128,10 @@ Partial Public Class cLSAXR
         'Performed only if the clock is broken. If Year = 2031, code is unable to set the clock, so a fix is applied for firmware versions 15 & 16
         If bNeedClock Then
             FixDeathClock()
+            If Not m_bDeathClockSynced Then
+                m_oDevice.DeviceStatus("FAILED - Clock Sync")
+                Return False
+            End If
         End If
 
         m_oDevice.ClearEventLog()
