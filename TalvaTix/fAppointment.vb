@@ -290,7 +290,7 @@ Public Class fAppointment
                                     bayAppt.Duration = New TimeSpan(0)
                                     bayAppt.LinkWithNext = False
                                     bayAppt.Text = ""
-                                ElseIf appt.Start <= bayAppt.Start AndAlso appt.End <= bayAppt.End AndAlso bayAppt.ResourceIndex = bayTuppy.ID2 Then
+                                ElseIf appt.Start <= bayAppt.Start AndAlso appt.End <= bayAppt.End AndAlso appt.End >= bayAppt.Start AndAlso bayAppt.ResourceIndex = bayTuppy.ID2 Then
                                     ' Case two: the special closing starts at or before the entry
                                     ' and ends at or before its end. The entry now starts one
                                     ' minute after the closing ends. Example: a closed block
@@ -298,7 +298,7 @@ Public Class fAppointment
                                     ' 18:01–23:59:59.
                                     bayAppt.Start = CDate(appt.End.AddMinutes(1)) 'merge appointments into special closing
                                     bayAppt.Text = ""
-                                ElseIf appt.Start >= bayAppt.Start AndAlso appt.End >= bayAppt.End AndAlso bayAppt.ResourceIndex = bayTuppy.ID2 Then
+                                ElseIf appt.Start >= bayAppt.Start AndAlso appt.End >= bayAppt.End AndAlso appt.Start <= bayAppt.End AndAlso bayAppt.ResourceIndex = bayTuppy.ID2 Then
                                     ' Case three: the special closing starts at or after the entry
                                     ' and ends at or after its end. The entry now ends one minute
                                     ' before the closing starts. Example: a block 0:00–8:00 and a
@@ -577,9 +577,9 @@ Public Class fAppointment
                        m_oClientData.GetLocationPath(CType(m_iClientLocationID, LocationID), "FeeList"),
                        MsgBoxStyle.OkOnly, Nothing)
             Else
-                ' Here the default group comes from the first row of the unfiltered fee list.
+                ' Here the default group comes from the first schedulable row, as in BindServiceDropDown.
                 If iFeeGroupID = 0 Then
-                    iFeeGroupID = q(0).FeeGroupID
+                    iFeeGroupID = q.First(Function(x) x.Schedulable).FeeGroupID
                 End If
 
                 Dim iServiceID As Integer = CInt(cbService.SelectedValue)
@@ -1056,7 +1056,7 @@ Public Class fAppointment
                 lblVehicle.Visible = False
             End If
 
-            If Not m_bFromInvoice Then
+            If Not m_bFromInvoice AndAlso m_oAppointment Is Nothing Then
                 'Pick 1st Available Bay/Time
                 Dim currentBayIndex As Integer = 0
                 ' Example: at 10:37 with a 15-minute interval the search starts at 10:30. If every
@@ -1064,8 +1064,9 @@ Public Class fAppointment
                 Dim dt As Date = CDate(RoundDateDownToInterval(Date.Now, TimeSpan.FromMinutes(15)))
                 Dim lFound As Boolean = False
                 ' Search for a starting slot. Each pass checks the bays in m_arBays order at time
-                ' dt, and the first bay with no booking starting exactly at dt wins. Only an exact
-                ' BeginDT match blocks a slot, so a 10:00–11:00 booking does not block 10:15. If
+                ' dt, and the first bay with no booking starting at or running over dt wins. A
+                ' booking that begins at dt or is still running then blocks a slot, so a
+                ' 10:00–11:00 booking blocks 10:15. If
                 ' every bay has a booking at dt, the search moves 15 minutes later and scans
                 ' again.
                 Do
@@ -1075,7 +1076,7 @@ Public Class fAppointment
                         ' date in mcSelectDate. This matches a search that starts from the current
                         ' time.
                         If Not (m_filteredApptList Is Nothing) AndAlso
-                             m_filteredApptList.Any(Function(a) (a.BeginDT = dt) AndAlso
+                             m_filteredApptList.Any(Function(a) (a.BeginDT = dt OrElse (a.BeginDT < dt AndAlso a.EndDT > dt)) AndAlso
                                                               (a.BayID = iT.ID)) Then
                             lFound = True
                         Else
@@ -1088,8 +1089,8 @@ Public Class fAppointment
                     End If
                 Loop While lFound
 
-                ' This also runs when an existing appointment is being edited, so it replaces the
-                ' time and bay that SetApptTime set above.
+                ' This runs only for a new appointment, so an edited appointment keeps the time
+                ' and bay that SetApptTime set above.
                 SetApptTime(dt, CShort(currentBayIndex)) 'current date/time, rounded to nearest 15 minutes - date/time should be open in the filtered list
                 ' Once a slot has been picked automatically, the date and time button stays
                 ' disabled.
@@ -1157,8 +1158,9 @@ Public Class fAppointment
     Private Sub butAddVehicle_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) _
             Handles btnAddVehicle.Click
 
-        Dim frmVehicle As New fVehicleEdit(m_fMainForm, m_oClientData, m_lClientID, m_oClientData.GetLocationIDCur(), False, m_fServiceForm)
-        frmVehicle.ShowDialog(Me)
+        Using frmVehicle As New fVehicleEdit(m_fMainForm, m_oClientData, m_lClientID, m_oClientData.GetLocationIDCur(), False, m_fServiceForm)
+            frmVehicle.ShowDialog(Me)
+        End Using
 
         BindNewVehicleDropDown()
 
