@@ -77,7 +77,7 @@ Partial Class fAppointmentSelect
         '
         'fAppointmentSelect
         '
-        Me.AcceptButton = Me.butCancel
+        Me.AcceptButton = Me.butContinue
         Me.AutoScaleMode = System.Windows.Forms.AutoScaleMode.None
         Me.ClientSize = New System.Drawing.Size(351, 167)
         Me.ControlBox = False
