@@ -136,6 +136,7 @@ Public Class fAppointmentSelect
     Private Sub butCancel_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles butCancel.Click
         m_iAppointmentID = -1
         m_iServiceID = -1
+        m_lNewVehicleID = -1
         Me.DialogResult = Windows.Forms.DialogResult.Cancel
         Me.Hide()
     End Sub
