@@ -70,6 +70,7 @@ Public Class fCameraV2
         Dim fCameraV2PhotoWaitInstance As fCameraV2PhotoWait
         fCameraV2PhotoWaitInstance = New fCameraV2PhotoWait(0)
         fCameraV2PhotoWaitInstance.ShowDialog()
+        fCameraV2PhotoWaitInstance.Dispose()
 
         Cursor = Cursors.Default
         ' The window closes after one attempt, so taking another picture needs the window opened
@@ -163,9 +164,8 @@ Public Class fCameraV2
 
         Dim Image1 As Image
 
-        Using ms As New MemoryStream(bytImage)
-            Image1 = Image.FromStream(ms)
-        End Using
+        Dim ms As New MemoryStream(bytImage)
+        Image1 = Image.FromStream(ms)
 
         UpdatePictureBox(Image1)
 
