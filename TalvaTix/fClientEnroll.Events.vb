@@ -110,11 +110,11 @@ Partial Public Class fClientEnroll
 
 #Region "METHODS"
     Private Sub fClientEnroll_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
-        ' The permission is checked before anything is bound. Without the token the form is hidden
+        ' The permission is checked before anything is bound. Without the token the form is closed
         ' and no drop-downs or fields are filled.
         ProcessSecurity()
         If Not m_bAllowOfflineClientEnroll Then
-            Me.Hide()
+            Me.Close()
             Return
         End If
 
