@@ -170,7 +170,7 @@ Partial Public Class fClientEnroll
             cbMonitoringInterval.SelectedValue = oLoc.MonitorUnit
             ' The fee group default comes from the location even if the fee group field is hidden.
             cbFeeGroup.SelectedValue = oLoc.DefaultFeeGroupID
-            oClient.ReportingAgencyID = oLoc.ReportingAgencyID
+            If Not oClient Is Nothing Then oClient.ReportingAgencyID = oLoc.ReportingAgencyID
             ' Loss protection starts checked only when the location was found.
             ckLossProtection.Checked = True
         End If
