@@ -387,7 +387,10 @@ Partial Public Class fClientEnroll
         If cStateOptions.Any Then
             'Bind all options for the state to the combobox and set the default
             BindCombo(cbOptionSetting, cStateOptions, "Description", "OptionSettingID", True)
-            iOptionSelected = cStateOptions.FirstOrDefault(Function(x) x.IsDefault).OptionSettingID
+            Dim oDefaultOption As cStateOptionDR = cStateOptions.FirstOrDefault(Function(x) x.IsDefault)
+            If oDefaultOption IsNot Nothing Then
+                iOptionSelected = oDefaultOption.OptionSettingID
+            End If
         Else
             'Bind all default options to the combobox and set the default
             BindCombo(cbOptionSetting, m_colOptionAll, "Description", "OptionSettingID", True)
