@@ -338,6 +338,7 @@ Partial Public Class fDebug
                     Dim oEventLog As cEventLogSerializable = JsonConvert.DeserializeObject(Of cEventLogSerializable)(cCrypt.DecryptEventlog(m_sEventLogPath))
                     If oEventLog Is Nothing Then
                         MessageBox.Show(m_oClientData.LangResource.GetTextC(ResTextClient.fDebug3534), m_oClientData.LangResource.GetTextC(ResTextClient.fDebug3535), MessageBoxButtons.OK)
+                        SSLR.Dispose()
                         Exit Sub
                     End If
 
@@ -357,6 +358,7 @@ Partial Public Class fDebug
                     If SSLR.ClientImageFileName <> "" AndAlso System.IO.File.Exists(SSLR.ClientImageFileName) Then
                         System.IO.File.Delete(SSLR.ClientImageFileName)
                     End If
+                    SSLR.Dispose()
                 End If
                 Try
                     ' A file whose name ends in "OLD" is deleted after viewing. Any error during
@@ -624,12 +626,16 @@ Partial Public Class fDebug
             ' path is uploaded.
             Dim sFile As String = IO.Path.Combine(m_oClientData.GetPath("images\"), m_iClientID & ".bmp")
             InterlockStatus(m_oClientData.LangResource.GetTextC(ResTextClient.fDebug3550))
-            Dim img As Image = m_oInterlock.GetPicture()
-            If img IsNot Nothing Then
-                ' When GetPicture returns Nothing, nothing is saved, and the upload still runs on
-                ' whatever file already sits at sFile.
-                img.Save(sFile)
-            End If
+            Using img As Image = m_oInterlock.GetPicture()
+                If img IsNot Nothing Then
+                    ' When GetPicture returns Nothing, nothing is saved and nothing is uploaded.
+                    img.Save(sFile)
+                Else
+                    InterlockStatus(m_oClientData.LangResource.GetTextC(ResTextClient.fDebug3551))
+                    MsgBox(m_oClientData.LangResource.GetTextC(ResTextClient.fDebug2664))
+                    Return
+                End If
+            End Using
             If FileLoader.UploadFile(sFile, FileArea.ClientCameraCaptureImage, "", True, "") = False Then
                 InterlockStatus(m_oClientData.LangResource.GetTextC(ResTextClient.fDebug3551))
                 MsgBox(m_oClientData.LangResource.GetTextC(ResTextClient.fDebug2664))
@@ -651,8 +657,11 @@ Partial Public Class fDebug
             ' folder.
             IO.File.Copy(ImageDialog.FileName, sFile, True)
             Dim FileLoader As New cFileTransferThread(m_oClientData)
-            FileLoader.UploadFile(sFile, FileArea.ClientCameraCaptureImage, "", True, "")
-            MsgBox(m_oClientData.LangResource.GetTextC(ResTextClient.fDebug2665), MsgBoxStyle.OkOnly, m_oClientData.LangResource.GetTextC(ResTextClient.fDebug2666))
+            If FileLoader.UploadFile(sFile, FileArea.ClientCameraCaptureImage, "", True, "") = False Then
+                MsgBox(m_oClientData.LangResource.GetTextC(ResTextClient.fDebug2664))
+            Else
+                MsgBox(m_oClientData.LangResource.GetTextC(ResTextClient.fDebug2665), MsgBoxStyle.OkOnly, m_oClientData.LangResource.GetTextC(ResTextClient.fDebug2666))
+            End If
         End If
     End Sub
 
