@@ -249,11 +249,12 @@ Partial Public Class fDebug
             ' moves on to the next file.
             For Each pdf As String In arrPDFList
                 Try
-                    Dim fpdf As New fPDFViewer(pdf, False)
-                    fpdf.Size = New System.Drawing.Size(550, 712)
-                    fpdf.Text = pdf
-                    fpdf.BringToFront()
-                    fpdf.ShowDialog(Me)
+                    Using fpdf As New fPDFViewer(pdf, False)
+                        fpdf.Size = New System.Drawing.Size(550, 712)
+                        fpdf.Text = pdf
+                        fpdf.BringToFront()
+                        fpdf.ShowDialog(Me)
+                    End Using
                 Catch ex As Exception
                     MsgBox(m_oClientData.LangResource.GetTextC(3352) & pdf, MsgBoxStyle.Critical, "Error")
                 End Try
@@ -265,8 +266,8 @@ Partial Public Class fDebug
 
     ''' <summary>
     ''' Each non-null letter is written to the log directory as clientID_Letter_yyMMdd_HHmmss.pdf,
-    ''' e.g. client 1234 gives "1234_Letter_" plus the second-resolution timestamp. The path is
-    ''' listed whatever SaveToPDFFile returns.
+    ''' e.g. client 1234 gives "1234_Letter_" plus the second-resolution timestamp. A name already
+    ''' in the list gets the list count appended. The path is listed whatever SaveToPDFFile returns.
     ''' </summary>
     Private Sub SaveServicingComplianceDocs(ByRef pdfList As IList(Of String), letterPDF As Byte(), financialLetterPDF As Byte())
         Dim LogDir As String = m_oClientData.SettingsGeneral.LogDirectory
@@ -274,12 +275,14 @@ Partial Public Class fDebug
         If (letterPDF IsNot Nothing) Then
             Dim PDFName As String = String.Format("{0}_Letter_{1}.pdf", m_iClientID, Date.Now.ToString("yyMMdd_HHmmss"))
             Dim file As String = System.IO.Path.Combine(LogDir, PDFName)
+            If pdfList.Contains(file) Then file = System.IO.Path.Combine(LogDir, System.IO.Path.GetFileNameWithoutExtension(PDFName) & "_" & CStr(pdfList.Count) & ".pdf")
             SaveToPDFFile(file, letterPDF)
             pdfList.Add(file)
         End If
         If (financialLetterPDF IsNot Nothing) Then
             Dim PDFName As String = String.Format("{0}_FinancialLetter_{1}.pdf", m_iClientID, Date.Now.ToString("yyMMdd_HHmmss"))
             Dim file As String = System.IO.Path.Combine(LogDir, PDFName)
+            If pdfList.Contains(file) Then file = System.IO.Path.Combine(LogDir, System.IO.Path.GetFileNameWithoutExtension(PDFName) & "_" & CStr(pdfList.Count) & ".pdf")
             SaveToPDFFile(file, financialLetterPDF)
             pdfList.Add(file)
         End If
@@ -290,10 +293,11 @@ Partial Public Class fDebug
     ''' </summary>
     Private Function SaveToPDFFile(ByVal fileName As String, ByVal data As Byte()) As Boolean
         Try
-            Dim writer As New IO.BinaryWriter(IO.File.OpenWrite(fileName))
-            writer.Write(data)
-            writer.Flush()
-            writer.Close()
+            Using writer As New IO.BinaryWriter(IO.File.Create(fileName))
+                writer.Write(data)
+                writer.Flush()
+                writer.Close()
+            End Using
         Catch
             Return False
         End Try
