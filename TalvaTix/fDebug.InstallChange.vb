@@ -259,10 +259,10 @@ Partial Public Class fDebug
 
     Private Function VerifySelectedDevice()
         Select Case m_fMainForm.cbxDeviceType.SelectedValue
-            ' Accepted pairs: LSA100 with FC200 or TX500, LSA200 with FC100, LSA250 with FC250;
+            ' Accepted pairs: LSA100 with FC100, LSA200 with FC200 or TX500, LSA250 with FC250;
             ' any other selection returns False.
-            Case Device.eDeviceHandlerType.LSA100 : Return IIf(m_oInterlock.DeviceType = eDeviceType.FC200 Or m_oInterlock.DeviceType = eDeviceType.TX500, True, False)
-            Case Device.eDeviceHandlerType.LSA200 : Return IIf(m_oInterlock.DeviceType = eDeviceType.FC100, True, False)
+            Case Device.eDeviceHandlerType.LSA100 : Return IIf(m_oInterlock.DeviceType = eDeviceType.FC100, True, False)
+            Case Device.eDeviceHandlerType.LSA200 : Return IIf(m_oInterlock.DeviceType = eDeviceType.FC200 Or m_oInterlock.DeviceType = eDeviceType.TX500, True, False)
             Case Device.eDeviceHandlerType.LSA250 : Return IIf(m_oInterlock.DeviceType = eDeviceType.FC250, True, False)
             Case Else
                 Return False
