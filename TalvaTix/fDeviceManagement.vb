@@ -75,12 +75,12 @@ Public Class fDeviceManagement
 
                 'Eventlog
                 chkEventlogExists.Checked = True
-                Disconnect()
             End If
 
         Catch ex As Exception
             m_oClientData.LogException(ex, False)
         Finally
+            If m_bConnected Then Disconnect()
             Showhourglass(Me, False)
         End Try
     End Sub
@@ -94,16 +94,16 @@ Public Class fDeviceManagement
                 Dim oList As cSettingsGeneral
                 oList = m_oClientData.SettingsGeneral
                 ' CInt throws if LocationID is not numeric. The Catch below logs it, and the
-                ' handset stays connected. A False result means the handset refused the receive.
+                ' Finally disconnects the handset. A False result means the handset refused the receive.
                 If Not m_oInterlock.InventoryReceive(CInt(oList.LocationID)) Then
                     MsgBox(m_oClientData.LangResource.GetTextC(ResTextClient.TXTCLI699))
                 End If
-                Disconnect()
             End If
 
         Catch ex As Exception
             m_oClientData.LogException(ex, False)
         Finally
+            If m_bConnected Then Disconnect()
             Showhourglass(Me, False)
         End Try
     End Sub
@@ -244,6 +244,7 @@ Public Class fDeviceManagement
         Catch ex As Exception
             m_oClientData.LogException(ex, False)
         Finally
+            If m_bConnected Then Disconnect()
             Showhourglass(Me, False)
         End Try
     End Sub
