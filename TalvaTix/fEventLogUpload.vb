@@ -245,8 +245,8 @@ Public Class fEventLogUpload
         End With
         Dim oDataWebService As cDataWebService = m_oClientData.Plus2WebService
         ' Needs m_oJurDO to be set. It stays Nothing when offline, when the lookup fails, or when
-        ' the jurisdiction ID is 0.
-        If oDataWebService.VerifyUnitExists(m_oClientData.DataWebSession_legacy, txtSerial.Text, m_oJurDO.JurisdictionID) Then
+        ' the jurisdiction ID is 0, and then the unit is reported as not found.
+        If m_oJurDO IsNot Nothing AndAlso oDataWebService.VerifyUnitExists(m_oClientData.DataWebSession_legacy, txtSerial.Text, m_oJurDO.JurisdictionID) Then
             'Add Send evt file to server's FTP/Eventlogs folder 1st
             'Whether or not to upload bad file is questionable, but it should not be added to the Unprocessed folder as a regular file to be processed. They should find the one they need to upload in the key file and upload it themselves 
 
@@ -449,6 +449,7 @@ Public Class fEventLogUpload
                 .EventLogFile = txtEventLogPath.Text
                 .Mileage = CInt(m_oLogFile.Odometer)
                 .ShowDialog(Me)
+                .Dispose()
             End With
         End If
         butProcess.Enabled = True
