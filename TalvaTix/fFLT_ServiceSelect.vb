@@ -1014,7 +1014,7 @@ Public Class fFLT_ServiceSelect
                 m_oServiceItems.VehicleID = ofrmVehicleVerify.VehicleID
                 m_oServiceItems.ClientID = ofrmVehicleVerify.ClientID
 
-                If m_oServiceItems.AppointmentID >= 0 Then
+                If m_oServiceItems.AppointmentID > 0 Then
                     Return True
                 Else
                     Return False
@@ -1105,7 +1105,7 @@ Public Class fFLT_ServiceSelect
                     m_oServiceItems.AppointmentID = CreateAppointment(ofrmVehicleVerify.VehicleID, PlusDomain.ServiceID.SwapCamera)
                     m_oServiceItems.VehicleID = ofrmVehicleVerify.VehicleID
                     m_oServiceItems.ClientID = ofrmVehicleVerify.ClientID
-                    If m_oServiceItems.AppointmentID < 0 Then
+                    If m_oServiceItems.AppointmentID <= 0 Then
                         Return False
                     End If
                 End If
