@@ -302,6 +302,7 @@ Public Class fHmuAppointment
                                     appt.LinkWithNext = False
                                     appt.Text = ""
                                 ElseIf oAppoint.Start <= appt.Start AndAlso oAppoint.End <= appt.End AndAlso
+                                    oAppoint.End > appt.Start AndAlso
                                     appt.ResourceIndex = arBaysID.ID2 Then
                                     ' An entry overlapping the closing's end is trimmed to start
                                     ' one minute after it. For example, closing 06:00-10:00 over a
@@ -309,6 +310,7 @@ Public Class fHmuAppointment
                                     appt.Start = oAppoint.End.AddMinutes(1)
                                     appt.Text = ""
                                 ElseIf oAppoint.Start >= appt.Start AndAlso oAppoint.End >= appt.End AndAlso
+                                    oAppoint.Start < appt.End AndAlso
                                     appt.ResourceIndex = arBaysID.ID2 Then
                                     ' An entry overlapping the closing's start is trimmed to end
                                     ' one minute before it. For example, closing 11:00-14:00 over
@@ -490,7 +492,7 @@ Public Class fHmuAppointment
         ' FeeList is narrowed in place to schedulable rows of one fee group, so SetDuration later
         ' sees only that group. A fee group of 0 falls back to the group of the first schedulable
         ' row.
-        If iFeeGroupID = 0 Then
+        If iFeeGroupID = 0 AndAlso m_oAppointCreationInfo.FeeList.Count > 0 Then
             iFeeGroupID = m_oAppointCreationInfo.FeeList(0).FeeGroupID
         End If
 
@@ -962,9 +964,11 @@ Public Class fHmuAppointment
     End Sub
 
     Private Sub fHmuAppointment_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles Me.KeyPress
-        ' ChrW(Keys.Q) is the upper-case Q character, and Load turns KeyPreview on. Typing a
-        ' capital Q in any control, including the note, runs this slot search.
+        ' ChrW(Keys.Q) is the upper-case Q character, and Load turns KeyPreview on. In debug
+        ' builds, typing a capital Q in any control, including the note, runs this slot search.
+#If DEBUG Then
         If e.KeyChar = ChrW(Keys.Q) Then HandleRanorexSetAppt()
+#End If
     End Sub
 
     Private Sub fHmuAppointment_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
@@ -1056,7 +1060,7 @@ Public Class fHmuAppointment
                 For Each arBaysID As cTupleID2 In m_arBays
                     iBay = arBaysID.ID2
                     If m_filteredApptList IsNot Nothing AndAlso
-                        m_filteredApptList.Any(Function(a) a.BeginDT = rightNow AndAlso a.BayID = iBay) Then
+                        m_filteredApptList.Any(Function(a) a.BeginDT = rightNow AndAlso a.BayID = arBaysID.ID) Then
                         bAppFound = True
                     Else
                         bAppFound = False
