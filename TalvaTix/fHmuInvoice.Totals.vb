@@ -348,11 +348,11 @@ Partial Public Class fHmuInvoice
     End Sub
 
     Private Sub EnableSave()
-        If m_bDetailValid AndAlso m_bDetailValid AndAlso m_bDetailValid Then
+        If m_bDetailValid AndAlso m_bAdjustmentValid AndAlso m_bPaymentValid Then
             butSave.Enabled = True
             Return
         End If
-        butSave.Enabled = True
+        butSave.Enabled = False
     End Sub
 
     Private Sub butSave_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles butSave.Click

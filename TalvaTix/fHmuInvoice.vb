@@ -41,9 +41,9 @@ Partial Public Class fHmuInvoice
     Private m_colPaymentTypeList As List(Of cPaymentTypeListDR)
     Private m_colAdjustmentTypeList As List(Of AdjustmentTypeDO)
     Private m_colServiceFeeXref As List(Of cServiceFeeListLocationDR)
-    Private m_bDetailValid As Boolean
-    Private m_bAdjustmentValid As Boolean
-    Private m_bPaymentValid As Boolean
+    Private m_bDetailValid As Boolean = True
+    Private m_bAdjustmentValid As Boolean = True
+    Private m_bPaymentValid As Boolean = True
     Private m_bApptModified As Boolean
     Private m_oNextAppointment As cAppointment
     Private m_iNextInvoiceNumber As Integer
