@@ -44,10 +44,9 @@ Partial Public Class fHmuInvoice
         m_oBusi.InvoiceDate = m_dDefaultDate
         m_oBusi.SerialNumber = m_oServiceItems.MMU_BaseSerial
         m_oBusi.Completed = True
-        ' At save, NextServiceDate is taken from m_oServiceItems. This replaces any value the
-        ' calendar, the date picker or the LTM interval path put on m_oBusi. Only the non-LTM
-        ' interval path also writes MMU_NextServiceDate.
-        m_oBusi.NextServiceDate = m_oServiceItems.MMU_NextServiceDate
+        ' At save, the NextServiceDate chosen through the calendar, the date picker or the
+        ' interval is copied back to m_oServiceItems, so both hold the same date.
+        m_oServiceItems.MMU_NextServiceDate = m_oBusi.NextServiceDate
 
         ' The paid-to date is the start date plus the paid days. For example, a start on the 1st
         ' with 30 DaysPaid gives the 31st of a 31-day month.
@@ -82,30 +81,35 @@ Partial Public Class fHmuInvoice
             If Not m_oNextAppointment Is Nothing AndAlso m_bApptModified Then
                 m_oClientData.GetDataLocation(m_iClientLocationID)
                 WSUtils.WSRetry(Sub() Me.CreateNextAppointment_MainThread(), 3, 3000)
+                m_bApptModified = False
             End If
 
 
             Dim rtnString As String
             rtnString = m_oClientData.LSWebService.SaveInvoice(m_oClientData.DataWebSession, jsonInvoice,
                                                                 m_oClientData.GetJurisdictionID(), m_oClientData.LoginDR.WebUserID)
-            ' This runs before the invoice result is checked, so the interval is saved even when
-            ' SaveInvoice returns a non-numeric result. CByte throws OverflowException outside 0
-            ' to 255, and the catch below reports that as a failed invoice save.
-            m_oClientData.LSWebService.QS_SaveClientMonitoringIntvl(m_oClientData.DataWebSession, m_iClientID, CByte(m_MonitoringIntvl), m_oClientData.GetJurisdictionID())
             Dim rtn As Integer = -1
             ' The service answers with the new invoice ID as text. Anything that is not an integer
             ' is treated as failure and thrown, so the catch shows the same message as other
             ' errors.
             If Integer.TryParse(rtnString, rtn) Then
+                ' The flag is set and InvoiceComplete raised only after a numeric result. A failed
+                ' save leaves the window open without them.
+                m_bInvoiceSaved = True
+                ' The interval is saved only after the invoice is saved. CByte throws
+                ' OverflowException outside 0 to 255; such a failure is logged and the saved
+                ' invoice stands.
+                Try
+                    m_oClientData.LSWebService.QS_SaveClientMonitoringIntvl(m_oClientData.DataWebSession, m_iClientID, CByte(m_MonitoringIntvl), m_oClientData.GetJurisdictionID())
+                Catch exIntvl As Exception
+                    m_oClientData.LogException(exIntvl, False)
+                End Try
                 Dim sInvoiceID = rtnString
                 Dim filter As String
                 filter = "reporting.aspx?mode=run&ID=676&InvIDs=" & sInvoiceID
                 Dim oInvoiceBrowserDlg As fWebBrowser = CreateWebBrowserDlg(filter)
                 AddHandler oInvoiceBrowserDlg.ServerEvent, AddressOf HandleServerEvent
                 oInvoiceBrowserDlg.DownloadInvoice(False, False)
-                ' The flag is set and InvoiceComplete raised only after a numeric result. A failed
-                ' save still closes the window without them.
-                m_bInvoiceSaved = True
                 RaiseEvent InvoiceComplete(Me)
 
             Else
@@ -113,12 +117,16 @@ Partial Public Class fHmuInvoice
             End If
 
         Catch ex As Exception
-            ' One generic message covers any failure in the appointment save, invoice save,
-            ' interval save or download. The exception itself is not logged here.
+            ' One generic message covers any failure in the appointment save, invoice save or
+            ' download. The exception is logged as well.
+            m_oClientData.LogException(ex, False)
             MsgBox(m_oClientData.LangResource.GetTextC(ResTextClient.ErrorSavingInvoice), MsgBoxStyle.Exclamation, m_oClientData.LangResource.GetTextC(ResTextClient.SaveInvoiceText))
+            ' The window stays open while the invoice is not saved, so the save can be tried again.
+            If Not m_bInvoiceSaved Then
+                Return
+            End If
         End Try
-        ' This is reached after both success and failure, so the window always closes once a save
-        ' has been attempted. Only a validation failure keeps it open.
+        ' The window closes once the invoice is saved, even if a later step failed.
         Me.Close()
     End Sub
 
