@@ -105,6 +105,11 @@ Public Class fInventoryReceive
 		Try
 			'Disconnect from handset
 			m_oInterlock.Disconnect()
+		Catch ex As Exception
+			'Probably just trying to disconnect when already disconnected,
+			'so the local connection state is still reset below.
+			m_oClientData.LogException(ex, False)
+		Finally
 			m_bConnected = False
 			tbutConnect.Enabled = Not m_bConnected
 			tbutDisconnect.Enabled = m_bConnected
@@ -112,9 +117,6 @@ Public Class fInventoryReceive
 			If Not m_bConnected Then
 				txtSerialNumData.Text = ""
 			End If
-		Catch ex As Exception
-			'Probably just trying to disconnect when already disconnected,
-			'so do nothing.
 		End Try
 	End Sub
 
