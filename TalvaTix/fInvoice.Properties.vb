@@ -175,7 +175,7 @@ Partial Public Class fInvoice
     Private Sub fInvoice_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Try
             ' Raised for the whole load so handlers fired by the setup steps can tell automatic
-            ' changes from user edits. It is cleared only after every step below has run.
+            ' changes from user edits. It is cleared once the steps below have run or failed.
             m_bAutoLoading = True
             ProcessSecurity()
             SetupDisplay()
@@ -212,13 +212,14 @@ Partial Public Class fInvoice
                 End If
             End If
 
+        Catch ex As Exception
+            m_oClientData.LogException(ex, False)
+        Finally
             ' Taken after all setup steps, so it holds the service as it stood when the form
             ' finished loading.
             m_iOriginalServiceID = m_iServiceID
 
             m_bAutoLoading = False
-        Catch ex As Exception
-            m_oClientData.LogException(ex, False)
         End Try
     End Sub
 
