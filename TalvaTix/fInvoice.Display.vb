@@ -20,9 +20,9 @@ Partial Public Class fInvoice
         m_colPaymentTypeList = New List(Of cPaymentTypeListDR)
         m_colAdjustmentTypeList = New List(Of PlusDomain.AdjustmentTypeDO)
         m_colServiceFeeXref = New List(Of cServiceFeeListLocationDR)
-        m_bDetailValid = False
-        m_bAdjustmentValid = False
-        m_bPaymentValid = False
+        m_bDetailValid = True
+        m_bAdjustmentValid = True
+        m_bPaymentValid = True
         m_bApptModified = False
         m_iNextInvoiceNumber = 0
         m_bAllowNonCCPayment = False

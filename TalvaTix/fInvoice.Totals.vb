@@ -495,10 +495,10 @@ Partial Public Class fInvoice
     End Sub
 
     Private Sub EnableSave()
-        If m_bDetailValid AndAlso m_bDetailValid AndAlso m_bDetailValid Then
+        If m_bDetailValid AndAlso m_bAdjustmentValid AndAlso m_bPaymentValid Then
             butSave.Enabled = True
         Else
-            butSave.Enabled = True
+            butSave.Enabled = False
         End If
     End Sub
 
