@@ -35,6 +35,7 @@ Partial Public Class fInvoice
             End If
         Catch ex As Exception
             m_oClientData.LogException(ex, False)
+            butSave.Enabled = True
         End Try
     End Sub
 
@@ -381,7 +382,7 @@ Partial Public Class fInvoice
                     UpdateTotals()
                     Me.m_oBusi.UpdateNextServiceDate(m_oVehicleSnapshot, m_bClientHasActiveCard, m_bAllowNSDChange, m_oClientData.IsOnline, "M/d/yyy")
                     If Me.m_oBusi.NextServiceDate < DateTime.Now.AddDays(1) Then
-                        Me.m_oBusi.NextServiceDate.AddDays(30)
+                        Me.m_oBusi.NextServiceDate = Me.m_oBusi.NextServiceDate.AddDays(30)
                     End If
                     ' The picker is synced so the form shows the recalculated date.
                     dtNextServiceDate.Value = Me.m_oBusi.NextServiceDate
@@ -508,6 +509,7 @@ Partial Public Class fInvoice
                 oSSRS.LoadInvoiceEN(oSnapshot, oLocation, m_oBusi, m_oClientData, oNewAppointmentSnapshot, bActiveCard, dProcessed, bIsFranchLoc, m_oNextAppointment)
                 oSSRS.ShowDialog()
             End If
+            oSSRS.Dispose()
 
             ' Check if the service type of the appointment has changed
             ' Update the appointment with the new service type if necessary
