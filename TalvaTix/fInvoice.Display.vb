@@ -162,6 +162,7 @@ Partial Public Class fInvoice
                 m_oBusi.NextAppointmentDT = CType(Me.m_oNextAppointment.BeginDT, DateTime)
                 butNextAppt.Text = m_oClientData.LangResource.GetTextC(ResTextClient.Update)
             End If
+            fAppt.Dispose()
 
         End If
     End Sub
@@ -426,8 +427,11 @@ Partial Public Class fInvoice
             Next
 
             ' m_colFeeList must hold a fee with exactly this description. Otherwise oFeeDef is
-            ' Nothing and the next line throws.
+            ' Nothing and no fee is added.
             Dim oFeeDef As cFeeListLocClientDR = m_colFeeList.FirstOrDefault(Function(x) x.Description = "Missed Appt Charge")
+            If oFeeDef Is Nothing Then
+                Return
+            End If
 
             Dim oInvDetail As New cInvoiceDetail()
             oInvDetail.InvoiceDetailID = -1
