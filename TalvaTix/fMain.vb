@@ -723,8 +723,8 @@ Public Class fMain
             If Not (m_oClientData.SettingsGeneral.TimeSyncDisable) And (m_oClientData.LoginDR.UserName.ToLower <> "plusadmin") Then
 
                 If (m_oClientData.m_oAppConfig.ConfigMode.ToUpper = ConfigMode.DEV.ToString) OrElse
-            (m_oClientData.m_oAppConfig.ConfigMode.ToUpper = ConfigMode.Debug.ToString) OrElse
-            (m_oClientData.m_oAppConfig.ConfigMode.ToUpper = ConfigMode.MNDev.ToString) OrElse
+            (m_oClientData.m_oAppConfig.ConfigMode.ToUpper = ConfigMode.Debug.ToString.ToUpper) OrElse
+            (m_oClientData.m_oAppConfig.ConfigMode.ToUpper = ConfigMode.MNDev.ToString.ToUpper) OrElse
             (m_oClientData.m_oAppConfig.ConfigMode.ToUpper = ConfigMode.TEST.ToString) Then
 
                     oLocationDR = m_oClientData.GetLocationDR(m_oClientData.GetLocationIDCur())
@@ -834,6 +834,18 @@ Public Class fMain
         End If
 
         If (bAutoLogin) Then
+            If (m_oClientData.IsOnline) Then
+                If (m_tOfflineDataTimer Is Nothing) Then
+                    m_tOfflineDataTimer = New System.Windows.Forms.Timer()
+                    m_tOfflineDataTimer.Interval = 60000
+                End If
+
+                m_tOfflineDataTimer.Enabled = True
+
+                UpdateOfflineData(True, m_bForceSnapshotUpdate, m_oClientData.GetLocationIDCur())
+                m_bForceSnapshotUpdate = False
+            End If
+
             Return True
         End If
 
@@ -847,6 +859,11 @@ Public Class fMain
         m_tUserSessionTimer.Enabled = True
 
         If (m_oClientData.IsOnline) Then
+
+            If (m_tOfflineDataTimer IsNot Nothing) Then
+                m_tOfflineDataTimer.Enabled = False
+                m_tOfflineDataTimer.Dispose()
+            End If
 
             m_tOfflineDataTimer = New System.Windows.Forms.Timer()
 
@@ -1328,7 +1345,10 @@ Public Class fMain
 
             Dim oSettingLocation As cSettingsLocation = m_oClientData.GetSettingsLocationCur()
 
-            Dim sFiles As List(Of String) = (Directory.GetFiles(sAppDataLLFFolder)).ToList()
+            Dim sFiles As List(Of String) = New List(Of String)()
+            If Directory.Exists(sAppDataLLFFolder) Then
+                sFiles.AddRange((Directory.GetFiles(sAppDataLLFFolder)).ToList())
+            End If
             If Directory.Exists(sClientDataLLFFolder) Then
                 sFiles.AddRange((Directory.GetFiles(sClientDataLLFFolder)).ToList())
             End If
@@ -2182,6 +2202,8 @@ OFFLINE:
             If Not (m_oClientData Is Nothing) Then
                 m_oClientData.LogException(ex)
             End If
+        Finally
+            UpdateFileTransferStatus()
         End Try
     End Sub
 
