@@ -6,6 +6,7 @@ Public Class fOfflineDataStatus
     Private ReadOnly m_fMainForm As fMain
     Private ReadOnly m_oClientData As PlusClientData.IClientData
     Private ReadOnly m_colLocationList As List(Of PlusDataTransfer.cLocation_ListWebUserDR)
+    Private m_bUpdating As Boolean
 
 #Region "Formatting"
     ''' <summary>
@@ -61,7 +62,10 @@ Public Class fOfflineDataStatus
 
 #Region "Button Handling"
     Private Sub UpdateData()
+        If m_bUpdating Then Return
+        m_bUpdating = True
         Showhourglass(Me, True)
+        Try
         UpdateFileTransferStatus(m_oClientData.LangResource.GetTextC(PlusResource.ResTextClient.SyncingOfflineData2625))
         For Each oRow As DataGridViewRow In dgvDetail.Rows
             Dim oLoc As PlusClientData.cOfflineDataStatus = CType(oRow.DataBoundItem, PlusClientData.cOfflineDataStatus)
@@ -86,7 +90,7 @@ Public Class fOfflineDataStatus
 
 
                 'Unified repository
-                Dim unified = Newtonsoft.Json.JsonConvert.DeserializeObject(Of PlusDataTransfer.cLocationLocalRepositoryDR)(m_oClientData.LSWebService.GetUnifiedLocationInformation(m_oClientData.DataWebSession, Convert.ToInt32(oLoc.LocationID), m_oClientData.GetJurisdictionID(), m_oClientData.LoginDR.WebUserID))
+                Dim unified = Newtonsoft.Json.JsonConvert.DeserializeObject(Of PlusDataTransfer.cLocationLocalRepositoryDR)(m_oClientData.LSWebService.GetUnifiedLocationInformation(m_oClientData.DataWebSession, Convert.ToInt32(oLoc.LocationID), Convert.ToInt32(oLoc.JurID), m_oClientData.LoginDR.WebUserID))
                 Dim unifiedPath = m_oClientData.GetOfflinePath("unified\")
                 Dim encryptedUnified = PlusCommon.cCrypt.Encrypt(Newtonsoft.Json.JsonConvert.SerializeObject(unified, Newtonsoft.Json.Formatting.Indented))
                 IO.File.WriteAllText(IO.Path.Combine(unifiedPath, String.Format("PlusLocation{0}.json", CInt(oLoc.LocationID))), encryptedUnified)
@@ -105,9 +109,12 @@ Public Class fOfflineDataStatus
             UnifiedLocalRepository.UnifiedLocalRepositoryManager.LoadBase()
         End If
 
-        SetupGrid()
-        Showhourglass(Me, False)
-        UpdateFileTransferStatus("")
+        Finally
+            SetupGrid()
+            Showhourglass(Me, False)
+            UpdateFileTransferStatus("")
+            m_bUpdating = False
+        End Try
     End Sub
 #End Region
 
@@ -145,6 +152,7 @@ Public Class fOfflineDataStatus
     ''' current location, not for the checked rows.
     ''' </summary>
     Private Sub Button1_Click(sender As Object, e As EventArgs) Handles Button1.Click
+        If m_bUpdating Then Return
         'load latest base
         UpdateFileTransferStatus(m_oClientData.LangResource.GetTextC(PlusResource.ResTextClient.RefreshingUnifiedData2630))
         UnifiedLocalRepository.UnifiedLocalRepositoryManager.LoadBase()
