@@ -18,6 +18,9 @@ Imports PlusResource
 
 Partial Public Class fOptions
 
+    ' Set when the PrintDocument begins a job, so the first PrintPage call starts at page 1.
+    Private m_bOptionsPrintBegun As Boolean
+
     ''' <summary>
     ''' Draws one page of the two-page options report each time the PrintDocument raises PrintPage.
     ''' Which page gets drawn depends only on the static page counter. All values are read from the
@@ -26,9 +29,13 @@ Partial Public Class fOptions
     ''' </summary>
     Private Sub PrintDocument_PrintPage(ByVal sender As Object, ByVal e As System.Drawing.Printing.PrintPageEventArgs) Handles PrintDocument1.PrintPage
         ' Static keeps the counter between PrintPage calls, so the second call knows page 1 is
-        ' done. In an instance method the static is held per form instance. Only the end of page 2
-        ' sets it back to 1, so a job that stops after page 1 leaves it at 2 for the next job.
+        ' done. In an instance method the static is held per form instance. The end of page 2 and
+        ' the start of each job set it back to 1.
         Static intPage As Integer = 1
+        If m_bOptionsPrintBegun Then
+            intPage = 1
+            m_bOptionsPrintBegun = False
+        End If
         ' The first two x positions are the label and value columns of the left block. The last
         ' two are the label and value columns of the right block. The value column sits 200 units
         ' right of its label column on the left and 250 on the right.
@@ -399,6 +406,16 @@ Partial Public Class fOptions
             e.HasMorePages = False
         End If
 
+        PrintFont14Bold.Dispose()
+        PrintFont8Bold.Dispose()
+        PrintFont8.Dispose()
+        PrintFont8Bold_underline.Dispose()
+        PrintFont8_underline.Dispose()
+
+    End Sub
+
+    Private Sub PrintDocument_BeginPrintOptions(ByVal sender As Object, ByVal e As System.Drawing.Printing.PrintEventArgs) Handles PrintDocument1.BeginPrint
+        m_bOptionsPrintBegun = True
     End Sub
 
 End Class
