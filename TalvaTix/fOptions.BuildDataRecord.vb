@@ -92,6 +92,7 @@ Partial Public Class fOptions
                 txtMaxHighBracsEarlyRecall.Text = ""
                 txtMaxHighBracsEarlyRecallGrace.Text = ""
                 .Max_High_Brac = 255
+                .Max_High_Brac_Applied = False
             End If
             
             .Max_Startup_Violation_OnOff = chkMaxStartupViolations.Checked
@@ -166,7 +167,7 @@ Partial Public Class fOptions
                 txtMaxDisconnects.Text = ""
                 txtMaxDisconnectsGrace.Text = ""
                 .Max_Disconnects = 255
-                .Max_Disconnects_Applied = True
+                .Max_Disconnects_Applied = False
             End If
 
             .Too_Many_Fails_OnOff = chkTooManyFails.Checked
