@@ -38,7 +38,7 @@ Partial Class fOptions
         ElseIf txtBreathVolume.Text = String.Empty Or txtBreathVolume.Text.Length > 3 Then
             MsgBox(m_oClientData.LangResource.GetTextC(ResTextClient.RES_ID_E_VOLUMEDIRTY), MsgBoxStyle.Critical + MsgBoxStyle.OkOnly, m_oClientData.LangResource.GetTextC(ResTextClient.RES_ID_I_OPTIONS))
             Return False
-        ElseIf CDec(txtBreathVolume.Text) > 1.5 Or CDec(txtBreathVolume.Text) < 1.0 Then
+        ElseIf Not IsNumeric(txtBreathVolume.Text) OrElse CDec(txtBreathVolume.Text) > 1.5 OrElse CDec(txtBreathVolume.Text) < 1.0 Then
             MsgBox(m_oClientData.LangResource.GetTextC(ResTextClient.RES_ID_E_INVALIDVOLUME), MsgBoxStyle.Critical + MsgBoxStyle.OkOnly, m_oClientData.LangResource.GetTextC(ResTextClient.RES_ID_I_OPTIONS))
             Return False
         ElseIf txtStartLouderToneTimeRetest.Text = String.Empty Then
@@ -113,55 +113,55 @@ Partial Class fOptions
         ElseIf txtMaxViolations.Text = String.Empty Then
             MsgBox(m_oClientData.LangResource.GetTextC(ResTextClient.RES_ID_E_MAXVIOLATIONSDIRTY), MsgBoxStyle.Critical + MsgBoxStyle.OkOnly, m_oClientData.LangResource.GetTextC(ResTextClient.RES_ID_I_OPTIONS))
             Return False
-        ElseIf chkMaxHighBracsEarlyRecall.Checked = True And (System.Text.RegularExpressions.Regex.Match(txtMaxHighBracsEarlyRecall.Text, "[0-9]").Success = False Or System.Text.RegularExpressions.Regex.Match(txtMaxHighBracsEarlyRecallGrace.Text, "[0-9]").Success = False) Then
+        ElseIf chkMaxHighBracsEarlyRecall.Checked = True And (System.Text.RegularExpressions.Regex.Match(txtMaxHighBracsEarlyRecall.Text, "^[0-9]+$").Success = False Or System.Text.RegularExpressions.Regex.Match(txtMaxHighBracsEarlyRecallGrace.Text, "^[0-9]+$").Success = False) Then
             MsgBox(m_oClientData.LangResource.GetTextC(ResTextClient.RES_ID_E_BRACMUSTBENUM), MsgBoxStyle.Critical + MsgBoxStyle.OkOnly, m_oClientData.LangResource.GetTextC(ResTextClient.RES_ID_I_OPTIONS))
             Return False
-        ElseIf chkMaxStartupViolations.Checked = True And (System.Text.RegularExpressions.Regex.Match(txtMaxStartupViolations.Text, "[0-9]").Success = False Or System.Text.RegularExpressions.Regex.Match(txtMaxStartupViolationsGrace.Text, "[0-9]").Success = False) Then
+        ElseIf chkMaxStartupViolations.Checked = True And (System.Text.RegularExpressions.Regex.Match(txtMaxStartupViolations.Text, "^[0-9]+$").Success = False Or System.Text.RegularExpressions.Regex.Match(txtMaxStartupViolationsGrace.Text, "^[0-9]+$").Success = False) Then
             MsgBox(m_oClientData.LangResource.GetTextC(ResTextClient.RES_ID_E_STARTUPVIOLATIONMUSTBENUM), MsgBoxStyle.Critical + MsgBoxStyle.OkOnly, m_oClientData.LangResource.GetTextC(ResTextClient.RES_ID_I_OPTIONS))
             Return False
-        ElseIf chkMaxRunningRetestViolations.Checked = True And (System.Text.RegularExpressions.Regex.Match(txtMaxRunningRetestViolations.Text, "[0-9]").Success = False Or System.Text.RegularExpressions.Regex.Match(txtMaxRunningRetestViolationsGrace.Text, "[0-9]").Success = False) Then
+        ElseIf chkMaxRunningRetestViolations.Checked = True And (System.Text.RegularExpressions.Regex.Match(txtMaxRunningRetestViolations.Text, "^[0-9]+$").Success = False Or System.Text.RegularExpressions.Regex.Match(txtMaxRunningRetestViolationsGrace.Text, "^[0-9]+$").Success = False) Then
             MsgBox(m_oClientData.LangResource.GetTextC(ResTextClient.RES_ID_E_RETESTVIOLATIONMUSTBENUM), MsgBoxStyle.Critical + MsgBoxStyle.OkOnly, m_oClientData.LangResource.GetTextC(ResTextClient.RES_ID_I_OPTIONS))
             Return False
-        ElseIf chkRetestFailedViolation.Checked = True And (System.Text.RegularExpressions.Regex.Match(txtRetestFailedViolation.Text, "[0-9]").Success = False Or System.Text.RegularExpressions.Regex.Match(txtRetestFailedViolationGrace.Text, "[0-9]").Success = False) Then
+        ElseIf chkRetestFailedViolation.Checked = True And (System.Text.RegularExpressions.Regex.Match(txtRetestFailedViolation.Text, "^[0-9]+$").Success = False Or System.Text.RegularExpressions.Regex.Match(txtRetestFailedViolationGrace.Text, "^[0-9]+$").Success = False) Then
             MsgBox(m_oClientData.LangResource.GetTextC(ResTextClient.RES_ID_E_RETESTFAILEDVIOLATIONMUSTBENUM), MsgBoxStyle.Critical + MsgBoxStyle.OkOnly, m_oClientData.LangResource.GetTextC(ResTextClient.RES_ID_I_OPTIONS))
             Return False
-        ElseIf chkRetestRefusedViolation.Checked = True And (System.Text.RegularExpressions.Regex.Match(txtRetestRefusedViolation.Text, "[0-9]").Success = False Or System.Text.RegularExpressions.Regex.Match(txtRetestRefusedViolationGrace.Text, "[0-9]").Success = False) Then
+        ElseIf chkRetestRefusedViolation.Checked = True And (System.Text.RegularExpressions.Regex.Match(txtRetestRefusedViolation.Text, "^[0-9]+$").Success = False Or System.Text.RegularExpressions.Regex.Match(txtRetestRefusedViolationGrace.Text, "^[0-9]+$").Success = False) Then
             MsgBox(m_oClientData.LangResource.GetTextC(ResTextClient.RES_ID_E_RETESTREFUSEDVIOLATIONMUSTBENUM), MsgBoxStyle.Critical + MsgBoxStyle.OkOnly, m_oClientData.LangResource.GetTextC(ResTextClient.RES_ID_I_OPTIONS))
             Return False
-        ElseIf chkMaxLockoutsViolations.Checked = True And (System.Text.RegularExpressions.Regex.Match(txtMaxLockoutsViolations.Text, "[0-9]").Success = False Or System.Text.RegularExpressions.Regex.Match(txtMaxLockoutsViolationsGrace.Text, "[0-9]").Success = False) Then
+        ElseIf chkMaxLockoutsViolations.Checked = True And (System.Text.RegularExpressions.Regex.Match(txtMaxLockoutsViolations.Text, "^[0-9]+$").Success = False Or System.Text.RegularExpressions.Regex.Match(txtMaxLockoutsViolationsGrace.Text, "^[0-9]+$").Success = False) Then
             MsgBox(m_oClientData.LangResource.GetTextC(ResTextClient.RES_ID_E_MAXLOCKOUTSMUSTBENUM), MsgBoxStyle.Critical + MsgBoxStyle.OkOnly, m_oClientData.LangResource.GetTextC(ResTextClient.RES_ID_I_OPTIONS))
             Return False
-        ElseIf chkMaxDisconnects.Checked = True And (System.Text.RegularExpressions.Regex.Match(txtMaxDisconnects.Text, "[0-9]").Success = False Or System.Text.RegularExpressions.Regex.Match(txtMaxDisconnectsGrace.Text, "[0-9]").Success = False) Then
+        ElseIf chkMaxDisconnects.Checked = True And (System.Text.RegularExpressions.Regex.Match(txtMaxDisconnects.Text, "^[0-9]+$").Success = False Or System.Text.RegularExpressions.Regex.Match(txtMaxDisconnectsGrace.Text, "^[0-9]+$").Success = False) Then
             MsgBox(m_oClientData.LangResource.GetTextC(ResTextClient.RES_ID_E_DISCONNECTSMUSTBENUM), MsgBoxStyle.Critical + MsgBoxStyle.OkOnly, m_oClientData.LangResource.GetTextC(ResTextClient.RES_ID_I_OPTIONS))
             Return False
-        ElseIf chkTooManyFails.Checked = True And (System.Text.RegularExpressions.Regex.Match(txtTooManyFails.Text, "[0-9]").Success = False Or System.Text.RegularExpressions.Regex.Match(txtTooManyFailsGrace.Text, "[0-9]").Success = False) Then
+        ElseIf chkTooManyFails.Checked = True And (System.Text.RegularExpressions.Regex.Match(txtTooManyFails.Text, "^[0-9]+$").Success = False Or System.Text.RegularExpressions.Regex.Match(txtTooManyFailsGrace.Text, "^[0-9]+$").Success = False) Then
             MsgBox(m_oClientData.LangResource.GetTextC(ResTextClient.RES_ID_E_FAILSMUSTBENUM), MsgBoxStyle.Critical + MsgBoxStyle.OkOnly, m_oClientData.LangResource.GetTextC(ResTextClient.RES_ID_I_OPTIONS))
             Return False
-        ElseIf chkMaxSubsequentLockouts.Checked = True And (System.Text.RegularExpressions.Regex.Match(txtMaxSubsequentLockouts.Text, "[0-9]").Success = False Or System.Text.RegularExpressions.Regex.Match(txtMaxSubsequentLockoutsGrace.Text, "[0-9]").Success = False) Then
+        ElseIf chkMaxSubsequentLockouts.Checked = True And (System.Text.RegularExpressions.Regex.Match(txtMaxSubsequentLockouts.Text, "^[0-9]+$").Success = False Or System.Text.RegularExpressions.Regex.Match(txtMaxSubsequentLockoutsGrace.Text, "^[0-9]+$").Success = False) Then
             MsgBox(m_oClientData.LangResource.GetTextC(ResTextClient.RES_ID_E_CAMLOCKOUTSMUSTBENUM), MsgBoxStyle.Critical + MsgBoxStyle.OkOnly, m_oClientData.LangResource.GetTextC(ResTextClient.RES_ID_I_OPTIONS))
             Return False
-        ElseIf chkStartupTestRefused.Checked = True And (System.Text.RegularExpressions.Regex.Match(txtStartupTestRefused.Text, "[0-9]").Success = False Or System.Text.RegularExpressions.Regex.Match(txtStartupTestRefusedGrace.Text, "[0-9]").Success = False) Then
+        ElseIf chkStartupTestRefused.Checked = True And (System.Text.RegularExpressions.Regex.Match(txtStartupTestRefused.Text, "^[0-9]+$").Success = False Or System.Text.RegularExpressions.Regex.Match(txtStartupTestRefusedGrace.Text, "^[0-9]+$").Success = False) Then
             MsgBox(m_oClientData.LangResource.GetTextC(ResTextClient.RES_ID_E_STARTUPREFUSEDMUSTBENUM), MsgBoxStyle.Critical + MsgBoxStyle.OkOnly, m_oClientData.LangResource.GetTextC(ResTextClient.RES_ID_I_OPTIONS))
             Return False
-        ElseIf chkStartupTestFailed.Checked = True And (System.Text.RegularExpressions.Regex.Match(txtStartupTestFailed.Text, "[0-9]").Success = False Or System.Text.RegularExpressions.Regex.Match(txtStartupTestFailedGrace.Text, "[0-9]").Success = False) Then
+        ElseIf chkStartupTestFailed.Checked = True And (System.Text.RegularExpressions.Regex.Match(txtStartupTestFailed.Text, "^[0-9]+$").Success = False Or System.Text.RegularExpressions.Regex.Match(txtStartupTestFailedGrace.Text, "^[0-9]+$").Success = False) Then
             MsgBox(m_oClientData.LangResource.GetTextC(ResTextClient.RES_ID_E_STARTUPFAILEDMUSTBENUM), MsgBoxStyle.Critical + MsgBoxStyle.OkOnly, m_oClientData.LangResource.GetTextC(ResTextClient.RES_ID_I_OPTIONS))
             Return False
-        ElseIf chkCameraPowerDisconnectViolation.Checked = True And (System.Text.RegularExpressions.Regex.Match(txtCameraPowerDisconnectViolation.Text, "[0-9]").Success = False Or System.Text.RegularExpressions.Regex.Match(txtCameraPowerDisconnectViolationGrace.Text, "[0-9]").Success = False) Then
+        ElseIf chkCameraPowerDisconnectViolation.Checked = True And (System.Text.RegularExpressions.Regex.Match(txtCameraPowerDisconnectViolation.Text, "^[0-9]+$").Success = False Or System.Text.RegularExpressions.Regex.Match(txtCameraPowerDisconnectViolationGrace.Text, "^[0-9]+$").Success = False) Then
             MsgBox(m_oClientData.LangResource.GetTextC(ResTextClient.RES_ID_E_CAMERAPOWERDISCONNECTMUSTBENUM), MsgBoxStyle.Critical + MsgBoxStyle.OkOnly, m_oClientData.LangResource.GetTextC(ResTextClient.RES_ID_I_OPTIONS))
             Return False
-        ElseIf chkRefusedProgramTestViolation.Checked = True And (System.Text.RegularExpressions.Regex.Match(txtRefusedProgramTestViolation.Text, "[0-9]").Success = False Or System.Text.RegularExpressions.Regex.Match(txtRefusedProgramTestViolationGrace.Text, "[0-9]").Success = False) Then
+        ElseIf chkRefusedProgramTestViolation.Checked = True And (System.Text.RegularExpressions.Regex.Match(txtRefusedProgramTestViolation.Text, "^[0-9]+$").Success = False Or System.Text.RegularExpressions.Regex.Match(txtRefusedProgramTestViolationGrace.Text, "^[0-9]+$").Success = False) Then
             MsgBox(m_oClientData.LangResource.GetTextC(ResTextClient.RES_ID_E_REFUSEDPROGRAMTESTMUSTBENUM), MsgBoxStyle.Critical + MsgBoxStyle.OkOnly, m_oClientData.LangResource.GetTextC(ResTextClient.RES_ID_I_OPTIONS))
             Return False
-        ElseIf chkFailedProgramTestViolation.Checked = True And (System.Text.RegularExpressions.Regex.Match(txtFailedProgramTestViolation.Text, "[0-9]").Success = False Or System.Text.RegularExpressions.Regex.Match(txtFailedProgramTestViolationGrace.Text, "[0-9]").Success = False) Then
+        ElseIf chkFailedProgramTestViolation.Checked = True And (System.Text.RegularExpressions.Regex.Match(txtFailedProgramTestViolation.Text, "^[0-9]+$").Success = False Or System.Text.RegularExpressions.Regex.Match(txtFailedProgramTestViolationGrace.Text, "^[0-9]+$").Success = False) Then
             MsgBox(m_oClientData.LangResource.GetTextC(ResTextClient.RES_ID_E_FAILEDPROGRAMTESTMUSTBENUM), MsgBoxStyle.Critical + MsgBoxStyle.OkOnly, m_oClientData.LangResource.GetTextC(ResTextClient.RES_ID_I_OPTIONS))
             Return False
-        ElseIf chkRefusedRandomTestViolation.Checked = True And (System.Text.RegularExpressions.Regex.Match(txtRefusedRandomTestViolation.Text, "[0-9]").Success = False Or System.Text.RegularExpressions.Regex.Match(txtRefusedRandomTestViolationGrace.Text, "[0-9]").Success = False) Then
+        ElseIf chkRefusedRandomTestViolation.Checked = True And (System.Text.RegularExpressions.Regex.Match(txtRefusedRandomTestViolation.Text, "^[0-9]+$").Success = False Or System.Text.RegularExpressions.Regex.Match(txtRefusedRandomTestViolationGrace.Text, "^[0-9]+$").Success = False) Then
             MsgBox(m_oClientData.LangResource.GetTextC(ResTextClient.RES_ID_E_REFUSEDRANDOMTESTMUSTBENUM), MsgBoxStyle.Critical + MsgBoxStyle.OkOnly, m_oClientData.LangResource.GetTextC(ResTextClient.RES_ID_I_OPTIONS))
             Return False
-        ElseIf chkFailedRandomTestViolation.Checked = True And (System.Text.RegularExpressions.Regex.Match(txtFailedRandomTestViolation.Text, "[0-9]").Success = False Or System.Text.RegularExpressions.Regex.Match(txtFailedRandomTestViolationGrace.Text, "[0-9]").Success = False) Then
+        ElseIf chkFailedRandomTestViolation.Checked = True And (System.Text.RegularExpressions.Regex.Match(txtFailedRandomTestViolation.Text, "^[0-9]+$").Success = False Or System.Text.RegularExpressions.Regex.Match(txtFailedRandomTestViolationGrace.Text, "^[0-9]+$").Success = False) Then
             MsgBox(m_oClientData.LangResource.GetTextC(ResTextClient.RES_ID_E_FAILEDRANDOMTESTMUSTBENUM), MsgBoxStyle.Critical + MsgBoxStyle.OkOnly, m_oClientData.LangResource.GetTextC(ResTextClient.RES_ID_I_OPTIONS))
             Return False
-        ElseIf chkRetestEngineOffViolation.Checked = True And (System.Text.RegularExpressions.Regex.Match(txtRetestEngineOffViolation.Text, "[0-9]").Success = False Or System.Text.RegularExpressions.Regex.Match(txtRetestEngineOffViolationGrace.Text, "[0-9]").Success = False) Then
+        ElseIf chkRetestEngineOffViolation.Checked = True And (System.Text.RegularExpressions.Regex.Match(txtRetestEngineOffViolation.Text, "^[0-9]+$").Success = False Or System.Text.RegularExpressions.Regex.Match(txtRetestEngineOffViolationGrace.Text, "^[0-9]+$").Success = False) Then
             MsgBox(m_oClientData.LangResource.GetTextC(ResTextClient.RES_ID_E_RETESTENGINEOFFVIOLATIONMUSTBENUM), MsgBoxStyle.Critical + MsgBoxStyle.OkOnly, m_oClientData.LangResource.GetTextC(ResTextClient.RES_ID_I_OPTIONS))
             Return False
         ElseIf txtBeforeServiceDate.Text = String.Empty Then
