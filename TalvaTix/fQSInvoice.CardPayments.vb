@@ -13,9 +13,9 @@ Partial Public Class fQSInvoice
     Private m_colPaymentTypeList As New List(Of cPaymentTypeListDR)
     Private m_colAdjustmentTypeList As New List(Of AdjustmentTypeDO)
     Private m_colServiceFeeXref As New List(Of cServiceFeeListLocationDR)  '20230420 US2814
-    Private m_bDetailValid As Boolean = False   'until "Next" is pressed or record saved
-    Private m_bAdjustmentValid As Boolean = False   'until "Next" is pressed or record saved  (2/13/07)
-    Private m_bPaymentValid As Boolean = False   'until "Next" is pressed or record saved
+    Private m_bDetailValid As Boolean = True   'until a row of the grid fails validation
+    Private m_bAdjustmentValid As Boolean = True   'until a row of the grid fails validation
+    Private m_bPaymentValid As Boolean = True   'until a row of the grid fails validation
     Private m_bApptModified As Boolean = False
     Private m_iNextInvoiceNumber As Integer = 0
 

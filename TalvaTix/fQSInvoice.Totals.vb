@@ -443,10 +443,10 @@ Partial Public Class fQSInvoice
     End Sub
 
     Private Sub EnableSave()
-        If m_bDetailValid AndAlso m_bDetailValid AndAlso m_bDetailValid Then
+        If m_bDetailValid AndAlso m_bAdjustmentValid AndAlso m_bPaymentValid Then
             Me.butSave.Enabled = True
         Else
-            Me.butSave.Enabled = True
+            Me.butSave.Enabled = False
         End If
     End Sub
 
@@ -456,9 +456,12 @@ Partial Public Class fQSInvoice
             If Me.CheckSaveWarnings() Then
                 ' Disabled while saving so a second click cannot start another save.
                 butSave.Enabled = False
-                'Save the form
-                SaveForm()
-                butSave.Enabled = True
+                Try
+                    'Save the form
+                    SaveForm()
+                Finally
+                    butSave.Enabled = True
+                End Try
             End If
 
         Catch ex As Exception
