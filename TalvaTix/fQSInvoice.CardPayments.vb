@@ -231,6 +231,7 @@ Partial Public Class fQSInvoice
             ' Do not Add Missed Appt Fee if already automatically added.
             If Not m_oBusi.DetailItems.Any(Function(x) x.Description = "Missed Appt Charge") Then
                 Dim qMissedAppFee = m_colFeeList.FirstOrDefault(Function(x) x.Description = "Missed Appt Charge")
+                If qMissedAppFee Is Nothing Then Return
                 Dim oDetailMissedApp As New cInvoiceDetail
                 oDetailMissedApp.InvoiceDetailID = -1
                 oDetailMissedApp.FeeID = qMissedAppFee.FeeID
