@@ -151,7 +151,7 @@ Implements iQSServiceView
         End If
         ' AndAlso means the pause question is only asked of QB users. Everyone else is forced into
         ' automatic execution below, with the checkbox locked.
-        If m_oClientData.HasToken(SecTokID.QB) AndAlso MsgBox((m_oClientData.LangResource.GetTextC(ResTextClient.PauseBetweenSteps)), MsgBoxStyle.YesNo) = MsgBoxResult.Yes Then
+        If m_oClientData.HasToken(SecTokID.QB) AndAlso MsgBox((m_oClientData.LangResource.GetTextC(ResTextClient.PauseBetweenSteps)), MsgBoxStyle.YesNo) = MsgBoxResult.No Then
             chkAutoExecute.Checked = True
             m_oService.AutoExecuteSteps = True
         Else
@@ -265,6 +265,11 @@ Implements iQSServiceView
     ''' Same display as ServiceFailed, for device failures.
     ''' </summary>
     Private Sub DeviceFailed_Handler(ByVal sender As Object, ByVal e As QSService.ServiceStatusArgs) Handles m_oService.DeviceFailed
+        If tbxDeviceMessages.InvokeRequired Then
+            Dim DFHC As New ServiceFailed_Handler_Callback(AddressOf DeviceFailed_Handler)
+            Me.Invoke(DFHC, New Object() {sender, e})
+            Exit Sub
+        End If
         If m_oClientData.HasToken(SecTokID.QB) Then
             pnlAdvancedOptions.Visible = True
             pnlAdvancedOptions.Enabled = True
@@ -276,6 +281,10 @@ Implements iQSServiceView
 
 
     Private Sub UpdateProgress_Handler(ByVal sender As Object, ByVal e As QSService.ServiceProgressArgs) Handles m_oService.UpdateProgress
+        If dgvServiceItems.InvokeRequired Then
+            Me.Invoke(New Action(Of Object, QSService.ServiceProgressArgs)(AddressOf UpdateProgress_Handler), New Object() {sender, e})
+            Exit Sub
+        End If
         If Not String.IsNullOrEmpty(e.name) Then
             For Each row As DataGridViewRow In dgvServiceItems.Rows
                 ' The search starts at the current row, so the pointer only moves forward. A name
@@ -473,6 +482,7 @@ Implements iQSServiceView
                     If myReportViewer.ClientImageFileName <> "" AndAlso IO.File.Exists(myReportViewer.ClientImageFileName) Then
                         IO.File.Delete(myReportViewer.ClientImageFileName)
                     End If
+                    myReportViewer.Dispose()
                 End If
             Else
                 MsgBox(m_oClientData.LangResource.GetTextC(ResTextClient.NoDeviceData))
@@ -508,6 +518,7 @@ Implements iQSServiceView
             If myReportViewer.ClientImageFileName <> "" AndAlso IO.File.Exists(myReportViewer.ClientImageFileName) Then
                 IO.File.Delete(myReportViewer.ClientImageFileName)
             End If
+            myReportViewer.Dispose()
         End If
 
         AddHandler m_oDevice.UpdateProgress, AddressOf m_oService.m_oDevice_UpdateProgress
@@ -999,5 +1010,6 @@ Implements iQSServiceView
     Private Sub ShowFRetry()
         Dim Retry As New fRetry
         Retry.ShowDialog()
+        Retry.Dispose()
     End Sub
 End Class
