@@ -170,7 +170,7 @@ Partial Public Class fQS_ServiceSelect
                     sEventLogFile = ""
                 End If
             Else
-                MessageBox.Show(m_oClientData.LangResource.GetTextC(ResTextClient.EVENTLOG_TRANSFER_COMPLETE), m_oClientData.LangResource.GetTextC(ResTextClient.ALERT), MessageBoxButtons.OK)
+                MessageBox.Show(m_oClientData.LangResource.GetTextC(ResTextClient.EVENTLOG_DOWNLOAD_FAILED), m_oClientData.LangResource.GetTextC(ResTextClient.EVENTLOG_DOWNLOAD_FAILED_MSGBOXT), MessageBoxButtons.OK)
             End If
         End If
 
