@@ -207,10 +207,12 @@ Partial Public Class fQS_ServiceSelect
                         'The user close the screen without update the required VIN number, we need to close service screen and disconnect device
                         m_oDevice.Disconnect()
                         MessageBox.Show(m_oClientData.LangResource.GetTextC(ResTextClient.NEED_VIN_TO_GO_ON))
+                        oVINVeriScreen.Dispose()
                         Close()
                         Exit Sub
                     End If
                     Dim sNewVIN As String = oVINVeriScreen.txtVIN.Text
+                    oVINVeriScreen.Dispose()
                     iMaxSize = 2000
                     cVehicle.Validate_VIN_Format(sNewVIN, iMaxSize, strMsg)
                 End While
