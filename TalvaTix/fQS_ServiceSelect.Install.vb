@@ -177,6 +177,7 @@ Partial Public Class fQS_ServiceSelect
         ' Cancellation is recognised only when both hold: the dialog's handle is gone and no
         ' client was chosen.
         If fmoClerk.IsHandleCreated = False And fmoClerk.ClientID = 0 Then
+          fmoClerk.Dispose()
           MessageBox.Show(m_oClientData.LangResource.GetTextC(ResTextClient.BUSI_NSVC_INSTALLCANCELED))
           Me.Close()
           Exit Sub
@@ -186,12 +187,14 @@ Partial Public Class fQS_ServiceSelect
 
         'Prompt user to select a vehicle.
         Dim fVehicleSelectionWindow As New fClientVehicleVerify(m_fMain, m_oClientData, "", fmoClerk.ClientID, -1, ClientSelectionType.Install)
+        fmoClerk.Dispose()
         fVehicleSelectionWindow.BringToFront()
         fVehicleSelectionWindow.Focus()
         fVehicleSelectionWindow.ShowDialog()
         ' The vehicle step counts as cancelled when the handle is gone and either no client name
         ' came back or the vehicle was not confirmed.
         If fVehicleSelectionWindow.IsHandleCreated = False And (fVehicleSelectionWindow.ClientName Is Nothing Or fVehicleSelectionWindow.ClientName = "" Or fVehicleSelectionWindow.Correct = False) Then
+          fVehicleSelectionWindow.Dispose()
           MessageBox.Show(m_oClientData.LangResource.GetTextC(ResTextClient.BUSI_NSVC_INSTALLCANCELED))
           Me.Close()
           Exit Sub
@@ -234,7 +237,7 @@ Partial Public Class fQS_ServiceSelect
 
 
         'Check if the client has an Install Appointment for this vehicle
-        If WSUtils.WSRetry(Sub() oClientInstalls = (From x In m_oClientData.LSWebService.GetVehicleInstalls(m_oClientData.DataWebSession, m_oServiceItems.VehicleID)).ToList(),
+        If WSUtils.WSRetry(Sub() oClientInstalls = (From x In m_oClientData.LSWebService.GetVehicleInstalls(m_oClientData.DataWebSession, fVehicleSelectionWindow.VehicleID)).ToList(),
                            3, 3000) = False Then bDisconnected = True : Exit Sub
 
         ' Any install with no RemDate counts as still on the vehicle. Answering No leaves the
@@ -355,6 +358,7 @@ Partial Public Class fQS_ServiceSelect
 
 
         End If
+        fVehicleSelectionWindow.Dispose()
       End If
 
       ' Runs for every path that reaches here, whether the appointment was matched, found for the
