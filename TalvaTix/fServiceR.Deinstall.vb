@@ -170,6 +170,7 @@ Partial Class fServiceR
 
         If CheckForNoComm() Then
             Showhourglass(Me, False)
+            EnableAllButtons()
             Exit Sub
         End If
 
