@@ -162,6 +162,10 @@ Partial Public Class fServiceR
             ' stops the routine.
             If UnifiedLocalRepositoryManager.GetFirmwareRevisionsFromRepository(repository) Then
                 If m_oInterlock.CheckForFirmwareUpdateFromRepository(repository) = eFirmwareUpdateResult.Unsuccessful Then
+                    m_oInvServiceItem.ServiceID = ServiceID.DeviceEMS
+                    OnInvoiceComplete()
+                    m_fMainForm.ShowStatus("")
+                    EnableAllButtons()
                     Exit Sub
                 End If
                 ' Blocks the UI thread for 5000 ms after any result other than Unsuccessful,
@@ -541,7 +545,7 @@ Partial Public Class fServiceR
                         cEventLogSerializable.EncryptEventlog(oEventLogDTO, m_sEventLogPath)
 
                         ' need to update cache of eventlog because we updated an eventlog file
-                        If m_oInterlock.SupportsEventlogCaching Then
+                        If m_bFinalDownload AndAlso m_oInterlock.SupportsEventlogCaching Then
                             ' The cast requires that only FC250 devices report
                             ' SupportsEventlogCaching. Any other device type would throw
                             ' InvalidCastException here.
