@@ -119,10 +119,10 @@ Partial Public Class fServiceR
                 Dim sMessage As String = ea.sMessage
                 'NOT A STANDARD STRING
                 If sMessage.Length > 50 Then
-                    ' Substring(50) keeps the text from character 50 onward, so a 70-character
-                    ' message shows only its last 20 characters. A message of 50 characters or
+                    ' Substring(0, 50) keeps the first 50 characters, so a 70-character
+                    ' message shows only its first 50 characters. A message of 50 characters or
                     ' fewer is shown whole.
-                    sMessage = sMessage.Substring(50)
+                    sMessage = sMessage.Substring(0, 50)
                 End If
                 Me.lblUnitStatus.Text = sMessage
             End Sub)
@@ -165,10 +165,11 @@ Partial Public Class fServiceR
                 .LocationID = m_oClientData.SettingsGeneral.LocationID
             End With
             ' A validation problem shows a message box and skips the save. Any exception is
-            ' swallowed below so a failure record never stops the device run.
+            ' logged below and not rethrown, so a failure record never stops the device run.
             SaveDeviceFailure(oDeviceFailure)
         Catch Ex As Exception
-            'Not much we can do but ignore it and carry on...
+            'Not much we can do but log it and carry on...
+            m_oClientData.LogException(Ex, False)
         End Try
     End Sub
 
