@@ -303,9 +303,15 @@ Partial Public Class fServiceR
         DisableAllButtons()
 
         ' On an FC250 the tachometer test applies only to the mechanical engine-run type. This
-        ' early exit re-enables the buttons only.
+        ' early exit restores the inputs and buttons.
         If TypeOf (m_oInterlock) Is FC250 AndAlso DirectCast(m_oInterlock, FC250).EngineRunType <> PlusDeviceHandler.FC250.eEngineRunType.erMech Then
             MsgBox(m_oClientData.LangResource.GetTextC(ResTextClient.SVCW3511))
+            If bAllowEntryInputs Then
+                AllowEntryInputs(True)
+            End If
+            If bAllowCommentInputs Then
+                AllowCommentInputs(True)
+            End If
             EnableAllButtons()
             Exit Sub
         Else
@@ -340,6 +346,12 @@ Partial Public Class fServiceR
         ' device types go on to the HMU check.
         If TypeOf (m_oInterlock) Is FC250 AndAlso DirectCast(m_oInterlock, FC250).EngineRunType <> PlusDeviceHandler.FC250.eEngineRunType.erElec Then
             MsgBox(m_oClientData.LangResource.GetTextC(ResTextClient.SVCW3512))
+            If bAllowEntryInputs Then
+                AllowEntryInputs(True)
+            End If
+            If bAllowCommentInputs Then
+                AllowCommentInputs(True)
+            End If
             EnableAllButtons()
             Exit Sub
         Else
@@ -561,6 +573,7 @@ Partial Public Class fServiceR
                     Dim eventLog As cEventLogSerializable = JsonConvert.DeserializeObject(Of cEventLogSerializable)(cCrypt.DecryptEventlog(m_sEventLogPath))
                     If eventLog Is Nothing Then
                         MessageBox.Show(m_oClientData.LangResource.GetTextC(ResTextClient.SVCW3534), m_oClientData.LangResource.GetTextC(ResTextClient.SVCW3535), MessageBoxButtons.OK)
+                        oSSRS.Dispose()
                         Exit Sub
                     End If
                     oSSRS.ClientFirstName = eventLog.ClientFirstName
@@ -580,6 +593,7 @@ Partial Public Class fServiceR
                     If oSSRS.ClientImageFileName <> "" AndAlso IO.File.Exists(oSSRS.ClientImageFileName) Then
                         IO.File.Delete(oSSRS.ClientImageFileName)
                     End If
+                    oSSRS.Dispose()
                 End If
                 Try
                     ' Only files whose path ends with OLD are deleted after viewing. Delete errors
