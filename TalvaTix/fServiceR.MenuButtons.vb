@@ -242,10 +242,10 @@ Partial Public Class fServiceR
 
             InterlockStatus(m_oClientData.LangResource.GetTextC(ResTextClient.CapturingClientImageSavingToDirectory))
             bm = m_oInterlock.GetPicture
-            ' When GetPicture returns Nothing, no file is written, yet the upload below still runs
-            ' with that path.
+            ' When GetPicture returns Nothing, no file is written, the upload is skipped and the
+            ' failure message is shown.
             If bm IsNot Nothing Then bm.Save(sFullFilePath)
-            If Not oFT.UploadFile(sFullFilePath, FileArea.CompanyLogo, "", True, "") Then
+            If bm Is Nothing OrElse Not oFT.UploadFile(sFullFilePath, FileArea.CompanyLogo, "", True, "") Then
                 InterlockStatus(m_oClientData.LangResource.GetTextC(ResTextClient.SavingOfCapturedClientImageFailedPleaseSeeExceptionLogForDetails))
                 MsgBox(m_oClientData.LangResource.GetTextC(ResTextClient.SavingOfCapturedClientImageFailedPleaseSeeExceptionLogForDetailsMsg))
             Else
@@ -262,14 +262,17 @@ Partial Public Class fServiceR
         ofd.Filter = "Bitmap Files (*.bmp)|*.bmp"
         If ofd.ShowDialog = Windows.Forms.DialogResult.OK Then
             ' The copy is named after the handset's ClientID in the application startup folder.
-            ' File.Copy without an overwrite flag throws when that file already exists.
+            ' An existing file of that name is overwritten.
             Dim sFullFilePath As String = IO.Path.Combine(Application.StartupPath, m_oInterlock.ClientID & ".bmp")
             Dim oFT As New cFileTransferThread(m_oClientData)
 
-            IO.File.Copy(ofd.FileName, sFullFilePath)
-            ' The upload result is not checked, so the success message below is shown regardless.
-            oFT.UploadFile(sFullFilePath, FileArea.CompanyLogo, "", True, "")
-            MsgBox(m_oClientData.LangResource.GetTextC(ResTextClient.UploadOfClientImageSuccesfulPleaseUseCaptureClientImageToSaveTheImageToTheHandset), , m_oClientData.LangResource.GetTextC(ResTextClient.UploadSuccessful))
+            IO.File.Copy(ofd.FileName, sFullFilePath, True)
+            ' The success message below is shown only when the upload succeeds.
+            If oFT.UploadFile(sFullFilePath, FileArea.CompanyLogo, "", True, "") Then
+                MsgBox(m_oClientData.LangResource.GetTextC(ResTextClient.UploadOfClientImageSuccesfulPleaseUseCaptureClientImageToSaveTheImageToTheHandset), , m_oClientData.LangResource.GetTextC(ResTextClient.UploadSuccessful))
+            Else
+                MsgBox("Upload of client image failed.", MsgBoxStyle.Critical)
+            End If
         End If
     End Sub
 
