@@ -194,8 +194,8 @@ Partial Public Class fServiceR
                 Dim manifestitems = m_oClientData.GetManifestWork.LoadManifestIndex(False)
                 Dim installItems = (From x In manifestitems
                                     Where x.TransactionType = ManifestItemType.ClientInstall
-                                    Order By x.TransactionDT).ToList
-                ' Ascending TransactionDT order plus Exit For credits the earliest install invoice
+                                    Order By x.TransactionDT Descending).ToList
+                ' Descending TransactionDT order plus Exit For credits the latest install invoice
                 ' whose VehicleID matches m_fInvoice, so m_fInvoice must be set before this runs.
                 ' The credit is saved to the manifest invoice, not to a live form.
                 For Each installManifest As cManifestItemDR In installItems
@@ -449,11 +449,12 @@ Partial Public Class fServiceR
                 Try
                     ' Each letter opens modally, so the next one appears only after the previous
                     ' viewer closes.
-                    Dim viewer As fPDFViewer = New fPDFViewer(path, False)
-                    viewer.Size = New Size(550, 712)
-                    viewer.Text = path
-                    viewer.BringToFront()
-                    viewer.ShowDialog(Me)
+                    Using viewer As fPDFViewer = New fPDFViewer(path, False)
+                        viewer.Size = New Size(550, 712)
+                        viewer.Text = path
+                        viewer.BringToFront()
+                        viewer.ShowDialog(Me)
+                    End Using
                 Catch ex As Exception
                     MsgBox(m_oClientData.LangResource.GetTextC(ResTextClient.T_305604) & path, MsgBoxStyle.Critical, "Error")
                 End Try
@@ -468,16 +469,17 @@ Partial Public Class fServiceR
         If letterPDF IsNot Nothing Then
             Dim filePath As String = System.IO.Path.Combine(saveDirRoot,
                                               String.Format("{0}_Letter_{1}.pdf", m_iClientID, Date.Now.ToString("yyMMdd_HHmmss")))
-            SaveToPDFFile(filePath, letterPDF)
-            ' The path is listed whether or not the write succeeded, since the result of
-            ' SaveToPDFFile is not checked.
-            pdfList.Add(filePath)
+            ' The path is listed only when SaveToPDFFile reports that the write succeeded.
+            If SaveToPDFFile(filePath, letterPDF) Then
+                pdfList.Add(filePath)
+            End If
         End If
         If financialLetterPDF IsNot Nothing Then
             Dim filePath As String = System.IO.Path.Combine(saveDirRoot,
                                               String.Format("{0}_FinancialLetter_{1}.pdf", m_iClientID, Date.Now.ToString("yyMMdd_HHmmss")))
-            SaveToPDFFile(filePath, financialLetterPDF)
-            pdfList.Add(filePath)
+            If SaveToPDFFile(filePath, financialLetterPDF) Then
+                pdfList.Add(filePath)
+            End If
         End If
     End Sub
     ''' <summary>
@@ -485,10 +487,11 @@ Partial Public Class fServiceR
     ''' </summary>
     Private Function SaveToPDFFile(ByVal fileName As String, data As Byte()) As Boolean
         Try
-            Dim writer As New System.IO.BinaryWriter(System.IO.File.OpenWrite(fileName))
-            writer.Write(data)
-            writer.Flush()
-            writer.Close()
+            Using writer As New System.IO.BinaryWriter(System.IO.File.OpenWrite(fileName))
+                writer.Write(data)
+                writer.Flush()
+                writer.Close()
+            End Using
         Catch
             Return False
         End Try
