@@ -563,9 +563,10 @@ Partial Public Class fServiceR
         Dim firmwareRepo As UnifiedBusiness.FirmwareRevision.FirmwareRevisionRepository = Nothing
         If UnifiedLocalRepository.UnifiedLocalRepositoryManager.GetFirmwareRevisionsFromRepository(firmwareRepo) Then
             Dim firmware = From x In firmwareRepo.FirmwareRevisionItems Where x.UnitTypeID = unitType
-            ' Takes the revision whose DeviceDisplayDescription sorts highest. The result is
+            ' Takes the revision whose DeviceDisplayDescription sorts highest, with runs of digits
+            ' compared by numeric value. The result is
             ' Nothing when the store has no entry for this unit type, and then nothing is flashed.
-            Dim appVersion = firmware.OrderByDescending(Function(x) x.DeviceDisplayDescription).FirstOrDefault
+            Dim appVersion = firmware.OrderByDescending(Function(x) System.Text.RegularExpressions.Regex.Replace(If(x.DeviceDisplayDescription, ""), "\d+", Function(m) m.Value.PadLeft(20, "0"c))).FirstOrDefault
             ' The repository is handed to the device even when no revision matches.
             oInterlock.SetFirmwareRepository(firmwareRepo)
             If (Not appVersion Is Nothing) Then
