@@ -125,11 +125,12 @@ Partial Public Class fServiceR
                 End If
                 With m_oClientData
                     oVerifyInstall = cObject.FromSerial(Of cServiceUnitInstallsDR)(.LSWebService.IID_GetServiceVerifyInstall(.DataWebSession, m_iClientID, sHandsetSerial, sRelaySerials, .GetJurisdictionID))
-                    m_oRelayAndCameraInstallInfo = oVerifyInstall.RelayAndCameraInstalls
                 End With
                 If oVerifyInstall IsNot Nothing Then
+                    m_oRelayAndCameraInstallInfo = oVerifyInstall.RelayAndCameraInstalls
                     Return oVerifyInstall
                 End If
+                oVerifyInstall = New cServiceUnitInstallsDR
             Catch ex As Exception
                 ' Any failure of the online check switches the client offline and falls through to
                 ' the snapshot-based result below.
