@@ -29,6 +29,7 @@ Partial Public Class fServiceR
         If oDefaultSetting IsNot Nothing Then
             Dim oVehicle As cVehicle = m_oClientData.GetVehicleLocal(m_iVehicleID, m_iClientLocationID)
             If oVehicle IsNot Nothing Then
+                oDeviceOption = New cDeviceOptionDR
                 oDeviceOption.EngineRun = CInt(oVehicle.Engine_Run)
                 oDeviceOption.RunLevel = CDec(oVehicle.VoltRunLevel)
                 oDeviceOption.RunRise = CDec(oVehicle.VoltRunRise)
@@ -231,7 +232,7 @@ Partial Public Class fServiceR
         tbutDisconnect.Enabled = m_bConnected
         tbutDownloadEventlog.Enabled = m_bConnected
         tbutNoCommSwapDeinstall.Enabled = Not m_bConnected
-        tbutOption.Enabled = m_bConnected
+        tbutOption.Enabled = m_bConnected AndAlso m_oClientData.HasToken(PlusDomain.SecTokID.OptionUpdates)
         tbutTraining.Enabled = m_bConnected
 
         ' Only these two brands relabel the fix tool. For any other brand the designer text stays.
