@@ -191,6 +191,8 @@ Partial Public Class fServiceR
             If UnifiedLocalRepositoryManager.GetFirmwareRevisionsFromRepository(oFirmwareRevision) Then
                 Dim oUpdateResult As eFirmwareUpdateResult = m_oInterlock.CheckForFirmwareUpdateFromRepository(oFirmwareRevision)
                 If oUpdateResult = eFirmwareUpdateResult.Failed Then
+                    m_fMainForm.ShowStatus("")
+                    EnableAllButtons()
                     Exit Sub
                 End If
                 ' This fixed 5 second pause runs after every non-failed result, including when no
