@@ -18,14 +18,15 @@ Public Class fSetClientID
 
     Public Sub New(ByRef Device As PlusDeviceHandler.Device, oClientData As PlusClientData.IClientData, ByVal type As eSetType)
         InitializeComponent()
-        ' CType throws for a device of another type. Nothing passes through to the check below.
-        m_oDevice = CType(Device, FC250)
+        ' TryCast gives Nothing for a device of another type, which the check below catches.
+        m_oDevice = TryCast(Device, FC250)
         m_oClientData = oClientData
         typeToSet = type
 
         If TypeOf (m_oDevice) IsNot FC250 Then
             MessageBox.Show(m_oClientData.LangResource.GetTextC(ResTextClient.RESTEXT_CLIENT_MUST_BE_IN_SERVICE_MODE_TO_SET_CLIENT_ID))
             Me.Close()
+            Exit Sub
         End If
 
         Call SetupDisplay()
@@ -40,7 +41,7 @@ Public Class fSetClientID
     Public Sub onSaveClick() Handles btnSetClientID.Click
         If typeToSet = eSetType.CLIENT Then
             ' A client ID must be exactly 11 characters and numeric. Or evaluates both sides.
-            If Not IsNumeric(Me.txtClientID.Text) Or Not (Me.txtClientID.Text.Length = 11) Then
+            If Not IsAllDigits(Me.txtClientID.Text) Or Not (Me.txtClientID.Text.Length = 11) Then
                 MsgBox(m_oClientData.LangResource.GetTextC(ResTextClient.RESTEXT_CLIENT_SET_CLIENT_ID_INVALID_DIGITS))
                 Exit Sub
             Else
@@ -62,7 +63,7 @@ Public Class fSetClientID
         ElseIf typeToSet = eSetType.VEHICLE Then
             ' A vehicle ID must be exactly 13 numeric characters. It is kept as text, so leading
             ' zeros survive.
-            If Not IsNumeric(Me.txtClientID.Text) Or Not (Me.txtClientID.Text.Length = 13) Then
+            If Not IsAllDigits(Me.txtClientID.Text) Or Not (Me.txtClientID.Text.Length = 13) Then
                 MsgBox(m_oClientData.LangResource.GetTextC(ResTextClient.RESTEXT_CLIENT_SET_VEHICLE_ID_INVALID_DIGITS))
                 Exit Sub
             Else
@@ -92,5 +93,12 @@ Public Class fSetClientID
             btnSetClientID.Text = "Set Vehicle ID"
         End If
     End Sub
+
+    Private Shared Function IsAllDigits(ByVal s As String) As Boolean
+        For Each c As Char In s
+            If c < "0"c OrElse c > "9"c Then Return False
+        Next
+        Return True
+    End Function
 
 End Class
