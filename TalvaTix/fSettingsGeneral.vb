@@ -72,6 +72,11 @@ Public Class fSettingsGeneral
             sError = sError & m_oClientData.LangResource.GetTextC(ResTextClient.rtcsr_LogDirectoryInvalid) & vbCrLf
         End If
 
+        Dim iMaxSnapshotRecordCount As Integer
+        If Not Integer.TryParse(txtMaxSnapshotRecordCount.Text, Globalization.NumberStyles.Number, Globalization.CultureInfo.CurrentCulture, iMaxSnapshotRecordCount) Then
+            sError = sError & lblMaxSnapshotRecordCount.Text & vbCrLf
+        End If
+
         ' All failed checks are gathered into one message. Nothing is saved and the dialog stays
         ' open.
         If (Not String.IsNullOrWhiteSpace(sError)) Then
@@ -125,7 +130,7 @@ Public Class fSettingsGeneral
             ' The hidden replacement checkbox is loaded but never read, so this is always saved as
             ' False.
             .UseLSAXReplacement = False
-            .MaxSnapshotRecordCount = CType(txtMaxSnapshotRecordCount.Text, Integer)
+            .MaxSnapshotRecordCount = iMaxSnapshotRecordCount
             .TimeSyncDisable = chkTimeSyncDisable.Checked
             ' The hidden textbox carries LastLogin from load to save as text, so the value goes
             ' through a string conversion both ways.
@@ -166,6 +171,7 @@ Public Class fSettingsGeneral
             txtStaticInterval.Text = CStr(.StaticInterval)
             chkStatic.Checked = .StaticUpdateEnabled
             txtLSWebsite.Text = .WebsiteURL
+            chkShowHelp.Checked = .ShowHelp
             cboLanguage.SelectedValue = CInt(cLanguage.GetLanguageID(.Language))
             chkUseLASXReplacement.Checked = .UseLSAXReplacement
             txtMaxSnapshotRecordCount.Text = CStr(.MaxSnapshotRecordCount)
@@ -188,16 +194,17 @@ Public Class fSettingsGeneral
 
     Private Sub butBrowseLofDir_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles butBrowseLofDir.Click
         Try
-            Dim ofDer As New FolderBrowserDialog
+            Using ofDer As New FolderBrowserDialog
 
-            ' SelectedPath is preset only when the typed folder exists.
-            If IO.Directory.Exists(txtLogDirectory.Text) Then
-                ofDer.SelectedPath = txtLogDirectory.Text
-            End If
+                ' SelectedPath is preset only when the typed folder exists.
+                If IO.Directory.Exists(txtLogDirectory.Text) Then
+                    ofDer.SelectedPath = txtLogDirectory.Text
+                End If
 
-            If ofDer.ShowDialog(m_fMainForm) = DialogResult.OK Then
-                txtLogDirectory.Text = ofDer.SelectedPath
-            End If
+                If ofDer.ShowDialog(m_fMainForm) = DialogResult.OK Then
+                    txtLogDirectory.Text = ofDer.SelectedPath
+                End If
+            End Using
         Catch Ex As Exception
             m_oClientData.LogException(Ex, False)
         End Try
