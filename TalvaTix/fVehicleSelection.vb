@@ -83,7 +83,7 @@ Public Class fVehicleSelection
 			butAdd.Enabled = m_bClientSelected
 			If (m_bClientSelected) Then
 				txtName.Text = m_sClientName
-				LoadClientVehicles()
+				LoadClientVehicles(m_iLocationID)
 			Else
 				MsgBox(m_oClientData.LangResource.GetTextC(zSelectClient))
 				' Closing from Load means the dialog never shows without a client.
@@ -149,8 +149,9 @@ Public Class fVehicleSelection
 #Region "Add New Vehicle Methods"
 	Private Sub butAdd_Click(sender As Object, e As EventArgs) Handles butAdd.Click
 		Try
-			Dim oForm As New fVehicleEdit(m_fMainForm, m_oClientData, m_iClientID, m_oClientData.GetLocationIDCur, False, Nothing)
-			oForm.ShowDialog(Me)
+			Using oForm As New fVehicleEdit(m_fMainForm, m_oClientData, m_iClientID, m_oClientData.GetLocationIDCur, False, Nothing)
+				oForm.ShowDialog(Me)
+			End Using
 
 			' Reloads whatever the edit dialog's outcome, so a saved vehicle appears at once.
 			LoadClientVehicles()
