@@ -111,7 +111,7 @@ Public Class fVerifyPhone
     ''' </summary>
     Private Sub SetMask()
         If m_fMainForm.m_oClientData.m_oAppConfig.ConfigMode.ToUpperInvariant = PlusCommon.ConfigMode.ASTANA.ToString OrElse _
-            m_fMainForm.m_oClientData.m_oAppConfig.ConfigMode.ToUpperInvariant = PlusCommon.ConfigMode.Tajikistan.ToString Then
+            m_fMainForm.m_oClientData.m_oAppConfig.ConfigMode.ToUpperInvariant = PlusCommon.ConfigMode.Tajikistan.ToString.ToUpperInvariant Then
             txtHomePhone.Mask = "0000-000-000"
         Else
             txtHomePhone.Mask = "000-000-0000"
