@@ -140,7 +140,7 @@ Public Class fWebBrowser
             Exit Sub
         End If
 
-        Dim psData As String = "UserName=" & m_sUsername & "&Password=" & m_sPassword & "&Language=" & CInt(m_eLanguage) & "&LocationID=" & CInt(Me.m_iLocationID)
+        Dim psData As String = "UserName=" & Uri.EscapeDataString(m_sUsername) & "&Password=" & Uri.EscapeDataString(m_sPassword) & "&Language=" & CInt(m_eLanguage) & "&LocationID=" & CInt(Me.m_iLocationID)
         Dim oASCII As New ASCIIEncoding()
 
         m_wbe.Navigate(New System.Uri(sURL), "", oASCII.GetBytes(psData), "Content-Type: application/x-www-form-urlencoded")
@@ -155,7 +155,7 @@ Public Class fWebBrowser
             Me.Width = 1
             Me.TopMost = True
             Me.ShowInTaskbar = True
-            If Me.m_bContractorInvoice Then
+            If Me.m_bContractorInvoice AndAlso Not Me.Visible Then
                 Me.ShowDialog()
             Else
                 Me.Show()
@@ -178,7 +178,7 @@ Public Class fWebBrowser
             Exit Sub
         End If
 
-        Dim psData As String = "UserName=" & m_sUsername & "&Password=" & m_sPassword & "&Language=" & CInt(m_eLanguage) & "&LocationID=" & CInt(Me.m_iLocationID)
+        Dim psData As String = "UserName=" & Uri.EscapeDataString(m_sUsername) & "&Password=" & Uri.EscapeDataString(m_sPassword) & "&Language=" & CInt(m_eLanguage) & "&LocationID=" & CInt(Me.m_iLocationID)
         Dim oASCII As New ASCIIEncoding()
 
         m_wbe.Navigate(New System.Uri(sURL), "", oASCII.GetBytes(psData), "Content-Type: Application/x-www-form-urlencoded")
@@ -325,6 +325,7 @@ Public Class fWebBrowser
 
         Select Case aEventArgs(0)
             Case PlusDataTransfer.WebBrowserEvent.FileTransferDownload.ToString()
+                RemoveHandler FileTransferObject.RunWorkerCompleted, AddressOf oFileTransfer_RunWorkerCompleted
                 AddHandler FileTransferObject.RunWorkerCompleted, AddressOf oFileTransfer_RunWorkerCompleted
                 FileTransferObject.DownloadFile(CStr(aEventArgs(1)), PlusDomain.FileArea.ServerProfiled, CStr(aEventArgs(2)), PlusCommon.cYesNoString.YES_Boolean)
             Case PlusDataTransfer.WebBrowserEvent.FileTransferUpload.ToString()
@@ -358,6 +359,7 @@ Public Class fWebBrowser
         End With
         oProcess.Start() 'RWQ 637 Merge Print - Make Merge Print Code For Webpage same as on App
         oProcess.WaitForExit(10000)
+        oProcess.Dispose()
 
     End Sub
 
@@ -366,17 +368,17 @@ Public Class fWebBrowser
         Dim temppath As String = Environment.GetFolderPath(System.Environment.SpecialFolder.LocalApplicationData) + "\VirtualStore\" + Part5
         If File.Exists(temppath) Then sFilePath = temppath
 
-        Dim oProcess As New Process()
-        With oProcess.StartInfo()
-            .FileName = AppDomain.CurrentDomain.BaseDirectory & "SumatraPDF.exe"
-            .Arguments = """" & sFilePath & """"
-            .UseShellExecute = False
-            .RedirectStandardOutput = True
-            .WindowStyle = ProcessWindowStyle.Hidden
-            .CreateNoWindow = True
-            oProcess.Start()
-            oProcess.WaitForExit(10000)
-        End With
+        Using oProcess As New Process()
+            With oProcess.StartInfo()
+                .FileName = AppDomain.CurrentDomain.BaseDirectory & "SumatraPDF.exe"
+                .Arguments = """" & sFilePath & """"
+                .UseShellExecute = False
+                .RedirectStandardOutput = True
+                .WindowStyle = ProcessWindowStyle.Hidden
+                .CreateNoWindow = True
+                oProcess.Start()
+            End With
+        End Using
 
     End Sub
 
@@ -483,7 +485,7 @@ Public Class fWebBrowser
                         End Select
                     Next
                 Case "reporting.aspx"
-                    If Not String.IsNullOrWhiteSpace(e.Url.Query) AndAlso e.Url.Query.Substring(1, 8) = "mode=run" AndAlso InStr(e.Url.ToString().ToLower, "&path=") = 0 Then
+                    If Not String.IsNullOrWhiteSpace(e.Url.Query) AndAlso e.Url.Query.Length > 8 AndAlso e.Url.Query.Substring(1, 8) = "mode=run" AndAlso InStr(e.Url.ToString().ToLower, "&path=") = 0 Then
                         If IsDisposedWBE() Then
                             Exit Sub
                         Else
@@ -494,7 +496,7 @@ Public Class fWebBrowser
                 Case "printforms.aspx"
                     m_bIsPrintForms = True
                     m_bDoNotPrintClicked = False
-                    If Not String.IsNullOrWhiteSpace(e.Url.Query) AndAlso e.Url.Query.Substring(1, 12) = "mode=invoice" AndAlso InStr(e.Url.ToString().ToLower, "&path=") = 0 Then
+                    If Not String.IsNullOrWhiteSpace(e.Url.Query) AndAlso e.Url.Query.Length > 12 AndAlso e.Url.Query.Substring(1, 12) = "mode=invoice" AndAlso InStr(e.Url.ToString().ToLower, "&path=") = 0 Then
                         If IsDisposedWBE() Then
                             Exit Sub
                         Else
@@ -525,7 +527,7 @@ Public Class fWebBrowser
                 m_wbe.Dock = DockStyle.None
                 m_wbe.Top = tsBrowser.Bottom
                 m_wbe.Height = Me.Height - tsBrowser.Height - m_oProgressBar.Height - 20
-                m_wbe.Left = Me.Left + 1
+                m_wbe.Left = 1
                 m_wbe.Width = Me.Right - Me.Left - 17
             Else
                 m_wbe.Dock = DockStyle.Fill
@@ -557,11 +559,17 @@ Public Class fWebBrowser
     End Sub
 
     Private Sub LSAWebBrowser_Activated(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Activated
+        Application.RemoveMessageFilter(Me)
         Application.AddMessageFilter(Me)
     End Sub
 
     Private Sub LSAWebBrowser_Deactivate(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Deactivate
         Application.RemoveMessageFilter(Me)
+    End Sub
+
+    Private Sub LSAWebBrowser_Disposed(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Disposed
+        Application.RemoveMessageFilter(Me)
+        RemoveHandler FileTransferObject.RunWorkerCompleted, AddressOf oFileTransfer_RunWorkerCompleted
     End Sub
 
 
