@@ -63,10 +63,9 @@ Public Class cEventLog
 
         'Read event log
         oDeviceEventlogFileDR = New BRIDEVEL_DeviceCommon.cEventlogFileDR()
-        ' The photo folder here is Path.Combine(sPhotoDir, FileName), but the detail
-        ' post-processing below builds it by plain concatenation plus "\". Both give the same
-        ' folder only when sPhotoDir ends with a separator, e.g. "C:\ph\" + "a.evt" + "\" =
-        ' "C:\ph\a.evt\".
+        ' The photo folder here is Path.Combine(sPhotoDir, FileName), and the detail
+        ' post-processing below uses the same path with a trailing "\", so both name the
+        ' same folder whether or not sPhotoDir ends with a separator.
         oDeviceEventlogFileDR.Read_EventLog(sFilePath, System.IO.Path.Combine(sPhotoDir, oEventLogDR.FileName), sClientPhotoDir)
 
         If oDeviceEventlogFileDR Is Nothing Then
@@ -105,7 +104,7 @@ Public Class cEventLog
         'Post process event log detail
         oPostProcessEventLogDetails = PostProcessEventLogDetails( _
                 oDeviceEventlogFileDR.EventLogDetails, _
-                String.Concat(sPhotoDir, oEventLogDR.FileName, "\"), _
+                String.Concat(System.IO.Path.Combine(sPhotoDir, oEventLogDR.FileName), "\"), _
                 oEventLogDR.Tampering)
 
         If oPostProcessEventLogDetails Is Nothing Then
