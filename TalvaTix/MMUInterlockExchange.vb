@@ -145,8 +145,8 @@ Public Class MMUInterlockExchange
     ''' byte of 255 becomes "FF". The file is opened read-only and shared for reading.
     ''' </summary>
     Public Function GetFileHash(ByVal filename As String) As String
-        Dim md5 As New System.Security.Cryptography.MD5CryptoServiceProvider()
-        Dim file As System.IO.FileStream = New System.IO.FileStream(filename, System.IO.FileMode.Open, System.IO.FileAccess.Read, System.IO.FileShare.Read, 8192)
+        Using md5 As New System.Security.Cryptography.MD5CryptoServiceProvider()
+        Using file As System.IO.FileStream = New System.IO.FileStream(filename, System.IO.FileMode.Open, System.IO.FileAccess.Read, System.IO.FileShare.Read, 8192)
 
         md5.ComputeHash(file)
 
@@ -159,6 +159,8 @@ Public Class MMUInterlockExchange
 
         file.Close()
         Return sb.ToString()
+        End Using
+        End Using
     End Function
 
     Public Sub New(device As PlusDeviceHandler.FC250, view As IMMUServiceView, clientData As PlusClientData.IClientData, serviceItems As PlusDeviceHandler.Device.MMUServiceArgs, webService As ILSWebService)
