@@ -95,8 +95,8 @@ Public Class MMUEarlyRecallReset
     ''' byte of 10 becomes "0A". The file is opened read-only and shared for reading.
     ''' </summary>
     Public Function GetFileHash(ByVal filename As String) As String
-        Dim md5 As New System.Security.Cryptography.MD5CryptoServiceProvider()
-        Dim file As System.IO.FileStream = New System.IO.FileStream(filename, System.IO.FileMode.Open, System.IO.FileAccess.Read, System.IO.FileShare.Read, 8192)
+        Using md5 As New System.Security.Cryptography.MD5CryptoServiceProvider()
+        Using file As System.IO.FileStream = New System.IO.FileStream(filename, System.IO.FileMode.Open, System.IO.FileAccess.Read, System.IO.FileShare.Read, 8192)
 
         md5.ComputeHash(file)
 
@@ -109,6 +109,8 @@ Public Class MMUEarlyRecallReset
 
         file.Close()
         Return sb.ToString()
+        End Using
+        End Using
     End Function
 
 
