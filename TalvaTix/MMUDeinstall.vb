@@ -55,8 +55,8 @@ Public Class MMUDeinstall
     ''' FileShare.Read, so other readers can keep it open meanwhile.
     ''' </summary>
     Function GetFileHash(filename As String) As String
-        Dim md5 As New System.Security.Cryptography.MD5CryptoServiceProvider
-        Dim fs As New IO.FileStream(filename, IO.FileMode.Open,
+        Using md5 As New System.Security.Cryptography.MD5CryptoServiceProvider
+        Using fs As New IO.FileStream(filename, IO.FileMode.Open,
                                     IO.FileAccess.Read,
                                     IO.FileShare.Read, 8192)
         md5.ComputeHash(fs)
@@ -67,6 +67,8 @@ Public Class MMUDeinstall
         Next
         fs.Close()
         Return sb.ToString
+        End Using
+        End Using
     End Function
 
     Public Sub New(ByVal device As FC250, ByVal view As IMMUServiceView, ByVal clientData As IClientData, ByVal serviceItems As Device.MMUServiceArgs, ByVal webService As PlusClientData.GalvoNia.ILSWebService)
