@@ -1031,8 +1031,8 @@ startService:
     ''' example, byte 10 becomes "0A".
     ''' </summary>
     Public Function GetFileHash(filename As String) As String
-        Dim md5 = New System.Security.Cryptography.MD5CryptoServiceProvider()
-        Dim strm As FileStream = New FileStream(filename, _
+        Using md5 = New System.Security.Cryptography.MD5CryptoServiceProvider()
+        Using strm As FileStream = New FileStream(filename, _
                         FileMode.Open, FileAccess.Read, FileShare.Read, _
                         8192)
         md5.ComputeHash(strm)
@@ -1043,6 +1043,8 @@ startService:
         Next
         strm.Close()
         Return sb.ToString()
+        End Using
+        End Using
     End Function
 
     ''' <summary>
