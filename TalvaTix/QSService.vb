@@ -2286,8 +2286,8 @@ Public Class QSService
     ''' bytes 0A and FF give "0AFF".
     ''' </summary>
     Public Function GetFileHash(ByVal filename As String) As String
-        Dim md5Hasher As New System.Security.Cryptography.MD5CryptoServiceProvider()
-        Dim fs As New System.IO.FileStream(filename, IO.FileMode.Open, IO.FileAccess.Read, IO.FileShare.Read, 8192)
+        Using md5Hasher As New System.Security.Cryptography.MD5CryptoServiceProvider()
+        Using fs As New System.IO.FileStream(filename, IO.FileMode.Open, IO.FileAccess.Read, IO.FileShare.Read, 8192)
         md5Hasher.ComputeHash(CType(fs, System.IO.Stream))
         Dim md5Hash() As Byte = md5Hasher.Hash()
         Dim sBuilder As New System.Text.StringBuilder()
@@ -2297,6 +2297,8 @@ Public Class QSService
         Next
         fs.Close()
         Return sBuilder.ToString()
+        End Using
+        End Using
     End Function
 
     ''' <summary>
