@@ -122,6 +122,12 @@ Partial Public Class cLSAXR
             ' FixDeathClock runs after SyncClock and before the event log is cleared.
             If bDay31NeedsFixing Then
                 FixDeathClock()
+                If Not m_bDeathClockSynced Then
+                    m_oDevice.DeviceStatus("FAILED - Clock Sync")
+                    RaiseEvent ForceSwapout("FAILED - Clock Sync")
+                    PlusSwapOut(True, False)
+                    Return eLSAXReturn.ForceSwapIn
+                End If
             End If
 
             'Clear Event Log (but only if device after the clock has been synced)
@@ -179,6 +185,12 @@ Partial Public Class cLSAXR
             Else
                 If bDay31NeedsFixing Then
                     FixDeathClock()
+                    If Not m_bDeathClockSynced Then
+                        m_oDevice.DeviceStatus("FAILED - Clock Sync")
+                        RaiseEvent ForceSwapout("FAILED - Clock Sync")
+                        PlusSwapOut(True, False)
+                        Return eLSAXReturn.ForceSwapIn
+                    End If
                 End If
                 m_oDevice.ClearEventLog()
             End If
@@ -336,6 +348,10 @@ Partial Public Class cLSAXR
 
         If bDay31NeedsFixing Then
             FixDeathClock()
+            If Not m_bDeathClockSynced Then
+                m_oDevice.DeviceStatus("FAILED - Clock Sync")
+                Return False
+            End If
         End If
 
         'Clear Event Log (but only if device after the clock has been synced)
@@ -466,6 +482,10 @@ ClientDataSkip:
 
         If bDay31NeedsFixing Then
             FixDeathClock()
+            If Not m_bDeathClockSynced Then
+                m_oDevice.DeviceStatus("FAILED - Clock Sync")
+                Return False
+            End If
         End If
 
         'Clear Event Log
@@ -566,6 +586,12 @@ ClientDataSkip:
 
         If bDay31NeedsFixing Then
             FixDeathClock()
+            If Not m_bDeathClockSynced Then
+                m_oDevice.DeviceStatus("FAILED - Clock Sync")
+                RaiseEvent ForceSwapout("FAILED - Clock Sync")
+                PlusSwapOut(False, False)
+                Return eLSAXReturn.ForceSwapIn
+            End If
         End If
 
         'Clear Event Log (but only if device after the clock has been synced)
