@@ -133,4 +133,45 @@ Public Class ServiceStepTests
         Assert.Equal(PlusDomain.EventLogServiceID.Monitor, m_oDevice.m_oEventLogCache.ServiceType)
     End Sub
 
+    ''' <summary>A unit whose stability test is unstable and whose every calibration is aborted; it counts the calibrations.</summary>
+    Private Class AbortingFC250
+        Inherits PlusDeviceHandler.FC250
+        Public Calibrations As Integer
+        Public Sub New(oClientData As PlusClientData.IClientData)
+            MyBase.New(oClientData)
+        End Sub
+        Public Overrides Function StabilityTest(oCal As SerDeviceComm.cCalibrationProperties) As PlusDeviceHandler.Device.eCalibrationResult
+            Return PlusDeviceHandler.Device.eCalibrationResult.UNSTABLE
+        End Function
+        Public Overrides Function Calibrate(oCal As SerDeviceComm.cCalibrationProperties) As PlusDeviceHandler.Device.eCalibrationResult
+            Calibrations += 1
+            Return PlusDeviceHandler.Device.eCalibrationResult.Aborted
+        End Function
+    End Class
+
+    ''' <summary>The early recall's stability and calibration steps, run in turn.</summary>
+    Private Class RecallCalibration
+        Inherits TalvaTix.MMUEarlyRecallReset
+        Public Sub New(oDevice As PlusDeviceHandler.FC250, oView As TestView, oClientData As PlusClientData.IClientData)
+            MyBase.New(oDevice, oView, oClientData, New PlusDeviceHandler.Device.MMUServiceArgs(), Nothing)
+        End Sub
+        Public Function RunStabilityAndCalibration() As TalvaTix.ServiceStepResult
+            Stability()
+            Return Calibration()
+        End Function
+    End Class
+
+    <Fact>
+    Public Sub AnAbortedEarlyRecallCalibrationIsNotTriedAgain()
+        Dim oDevice As New AbortingFC250(m_oClientData)
+        Try
+            Dim oService As New RecallCalibration(oDevice, New TestView(), m_oClientData)
+
+            Assert.Equal(TalvaTix.eServiceStepResult.Fail, oService.RunStabilityAndCalibration().Result)
+            Assert.Equal(1, oDevice.Calibrations)
+        Finally
+            oDevice.StopLLFWriter()
+        End Try
+    End Sub
+
 End Class
