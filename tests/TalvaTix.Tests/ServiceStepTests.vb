@@ -174,4 +174,20 @@ Public Class ServiceStepTests
         End Try
     End Sub
 
+    <Fact>
+    Public Sub APumpTestThatFailsLeavesTheIrLedOff()
+        Environment.SetEnvironmentVariable("SERIAL_DEVICE_SERIAL", "FC100124")
+        Try
+            Dim oInterlock As New TalvaTix.cLSAXR(m_oClientData)
+            Assert.True(oInterlock.Connect("COM1", "FC100124", IO.Path.GetTempPath()))
+            ' The older unit's receiver reads 1 with the pump on, below the flow the test needs.
+            Assert.False(oInterlock.PumpTest())
+            Dim oLine As New SerDeviceComm.cDevice_Control()
+            Assert.True(oLine.Open(New SerDeviceComm.cFtdiSerialPort("COM1")))
+            Assert.False(oLine.IrLed)
+        Finally
+            Environment.SetEnvironmentVariable("SERIAL_DEVICE_SERIAL", Nothing)
+        End Try
+    End Sub
+
 End Class
