@@ -977,11 +977,13 @@ Public Class fAppointment
 #Region "Event Handlers"
 
     Private Sub fAppointment_KeyPress(ByVal sender As Object, ByVal e As KeyPressEventArgs) Handles Me.KeyPress
-        ' KeyPreview is set in Load, so an uppercase Q typed anywhere on the form reaches this
-        ' handler.
+        ' KeyPreview is set in Load, so in debug builds an uppercase Q typed anywhere on the form
+        ' reaches this handler.
+#If DEBUG Then
         If e.KeyChar = "Q"c Then
             HandleRanorexSetAppt()
         End If
+#End If
     End Sub
 
     Private Sub fAppointment_Load(ByVal sender As Object, ByVal e As EventArgs) Handles Me.Load
