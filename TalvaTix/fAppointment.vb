@@ -534,9 +534,9 @@ Public Class fAppointment
                    MsgBoxStyle.OkOnly, Nothing)
         Else
             q = (From x In q Where x.Schedulable).ToList
-            ' With fee group 0, the group of the first schedulable fee row is used. At least one
-            ' schedulable row must exist here.
-            If iFeeGroupID = 0 Then
+            ' With fee group 0, the group of the first schedulable fee row is used, if there is
+            ' one.
+            If iFeeGroupID = 0 AndAlso q.Count > 0 Then
                 iFeeGroupID = q(0).FeeGroupID
             End If
             q = (From x In q Where x.FeeGroupID = iFeeGroupID Order By x.Description).ToList
