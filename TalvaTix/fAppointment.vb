@@ -926,10 +926,10 @@ Public Class fAppointment
     End Function
 
     Private Sub SetupScheduleControl()
-        If (m_fMainForm.m_oClientData.m_oAppConfig.ConfigMode.ToUpperInvariant() = ConfigMode.AUSTest.ToString()) OrElse
-            (m_fMainForm.m_oClientData.m_oAppConfig.ConfigMode.ToUpperInvariant() = ConfigMode.AUSProd.ToString()) OrElse
-            (m_fMainForm.m_oClientData.m_oAppConfig.ConfigMode.ToUpperInvariant() = ConfigMode.EUProd.ToString()) OrElse
-            (m_fMainForm.m_oClientData.m_oAppConfig.ConfigMode.ToUpperInvariant() = ConfigMode.EUTest.ToString()) Then
+        If (m_fMainForm.m_oClientData.m_oAppConfig.ConfigMode.ToUpperInvariant() = ConfigMode.AUSTest.ToString().ToUpperInvariant()) OrElse
+            (m_fMainForm.m_oClientData.m_oAppConfig.ConfigMode.ToUpperInvariant() = ConfigMode.AUSProd.ToString().ToUpperInvariant()) OrElse
+            (m_fMainForm.m_oClientData.m_oAppConfig.ConfigMode.ToUpperInvariant() = ConfigMode.EUProd.ToString().ToUpperInvariant()) OrElse
+            (m_fMainForm.m_oClientData.m_oAppConfig.ConfigMode.ToUpperInvariant() = ConfigMode.EUTest.ToString().ToUpperInvariant()) Then
             lblCurrentdate.Text = mcSelectDate.SelectionStart.Date.ToString("dd MMMM, yyyy")
         Else
             lblCurrentdate.Text = mcSelectDate.SelectionStart.Date.ToString("MMMM dd, yyyy")
