@@ -1051,8 +1051,7 @@ Public Class fHmuAppointment
         If Not m_bFromInvoice Then
             ' Rounds down to the quarter hour, so 10:44 becomes 10:30. It then steps 15 minutes
             ' while every bay already has one of today's non-cancelled appointments beginning
-            ' exactly at that time. The first bay without one gets the slot. Only exact start
-            ' times block a slot, so a booking that began earlier and is still running does not.
+            ' at or running over that time. The first bay without one gets the slot.
             Dim rightNow As Date = CDate(RoundDateDownToInterval(DateTime.Now, TimeSpan.FromMinutes(15)))
             Dim iBay As Integer = 0
             Dim bAppFound As Boolean = False
@@ -1060,7 +1059,7 @@ Public Class fHmuAppointment
                 For Each arBaysID As cTupleID2 In m_arBays
                     iBay = arBaysID.ID2
                     If m_filteredApptList IsNot Nothing AndAlso
-                        m_filteredApptList.Any(Function(a) a.BeginDT = rightNow AndAlso a.BayID = arBaysID.ID) Then
+                        m_filteredApptList.Any(Function(a) (a.BeginDT = rightNow OrElse (a.BeginDT < rightNow AndAlso a.EndDT > rightNow)) AndAlso a.BayID = arBaysID.ID) Then
                         bAppFound = True
                     Else
                         bAppFound = False
