@@ -1048,7 +1048,7 @@ Public Class fHmuAppointment
 
 
         Dim l As Integer = m_iClientTypeId
-        If Not m_bFromInvoice Then
+        If Not m_bFromInvoice AndAlso m_oAppointment Is Nothing Then
             ' Rounds down to the quarter hour, so 10:44 becomes 10:30. It then steps 15 minutes
             ' while every bay already has one of today's non-cancelled appointments beginning
             ' at or running over that time. The first bay without one gets the slot.
