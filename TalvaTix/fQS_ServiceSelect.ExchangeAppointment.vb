@@ -130,14 +130,14 @@ Partial Public Class fQS_ServiceSelect
                     End If
 
                     ' CreateAppointment returns -1 when blocked and 0 when the web call fails.
-                    ' Only -1 stops the exchange here.
+                    ' Either stops the exchange here.
                     If m_oServiceItems.AppointmentID <= 0 Then
                         ' VehicleID and ClientID are assigned after this call, so the log entries
                         ' CreateAppointment writes carry the ClientID held before this step.
                         m_oServiceItems.AppointmentID = CreateAppointment(fVehVerify.VehicleID, ServiceID.Interlock_Exchange)
                         m_oServiceItems.VehicleID = fVehVerify.VehicleID
                         m_oServiceItems.ClientID = fVehVerify.ClientID
-                        If m_oServiceItems.AppointmentID < 0 Then
+                        If m_oServiceItems.AppointmentID <= 0 Then
                             Return False
                         End If
                     End If
