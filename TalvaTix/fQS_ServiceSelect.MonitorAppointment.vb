@@ -173,8 +173,8 @@ Partial Public Class fQS_ServiceSelect
                             ' The vehicle and client are set even before creation is checked.
                             m_oServiceItems.VehicleID = fVerify.VehicleID
                             m_oServiceItems.ClientID = fVerify.ClientID
-                            ' A negative ID from CreateAppointment means creation failed.
-                            If m_oServiceItems.AppointmentID < 0 Then Return False
+                            ' An ID of 0 or less from CreateAppointment means creation failed.
+                            If m_oServiceItems.AppointmentID <= 0 Then Return False
                         End If
                     Else
                         oLogItem = New cQuickService.QuickServiceLogItem
