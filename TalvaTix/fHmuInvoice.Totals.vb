@@ -362,9 +362,11 @@ Partial Public Class fHmuInvoice
             ' Disabled while SaveForm runs, so a second click cannot start another save.
             butSave.Enabled = False
 
-            SaveForm()
-
-            butSave.Enabled = True
+            Try
+                SaveForm()
+            Finally
+                butSave.Enabled = True
+            End Try
 
         Catch Ex As Exception
             m_oClientData.LogException(Ex, False)
