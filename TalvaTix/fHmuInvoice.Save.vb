@@ -381,11 +381,12 @@ Partial Public Class fHmuInvoice
             SetupInvoice()
             BindDropDowns()
             DisplayNextAppointmentDT()
-            m_iOriginalServiceID = m_iServiceID
-            m_bAutoLoading = False
             InvoiceDoneLoading()
         Catch ex As Exception
             m_oClientData.LogException(ex, False)
+        Finally
+            m_iOriginalServiceID = m_iServiceID
+            m_bAutoLoading = False
         End Try
     End Sub
 
