@@ -177,8 +177,8 @@ Partial Public Class fQSInvoice
 
     Private Sub fInvoice_Load(ByVal sender As Object, ByVal e As System.EventArgs) Handles MyBase.Load
         Try
-            ' The flag stays True for the whole load sequence and is cleared only after the last
-            ' step below.
+            ' The flag stays True for the whole load sequence and is cleared once the steps below
+            ' have run or failed.
             m_bAutoLoading = True
             ProcessSecurity()
             SetupDisplay()
@@ -215,14 +215,15 @@ Partial Public Class fQSInvoice
                     End If
                 End If
             End If
-            ' This records the service as it stands after loading, so later changes can be
-            ' compared against it.
-            m_iOriginalServiceID = m_iServiceID
-            m_bAutoLoading = False
         Catch ex As Exception
             ' Load errors are logged and not rethrown, so the form still opens with whatever steps
             ' finished.
             m_oClientData.LogException(ex, False)
+        Finally
+            ' This records the service as it stands after loading, so later changes can be
+            ' compared against it.
+            m_iOriginalServiceID = m_iServiceID
+            m_bAutoLoading = False
         End Try
     End Sub
 
