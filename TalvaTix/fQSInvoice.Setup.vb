@@ -879,6 +879,7 @@ Partial Public Class fQSInvoice
             m_oBusi.NextAppointmentDT = Me.m_oNextAppointment.BeginDT
             butNextAppt.Text = m_oClientData.LangResource.GetTextC(ResTextClient.Update)
         End If
+        fAppt.Dispose()
     End Sub
 
     ''' <summary>
