@@ -540,6 +540,7 @@ Partial Public Class fHmuInvoice
             m_oBusi.NextAppointmentDT = m_oNextAppointment.BeginDT
             butNextAppt.Text = m_oClientData.LangResource.GetTextC(ResTextClient.UpdateAppointment)
         End If
+        oAppt.Dispose()
 
     End Sub
 
