@@ -242,7 +242,7 @@ Partial Class fServiceR
                                     End If
                                 End With
                                 cEventLogSerializable.EncryptEventlog(oEventlog, m_sEventLogPath)
-                                If m_oInterlock.SupportsEventlogCaching Then
+                                If m_bFinalDownload AndAlso m_oInterlock.SupportsEventlogCaching Then
                                     CType(m_oInterlock, FC250).m_oEventLogCache.ServiceType = PlusDomain.EventLogServiceID.DATADOWNLOADEND
                                 End If
                             Case Else
@@ -378,7 +378,7 @@ Partial Class fServiceR
                                     End If
                                 End With
                                 cEventLogSerializable.EncryptEventlog(oEventlog, m_sEventLogPath)
-                                If m_oInterlock.SupportsEventlogCaching Then
+                                If m_bFinalDownload AndAlso m_oInterlock.SupportsEventlogCaching Then
                                     CType(m_oInterlock, FC250).m_oEventLogCache.ServiceType = PlusDomain.EventLogServiceID.DATADOWNLOADEND
                                 End If
                             Case Else
