@@ -458,7 +458,7 @@ Partial Public Class fServiceR
                         End If
                     End With
                     cEventLogSerializable.EncryptEventlog(oEventLog, m_sEventLogPath)
-                    If m_oInterlock.SupportsEventlogCaching Then
+                    If m_bFinalDownload AndAlso m_oInterlock.SupportsEventlogCaching Then
                         CType(m_oInterlock, FC250).m_oEventLogCache.ServiceType = EventLogServiceID.FinalDownload
                     End If
                 End If
