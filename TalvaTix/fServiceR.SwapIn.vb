@@ -189,6 +189,8 @@ Partial Public Class fServiceR
                 ' second pause, including when no update was applied. A missing repository only
                 ' shows a message on the device and the swap continues.
                 If m_oInterlock.CheckForFirmwareUpdateFromRepository(oFirmwareRepository) = eFirmwareUpdateResult.Failed Then
+                    m_fMainForm.ShowStatus("")
+                    EnableAllButtons()
                     Exit Sub
                 End If
                 Thread.Sleep(5000)
