@@ -469,6 +469,7 @@ Partial Public Class fServiceR
         If letterPDF IsNot Nothing Then
             Dim filePath As String = System.IO.Path.Combine(saveDirRoot,
                                               String.Format("{0}_Letter_{1}.pdf", m_iClientID, Date.Now.ToString("yyMMdd_HHmmss")))
+            If pdfList.Contains(filePath) Then filePath = System.IO.Path.Combine(saveDirRoot, System.IO.Path.GetFileNameWithoutExtension(filePath) & "_" & CStr(pdfList.Count) & ".pdf")
             ' The path is listed only when SaveToPDFFile reports that the write succeeded.
             If SaveToPDFFile(filePath, letterPDF) Then
                 pdfList.Add(filePath)
@@ -477,6 +478,7 @@ Partial Public Class fServiceR
         If financialLetterPDF IsNot Nothing Then
             Dim filePath As String = System.IO.Path.Combine(saveDirRoot,
                                               String.Format("{0}_FinancialLetter_{1}.pdf", m_iClientID, Date.Now.ToString("yyMMdd_HHmmss")))
+            If pdfList.Contains(filePath) Then filePath = System.IO.Path.Combine(saveDirRoot, System.IO.Path.GetFileNameWithoutExtension(filePath) & "_" & CStr(pdfList.Count) & ".pdf")
             If SaveToPDFFile(filePath, financialLetterPDF) Then
                 pdfList.Add(filePath)
             End If
@@ -487,7 +489,7 @@ Partial Public Class fServiceR
     ''' </summary>
     Private Function SaveToPDFFile(ByVal fileName As String, data As Byte()) As Boolean
         Try
-            Using writer As New System.IO.BinaryWriter(System.IO.File.OpenWrite(fileName))
+            Using writer As New System.IO.BinaryWriter(System.IO.File.Create(fileName))
                 writer.Write(data)
                 writer.Flush()
                 writer.Close()
