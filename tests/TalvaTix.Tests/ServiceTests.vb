@@ -467,4 +467,53 @@ Public Class ServiceTests
         oItem.GetType().GetMethod("OnClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance, Nothing, {GetType(EventArgs)}, Nothing).Invoke(oItem, New Object() {EventArgs.Empty})
     End Sub
 
+    <Fact>
+    Public Sub ConsoleStatusLineShowsTheFirstFiftyCharactersOfALongDeviceMessage()
+        OnFormsThread(
+            Sub()
+                Using f As TalvaTix.fServiceR = ServiceConsole(m_f.LoggedInClient())
+                    Const eMember As Reflection.BindingFlags = Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance
+                    Dim sMessage As String = New String("a"c, 50) & New String("b"c, 20)
+                    GetType(TalvaTix.fServiceR).GetMethod("InterlockStatus", eMember, Nothing, {GetType(String)}, Nothing).Invoke(f, New Object() {sMessage})
+                    Assert.Equal(New String("a"c, 50), Find(f, "lblUnitStatus").Text)
+                End Using
+            End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub ComplianceLettersOfARemovalAndAReinstallSavedTogetherAreBothKept()
+        OnFormsThread(
+            Sub()
+                Dim oClientData As PlusClientData.cClientData = m_f.LoggedInClient()
+                oClientData.SettingsGeneral.EventLogDirAppData = IO.Directory.CreateDirectory(IO.Path.Combine(IO.Path.GetTempPath(), "svcletters_" & Guid.NewGuid().ToString("N"))).FullName
+                Using f As TalvaTix.fServiceR = ServiceConsole(oClientData)
+                    Const eMember As Reflection.BindingFlags = Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance
+                    Dim oSave As Reflection.MethodInfo = GetType(TalvaTix.fServiceR).GetMethod("SaveServicingComplianceDocs", eMember)
+                    Dim rPdfs As New List(Of String)
+                    ' A company changeout saves the removal's letter and then the reinstall's, as a rule within one second.
+                    oSave.Invoke(f, New Object() {rPdfs, New Byte() {1, 1, 1, 1}, Nothing})
+                    oSave.Invoke(f, New Object() {rPdfs, New Byte() {2, 2}, Nothing})
+                    Assert.Equal(2, rPdfs.Distinct().Count())
+                    Assert.Equal({1, 1, 1, 1}, IO.File.ReadAllBytes(rPdfs(0)).Select(Function(b) CInt(b)))
+                    Assert.Equal({2, 2}, IO.File.ReadAllBytes(rPdfs(1)).Select(Function(b) CInt(b)))
+                End Using
+            End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub ComplianceLetterThatCouldNotBeSavedIsNotListedForViewing()
+        OnFormsThread(
+            Sub()
+                Dim oClientData As PlusClientData.cClientData = m_f.LoggedInClient()
+                ' The letters' folder does not exist, so the letter cannot be written.
+                oClientData.SettingsGeneral.EventLogDirAppData = IO.Path.Combine(IO.Path.GetTempPath(), "svcletters_" & Guid.NewGuid().ToString("N"))
+                Using f As TalvaTix.fServiceR = ServiceConsole(oClientData)
+                    Const eMember As Reflection.BindingFlags = Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance
+                    Dim rPdfs As New List(Of String)
+                    GetType(TalvaTix.fServiceR).GetMethod("SaveServicingComplianceDocs", eMember).Invoke(f, New Object() {rPdfs, New Byte() {1, 2, 3}, Nothing})
+                    Assert.Empty(rPdfs)
+                End Using
+            End Sub)
+    End Sub
+
 End Class
