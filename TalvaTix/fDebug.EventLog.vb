@@ -96,11 +96,11 @@ Partial Public Class fDebug
                                                                                                                                iSkipSerial,
                                                                                                                                m_oClientData.GetJurisdictionID()))
 
-                m_oRelayAndCameraInstallInfo = oDR.RelayAndCameraInstalls
-
                 If Not (oDR Is Nothing) Then
+                    m_oRelayAndCameraInstallInfo = oDR.RelayAndCameraInstalls
                     Return oDR
                 End If
+                oDR = New cServiceUnitInstallsDR
             Catch
                 ' Any failure of the web call switches the client to offline mode and falls
                 ' through to the local snapshot check below.
