@@ -425,9 +425,9 @@ Partial Public Class fDebug
             ' Only file entries for the requested unit type with LoadID 0 are candidates.
             Dim Query = From fats In repo.FirmwareRevisionItems Where fats.LoadID = 0 AndAlso fats.UnitType = unitType AndAlso fats.Category = FirmwareCategory.File
 
-            ' The first entry in descending text order of DeviceDisplayDescription wins;
-            ' comparison is character by character, so "B2" ranks above "B10".
-            Dim FWItem As FirmwareRevisionItem = Query.OrderByDescending(Function(x) x.DeviceDisplayDescription).FirstOrDefault
+            ' The first entry in descending order of DeviceDisplayDescription wins, with runs of
+            ' digits compared by numeric value, so "B10" ranks above "B2".
+            Dim FWItem As FirmwareRevisionItem = Query.OrderByDescending(Function(x) System.Text.RegularExpressions.Regex.Replace(If(x.DeviceDisplayDescription, ""), "\d+", Function(m) m.Value.PadLeft(20, "0"c))).FirstOrDefault
 
             ' The repository is handed to the device even when no matching file is found.
             oInterlock.SetFirmwareRepository(repo)
