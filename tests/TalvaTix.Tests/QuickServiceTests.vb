@@ -1,0 +1,84 @@
+''' <summary>
+''' The service console's firmware and toolbar jobs against the back-end stand-in and the handset simulator, on the forms
+''' thread of ServiceTests. Runs under Xvfb.
+''' </summary>
+Public Class QuickServiceTests
+    Implements IClassFixture(Of ServiceFixture), IDisposable
+
+    Private ReadOnly m_f As ServiceFixture
+    ''' <summary>The forms thread and the closed dialogs' texts.</summary>
+    Private ReadOnly m_oService As ServiceTests
+    ''' <summary>A handset on firmware 1115, older than any the tests offer it.</summary>
+    Private ReadOnly m_oSim As New DeviceSimulator.Simulator(0, 250777, 1115, False, False, 0.08F)
+
+    Public Sub New(ByVal f As ServiceFixture)
+        m_f = f
+        m_oService = New ServiceTests(f)
+        m_oSim.Start()
+        Environment.SetEnvironmentVariable("DEVICE_SIMULATOR", "127.0.0.1:" & m_oSim.Port)
+    End Sub
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        m_oSim.Stop()
+        m_oService.Dispose()
+    End Sub
+
+    ''' <summary>The service console, shown, with the simulator's handset connected and its toolbar set as Connect leaves it.</summary>
+    Private Shared Function ServiceConsole(ByVal oClientData As PlusClientData.cClientData) As TalvaTix.fServiceR
+        Const eMember As Reflection.BindingFlags = Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance
+        Dim f As New TalvaTix.fServiceR(Nothing, oClientData)
+        f.Show()
+        Application.DoEvents()
+        Dim oDevice = CType(PlusDeviceHandler.cDeviceFactory.GetFC250(oClientData, False), PlusDeviceHandler.FC250)
+        Assert.True(oDevice.Connect("", "", False, True, True, False))
+        GetType(TalvaTix.fServiceR).GetProperty("m_oInterlock", eMember).SetValue(f, oDevice)
+        GetType(TalvaTix.fServiceR).GetField("m_bConnected", eMember).SetValue(f, True)
+        GetType(TalvaTix.fServiceR).GetMethod("ToggleToolbarButtons", eMember).Invoke(f, Nothing)
+        Return f
+    End Function
+
+    <Fact>
+    Public Sub ForcedHandsetFirmwareUpdateFlashesTheNewestRevisionOfTheRepository()
+        m_oService.OnFormsThread(
+            Sub()
+                Dim oClientData As PlusClientData.cClientData = m_f.LoggedInClient()
+                Dim sFolder As String = IO.Path.Combine(IO.Path.GetTempPath(), "svcfirmware_" & Guid.NewGuid().ToString("N"))
+                IO.Directory.CreateDirectory(sFolder)
+                oClientData.SettingsGeneral.FirmwareDirAppData = sFolder
+                ' Two handset revisions, 990 and the newer 1116 (the store's descriptions are version numbers).
+                Dim oRepository As New UnifiedBusiness.FirmwareRevision.FirmwareRevisionRepository With {.JurisdictionID = 1}
+                For Each sVersion In {"990", "1116"}
+                    IO.File.WriteAllText(IO.Path.Combine(sFolder, "hs_" & sVersion & ".bin"), "***** GARNOREN FC250 Handset " & sVersion)
+                    oRepository.FirmwareRevisionItems.Add(New UnifiedBusiness.FirmwareRevision.FirmwareRevisionItem With {
+                        .DeviceDisplayDescription = sVersion, .FirmwareRevisionDescription = sVersion, .FileName = "hs_" & sVersion & ".bin",
+                        .UnitTypeID = PlusDomain.UnitTypeID.HandsetFW, .ForceUpdate = False})
+                Next
+                Dim sRepositoryFolder As String = UnifiedLocalRepository.UnifiedLocalRepositoryManager.UnifiedLocalRepositoryRootFolder
+                UnifiedLocalRepository.UnifiedLocalRepositoryManager.UnifiedLocalRepositoryRootFolder = sFolder
+                Try
+                    IO.File.WriteAllText(IO.Path.Combine(sFolder, "FirmwareRevisions.json"), Newtonsoft.Json.JsonConvert.SerializeObject(oRepository))
+                    Using f As TalvaTix.fServiceR = ServiceConsole(oClientData)
+                        Dim oForce As Reflection.MethodInfo = GetType(TalvaTix.fServiceR).GetMethod("ForceFwUpdate", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+                        Assert.True(CBool(oForce.Invoke(f, New Object() {PlusDomain.UnitTypeID.HandsetFW})))
+                    End Using
+                Finally
+                    UnifiedLocalRepository.UnifiedLocalRepositoryManager.UnifiedLocalRepositoryRootFolder = sRepositoryFolder
+                End Try
+                Assert.EndsWith("Handset 1116", Text.Encoding.ASCII.GetString(m_oSim.Handset.FirmwareImage))
+            End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub OptionsButtonOfAConnectedConsoleStaysOffWithoutTheOptionUpdatesRight()
+        m_oService.OnFormsThread(
+            Sub()
+                ' The seeded technician holds no OptionUpdates right.
+                Dim oClientData As PlusClientData.cClientData = m_f.LoggedInClient()
+                Assert.False(oClientData.HasToken(PlusDomain.SecTokID.OptionUpdates))
+                Using f As TalvaTix.fServiceR = ServiceConsole(oClientData)
+                    Assert.False(ServiceTests.ToolItem(f, "tbutOption").Enabled)
+                End Using
+            End Sub)
+    End Sub
+
+End Class
