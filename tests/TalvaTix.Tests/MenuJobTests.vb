@@ -229,4 +229,64 @@ Public Class MenuJobTests
             End Sub)
     End Sub
 
+    <Fact>
+    Public Sub DebugConnectsTheOlderUnitWithTheHandlerChosenForIt()
+        m_oService.OnFormsThread(
+            Sub()
+                Dim oMain As TalvaTix.fMain = LoggedInMain()
+                oMain.m_oClientData.SettingsGeneral.SolutionValue = oMain.m_oClientData.GetLocationDR(ServiceFixture.k_Location).SolutionValue
+                oMain.m_oClientData.SettingsGeneral.SolutionOpenDT = Date.Now
+                CType(ServiceTests.Find(oMain, "cbxDeviceType"), ComboBox).SelectedValue = CStr(CInt(PlusDeviceHandler.Device.eDeviceHandlerType.LSA100))
+                Environment.SetEnvironmentVariable("SERIAL_DEVICE_SERIAL", "FC100123")
+                Try
+                    Using f As New TalvaTix.fDebug(oMain, oMain.m_oClientData)
+                        f.Show()
+                        Application.DoEvents()
+                        ServiceTests.Click(ServiceTests.Find(f, "butConnect"))
+                        Assert.DoesNotContain("INVALID_DEVICE_TYPE_SELECTED", m_oService.m_rMessages)
+                        Assert.False(ServiceTests.Find(f, "butConnect").Enabled)
+                    End Using
+                Finally
+                    Environment.SetEnvironmentVariable("SERIAL_DEVICE_SERIAL", Nothing)
+                End Try
+                oMain.Dispose()
+            End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub OptionsWithLettersForTheBreathVolumeAreRefusedAndTheLoadedOnesUploaded()
+        ' Client 5001's handset, installed on vehicle 500101.
+        Dim oSim As New DeviceSimulator.Simulator(0, 250130, 1116, False, False, 0.08F, False, 500101)
+        oSim.Start()
+        Environment.SetEnvironmentVariable("DEVICE_SIMULATOR", "127.0.0.1:" & oSim.Port)
+        Try
+            m_oService.OnFormsThread(
+                Sub()
+                    Dim oMain As TalvaTix.fMain = LoggedInMain()
+                    Dim oDevice As PlusDeviceHandler.Device = PlusDeviceHandler.cDeviceFactory.GetFC250(oMain.m_oClientData, False)
+                    Assert.True(oDevice.Connect("", "", False, True, True, False))
+                    Using f As New TalvaTix.fOptions(oMain.m_oClientData)
+                        f.DeviceOptions = oDevice.DownloadDeviceOptions()
+                        f.ClientOptions = oDevice.DownloadClientOptions()
+                        f.SetDeviceObject(oDevice)
+                        f.AllowEdit = True
+                        f.Show()
+                        Application.DoEvents()
+                        Dim sVolume As String = ServiceTests.Find(f, "txtBreathVolume").Text
+                        ServiceTests.Find(f, "txtBreathVolume").Text = "ab"
+                        ServiceTests.Click(ServiceTests.ToolItem(f, "tbutUploadOptions"))
+                        Assert.Equal({"RES_ID_E_INVALIDVOLUME"}, m_oService.m_rMessages)
+                        ServiceTests.Find(f, "txtBreathVolume").Text = sVolume
+                        ServiceTests.Click(ServiceTests.ToolItem(f, "tbutUploadOptions"))
+                        Assert.Equal({"RES_ID_E_INVALIDVOLUME", "UploadComplete"}, m_oService.m_rMessages)
+                    End Using
+                    oDevice.Disconnect()
+                    oMain.Dispose()
+                End Sub)
+        Finally
+            Environment.SetEnvironmentVariable("DEVICE_SIMULATOR", "127.0.0.1:" & m_oSim.Port)
+            oSim.Stop()
+        End Try
+    End Sub
+
 End Class
