@@ -255,11 +255,11 @@ Partial Public Class fDebug
                 .DeviceFailureDT = Date.Now
                 .LocationID = m_oClientData.SettingsGeneral.LocationID
             End With
-            ' Any exception while building or saving is swallowed, so failure logging never
-            ' interrupts the device session.
+            ' Any exception while building or saving is logged and not rethrown, so failure logging
+            ' never interrupts the device session.
             SaveDeviceFailure(oDeviceFailureDR)
         Catch Exs As Exception
-            'do nothing
+            m_oClientData.LogException(Exs, False)
         End Try
     End Sub
 
