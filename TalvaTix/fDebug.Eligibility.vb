@@ -477,9 +477,9 @@ Partial Public Class fDebug
 
             '* Looks like adding a new payment to the invoice doesn't save the invoice. Just like the financial assistance note.
             Dim existingManifest = Me.m_oClientData.GetManifestWork.LoadManifestIndex(False)
-            ' Invoices are taken oldest first by TransactionDT. The payment goes on the earliest
+            ' Invoices are taken newest first by TransactionDT. The payment goes on the latest
             ' invoice whose VehicleID matches m_fInvoice, which must be set on this path.
-            Dim existingInvoices = existingManifest.Where(Function(x) x.TransactionType = ManifestItemType.INVOICE).OrderBy(Function(x) x.TransactionDT).ToList
+            Dim existingInvoices = existingManifest.Where(Function(x) x.TransactionType = ManifestItemType.INVOICE).OrderByDescending(Function(x) x.TransactionDT).ToList
 
             For Each removeManifestItemDR In existingInvoices
                 Dim existingInvoice = Me.m_oClientData.GetManifestWork.LoadTransactionObject(Of cInvoice)(removeManifestItemDR)
