@@ -186,51 +186,51 @@ Public Class QSService
             For Each oStep As cQSServiceStepDR In rSteps
 
                 Select Case oStep.QSServiceStepID
-                    Case 1 'Firmware Update
+                    Case PlusDomain.QSServiceStepID.FIRMWARE_UPDATE
 
                         rServiceSteps.Add(New QSServiceStep(oStep.Name, AddressOf FirmwareUpdate, oStep))
 
-                    Case 2 'Download Event Log
+                    Case PlusDomain.QSServiceStepID.DOWNLOAD_EVENTLOG
                         rServiceSteps.Add(New QSServiceStep(oStep.Name, AddressOf DownloadEventLog, oStep))
 
-                    Case 3 'Stability
+                    Case PlusDomain.QSServiceStepID.STABILITY_TEST
                         rServiceSteps.Add(New QSServiceStep(oStep.Name, AddressOf Stability, oStep))
 
-                    Case 4 'Calibration
+                    Case PlusDomain.QSServiceStepID.CALIBRATION
                         rServiceSteps.Add(New QSServiceStep(oStep.Name, AddressOf Calibration, oStep))
 
-                    Case 6 'upload options
+                    Case PlusDomain.QSServiceStepID.UPLOAD_OPTIONS
                         rServiceSteps.Add(New QSServiceStep(oStep.Name, AddressOf UploadOptions, oStep))
 
-                    Case 7 'Client image
+                    Case PlusDomain.QSServiceStepID.CLIENT_IMAGE
                         ' Camera-dependent steps are decided from the state of the device at
                         ' the moment the list is built, not when the step runs.
                         If (m_oDevice.CameraConnected) Then
                             rServiceSteps.Add(New QSServiceStep(oStep.Name, AddressOf ClientImage, oStep))
                         End If
 
-                    Case 8 'clock sync
+                    Case PlusDomain.QSServiceStepID.CLOCK_SYNC
                         rServiceSteps.Add(New QSServiceStep(oStep.Name, AddressOf ClockSync, oStep))
 
-                    Case 9 'self test
+                    Case PlusDomain.QSServiceStepID.SELF_TEST
                         rServiceSteps.Add(New QSServiceStep(oStep.Name, AddressOf SelfTest, oStep))
 
-                    Case 13 'Set Service Date
+                    Case PlusDomain.QSServiceStepID.SET_SERVICE_DATE
                         rServiceSteps.Add(New QSServiceStep(oStep.Name, AddressOf SetServiceDate, oStep))
 
-                    Case 11 'Clear Client info
+                    Case PlusDomain.QSServiceStepID.CLEAR_CLIENT_INFO
                         rServiceSteps.Add(New QSServiceStep(oStep.Name, AddressOf ClearClientInfo, oStep))
 
-                    Case 12
+                    Case PlusDomain.QSServiceStepID.CLEAR_EVENTLOG
                         rServiceSteps.Add(New QSServiceStep(oStep.Name, AddressOf ClearEventLog, oStep))
 
-                    Case 14
+                    Case PlusDomain.QSServiceStepID.EMPTY_DEVICE_CHECK
                         rServiceSteps.Add(New QSServiceStep(oStep.Name, AddressOf EmptyDeviceCheck, oStep))
 
-                    Case 15
+                    Case PlusDomain.QSServiceStepID.STORE_CLIENT_INFO
                         rServiceSteps.Add(New QSServiceStep(oStep.Name, AddressOf StoreClientInfo, oStep))
 
-                    Case 16
+                    Case PlusDomain.QSServiceStepID.WIRELESS_DATA_CHECK
                         ' AndAlso means the Australia check, which writes a log entry each
                         ' time, only runs when the camera, wireless and IP conditions all
                         ' hold.
@@ -238,14 +238,14 @@ Public Class QSService
                             rServiceSteps.Add(New QSServiceStep(oStep.Name, AddressOf WirelessDataCheck, oStep))
                         End If
 
-                    Case 17
-                        ' Step 18 only adds ReplaceDevice when step 17 came earlier in the
+                    Case PlusDomain.QSServiceStepID.INSTALL_CHANGE
+                        ' REPLACE_DEVICE only adds ReplaceDevice when INSTALL_CHANGE came earlier in the
                         ' server's list. The order of the returned steps therefore decides
                         ' whether a replace step exists.
                         bContainsSwapSteps = True
                         rServiceSteps.Add(New QSServiceStep(oStep.Name, AddressOf InstallChange, oStep))
 
-                    Case 18
+                    Case PlusDomain.QSServiceStepID.REPLACE_DEVICE
                         ' Or, unlike OrElse, evaluates both sides, so both recall checks
                         ' always run here and both old serials are recorded while the list is
                         ' being built.
@@ -258,9 +258,9 @@ Public Class QSService
 
                         End If
 
-                    Case 19
+                    Case PlusDomain.QSServiceStepID.INSTALLATION_CHECK
                         rServiceSteps.Add(New QSServiceStep(oStep.Name, AddressOf InstallationCheck, oStep))
-                    Case 20
+                    Case PlusDomain.QSServiceStepID.FORCE_CAMERA_SWAP
                         If (m_oDevice.CameraConnected = True) Then
                             ' bCameraBad is only recomputed when a camera is connected. With
                             ' no camera, the value from any earlier evaluation is used.
@@ -547,10 +547,10 @@ Public Class QSService
 
                         m_oDevice.DeviceStatusMessage(String.Format(m_oClientData.LangResource.GetTextC(PlusResource.ResTextClient.stepFailed), Name, oStepItem.Name), False)
 
-                        ' Step IDs 4 and 5 are the ones where the calibration-attempt limit
+                        ' The two calibration steps are the ones where the calibration-attempt limit
                         ' applies. The limit flag is read from the FC250 type itself, not from
                         ' this device instance.
-                        If (oStepItem.QSServiceStepDR.QSServiceStepID = 4 OrElse oStepItem.QSServiceStepDR.QSServiceStepID = 5) Then
+                        If (oStepItem.QSServiceStepDR.QSServiceStepID = PlusDomain.QSServiceStepID.CALIBRATION OrElse oStepItem.QSServiceStepDR.QSServiceStepID = PlusDomain.QSServiceStepID.CALIBRATION_CONFIRMATION) Then
                             If FC250.m_bMaxCalibrationTriesExceeded Then
                                 RaiseEvent ServiceStatusMessage(Me, New ServiceStatusArgs(m_oClientData.LangResource.GetTextC(PlusResource.ResTextClient.quickServiceExceedCalAttempts)))
                                 System.Windows.Forms.MessageBox.Show(ParentForm, String.Format(m_oClientData.LangResource.GetTextC(PlusResource.ResTextClient.quickServiceAbortingDueToExitImmediate), Name))
@@ -1845,14 +1845,14 @@ Public Class QSService
 
     ''' <summary>
     ''' Decided by the application config mode, not by the client's address. Every call writes a
-    ''' log entry against step 16.
+    ''' log entry against the wireless data check step.
     ''' </summary>
     Public Function ClientLocationIsAustralia() As Boolean
         If (m_oClientData.m_oAppConfig.isConfigModeAUSProd OrElse m_oClientData.m_oAppConfig.isConfigModeAUSTest) Then
-            QSDebugLog(m_oDevice.ClientID, "Client is in Australia - Skip Wireless data check", m_oDevice.HandsetSerialNumber, m_oServiceItems.AppointmentID, 16)
+            QSDebugLog(m_oDevice.ClientID, "Client is in Australia - Skip Wireless data check", m_oDevice.HandsetSerialNumber, m_oServiceItems.AppointmentID, PlusDomain.QSServiceStepID.WIRELESS_DATA_CHECK)
             Return True
         Else
-            QSDebugLog(m_oDevice.ClientID, "Client is not in Australia - Run wireless data check", m_oDevice.HandsetSerialNumber, m_oServiceItems.AppointmentID, 16)
+            QSDebugLog(m_oDevice.ClientID, "Client is not in Australia - Run wireless data check", m_oDevice.HandsetSerialNumber, m_oServiceItems.AppointmentID, PlusDomain.QSServiceStepID.WIRELESS_DATA_CHECK)
             Return False
         End If
     End Function
@@ -1897,11 +1897,11 @@ Public Class QSService
 
                     If (bHasWireless = True) Then
 
-                        QSDebugLog(m_oDevice.ClientID, "Wireless Data Check - Success", m_oDevice.HandsetSerialNumber, m_oServiceItems.AppointmentID, 16)
+                        QSDebugLog(m_oDevice.ClientID, "Wireless Data Check - Success", m_oDevice.HandsetSerialNumber, m_oServiceItems.AppointmentID, PlusDomain.QSServiceStepID.WIRELESS_DATA_CHECK)
                         Return New ServiceStepResult(eServiceStepResult.Success, Nothing)
                     Else
 
-                        QSDebugLog(m_oDevice.ClientID, "Wireless Data Check - Fail", m_oDevice.HandsetSerialNumber, m_oServiceItems.AppointmentID, 16)
+                        QSDebugLog(m_oDevice.ClientID, "Wireless Data Check - Fail", m_oDevice.HandsetSerialNumber, m_oServiceItems.AppointmentID, PlusDomain.QSServiceStepID.WIRELESS_DATA_CHECK)
 
                         ' Missing wireless data does not stop the service; it is reported as
                         ' FailWithContinue.
