@@ -316,10 +316,10 @@ Partial Public Class fServiceR
                     (bIsCAUGuardEnabled AndAlso MessageBox.Show(Me, m_oClientData.LangResource.GetTextC(ResTextClient.S_FINAL_DOWNLOAD_MSG), m_oClientData.LangResource.GetTextC(ResTextClient.S_FINAL_DOWNLOAD_TITLE), MessageBoxButtons.YesNo) = Windows.Forms.DialogResult.Yes) Then
                     m_bFinalDownload = True
 
-                    ' For conviction state 6265 a second confirmation is required. Declining shows
+                    ' For conviction state CT a second confirmation is required. Declining shows
                     ' the no-certificate message, adds a client comment when online, and reverts
                     ' to a normal download.
-                    If m_oClientSnapshot.ConvictionStateID = 6265 And m_bFinalDownload = True Then
+                    If m_oClientSnapshot.ConvictionStateID = PlusDomain.RegionID.CT_STATE And m_bFinalDownload = True Then
                         If MessageBox.Show(m_oClientData.LangResource.GetTextC(ResTextClient.S_FINAL_DOWNLOAD_CONV), m_oClientData.LangResource.GetTextC(ResTextClient.S_FINAL_DOWNLOAD_CONV_TITLE), MessageBoxButtons.YesNo) <> Windows.Forms.DialogResult.Yes Then
                             MessageBox.Show(m_oClientData.LangResource.GetTextC(ResTextClient.S_IIT_NO_CERT_MSG))
 

@@ -665,7 +665,7 @@ Partial Public Class fServiceR
             End If
 
             'No photos for this conviction state
-            If m_oClientSnapshot.ConvictionStateID = 3740 Then
+            If m_oClientSnapshot.ConvictionStateID = PlusDomain.RegionID.MA_STATE Then
                 ' Photos are turned off in both places, so neither the form nor the device
                 ' downloads them.
                 m_bDownloadPhotos = False
@@ -678,7 +678,7 @@ Partial Public Class fServiceR
             ' Or is not short-circuit, so every condition is evaluated. These rules only write
             ' to the log and never stop the connect. A count of 2 writes both log lines.
             If m_oClientData.IsOnline AndAlso (m_oClientData.GetJurisdictionID() = JurisdictionID.NorthCarolina _
-                Or m_oClientSnapshot.ConvictionStateID = 4122 _
+                Or m_oClientSnapshot.ConvictionStateID = PlusDomain.RegionID.VA_STATE _
                 Or m_oClientSnapshot.DLState = "VA") Then
 
                 Dim iFailedStabilities As Integer = m_oClientData.LSWebService.FailedStabilitiesInLastSixMonths(m_oClientData.DataWebSession,
