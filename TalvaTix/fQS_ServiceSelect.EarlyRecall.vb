@@ -173,9 +173,9 @@ Partial Public Class fQS_ServiceSelect
             End If
         End If
 
-        ' The indigent question is asked only for jurisdiction ID 41. When offline the answer is
+        ' The indigent question is asked only for Oregon. When offline the answer is
         ' not stored.
-        If m_oClientData.GetJurisdictionID = 41 Then
+        If m_oClientData.GetJurisdictionID = JurisdictionID.OR Then
             Dim dr As DialogResult = MessageBox.Show(m_oClientData.LangResource.GetTextC(ResTextClient.L3442), m_oClientData.LangResource.GetTextC(ResTextClient.L3443), MessageBoxButtons.YesNo)
 
             If dr = Windows.Forms.DialogResult.Yes Then

@@ -301,7 +301,7 @@ Partial Public Class fQS_ServiceSelect
 
             ' The notice letter opens only for these jurisdictions, only online, and only when the
             ' items are valid.
-            If (m_oClientData.GetJurisdictionID = 5 OrElse m_oClientData.GetJurisdictionID = 18 OrElse m_oClientData.GetJurisdictionID = 71) Then
+            If (m_oClientData.GetJurisdictionID = JurisdictionID.NIMI OrElse m_oClientData.GetJurisdictionID = JurisdictionID.TEST OrElse m_oClientData.GetJurisdictionID = JurisdictionID.TEST2) Then
                 If m_oClientData.IsOnline Then
 
 

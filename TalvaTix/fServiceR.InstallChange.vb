@@ -233,12 +233,12 @@ Partial Public Class fServiceR
 
             'if we get to this point and no message was printed, then 
             'for 6-2, go ahead and fail the unit for no/incomplete Calibration
-            If Not bMsgPrinted AndAlso (oPromptRecord.JurisdictionID = 6 AndAlso oPromptRecord.InvoicePromptID = 2) Then
+            If Not bMsgPrinted AndAlso (oPromptRecord.JurisdictionID = JurisdictionID.NIDE AndAlso oPromptRecord.InvoicePromptID = 2) Then
                 Return True
-            ElseIf Not bMsgPrinted AndAlso (oPromptRecord.JurisdictionID = 6 AndAlso oPromptRecord.InvoicePromptID = 1) Then
+            ElseIf Not bMsgPrinted AndAlso (oPromptRecord.JurisdictionID = JurisdictionID.NIDE AndAlso oPromptRecord.InvoicePromptID = 1) Then
                 Return True
                 'for 62-5 handle appropriately
-            ElseIf Not bMsgPrinted AndAlso (oPromptRecord.JurisdictionID = 62) Then
+            ElseIf Not bMsgPrinted AndAlso (oPromptRecord.JurisdictionID = JurisdictionID.CT) Then
                 Select Case oPromptRecord.InvoicePromptID
                 End Select
             Else

@@ -251,10 +251,10 @@ Partial Public Class fServiceR
                         iServicePayID = PlusDomain.eServicePayment.VehicleSwap
                     End If
                     If m_oClientData.LSWebService.CheckDirectPayEnabled(m_oClientData.DataWebSession, m_oClientSnapshot.FeeGroupID, m_oClientData.GetLocationIDCur(), m_oClientData.GetJurisdictionID(), m_iClientID, iServiceID) Then
-                        ' Indigent clients get a warning and no invoice, except in jurisdiction
-                        ' 33, where the invoice is still created.
+                        ' Indigent clients get a warning and no invoice, except in New
+                        ' Mexico, where the invoice is still created.
                         If m_oClientSnapshot.Indigent AndAlso
-                                Not m_oClientData.GetJurisdictionID() = 33 Then
+                                Not m_oClientData.GetJurisdictionID() = JurisdictionID.NM Then
                             MessageBox.Show(Me, m_oClientData.LangResource.GetTextC(ResTextClient.S_INDIGENT_CLIENT_WARN), m_oClientData.LangResource.GetTextC(ResTextClient.S_DETECTED_INDIGENT_CLIENT), MessageBoxButtons.OK)
                         Else
                             Dim iInvoiceID As Integer = m_oClientData.LSWebService.SaveContractorInvoice(m_oClientData.DataWebSession, m_iClientID, m_iVehicleID, m_oClientData.GetLocationIDCur, m_oInterlock.LogServiceDate, iServiceID, m_oClientData.LoginDR.WebUserID, m_oClientData.GetJurisdictionID())
