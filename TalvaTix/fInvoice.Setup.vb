@@ -233,7 +233,7 @@ Partial Public Class fInvoice
             m_oBusi.NextMonitorDate = m_oVehicleSnapshot.NextServiceDate
 
             '++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++
-            If m_oVehicleSnapshot.ConvictionStateID = RegionID.IL AndAlso m_oVehicleSnapshot.ProgramTypeID <> 3 Then
+            If m_oVehicleSnapshot.ConvictionStateID = RegionID.IL AndAlso m_oVehicleSnapshot.ProgramTypeID <> ProgramTypeID.Voluntary Then
                 m_bAllowNSDChange = False
             End If
             '++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++++

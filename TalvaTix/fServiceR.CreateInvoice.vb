@@ -200,7 +200,7 @@ Partial Public Class fServiceR
                     If m_oClientData.IsOnline Then
                         Dim otmpappt = New cAppointmentDR
                         Dim oNewApt As PlusBusi.cAppointment = fAppt.Appointment
-                        otmpappt.AppointmentStatusID = 2
+                        otmpappt.AppointmentStatusID = AppointmentStatusID.Kept
                         otmpappt.BayID = oNewApt.BayID
                         otmpappt.ServiceID = oNewApt.ServiceID
                         otmpappt.ClientID = oNewApt.ClientID
