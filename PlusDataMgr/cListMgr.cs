@@ -754,11 +754,11 @@ namespace PlusDataMgr
 			using (PlusBaseContext.PlusBaseDB Bdb = new PlusBaseContext.PlusBaseDB(GetConnectionStringAs(true)))
 			{
 				List<PlusBaseContext.PlusRegion> oList = new List<PlusBaseContext.PlusRegion>();
-				// Keeps children of the state whose region type is 2 or 6, sorted by type first,
+				// Keeps children of the state whose region type is County or Court, sorted by type first,
 				// so all of one type come before the other, then by description. The uppercase
 				// comparison drops "Court Convicted" in any letter case.
 				oList = (from r in Bdb.PlusRegions 
-							where r.ParentRegionID == iStateRegionID && (r.RegionTypeID==2 || r.RegionTypeID == 6) 
+							where r.ParentRegionID == iStateRegionID && (r.RegionTypeID==(int)PlusDomain.RegionTypeID.County || r.RegionTypeID == (int)PlusDomain.RegionTypeID.Court) 
 							&& r.Description.ToUpper() != "COURT CONVICTED"
 							orderby r.RegionTypeID , r.Description
 							select r).ToList<PlusBaseContext.PlusRegion>();
