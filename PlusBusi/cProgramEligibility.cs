@@ -26,13 +26,13 @@ namespace PlusBusi
             switch (iStateOfConvictionID)
             {
                 // Only these four IDs are mapped.
-                case 3757:
+                case (int)PlusDomain.RegionID.MD_STATE:
                     return "MD";
-                case 6274:
+                case (int)PlusDomain.RegionID.TN_STATE:
                     return "TN";
-                case 3890:
+                case (int)PlusDomain.RegionID.CO_STATE:
                     return "CO";
-                case 7206:
+                case (int)PlusDomain.RegionID.ON_STATE:
                     return "ON";
                 default:
                     return "";
