@@ -376,14 +376,14 @@ Partial Public Class fServiceR
                                                                    m_oClientData.GetJurisdictionID())
 
 
-                ' Brand 3 requires manufacturer ID 2 and brand 1 requires manufacturer ID 1.
+                ' Alremex requires the ALREMEX manufacturing config and CydeZo the CYDEZO one.
                 ' Any other brand passes this check.
-                If brandId = 3 AndAlso CType(m_oInterlock, FC250).manufacturerID <> 2 Then
+                If brandId = PlusDomain.BrandID.Alremex AndAlso CType(m_oInterlock, FC250).manufacturerID <> L250_DLL.Protocol.Engineering.ManufacturingConfig.ALREMEX Then
                     MessageBox.Show(m_oClientData.LangResource.GetTextC(ResTextClient.DlgErr_WrongVsn_Draralio))
                     m_oInterlock.Disconnect()
                     Close()
                     Return False
-                ElseIf brandId = 1 AndAlso CType(m_oInterlock, FC250).manufacturerID <> 1 Then
+                ElseIf brandId = PlusDomain.BrandID.CydeZo AndAlso CType(m_oInterlock, FC250).manufacturerID <> L250_DLL.Protocol.Engineering.ManufacturingConfig.CYDEZO Then
                     MessageBox.Show(m_oClientData.LangResource.GetTextC(ResTextClient.DlgErr_WrongVsn_LSA))
                     m_oInterlock.Disconnect()
                     Close()
