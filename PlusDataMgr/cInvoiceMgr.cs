@@ -460,7 +460,7 @@ namespace PlusDataMgr
                 int iPayType = oItem.PaymentTypeID;
                 // Payment type 22 is saved at most once per call, while every other type is always
                 // saved. For example, types 22, 5, 22, 5 save 22, 5 and 5.
-                if (!paymentPaymentType.Contains(iPayType) || iPayType != 22)
+                if (!paymentPaymentType.Contains(iPayType) || iPayType != (int)PaymentTypeID.MN_HennepinCtyGrant)
                 {
                     // Every saved type is recorded, but the list only ever changes the outcome for
                     // type 22.
