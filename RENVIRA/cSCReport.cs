@@ -778,10 +778,10 @@ namespace RENVIRA
             string sBeforeEventLastCorrectSerial = oLatestSuccessfulWasSent.Serial;
             string sAfterEventLastCorrectSerial = oSCReport0.EventLog.SerialNumber;
 
-            // b1 means the last accepted report was a deinstall, so no old serial is left to
+            // True when the last accepted report was a deinstall, so no old serial is left to
             // remove or restore.
-            bool b1 = PlusDomain.PlusData.EventLogServiceDeinstalls.Contains(oLatestSuccessfulWasSent.EventlogServiceID);
-            if (sAfterEventLastCorrectSerial == sBeforeEventLastCorrectSerial && !b1)
+            bool bLastWasDeinstall = PlusDomain.PlusData.EventLogServiceDeinstalls.Contains(oLatestSuccessfulWasSent.EventlogServiceID);
+            if (sAfterEventLastCorrectSerial == sBeforeEventLastCorrectSerial && !bLastWasDeinstall)
             {
                 return "Vehicle " + iVehicleID.ToString() + " has the most recent serial. " + oLatestSuccessfulWasSent.Serial;
             }
@@ -794,7 +794,7 @@ namespace RENVIRA
             // Synthetic service dates are spaced at 0, +2, +4 and +5 minutes from now to fix the
             // order in which the agency applies them.
             DateTime dtNow = DateTime.Now;
-            if (!b1)
+            if (!bLastWasDeinstall)
             {
                 PlusDomain.SCReport oSCReportDeconf = new PlusDomain.SCReport(oEventLogLastCorrect, sExpectedModel1, iWebUserID, null)
                 {
@@ -876,7 +876,7 @@ namespace RENVIRA
                 arrReportsToFix.Add(oSCReportDeconf3);
             }
 
-            if (!b1)
+            if (!bLastWasDeinstall)
             {
                 PlusDomain.SCReport oSCReportConf1 = new PlusDomain.SCReport(oEventLogLastCorrect, sExpectedModel1, iWebUserID, null)
                 {
