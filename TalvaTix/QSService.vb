@@ -1302,10 +1302,10 @@ Public Class QSService
             End If
 
             If m_ServiceType = PlusDomain.QSServiceID.Install Then
-                Dim o As L250_DLL.Protocol.HandsetOptions = m_oDevice.GetHandsetOptions()
-                Dim o2 As L250_DLL.Protocol.PamV3Options = m_oDevice.GetPamV3Options()
+                Dim oHandsetOptions As L250_DLL.Protocol.HandsetOptions = m_oDevice.GetHandsetOptions()
+                Dim oPamV3Options As L250_DLL.Protocol.PamV3Options = m_oDevice.GetPamV3Options()
 
-                m_oDevice.SetTimeZoneForInstallLikeServices(o, o2)
+                m_oDevice.SetTimeZoneForInstallLikeServices(oHandsetOptions, oPamV3Options)
             End If
 
             Return New ServiceStepResult(eServiceStepResult.Success, Nothing)

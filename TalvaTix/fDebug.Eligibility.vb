@@ -232,9 +232,9 @@ Partial Public Class fDebug
             dataDR.ViolationEventCodes = cProgramEligibility.GetDeinstallViolationCodes(iStateOfConvictionID)
             dataDR.sDriversLicense = sDLNum
             dataDR.ProgramEndDate = dtProgEndDt
-            Dim result2 = sharedProgEligibilityBase.EligibleForDeinstall(dataDR)
+            Dim eEligibilityResult = sharedProgEligibilityBase.EligibleForDeinstall(dataDR)
 
-            Select Case result2
+            Select Case eEligibilityResult
                 ' This empty Case falls out of the Select to the final Return True, so failed
                 ' events still allow the deinstall. Results not listed here do the same.
                 Case SharedProgramEligibilityHelper.eDeinstallEligibilityResult.PASSFAILEDEVENTS
