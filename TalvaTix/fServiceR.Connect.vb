@@ -268,7 +268,7 @@ Partial Public Class fServiceR
             ' Offline, the first stored snapshot for this client gives the unit ID, which is then
             ' found in the static unit list for this location. No snapshot or no matching unit
             ' means no recall.
-            Dim oDataLoc As cDataLocation = m_oClientData.GetDataLocation(m_oClientData.SettingsGeneral.LocationID, CType(0, JurisdictionID))
+            Dim oDataLoc As cDataLocation = m_oClientData.GetDataLocation(m_oClientData.SettingsGeneral.LocationID, JurisdictionID.NONE)
             Dim recall As cOfflineSnapshotDR = (From o As cOfflineSnapshotDR In oDataLoc.GetSnapshotsForClient(m_oInterlock.ClientID) Select o).FirstOrDefault
             Dim oUnit As cUnit_ListDR = Nothing
             If recall IsNot Nothing Then

@@ -119,18 +119,18 @@ Partial Public Class fServiceR
         Jurs.Add(JurisdictionID.TX)
         Jurs.Add(JurisdictionID.UT)
         Jurs.Add(JurisdictionID.WY)
-        Jurs.Add(CType(52, JurisdictionID))
-        Jurs.Add(CType(53, JurisdictionID))
-        Jurs.Add(CType(54, JurisdictionID))
-        Jurs.Add(CType(55, JurisdictionID))
-        Jurs.Add(CType(62, JurisdictionID))
-        Jurs.Add(CType(63, JurisdictionID))
-        Jurs.Add(CType(64, JurisdictionID))
-        Jurs.Add(CType(65, JurisdictionID))
-        Jurs.Add(CType(66, JurisdictionID))
-        Jurs.Add(CType(68, JurisdictionID))
-        Jurs.Add(CType(69, JurisdictionID))
-        Jurs.Add(CType(71, JurisdictionID))
+        Jurs.Add(JurisdictionID.IA)
+        Jurs.Add(JurisdictionID.NE)
+        Jurs.Add(JurisdictionID.AK)
+        Jurs.Add(JurisdictionID.UT)
+        Jurs.Add(JurisdictionID.CT)
+        Jurs.Add(JurisdictionID.LITN)
+        Jurs.Add(JurisdictionID.IICA)
+        Jurs.Add(JurisdictionID.TMMI)
+        Jurs.Add(JurisdictionID.ACPA)
+        Jurs.Add(JurisdictionID.AMAK)
+        Jurs.Add(JurisdictionID.OHMA)
+        Jurs.Add(JurisdictionID.TEST2)
         ' Online sessions always get False. Offline, the lease agreement shows only when the
         ' current jurisdiction is in the list above.
         If (Not m_oClientData.IsOnline AndAlso Jurs.Contains(m_oClientData.GetJurisdictionID)) Then
@@ -187,7 +187,7 @@ Partial Public Class fServiceR
         If m_oClientData.IsOnline Then
             If m_oClientData.OnlineCheck Then
                 m_oClientData.GetDataStatic.UpdateStaticDataRowCheck(m_oClientData.SettingsGeneral.LocationID)
-                m_oClientData.GetDataLocation(m_oClientData.SettingsGeneral.LocationID, CType(0, JurisdictionID)).UpdateSnapshot()
+                m_oClientData.GetDataLocation(m_oClientData.SettingsGeneral.LocationID, JurisdictionID.NONE).UpdateSnapshot()
                 MessageBox.Show(m_oClientData.LangResource.GetTextC(ResTextClient.cst3732)) 'Data updated from server."
             Else
                 ' The client is switched to offline, so later IsOnline checks skip server calls.
