@@ -428,7 +428,7 @@ Public Class fVehicleEdit
     ''' <summary>
     ''' Builds the client choices from cached snapshots plus clients still queued in the manifest.
     ''' </summary>
-    Private Sub PopulateClientList(Optional ByVal iLocationID As PlusDomain.LocationID = CType(-1, PlusDomain.LocationID))
+    Private Sub PopulateClientList(Optional ByVal iLocationID As PlusDomain.LocationID = PlusDomain.LocationID.NULL)
         Dim lstClients As New List(Of PlusCommon.cTupleLong)
 
         Dim lstSnapshots As List(Of cOfflineSnapshotDR) = m_oClientData.GetDataLocation(Me.m_iClientLocationID, 0).LoadSnapshotsList()
