@@ -31,7 +31,7 @@ Public Class fSelectLanguage
     End Sub
 
     Private Sub butContinue_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles butContinue.Click
-        Dim oSettings As PlusClientData.cSettingsGeneral = DirectCast(m_oClientData.SettingsGeneral, PlusClientData.cSettingsGeneral)
+        Dim oSettings As PlusClientData.cSettingsGeneral = m_oClientData.SettingsGeneral
         ' Uses the same GetLanguageID mapping as the preview, so the saved language is the one
         ' shown.
         oSettings.LanguageID = PlusCommon.cLanguage.GetLanguageID(CStr(cboLanguage.SelectedValue))

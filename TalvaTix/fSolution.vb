@@ -86,7 +86,7 @@ Public Class fSolution
         Dim oSolution As PlusBusi.cSolution
         Dim sbError As StringBuilder
 
-        oSettingsGen = CType(m_oClientData.SettingsGeneral, cSettingsGeneral)
+        oSettingsGen = m_oClientData.SettingsGeneral
         oSettingsLoc = m_oClientData.GetSettingsLocationCur()
 
         oSolution = PlusBusi.cPlusBusiBase.Create(Of PlusBusi.cSolution)(m_oClientData.GetJurInfo, Nothing)

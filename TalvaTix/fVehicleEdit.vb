@@ -289,7 +289,7 @@ Public Class fVehicleEdit
         ''''''''''''''''''''''''''''''''''''''''''''''''''''''
         'Obtain new Vehicle ID if necessary
         ''''''''''''''''''''''''''''''''''''''''''''''''''''''
-        Dim oSettings As cSettingsGeneral = DirectCast(m_oClientData.SettingsGeneral, cSettingsGeneral)
+        Dim oSettings As cSettingsGeneral = m_oClientData.SettingsGeneral
 
         ' With no location from the constructor or the loaded vehicle, the general settings
         ' location is used.
