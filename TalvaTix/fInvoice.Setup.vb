@@ -262,7 +262,7 @@ Partial Public Class fInvoice
         If eEventLogServiceXREF = PlusDomain.EventLogServiceID.MonthlyMonitor Then
             'LSFY-2880
 
-            iDaysToAdd = DateDiff(DateInterval.Day, m_oVehicleSnapshot.PaidToDT, CDate(m_dDefaultDate))
+            iDaysToAdd = DateDiff(DateInterval.Day, m_oVehicleSnapshot.PaidToDT, m_dDefaultDate)
 
             If iDaysToAdd < 0 Then iDaysToAdd = 0
         End If
@@ -279,7 +279,7 @@ Partial Public Class fInvoice
             ' The service counts as early when the invoice date is before NextServiceDate minus
             ' the location's EarlyServiceDays. With the next service in 10 days and 3 early days,
             ' 10 - 3 = 7 > 0, so it is early. With 3 days or fewer to go, it is not.
-            If DateDiff(DateInterval.Day, CDate(m_dDefaultDate), CDate(m_oVehicleSnapshot.NextServiceDate).AddDays(dr_location.EarlyServiceDays * -1)) > 0 Then
+            If DateDiff(DateInterval.Day, m_dDefaultDate, CDate(m_oVehicleSnapshot.NextServiceDate).AddDays(dr_location.EarlyServiceDays * -1)) > 0 Then
                 bEarlyService = True
             End If
         End If
@@ -300,7 +300,7 @@ Partial Public Class fInvoice
 
         'set next appointment
         Dim lstAppointments = (From oAppt In m_oClientData.GetAppointmentList(m_iClientLocationID, m_lVehicleID)
-                               Where oAppt.BeginDT.Date > CDate(m_dDefaultDate).Date
+                               Where oAppt.BeginDT.Date > m_dDefaultDate.Date
                                Order By oAppt.BeginDT).ToList()
         ' Appointments are in date order and all fall after the invoice day. The first one that is
         ' scheduled or has no status, and is not the current appointment, becomes the next
@@ -482,7 +482,7 @@ Partial Public Class fInvoice
 
         ' The fee is due again only after more than 25 days: 26 days since the last one adds it,
         ' 25 does not.
-        If lstApplicableFees.Count > 0 AndAlso DateDiff(DateInterval.Day, dLastAdminFeeDate, CDate(m_dDefaultDate.Date)) > 25 Then
+        If lstApplicableFees.Count > 0 AndAlso DateDiff(DateInterval.Day, dLastAdminFeeDate, m_dDefaultDate.Date) > 25 Then
             For Each oFee As AdministrativeFee In lstApplicableFees
                 m_colServiceFeeXref.Add(New cServiceFeeListLocationDR(ServiceID, oFee.ServiceID, False))
             Next

@@ -190,7 +190,7 @@ Partial Public Class fQSInvoice
             ' When offline, the web rate lookup is skipped entirely and the invoice keeps its
             ' existing prices.
             If m_oClientData.IsOnline() Then
-                m_dMonitoringRate = m_oClientData.LSWebService.GetClientDailyRate(m_oClientData.DataWebSession, ClientID, CInt(m_oClientData.GetJurisdictionID()), CInt(m_oClientData.LoginDR.WebUserID))
+                m_dMonitoringRate = m_oClientData.LSWebService.GetClientDailyRate(m_oClientData.DataWebSession, ClientID, CInt(m_oClientData.GetJurisdictionID()), m_oClientData.LoginDR.WebUserID)
                 If m_dMonitoringRate.HasValue Then
                     ' A missing rate or one of zero or less leaves all line prices as they were.
                     If m_dMonitoringRate > 0 Then

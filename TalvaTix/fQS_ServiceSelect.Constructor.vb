@@ -46,7 +46,7 @@ Partial Public Class fQS_ServiceSelect
         m_oWebService = WebService
         m_oServiceItems = New QuickServiceArgs
         m_fMain = oMainForm
-        m_iWebUserID = CInt(m_oClientData.LoginDR.WebUserID)
+        m_iWebUserID = m_oClientData.LoginDR.WebUserID
         m_iJurisdictionID = CInt(m_oClientData.GetJurisdictionID)
         m_iLocationID = CInt(m_oClientData.GetLocationIDCur)
         m_oLocationMe = m_oClientData.GetLocationDR(CType(m_iLocationID, LocationID))
@@ -238,7 +238,7 @@ Partial Public Class fQS_ServiceSelect
         oQSRequest.ClientID = m_oDevice.ClientID
         oQSRequest.JurisdictionID = m_iJurisdictionID
         oQSRequest.LocationID = CInt(m_oClientData.GetLocationIDCur)
-        oQSRequest.WebUserID = CInt(m_oClientData.LoginDR.WebUserID)
+        oQSRequest.WebUserID = m_oClientData.LoginDR.WebUserID
         oQSRequest.CameraFWVersion = m_oDevice.CameraFirmwareversion
         oQSRequest.CameraSerial = m_oDevice.CameraSerialNumber
         oQSRequest.HandsetFWVersion = m_oDevice.HandsetFirmwareVersion
@@ -450,7 +450,7 @@ Partial Public Class fQS_ServiceSelect
         m_oServiceItems.ClientLastName = m_oDevice.LastName
         m_oServiceItems.JurisdictionID = m_iJurisdictionID
         m_oServiceItems.LocationID = CInt(m_oClientData.GetLocationIDCur)
-        m_oServiceItems.WebUserID = CInt(m_oClientData.LoginDR.WebUserID)
+        m_oServiceItems.WebUserID = m_oClientData.LoginDR.WebUserID
         m_oServiceItems.CameraSerial = m_oDevice.CameraSerialNumber
         m_oServiceItems.HandsetSerial = m_oDevice.HandsetSerialNumber
         m_oServiceItems.RelaySerial = m_oDevice.RelaySerialNumber
@@ -543,9 +543,9 @@ Partial Public Class fQS_ServiceSelect
     ''' serial. It replaces any Serial the caller set.
     ''' </summary>
     Public Function UploadQSLog(ByVal logItem As cQuickService.QuickServiceLogItem)
-        logItem.JurisdictionID = CInt(m_iJurisdictionID)
+        logItem.JurisdictionID = m_iJurisdictionID
         logItem.Serial = m_oDevice.HandsetSerialNumber
-        logItem.AddBy = CInt(m_iWebUserID)
+        logItem.AddBy = m_iWebUserID
         logItem.AddDT = Date.Now
         ' Logging is best effort. Exceptions from QS_LogMessage are caught and dropped, so the
         ' caller never sees a logging failure.

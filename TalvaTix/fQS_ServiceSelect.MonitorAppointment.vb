@@ -34,9 +34,9 @@ Partial Public Class fQS_ServiceSelect
             ' The window is exclusive on both sides. At 10:00, BeginDT must be after 09:45 and
             ' before 10:15. And (not AndAlso) evaluates every part, so each BeginDT must convert
             ' with CDate.
-            oLookupAppointments = oAppointments.Where(Function(x) x.AppointmentStatusID = PlusDomain.AppointmentStatusID.Scheduled And CDate(x.BeginDT) > Date.Now.AddMinutes(-15) And CDate(x.BeginDT) < Date.Now.AddMinutes(15) And x.VehicleID = CDbl(m_oDevice.VehicleID) And (x.ServiceID = 105 Or x.ServiceID = 4)).ToList
+            oLookupAppointments = oAppointments.Where(Function(x) x.AppointmentStatusID = PlusDomain.AppointmentStatusID.Scheduled And x.BeginDT > Date.Now.AddMinutes(-15) And x.BeginDT < Date.Now.AddMinutes(15) And x.VehicleID = CDbl(m_oDevice.VehicleID) And (x.ServiceID = 105 Or x.ServiceID = 4)).ToList
         ElseIf iServiceType = EventLogServiceID.Recall_Start Then
-            oLookupAppointments = oAppointments.Where(Function(x) x.AppointmentStatusID = PlusDomain.AppointmentStatusID.Scheduled And CDate(x.BeginDT) > Date.Now.AddMinutes(-15) And x.VehicleID = CDbl(m_oDevice.VehicleID) And CDate(x.BeginDT) < Date.Now.AddMinutes(15) And (x.ServiceID = 20)).ToList
+            oLookupAppointments = oAppointments.Where(Function(x) x.AppointmentStatusID = PlusDomain.AppointmentStatusID.Scheduled And x.BeginDT > Date.Now.AddMinutes(-15) And x.VehicleID = CDbl(m_oDevice.VehicleID) And x.BeginDT < Date.Now.AddMinutes(15) And (x.ServiceID = 20)).ToList
         End If
         ' Exactly one match asks the technician. A No leaves AppointmentID unchanged, so the swap
         ' and install checks still run.

@@ -29,7 +29,7 @@ Partial Public Class fServiceR
 
 
         If m_oClientData.IsOnline Then
-            bDisallowServicePayments = m_oClientData.LSWebService.QS_GetDisallowServicePayments(CInt(m_oClientData.GetLocationIDCur), CInt(m_oClientData.GetJurisdictionID), CInt(m_oClientData.LoginDR.WebUserID))
+            bDisallowServicePayments = m_oClientData.LSWebService.QS_GetDisallowServicePayments(CInt(m_oClientData.GetLocationIDCur), CInt(m_oClientData.GetJurisdictionID), m_oClientData.LoginDR.WebUserID)
             dpaidtodt = Newtonsoft.Json.JsonConvert.DeserializeObject(Of DateTime)(m_oClientData.LSWebService.GetVehiclePaidToDate(m_oClientData.DataWebSession, m_iVehicleID, CInt(m_oClientData.GetLocationIDCur), CInt(m_oClientData.GetJurisdictionID)))
         Else
             Dim oLocationDR As cLocationDR = m_oClientData.GetLocationDR(m_iClientLocationID)
@@ -122,14 +122,14 @@ Partial Public Class fServiceR
                     dlgAppt.AppointmentList = lTodaysAppointments
                     eResponse = dlgAppt.ShowDialog(Me)
                     If Not dlgAppt.SelectedAppointment = -1 Then
-                        appointment = lTodaysAppointments.FirstOrDefault(Function(x) x.AppointmentID = CInt(dlgAppt.SelectedAppointment))
+                        appointment = lTodaysAppointments.FirstOrDefault(Function(x) x.AppointmentID = dlgAppt.SelectedAppointment)
                     End If
 
                 ElseIf (lTodaysAppointments.Count = 0) And (lAppointments.Count > 0) Then
                     dlgAppt.AppointmentList = lAppointments
                     eResponse = dlgAppt.ShowDialog(Me)
                     If Not dlgAppt.SelectedAppointment = -1 Then
-                        appointment = lAppointments.FirstOrDefault(Function(x) x.AppointmentID = CInt(dlgAppt.SelectedAppointment))
+                        appointment = lAppointments.FirstOrDefault(Function(x) x.AppointmentID = dlgAppt.SelectedAppointment)
                     End If
                 Else
                     eResponse = DialogResult.Cancel
@@ -205,7 +205,7 @@ Partial Public Class fServiceR
                         otmpappt.ServiceID = oNewApt.ServiceID
                         otmpappt.ClientID = oNewApt.ClientID
                         otmpappt.VehicleID = oNewApt.VehicleID
-                        otmpappt.BeginDT = CDate(oNewApt.BeginDT)
+                        otmpappt.BeginDT = oNewApt.BeginDT
                         otmpappt.EndDT = oNewApt.EndDT
                         ' Any nonzero NewVehicleID passes through unchanged; zero becomes -1.
                         otmpappt.NewVehicleID = If(CBool(oNewApt.NewVehicleID), CLng(oNewApt.NewVehicleID), -1)
@@ -214,7 +214,7 @@ Partial Public Class fServiceR
 
                         oNewApt = Nothing
 
-                        Dim iUserID As Integer = CInt(m_oClientData.LoginDR.WebUserID)
+                        Dim iUserID As Integer = m_oClientData.LoginDR.WebUserID
                         Try
                             ' Any failure of the call leaves -1, which sends this appointment down
                             ' the offline manifest path below.
@@ -230,17 +230,17 @@ Partial Public Class fServiceR
                     m_iNewVehicleID = CLng(fAppt.Appointment.NewVehicleID)
 
                     If m_oLocationMe.Mail Then
-                        frmInvoice.DefaultDate = CDate(fAppt.Appointment.BeginDT)
+                        frmInvoice.DefaultDate = fAppt.Appointment.BeginDT
                     End If
 
                     ' Only a positive ID from the server is used. Zero (offline, no call made) or
                     ' -1 (failed call) keeps the local appointment ID and records the appointment
                     ' in the offline manifest.
                     If iservicejobid > 0 Then
-                        frmInvoice.AppointmentID = CInt(iservicejobid)
+                        frmInvoice.AppointmentID = iservicejobid
                     Else
                         'offline mode
-                        frmInvoice.AppointmentID = CInt(fAppt.Appointment.AppointmentID)
+                        frmInvoice.AppointmentID = fAppt.Appointment.AppointmentID
                         'add to offline manifest
                         m_oClientData.GetManifestWork.SaveManifestObject(ManifestItemType.Appointment, fAppt.Appointment, 0)
                     End If

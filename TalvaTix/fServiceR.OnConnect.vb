@@ -216,7 +216,7 @@ Partial Public Class fServiceR
             Else
                 ' Offline, a recall can also come from the local device recall lookup by
                 ' serial, which the online branch does not use.
-                m_bRecall = CBool(CheckForDeviceRecall(m_sSerialNumber) Or CheckForVersionRecall() Or m_bMarkedForRecall)
+                m_bRecall = CheckForDeviceRecall(m_sSerialNumber) Or CheckForVersionRecall() Or m_bMarkedForRecall
             End If
 
             'Now check if device is recall status and prevent from connect to infinitely.

@@ -175,7 +175,7 @@ Partial Public Class fServiceR
 
                 oIncompleteInvoice.InvoiceDate = CDate(oInvoice.InvoiceDate)
                 oIncompleteInvoice.AppointmentID = CInt(oInvoice.AppointmentID)
-                oIncompleteInvoice.InvoiceAmt = CDec(oInvoice.InvoiceAmt)
+                oIncompleteInvoice.InvoiceAmt = oInvoice.InvoiceAmt
                 oIncompleteInvoice.NextMonitorDate = oInvoice.NextMonitorDate
                 oIncompleteInvoice.ServiceID = CInt(oInvoice.ServiceID)
                 oIncompleteInvoice.PaidToDt = CDate(oInvoice.PaidToDT)
@@ -245,7 +245,7 @@ Partial Public Class fServiceR
             If m_oClientData.IsOnline = True Then
                 ' The server is told first. A failure only switches to offline, and the local
                 ' manifest below is still updated.
-                m_oClientData.LSWebService.UpdateVehicleLastServiceComplete(m_oClientData.DataWebSession, m_iVehicleID, Date.Now, m_oClientData.GetLocationIDCur(), m_oInvServiceItem.ServiceID, CType(m_oClientData.LoginDR.WebUserID, Integer), CType(m_oClientData.GetJurisdictionID(), Integer))
+                m_oClientData.LSWebService.UpdateVehicleLastServiceComplete(m_oClientData.DataWebSession, m_iVehicleID, Date.Now, m_oClientData.GetLocationIDCur(), m_oInvServiceItem.ServiceID, m_oClientData.LoginDR.WebUserID, CType(m_oClientData.GetJurisdictionID(), Integer))
             End If
         Catch ex As Exception
             m_oClientData.LogException(ex, False)

@@ -274,7 +274,7 @@ Partial Public Class fServiceR
             ' The IMEI is sent only for camera firmware 1090 or higher. It is sent whether or not
             ' wireless data was found, along with that flag.
             If TypeOf m_oInterlock Is FC250 AndAlso CType(m_oInterlock, FC250).CameraFirmwareversion >= 1090 Then
-                m_oClientData.LSWebService.UpdateIMEINumber(m_oClientData.DataWebSession, CType(m_oInterlock, FC250).GetIMEINumber(), CType(m_oInterlock, FC250).CameraSerialNumber, bWirelessDataFound, CInt(m_oClientData.LoginDR.WebUserID), CInt(m_oClientData.GetLocationIDCur()), CInt(m_oClientData.GetJurisdictionID()))
+                m_oClientData.LSWebService.UpdateIMEINumber(m_oClientData.DataWebSession, CType(m_oInterlock, FC250).GetIMEINumber(), CType(m_oInterlock, FC250).CameraSerialNumber, bWirelessDataFound, m_oClientData.LoginDR.WebUserID, CInt(m_oClientData.GetLocationIDCur()), CInt(m_oClientData.GetJurisdictionID()))
             End If
         End If
 
@@ -299,7 +299,7 @@ Partial Public Class fServiceR
         oSwapInObjs.bStarterTest = m_iClientTypeID <> ClientTypeID.Commercial AndAlso m_oLocationMe.StarterRelayForce
         oSwapInObjs.bHornTest = m_iClientTypeID <> ClientTypeID.Commercial AndAlso m_oLocationMe.HornRelayForce
         oSwapInObjs.iVehicleID = m_iVehicleID
-        oSwapInObjs.iFeeGroupTypeID = CInt(m_iClientFeeGroupTypeID)
+        oSwapInObjs.iFeeGroupTypeID = m_iClientFeeGroupTypeID
         oSwapInObjs.FailedStabilityCausesSwap = m_bFailedStabilityCausesSwap
         oSwapInObjs.brandID = m_oClientData.LoginDR.BrandId
         oSwapInObjs.iAppointmentID = m_oInvServiceItem.AppointmentID
@@ -366,7 +366,7 @@ Partial Public Class fServiceR
                     If m_oClientSnapshot.Indigent AndAlso m_oClientData.GetJurisdictionID() <> JurisdictionID.NewYork Then
                         MessageBox.Show(m_oClientData.LangResource.GetTextC(ResTextClient.IndigentDirectPay), m_oClientData.LangResource.GetTextC(ResTextClient.IndigentDirectPayTitle), MessageBoxButtons.OK)
                     Else
-                        Dim iContractorInvoiceID As Integer = m_oClientData.LSWebService.SaveContractorInvoice(m_oClientData.DataWebSession, m_iClientID, m_iVehicleID, CInt(m_oClientData.GetLocationIDCur()), m_oInterlock.LogServiceDate, 8, CInt(m_oClientData.LoginDR.WebUserID), CInt(m_oClientData.GetJurisdictionID()))
+                        Dim iContractorInvoiceID As Integer = m_oClientData.LSWebService.SaveContractorInvoice(m_oClientData.DataWebSession, m_iClientID, m_iVehicleID, CInt(m_oClientData.GetLocationIDCur()), m_oInterlock.LogServiceDate, 8, m_oClientData.LoginDR.WebUserID, CInt(m_oClientData.GetJurisdictionID()))
                         ' An ID above 0 means the invoice was saved. The report date uses
                         ' ToShortDateString, so its format follows the current culture.
                         If iContractorInvoiceID > 0 Then
