@@ -1496,7 +1496,7 @@ Public Class QSService
             Dim sp As New L250_DLL.Protocol.ServiceProvider
             ' The provider block is written first, so a failure here stops the step before any
             ' client data is written.
-            sp.name = m_oDevice.SetBrandName(CType(m_oServiceItems.ClientBrandID, PlusDomain.BrandID))
+            sp.name = m_oDevice.SetBrandName(m_oServiceItems.ClientBrandID)
             sp.contact1 = m_oServiceItems.location_address1
             sp.contact2 = m_oServiceItems.location_address2
             sp.contact3 = m_oServiceItems.location_cityStateZip

@@ -485,7 +485,7 @@ Partial Public Class fDebug
                 Dim existingInvoice = Me.m_oClientData.GetManifestWork.LoadTransactionObject(Of cInvoice)(removeManifestItemDR)
                 If existingInvoice IsNot Nothing Then
                     If existingInvoice.VehicleID = m_fInvoice.VehicleID Then
-                        existingInvoice.Payments.Add(New cPayment(-1, "Financial Assistance - State of Colorado", PaymentType.FINCLASSISTANCE, Date.Now, "", CDec(coinstallfinancialassistanceamount)))
+                        existingInvoice.Payments.Add(New cPayment(-1, "Financial Assistance - State of Colorado", PaymentType.FINCLASSISTANCE, Date.Now, "", coinstallfinancialassistanceamount))
                         ' The invoice is saved explicitly here, and Exit For keeps the payment to
                         ' one invoice.
                         Me.m_oClientData.GetManifestWork.SaveManifestObject(ManifestItemType.INVOICE, existingInvoice, Nothing)

@@ -101,7 +101,7 @@ Partial Public Class fInvoice
                 ' which the checks below allow for.
                 _colUnInvoiceditems = Newtonsoft.Json.JsonConvert.DeserializeObject(Of List(Of cInvoiceDetail))(m_oClientData.LSWebService.CheckForUnInvoicedItems(m_oClientData.DataWebSession, _
                                                                                                                                                                       m_iClientID, _
-                                                                                                                                                                      CType(Me.ServiceID, PlusDomain.ServiceID), _
+                                                                                                                                                                      Me.ServiceID, _
                                                                                                                                                                       m_oClientData.GetJurisdictionID, _
                                                                                                                                                                       m_oClientData.LoginDR.WebUserID))
 

@@ -23,7 +23,7 @@ Partial Public Class fOptions
         chkLockoutViolation.Checked = m_oDeviceSettings.Settings.Lockout_Violation
         txtStallProtect.Text = CStr(m_oDeviceSettings.Settings.Stall_Protect_Time)
         chkVtcStartEnable.Checked = m_oDeviceSettings.Settings.Valid_Test_Confirmation_OnOff
-        chkVtcRetestEnable.Checked = CBool(m_oDeviceSettings.Settings.Valid_Retest_Confirmation_OnOff)
+        chkVtcRetestEnable.Checked = m_oDeviceSettings.Settings.Valid_Retest_Confirmation_OnOff
         txtValidTest.Text = CStr(m_oDeviceSettings.Settings.Valid_Test_Confirmation)
         txtValidRetest.Text = CStr(m_oDeviceSettings.Settings.Valid_Retest_Confirmation)
         ' FlowAmount is held in tenths, and VB "/" divides as floating point. For example, 25

@@ -45,7 +45,7 @@ Partial Public Class fServiceR
       If Me.m_oInterlock.SupportsEventlogCaching Then
         ' Only a device with SupportsEventlogCaching uses the in-memory cache, and the cast means
         ' such a device must be an FC250, or the cast throws before any comment is saved.
-        oEventLog = CType(CType(Me.m_oInterlock, FC250).m_oEventLogCache, LSA_DeviceCommon.cEventLogSerializable)
+        oEventLog = CType(Me.m_oInterlock, FC250).m_oEventLogCache
       Else
         ' Other devices have the log read back from the .sevt file, which holds encrypted JSON, so
         ' it is decrypted before it is deserialized.
@@ -178,7 +178,7 @@ Partial Public Class fServiceR
         .ClientLastName = Me.m_sClientLastName
         .client = Me.m_oClientData
         If Me.m_oInterlock.SupportsEventlogCaching Then
-          .eventlog = CType(CType(Me.m_oInterlock, FC250).m_oEventLogCache, LSA_DeviceCommon.cEventLogSerializable)
+          .eventlog = CType(Me.m_oInterlock, FC250).m_oEventLogCache
         Else
           .eventlog = JsonConvert.DeserializeObject(Of LSA_DeviceCommon.cEventLogSerializable)(cCrypt.Decrypt(System.IO.File.ReadAllText(m_sEventLogPath)))
         End If

@@ -209,7 +209,7 @@ Partial Public Class fServiceR
                         If (oListIncomplete.Any(Function(i) ((i.InvoiceNumber = iInvoiceNumber))) = False) Then
                             With item
                                 Dim oSelectedService = New cInvoice_ListIncompleteDR
-                                oSelectedService.InvoiceID = CInt(item.InvoiceID)
+                                oSelectedService.InvoiceID = item.InvoiceID
                                 oSelectedService.InvoiceDate = item.InvoiceDate
                                 oSelectedService.AppointmentID = item.AppointmentID
                                 oSelectedService.InvoiceAmt = item.InvoiceAmt
@@ -390,7 +390,7 @@ Partial Public Class fServiceR
                 m_oInvServiceItem.ServiceID = 127
             End If
             If Not String.IsNullOrWhiteSpace(m_oInvServiceItem.Odometer) Then
-                m_iOdometer = CInt(m_oInvServiceItem.Odometer)
+                m_iOdometer = m_oInvServiceItem.Odometer
                 m_bOdometerOK = True
             End If
             SetupServiceButtons()
