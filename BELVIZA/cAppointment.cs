@@ -69,7 +69,7 @@ namespace BELVIZA
         {
             var r = RepoJur();
 
-            long iClientID = (long)VehicleID / 100; // Vehicle id is client id + 01
+            long iClientID = (long)VehicleID / VehicleDO.k_ClientVehicleMagic; // Vehicle id is client id + 01
             Client oClient = r.Clients.FirstOrDefault(c => c.ClientID == iClientID);
 
             //1) Insert Aris Request recored

@@ -452,7 +452,7 @@ namespace PlusClientData {
 
         /// <summary>An ID for a vehicle made offline: the client's ID times 100 plus one more than its vehicles.</summary>
         public long GetNewVehicleID(long lClientID, int iLocationID) {
-            return lClientID * 100 + LoadClientVehicles(lClientID, (LocationID)iLocationID, false).Count + 1;
+            return lClientID * VehicleDO.k_ClientVehicleMagic + LoadClientVehicles(lClientID, (LocationID)iLocationID, false).Count + 1;
         }
 
         /// <summary>The vehicle the client's installed unit is in, from the location's snapshot; 0 when none.</summary>

@@ -196,7 +196,7 @@ namespace PlusDeviceHandler
             ulong lVehicle = (HandsetConnected ? m_oDevice.GetHandsetOptions()?.vehicleId
                 : SamplerBoardConnected ? m_oDevice.GetPAMV3Options(L250_DLL.Protocol.DeviceType.PRO_MMU_BASE_DEVICE)?.vehicleId : null) ?? 0;
             VehicleID = (long)lVehicle;
-            ClientID = VehicleID / 100;
+            ClientID = VehicleID / VehicleDO.k_ClientVehicleMagic;
             // The handset keeps no name: the client's is the one the client data keeps for the location.
             PlusBusi.cClient oClient = ClientID > 0 ? m_oClientData?.GetClientLocal(ClientID, m_oClientData.GetLocationIDCur()) : null;
             FirstName = oClient?.FirstName;

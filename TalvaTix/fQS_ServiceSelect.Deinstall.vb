@@ -101,7 +101,7 @@ Partial Public Class fQS_ServiceSelect
 
         ' An AppointmentID of zero or less means no appointment has been tied to this service yet.
         If m_oServiceItems.AppointmentID <= 0 Then 'Found an appointment and don't have one, verify client/vehicle
-            Dim oVehicleVerify As New fClientVehicleVerify(m_fMain, m_oClientData, m_oServiceItems.HandsetSerial, oInst.VehicleID / 100, oInst.VehicleID, ClientSelectionType.Unknown)
+            Dim oVehicleVerify As New fClientVehicleVerify(m_fMain, m_oClientData, m_oServiceItems.HandsetSerial, oInst.VehicleID / VehicleDO.k_ClientVehicleMagic, oInst.VehicleID, ClientSelectionType.Unknown)
             oVehicleVerify.BringToFront()
             oVehicleVerify.Focus()
             oVehicleVerify.ShowDialog()

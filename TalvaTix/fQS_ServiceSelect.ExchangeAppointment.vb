@@ -86,7 +86,7 @@ Partial Public Class fQS_ServiceSelect
 
                 ' "/" divides as floating point and CLng rounds half to even rather than
                 ' truncating. 12350 gives 124, and 12450 also gives 124.
-                Dim fVehVerify As New fClientVehicleVerify(m_fMain, m_oClientData, m_oServiceItems.HandsetSerial, CLng(oInstallDR.VehicleID / 100), oInstallDR.VehicleID, ClientSelectionType.ServiceInstall)
+                Dim fVehVerify As New fClientVehicleVerify(m_fMain, m_oClientData, m_oServiceItems.HandsetSerial, CLng(oInstallDR.VehicleID / VehicleDO.k_ClientVehicleMagic), oInstallDR.VehicleID, ClientSelectionType.ServiceInstall)
                 fVehVerify.BringToFront()
                 fVehVerify.Focus()
                 fVehVerify.ShowDialog()

@@ -123,7 +123,7 @@ Partial Public Class fQS_ServiceSelect
                     oLogItem.Serial = m_oDevice.HandsetSerialNumber
                     UploadQSLog(oLogItem)
 
-                    Dim fVerify = New fClientVehicleVerify(m_fMain, m_oClientData, m_oServiceItems.HandsetSerial, CLng(oMostRecentInstall.VehicleID / 100), oMostRecentInstall.VehicleID, PlusDomain.ClientSelectionType.SerialNumber)
+                    Dim fVerify = New fClientVehicleVerify(m_fMain, m_oClientData, m_oServiceItems.HandsetSerial, CLng(oMostRecentInstall.VehicleID / VehicleDO.k_ClientVehicleMagic), oMostRecentInstall.VehicleID, PlusDomain.ClientSelectionType.SerialNumber)
                     fVerify.BringToFront()
                     fVerify.Focus()
                     fVerify.ShowDialog()
