@@ -613,12 +613,12 @@ Partial Public Class fServiceR
   Private Sub tbutUploadOption_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tbutUploadOption.Click
     If Me.m_bConnected Then
       Dim iClientID As Long = Me.GetClientIDbySerial(Me.m_oInterlock.HandsetSerialNumber)
-      ' A result of 0 means no client was found for the handset serial. IDs up to 10000000000 are
+      ' A result of 0 means no client was found for the handset serial. IDs up to k_ClientID_Min are
       ' refused with a separate message, and only larger IDs continue.
       If iClientID = 0 Then
         MsgBox(Me.m_oClientData.LangResource.GetTextC(ResTextClient.aContent_x_UC))
         Return
-      ElseIf iClientID <= 10000000000L Then
+      ElseIf iClientID <= ClientDO.k_ClientID_Min Then
         MsgBox(Me.m_oClientData.LangResource.GetTextC(ResTextClient.aContent_x_CTVLC))
         Return
       Else
