@@ -67,7 +67,7 @@ namespace PlusClientHelper
             if (oSnapshotVehicle.VehicleID == 0)
             {
                 // if we don't find it in the manifest then try regular snapshot storage
-                cDataLocation oDataLocation = m_oClientData.GetDataLocation(iClientLocationID, (JurisdictionID)0);//no need use invoice JUR
+                cDataLocation oDataLocation = m_oClientData.GetDataLocation(iClientLocationID, JurisdictionID.NONE);//no need use invoice JUR
                 oSnapshotVehicle = oDataLocation.GetSnapshotForVehicle(Convert.ToInt64(oInvoice.VehicleID));
                 if (oSnapshotVehicle == null)
                 {
