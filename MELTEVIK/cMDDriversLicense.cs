@@ -70,8 +70,8 @@ namespace MELTEVIK {
             // A tail that does not parse becomes -1. For example, "12A" is -1, which is more than
             // 9 away from any generated tail from 010 upward. It can only pass against a generated
             // tail of 000 to 008.
-            int sDLID = cNull.ToSysInt32(sDL.Substring(sDL.Length - 3), -1);
-            int sNewDLID = cNull.ToSysInt32(sNewDL.Substring(sNewDL.Length - 3), -1);
+            int iDLID = cNull.ToSysInt32(sDL.Substring(sDL.Length - 3), -1);
+            int iNewDLID = cNull.ToSysInt32(sNewDL.Substring(sNewDL.Length - 3), -1);
 
             // After this point both values hold only the leading letter and the first nine digits.
             // For example, "S530 123 456 789" gives the body "S530123456" and the tail 789.
@@ -79,7 +79,7 @@ namespace MELTEVIK {
             sNewDL = sNewDL.Substring(0, sNewDL.Length - 3);
 
             //3 decimal digit, compare 9 in total
-            if (sDL == sNewDL && Math.Abs(sDLID - sNewDLID) < 10)
+            if (sDL == sNewDL && Math.Abs(iDLID - iNewDLID) < 10)
                 return true;
 
             return false;

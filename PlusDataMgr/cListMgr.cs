@@ -410,8 +410,8 @@ namespace PlusDataMgr
 								// 0 on failure, overwriting the -1.
 								if (!oRdr.IsDBNull(oRdr.GetOrdinal("DLStatusTypeID")))
 								{
-									string iId1 = oRdr.GetString(oRdr.GetOrdinal("DLStatusTypeID"));
-									Int32.TryParse(iId1, out iID);
+									string sID = oRdr.GetString(oRdr.GetOrdinal("DLStatusTypeID"));
+									Int32.TryParse(sID, out iID);
 								}
 								oDLStatusType.ID = iID;
 								oDLStatusType.Description = cNull.ToSysString(oRdr.GetValue(oRdr.GetOrdinal("Description")));

@@ -213,10 +213,10 @@ Public Class fVehicleEdit
         Dim oVehicle As PlusBusi.cVehicle = New PlusBusi.cVehicle
 
         'Note: do not test online, service calls this and already tests and gets info prior to calling event
-        Dim bJSONData As String = m_oClientData.LSWebService.QS_GetVehicleForVehicleEdit(m_oClientData.DataWebSession, iVehicleID, CInt(m_oClientData.GetJurisdictionID()))
+        Dim sJSONData As String = m_oClientData.LSWebService.QS_GetVehicleForVehicleEdit(m_oClientData.DataWebSession, iVehicleID, CInt(m_oClientData.GetJurisdictionID()))
         ' If the result deserializes to Nothing, no field is filled and the form keeps its
         ' defaults.
-        Dim oResult As cVehicleForVehicleEdit = JsonConvert.DeserializeObject(Of cVehicleForVehicleEdit)(bJSONData)
+        Dim oResult As cVehicleForVehicleEdit = JsonConvert.DeserializeObject(Of cVehicleForVehicleEdit)(sJSONData)
 
         If oVehicle IsNot Nothing Then
             oVehicle.LoadGetVehicleFields()
