@@ -160,8 +160,8 @@ Partial Public MustInherit Class MMUService
                 ' The dialog is only shown for wireless-capable units not switched off, but the
                 ' server data check below runs regardless.
                 If Not m_oDevice.GetWirelessConnectionState() = L250_DLL.L250.WirelessConnectionState.OFF Then
-                    Dim m_oMMUWirelessDataCheck As New fMMUWirelessDataCheck(m_oDevice)
-                    m_oMMUWirelessDataCheck.ShowDialog()
+                    Dim fDataCheck As New fMMUWirelessDataCheck(m_oDevice)
+                    fDataCheck.ShowDialog()
                 End If
             End If
 
