@@ -377,7 +377,7 @@ Partial Class fQSInvoice
         Me.txtInvoiceTotal.Name = "txtInvoiceTotal"
         Me.txtInvoiceTotal.ReadOnly = True
         Me.txtInvoiceTotal.Size = New System.Drawing.Size(50, 20)
-        Me.txtInvoiceTotal.TabIndex = m_DefaultMonIntvl
+        Me.txtInvoiceTotal.TabIndex = 30
         Me.txtInvoiceTotal.TextAlign = System.Windows.Forms.HorizontalAlignment.Right
         '
         'lblTitleInvoiceTotal
@@ -805,7 +805,7 @@ Partial Class fQSInvoice
         Me.lblAdjustmentNote.AutoSize = True
         Me.lblAdjustmentNote.Location = New System.Drawing.Point(214, 6)
         Me.lblAdjustmentNote.Name = "lblAdjustmentNote"
-        Me.lblAdjustmentNote.Size = New System.Drawing.Size(m_DefaultMonIntvl, 13)
+        Me.lblAdjustmentNote.Size = New System.Drawing.Size(30, 13)
         Me.lblAdjustmentNote.TabIndex = 12
         Me.lblAdjustmentNote.Text = "Note"
         '
