@@ -765,11 +765,11 @@ namespace PlusDeviceHandler
 
             int startLoopCount = 0;
             // A charge status from 1 to 254 counts as still charging, while 0 and 255 count as
-            // unplugged. The timeout count here is IMAGE_ALERT_THRESHOLD. Unlike
+            // unplugged. The timeout count here is 10. Unlike
             // BatteryChargerTest, there is no catch, so a null status throws out to the caller.
             while ((status.chargeStatus > 0) && ((int)status.chargeStatus < 255))  // < 255
             {
-                if (startLoopCount > IMAGE_ALERT_THRESHOLD)
+                if (startLoopCount > 10)
                 {
                     this.DeviceStatus("Timeout on adjusting the charger.");
                     return false;
@@ -786,7 +786,7 @@ namespace PlusDeviceHandler
             // Both 0 and CHARGE_FAILED_READ count as not yet charging.
             while ((status.chargeStatus == 0) || (status.chargeStatus == Protocol.PamV3ControllerStatus.eChargeStatus.CHARGE_FAILED_READ))
             {
-                if (startLoopCount > IMAGE_ALERT_THRESHOLD)
+                if (startLoopCount > 10)
                 {
                     this.DeviceStatus("Timeout on adjusting the charger.");
                     return false;
@@ -846,7 +846,7 @@ namespace PlusDeviceHandler
                 m_oDevice.RtuRunClst(testToRun, Protocol.DeviceType.PRO_FC250_RTU_DEVICE);
 
                 // Delay 5s before reading status (first time).
-                Thread.Sleep(ENGINE_ON_ALERT_THRESHOLD);
+                Thread.Sleep(5000);
 
                 Protocol.RtuStatus status = m_oDevice.GetRtuStatus(false);
                 if (status != null && status.clstStatus != 0)

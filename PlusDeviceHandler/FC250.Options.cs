@@ -647,7 +647,7 @@ namespace PlusDeviceHandler
 
                 // If an exception is thrown, it is swallowed with no status message. The finally
                 // block always unsubscribes all four handlers.
-                System.Threading.Thread.Sleep(ENGINE_ON_ALERT_THRESHOLD);
+                System.Threading.Thread.Sleep(5000);
 
                 DeviceStatusMessage("Brac reading:" + BracValue.ToString());
             }

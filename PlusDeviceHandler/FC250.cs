@@ -804,11 +804,11 @@ namespace PlusDeviceHandler
                     }
                     // A handset that was present at the start, with a cell but no sampler, is
                     // waited on. Utils.Retry polls HandsetConnected with a 1000 ms delay, up to
-                    // IMAGE_ALERT_THRESHOLD attempts.
+                    // 10 attempts.
                     if (isHandsetConnected && !SamplerBoardConnected && !bVMS)
                     {
                         DeviceStatus(m_oClientData.LangResource.GetTextC(ResTextClient.txt3856_CellInOperatorMode));
-                        if (Utils.Retry(x => HandsetConnected, IMAGE_ALERT_THRESHOLD, 1000))
+                        if (Utils.Retry(x => HandsetConnected, 10, 1000))
                         {
                             DeviceStatus(m_oClientData.LangResource.GetTextC(ResTextClient.txt3857_HandsetSerial) + HandsetSerialNumber);
                             DeviceStatus(m_oClientData.LangResource.GetTextC(ResTextClient.txt2459_HandsetFirmware) + formatFwRevision(m_oDevice.handsetInfo.firmwareVersion));

@@ -21,8 +21,6 @@ namespace PlusDeviceHandler
     /// </summary>
     public partial class FC250 : Device
     {
-        private const int ENGINE_ON_ALERT_THRESHOLD = 5000;
-        private const int IMAGE_ALERT_THRESHOLD = 10;
         private const int SLEEP_TIME = 100;
         private const int OPERATION_TIMEOUT_MS = 15 * 60 * 1000;
 
