@@ -184,7 +184,7 @@ namespace L250_DLL
                 // comes back as 40 / 10.0 = 4.0.
                 hardAccelThreshold = 4.0f;
                 hardBrakeThreshold = 4.0f;
-                overspeedThreshold = LS_TX_FREQ_SHIFT;
+                overspeedThreshold = 20;
 
                 // SSIDs and passwords must be ASCII, because ToByteArray and ParseBlock encode
                 // them with Encoding.ASCII.
@@ -201,7 +201,7 @@ namespace L250_DLL
                 overspeedDebounceSec = 10;
                 tripServerCell = false;
                 maxLogDays = 90;
-                serverAckTimeoutSec = LS_TX_FREQ_SHIFT;
+                serverAckTimeoutSec = 20;
                 serverRetryMinutes = 1;
                 overspeedLockoutHours = 1;
                 deploymentTier = IsaDeploymentTier.ISA_PRODUCTION;
