@@ -21,8 +21,6 @@ namespace PlusDeviceHandler
     /// </summary>
     public partial class FC250 : Device
     {
-        private const int ENGINE_ON_ALERT_THRESHOLD = 5000;
-        private const int IMAGE_ALERT_THRESHOLD = 10;
         private const int SLEEP_TIME = 100;
         private const int OPERATION_TIMEOUT_MS = 15 * 60 * 1000;
 
@@ -196,7 +194,7 @@ namespace PlusDeviceHandler
             ulong lVehicle = (HandsetConnected ? m_oDevice.GetHandsetOptions()?.vehicleId
                 : SamplerBoardConnected ? m_oDevice.GetPAMV3Options(L250_DLL.Protocol.DeviceType.PRO_MMU_BASE_DEVICE)?.vehicleId : null) ?? 0;
             VehicleID = (long)lVehicle;
-            ClientID = VehicleID / 100;
+            ClientID = VehicleID / VehicleDO.k_ClientVehicleMagic;
             // The handset keeps no name: the client's is the one the client data keeps for the location.
             PlusBusi.cClient oClient = ClientID > 0 ? m_oClientData?.GetClientLocal(ClientID, m_oClientData.GetLocationIDCur()) : null;
             FirstName = oClient?.FirstName;

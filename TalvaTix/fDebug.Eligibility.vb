@@ -232,9 +232,9 @@ Partial Public Class fDebug
             dataDR.ViolationEventCodes = cProgramEligibility.GetDeinstallViolationCodes(iStateOfConvictionID)
             dataDR.sDriversLicense = sDLNum
             dataDR.ProgramEndDate = dtProgEndDt
-            Dim result2 = sharedProgEligibilityBase.EligibleForDeinstall(dataDR)
+            Dim eEligibilityResult = sharedProgEligibilityBase.EligibleForDeinstall(dataDR)
 
-            Select Case result2
+            Select Case eEligibilityResult
                 ' This empty Case falls out of the Select to the final Return True, so failed
                 ' events still allow the deinstall. Results not listed here do the same.
                 Case SharedProgramEligibilityHelper.eDeinstallEligibilityResult.PASSFAILEDEVENTS
@@ -485,7 +485,7 @@ Partial Public Class fDebug
                 Dim existingInvoice = Me.m_oClientData.GetManifestWork.LoadTransactionObject(Of cInvoice)(removeManifestItemDR)
                 If existingInvoice IsNot Nothing Then
                     If existingInvoice.VehicleID = m_fInvoice.VehicleID Then
-                        existingInvoice.Payments.Add(New cPayment(-1, "Financial Assistance - State of Colorado", PaymentType.FINCLASSISTANCE, Date.Now, "", CDec(coinstallfinancialassistanceamount)))
+                        existingInvoice.Payments.Add(New cPayment(-1, "Financial Assistance - State of Colorado", PaymentType.FINCLASSISTANCE, Date.Now, "", coinstallfinancialassistanceamount))
                         ' The invoice is saved explicitly here, and Exit For keeps the payment to
                         ' one invoice.
                         Me.m_oClientData.GetManifestWork.SaveManifestObject(ManifestItemType.INVOICE, existingInvoice, Nothing)

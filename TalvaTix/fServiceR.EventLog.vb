@@ -45,7 +45,7 @@ Partial Public Class fServiceR
       If Me.m_oInterlock.SupportsEventlogCaching Then
         ' Only a device with SupportsEventlogCaching uses the in-memory cache, and the cast means
         ' such a device must be an FC250, or the cast throws before any comment is saved.
-        oEventLog = CType(CType(Me.m_oInterlock, FC250).m_oEventLogCache, LSA_DeviceCommon.cEventLogSerializable)
+        oEventLog = CType(Me.m_oInterlock, FC250).m_oEventLogCache
       Else
         ' Other devices have the log read back from the .sevt file, which holds encrypted JSON, so
         ' it is decrypted before it is deserialized.
@@ -178,7 +178,7 @@ Partial Public Class fServiceR
         .ClientLastName = Me.m_sClientLastName
         .client = Me.m_oClientData
         If Me.m_oInterlock.SupportsEventlogCaching Then
-          .eventlog = CType(CType(Me.m_oInterlock, FC250).m_oEventLogCache, LSA_DeviceCommon.cEventLogSerializable)
+          .eventlog = CType(Me.m_oInterlock, FC250).m_oEventLogCache
         Else
           .eventlog = JsonConvert.DeserializeObject(Of LSA_DeviceCommon.cEventLogSerializable)(cCrypt.Decrypt(System.IO.File.ReadAllText(m_sEventLogPath)))
         End If
@@ -613,12 +613,12 @@ Partial Public Class fServiceR
   Private Sub tbutUploadOption_Click(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles tbutUploadOption.Click
     If Me.m_bConnected Then
       Dim iClientID As Long = Me.GetClientIDbySerial(Me.m_oInterlock.HandsetSerialNumber)
-      ' A result of 0 means no client was found for the handset serial. IDs up to 10000000000 are
+      ' A result of 0 means no client was found for the handset serial. IDs up to k_ClientID_Min are
       ' refused with a separate message, and only larger IDs continue.
       If iClientID = 0 Then
         MsgBox(Me.m_oClientData.LangResource.GetTextC(ResTextClient.aContent_x_UC))
         Return
-      ElseIf iClientID <= 10000000000L Then
+      ElseIf iClientID <= ClientDO.k_ClientID_Min Then
         MsgBox(Me.m_oClientData.LangResource.GetTextC(ResTextClient.aContent_x_CTVLC))
         Return
       Else

@@ -251,10 +251,10 @@ Partial Public Class fServiceR
                         iServicePayID = PlusDomain.eServicePayment.VehicleSwap
                     End If
                     If m_oClientData.LSWebService.CheckDirectPayEnabled(m_oClientData.DataWebSession, m_oClientSnapshot.FeeGroupID, m_oClientData.GetLocationIDCur(), m_oClientData.GetJurisdictionID(), m_iClientID, iServiceID) Then
-                        ' Indigent clients get a warning and no invoice, except in jurisdiction
-                        ' 33, where the invoice is still created.
+                        ' Indigent clients get a warning and no invoice, except in New
+                        ' Mexico, where the invoice is still created.
                         If m_oClientSnapshot.Indigent AndAlso
-                                Not m_oClientData.GetJurisdictionID() = 33 Then
+                                Not m_oClientData.GetJurisdictionID() = JurisdictionID.NM Then
                             MessageBox.Show(Me, m_oClientData.LangResource.GetTextC(ResTextClient.S_INDIGENT_CLIENT_WARN), m_oClientData.LangResource.GetTextC(ResTextClient.S_DETECTED_INDIGENT_CLIENT), MessageBoxButtons.OK)
                         Else
                             Dim iInvoiceID As Integer = m_oClientData.LSWebService.SaveContractorInvoice(m_oClientData.DataWebSession, m_iClientID, m_iVehicleID, m_oClientData.GetLocationIDCur, m_oInterlock.LogServiceDate, iServiceID, m_oClientData.LoginDR.WebUserID, m_oClientData.GetJurisdictionID())
@@ -316,10 +316,10 @@ Partial Public Class fServiceR
                     (bIsCAUGuardEnabled AndAlso MessageBox.Show(Me, m_oClientData.LangResource.GetTextC(ResTextClient.S_FINAL_DOWNLOAD_MSG), m_oClientData.LangResource.GetTextC(ResTextClient.S_FINAL_DOWNLOAD_TITLE), MessageBoxButtons.YesNo) = Windows.Forms.DialogResult.Yes) Then
                     m_bFinalDownload = True
 
-                    ' For conviction state 6265 a second confirmation is required. Declining shows
+                    ' For conviction state CT a second confirmation is required. Declining shows
                     ' the no-certificate message, adds a client comment when online, and reverts
                     ' to a normal download.
-                    If m_oClientSnapshot.ConvictionStateID = 6265 And m_bFinalDownload = True Then
+                    If m_oClientSnapshot.ConvictionStateID = PlusDomain.RegionID.CT_STATE And m_bFinalDownload = True Then
                         If MessageBox.Show(m_oClientData.LangResource.GetTextC(ResTextClient.S_FINAL_DOWNLOAD_CONV), m_oClientData.LangResource.GetTextC(ResTextClient.S_FINAL_DOWNLOAD_CONV_TITLE), MessageBoxButtons.YesNo) <> Windows.Forms.DialogResult.Yes Then
                             MessageBox.Show(m_oClientData.LangResource.GetTextC(ResTextClient.S_IIT_NO_CERT_MSG))
 

@@ -216,7 +216,7 @@ Partial Public Class fServiceR
             Else
                 ' Offline, a recall can also come from the local device recall lookup by
                 ' serial, which the online branch does not use.
-                m_bRecall = CBool(CheckForDeviceRecall(m_sSerialNumber) Or CheckForVersionRecall() Or m_bMarkedForRecall)
+                m_bRecall = CheckForDeviceRecall(m_sSerialNumber) Or CheckForVersionRecall() Or m_bMarkedForRecall
             End If
 
             'Now check if device is recall status and prevent from connect to infinitely.
@@ -376,14 +376,14 @@ Partial Public Class fServiceR
                                                                    m_oClientData.GetJurisdictionID())
 
 
-                ' Brand 3 requires manufacturer ID 2 and brand 1 requires manufacturer ID 1.
+                ' Alremex requires the ALREMEX manufacturing config and CydeZo the CYDEZO one.
                 ' Any other brand passes this check.
-                If brandId = 3 AndAlso CType(m_oInterlock, FC250).manufacturerID <> 2 Then
+                If brandId = PlusDomain.BrandID.Alremex AndAlso CType(m_oInterlock, FC250).manufacturerID <> L250_DLL.Protocol.Engineering.ManufacturingConfig.ALREMEX Then
                     MessageBox.Show(m_oClientData.LangResource.GetTextC(ResTextClient.DlgErr_WrongVsn_Draralio))
                     m_oInterlock.Disconnect()
                     Close()
                     Return False
-                ElseIf brandId = 1 AndAlso CType(m_oInterlock, FC250).manufacturerID <> 1 Then
+                ElseIf brandId = PlusDomain.BrandID.CydeZo AndAlso CType(m_oInterlock, FC250).manufacturerID <> L250_DLL.Protocol.Engineering.ManufacturingConfig.CYDEZO Then
                     MessageBox.Show(m_oClientData.LangResource.GetTextC(ResTextClient.DlgErr_WrongVsn_LSA))
                     m_oInterlock.Disconnect()
                     Close()
@@ -665,7 +665,7 @@ Partial Public Class fServiceR
             End If
 
             'No photos for this conviction state
-            If m_oClientSnapshot.ConvictionStateID = 3740 Then
+            If m_oClientSnapshot.ConvictionStateID = PlusDomain.RegionID.MA_STATE Then
                 ' Photos are turned off in both places, so neither the form nor the device
                 ' downloads them.
                 m_bDownloadPhotos = False
@@ -678,7 +678,7 @@ Partial Public Class fServiceR
             ' Or is not short-circuit, so every condition is evaluated. These rules only write
             ' to the log and never stop the connect. A count of 2 writes both log lines.
             If m_oClientData.IsOnline AndAlso (m_oClientData.GetJurisdictionID() = JurisdictionID.NorthCarolina _
-                Or m_oClientSnapshot.ConvictionStateID = 4122 _
+                Or m_oClientSnapshot.ConvictionStateID = PlusDomain.RegionID.VA_STATE _
                 Or m_oClientSnapshot.DLState = "VA") Then
 
                 Dim iFailedStabilities As Integer = m_oClientData.LSWebService.FailedStabilitiesInLastSixMonths(m_oClientData.DataWebSession,

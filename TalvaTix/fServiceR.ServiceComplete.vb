@@ -175,7 +175,7 @@ Partial Public Class fServiceR
 
                 oIncompleteInvoice.InvoiceDate = CDate(oInvoice.InvoiceDate)
                 oIncompleteInvoice.AppointmentID = CInt(oInvoice.AppointmentID)
-                oIncompleteInvoice.InvoiceAmt = CDec(oInvoice.InvoiceAmt)
+                oIncompleteInvoice.InvoiceAmt = oInvoice.InvoiceAmt
                 oIncompleteInvoice.NextMonitorDate = oInvoice.NextMonitorDate
                 oIncompleteInvoice.ServiceID = CInt(oInvoice.ServiceID)
                 oIncompleteInvoice.PaidToDt = CDate(oInvoice.PaidToDT)
@@ -209,7 +209,7 @@ Partial Public Class fServiceR
                         If (oListIncomplete.Any(Function(i) ((i.InvoiceNumber = iInvoiceNumber))) = False) Then
                             With item
                                 Dim oSelectedService = New cInvoice_ListIncompleteDR
-                                oSelectedService.InvoiceID = CInt(item.InvoiceID)
+                                oSelectedService.InvoiceID = item.InvoiceID
                                 oSelectedService.InvoiceDate = item.InvoiceDate
                                 oSelectedService.AppointmentID = item.AppointmentID
                                 oSelectedService.InvoiceAmt = item.InvoiceAmt
@@ -245,7 +245,7 @@ Partial Public Class fServiceR
             If m_oClientData.IsOnline = True Then
                 ' The server is told first. A failure only switches to offline, and the local
                 ' manifest below is still updated.
-                m_oClientData.LSWebService.UpdateVehicleLastServiceComplete(m_oClientData.DataWebSession, m_iVehicleID, Date.Now, m_oClientData.GetLocationIDCur(), m_oInvServiceItem.ServiceID, CType(m_oClientData.LoginDR.WebUserID, Integer), CType(m_oClientData.GetJurisdictionID(), Integer))
+                m_oClientData.LSWebService.UpdateVehicleLastServiceComplete(m_oClientData.DataWebSession, m_iVehicleID, Date.Now, m_oClientData.GetLocationIDCur(), m_oInvServiceItem.ServiceID, m_oClientData.LoginDR.WebUserID, CType(m_oClientData.GetJurisdictionID(), Integer))
             End If
         Catch ex As Exception
             m_oClientData.LogException(ex, False)
@@ -390,7 +390,7 @@ Partial Public Class fServiceR
                 m_oInvServiceItem.ServiceID = 127
             End If
             If Not String.IsNullOrWhiteSpace(m_oInvServiceItem.Odometer) Then
-                m_iOdometer = CInt(m_oInvServiceItem.Odometer)
+                m_iOdometer = m_oInvServiceItem.Odometer
                 m_bOdometerOK = True
             End If
             SetupServiceButtons()

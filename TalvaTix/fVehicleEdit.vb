@@ -213,10 +213,10 @@ Public Class fVehicleEdit
         Dim oVehicle As PlusBusi.cVehicle = New PlusBusi.cVehicle
 
         'Note: do not test online, service calls this and already tests and gets info prior to calling event
-        Dim bJSONData As String = m_oClientData.LSWebService.QS_GetVehicleForVehicleEdit(m_oClientData.DataWebSession, iVehicleID, CInt(m_oClientData.GetJurisdictionID()))
+        Dim sJSONData As String = m_oClientData.LSWebService.QS_GetVehicleForVehicleEdit(m_oClientData.DataWebSession, iVehicleID, CInt(m_oClientData.GetJurisdictionID()))
         ' If the result deserializes to Nothing, no field is filled and the form keeps its
         ' defaults.
-        Dim oResult As cVehicleForVehicleEdit = JsonConvert.DeserializeObject(Of cVehicleForVehicleEdit)(bJSONData)
+        Dim oResult As cVehicleForVehicleEdit = JsonConvert.DeserializeObject(Of cVehicleForVehicleEdit)(sJSONData)
 
         If oVehicle IsNot Nothing Then
             oVehicle.LoadGetVehicleFields()
@@ -289,7 +289,7 @@ Public Class fVehicleEdit
         ''''''''''''''''''''''''''''''''''''''''''''''''''''''
         'Obtain new Vehicle ID if necessary
         ''''''''''''''''''''''''''''''''''''''''''''''''''''''
-        Dim oSettings As cSettingsGeneral = DirectCast(m_oClientData.SettingsGeneral, cSettingsGeneral)
+        Dim oSettings As cSettingsGeneral = m_oClientData.SettingsGeneral
 
         ' With no location from the constructor or the loaded vehicle, the general settings
         ' location is used.
@@ -428,7 +428,7 @@ Public Class fVehicleEdit
     ''' <summary>
     ''' Builds the client choices from cached snapshots plus clients still queued in the manifest.
     ''' </summary>
-    Private Sub PopulateClientList(Optional ByVal iLocationID As PlusDomain.LocationID = CType(-1, PlusDomain.LocationID))
+    Private Sub PopulateClientList(Optional ByVal iLocationID As PlusDomain.LocationID = PlusDomain.LocationID.NULL)
         Dim lstClients As New List(Of PlusCommon.cTupleLong)
 
         Dim lstSnapshots As List(Of cOfflineSnapshotDR) = m_oClientData.GetDataLocation(Me.m_iClientLocationID, 0).LoadSnapshotsList()
