@@ -190,8 +190,8 @@ Partial Public Class fQS_ServiceSelect
     End Sub
 
     Private Function IsMAConvictionState() As Boolean
-        ' Only conviction state ID 3740 gives True here.
-        Return m_oServiceItems.StateOfConvictionID = 3740
+        ' Only conviction state MA gives True here.
+        Return m_oServiceItems.StateOfConvictionID = PlusDomain.RegionID.MA_STATE
     End Function
 
     Private Function ShouldBlockAutoAppointmentForService(ByVal iServiceType As Integer) As Boolean

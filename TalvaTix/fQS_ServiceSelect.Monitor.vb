@@ -100,19 +100,19 @@ Partial Public Class fQS_ServiceSelect
 
                     Dim showconvictiontransfer As Boolean = False
 
-                    ' The transferred question is asked only for conviction state 6265; for other
+                    ' The transferred question is asked only for conviction state CT; for other
                     ' states showconvictiontransfer stays False and is not needed by the test
                     ' below.
-                    If m_oServiceItems.StateOfConvictionID = 6265 Then
+                    If m_oServiceItems.StateOfConvictionID = PlusDomain.RegionID.CT_STATE Then
                         showconvictiontransfer = (MessageBox.Show(m_oClientData.LangResource.GetTextC(ResTextClient.ASK_CLIENT_TRANSFERRED), m_oClientData.LangResource.GetTextC(ResTextClient.ASK_CLIENT_TRANSFERRED_Q), MessageBoxButtons.YesNo) = System.Windows.Forms.DialogResult.Yes)
                     End If
 
-                    ' AndAlso binds tighter than OrElse, so any conviction state other than 6265
-                    ' always switches to transfer-down, and 6265 does so only when the technician
+                    ' AndAlso binds tighter than OrElse, so any conviction state other than CT
+                    ' always switches to transfer-down, and CT does so only when the technician
                     ' confirms the client was transferred. Otherwise the client is told they are
                     ' not eligible, a client comment is added, and the visit goes on as a
                     ' scheduled calibration.
-                    If (m_oServiceItems.StateOfConvictionID = 6265 AndAlso showconvictiontransfer OrElse m_oServiceItems.StateOfConvictionID <> 6265) Then
+                    If (m_oServiceItems.StateOfConvictionID = PlusDomain.RegionID.CT_STATE AndAlso showconvictiontransfer OrElse m_oServiceItems.StateOfConvictionID <> PlusDomain.RegionID.CT_STATE) Then
                         ' Clearing IsVehicleSwap here means a transfer-down visit never takes the
                         ' vehicle swap branch further down.
                         m_oServiceItems.IsVehicleSwap = False

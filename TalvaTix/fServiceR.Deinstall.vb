@@ -222,7 +222,7 @@ Partial Class fServiceR
                                 ' For this conviction state a Yes still needs a second
                                 ' confirmation. Declining shows a notice, adds a client comment
                                 ' when online, and clears m_bFinalDownload.
-                                If m_oClientSnapshot.ConvictionStateID = 6265 And m_bFinalDownload Then
+                                If m_oClientSnapshot.ConvictionStateID = PlusDomain.RegionID.CT_STATE And m_bFinalDownload Then
                                     If MessageBox.Show(m_oClientData.LangResource.GetTextC(3646), m_oClientData.LangResource.GetTextC(3647), MessageBoxButtons.YesNo) <> Windows.Forms.DialogResult.Yes Then
                                         MessageBox.Show(m_oClientData.LangResource.GetTextC(3648))
                                         If m_oClientData.IsOnline Then
@@ -361,7 +361,7 @@ Partial Class fServiceR
                         Select Case sFinalCheck
                             Case Windows.Forms.DialogResult.Yes
                                 m_bFinalDownload = True
-                                If m_oClientSnapshot.ConvictionStateID = 6265 And m_bFinalDownload Then
+                                If m_oClientSnapshot.ConvictionStateID = PlusDomain.RegionID.CT_STATE And m_bFinalDownload Then
                                     If MessageBox.Show(m_oClientData.LangResource.GetTextC(3646), m_oClientData.LangResource.GetTextC(3647), MessageBoxButtons.YesNo) <> Windows.Forms.DialogResult.Yes Then
                                         MessageBox.Show(m_oClientData.LangResource.GetTextC(3648))
                                         If m_oClientData.IsOnline Then
