@@ -463,7 +463,7 @@ Partial Public Class fDebug
     End Sub
 
     ''' <summary>
-    ''' Returns True only for prompt IDs 1 and 2 of jurisdiction 6, and only when not blocked. Every
+    ''' Returns True only for prompt IDs 1 and 2 of Delaware NI, and only when not blocked. Every
     ''' other case returns False.
     ''' </summary>
     Private Function CheckForPrompt(ByVal CheckType As PlusDomain.ServiceID) As Boolean
@@ -515,12 +515,12 @@ Partial Public Class fDebug
             ' only at repair now, to implement this code depends on which IDs are listed below.
             'ok, as of may 30th we still can not start the car at cal, at repair or install.  this is from normal install so it may be just this client or all installs (probably all)
 
-            If Not PromptBlocked AndAlso oPrompt.JurisdictionID = 6 AndAlso oPrompt.InvoicePromptID = 2 Then Return True
-            If Not PromptBlocked AndAlso oPrompt.JurisdictionID = 6 AndAlso oPrompt.InvoicePromptID = 1 Then Return True 'these need to be in the DB now
+            If Not PromptBlocked AndAlso oPrompt.JurisdictionID = JurisdictionID.NIDE AndAlso oPrompt.InvoicePromptID = 2 Then Return True
+            If Not PromptBlocked AndAlso oPrompt.JurisdictionID = JurisdictionID.NIDE AndAlso oPrompt.InvoicePromptID = 1 Then Return True 'these need to be in the DB now
 
 
             'Check for missed date on install operations until Feb 06.
-            If Not PromptBlocked AndAlso oPrompt.JurisdictionID = 62 Then
+            If Not PromptBlocked AndAlso oPrompt.JurisdictionID = JurisdictionID.CT Then
                 Select Case oPrompt.InvoicePromptID
                     Case 55
                         '"Please check the box in the 9th question (the date the unit was installed) on the entry screen if the date below is correct; otherwise please correct the date."

@@ -238,8 +238,8 @@ Partial Public Class fServiceR
                 ' propagates out of SendMail and skips the relay restore and install-change record
                 ' below.
                 If m_oClientData.IsOnline AndAlso m_oClientData.LSWebService.CheckDirectPayEnabled(m_oClientData.DataWebSession, m_oClientSnapshot.FeeGroupID, m_oClientData.GetLocationIDCur, m_oClientData.GetJurisdictionID, m_iClientID, ServiceID.SendMail) Then
-                    ' Indigent clients get no voucher, except in jurisdiction 33.
-                    If m_oClientSnapshot.Indigent = True AndAlso m_oClientData.GetJurisdictionID <> 33 Then
+                    ' Indigent clients get no voucher, except in New Mexico.
+                    If m_oClientSnapshot.Indigent = True AndAlso m_oClientData.GetJurisdictionID <> JurisdictionID.NM Then
                         MessageBox.Show(m_oClientData.LangResource.GetTextC(ResTextClient.VoucherNotIssuedThisClientIsIndigent_), m_oClientData.LangResource.GetTextC(ResTextClient.Warning_), MessageBoxButtons.OK)
                     Else
                         Dim lContInvID As Integer = m_oClientData.LSWebService.SaveContractorInvoice(m_oClientData.DataWebSession, m_iClientID, m_iVehicleID, m_oClientData.GetLocationIDCur, m_oInterlock.LogServiceDate, ServiceID.SendMail, m_oClientData.LoginDR.WebUserID, m_oClientData.GetJurisdictionID)
@@ -474,7 +474,7 @@ Partial Public Class fServiceR
             'Auto invoicing of Monitor Calibration on CO Install
             Try
                 If m_oClientData.IsOnline AndAlso m_oClientData.LSWebService.CheckDirectPayEnabled(m_oClientData.DataWebSession, m_oClientSnapshot.FeeGroupID, m_oClientData.GetLocationIDCur, m_oClientData.GetJurisdictionID, m_iClientID, ServiceID.SendMail) Then
-                    If m_oClientSnapshot.Indigent = True AndAlso m_oClientData.GetJurisdictionID <> 33 Then
+                    If m_oClientSnapshot.Indigent = True AndAlso m_oClientData.GetJurisdictionID <> JurisdictionID.NM Then
                         MessageBox.Show(m_oClientData.LangResource.GetTextC(ResTextClient.VoucherNotIssuedThisClientIsIndigent_), m_oClientData.LangResource.GetTextC(ResTextClient.Warning_), MessageBoxButtons.OK)
                     Else
                         ' Direct pay is checked against ServiceID.SendMail, while the invoice and
