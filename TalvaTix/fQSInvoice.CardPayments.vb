@@ -6,7 +6,7 @@ Imports PlusResource
 Partial Public Class fQSInvoice
     Inherits System.Windows.Forms.Form
 
-    Private m_iClientLocationID As PlusDomain.LocationID = CType(-1, PlusDomain.LocationID)
+    Private m_iClientLocationID As PlusDomain.LocationID = PlusDomain.LocationID.NULL
     Private m_iClientID As Long = -1
 
     Private m_colFeeList As New List(Of cFeeListLocClientDR)
