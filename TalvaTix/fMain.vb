@@ -1864,7 +1864,7 @@ Public Class fMain
             'Added to give this app higher permission. - Relates to upgrading .net 3.0 to .Net 4.0
             If (System.Net.ServicePointManager.SecurityProtocol = (System.Net.SecurityProtocolType.Ssl3 Or System.Net.SecurityProtocolType.Tls)) Then
                 ' TLS 1.2 and TLS 1.3
-                System.Net.ServicePointManager.SecurityProtocol = CType(15360, System.Net.SecurityProtocolType)
+                System.Net.ServicePointManager.SecurityProtocol = System.Net.SecurityProtocolType.Tls12 Or System.Net.SecurityProtocolType.Tls13
             End If
 
             ' get an update and try to go online, (there's a slim chance fOnline still False after update due to firewalls, etc... this is more of a catchall)
