@@ -138,22 +138,22 @@ Public Class fAppointment
         Dim startTime As DateTime
         m_arBays = New List(Of cTupleID2)
         If lBayNormalHourList.Count > 0 Then
-            Dim i2 As Short = 0
-            Dim i As Integer = 0
+            Dim iBayIndex As Short = 0
+            Dim iPrevBayID As Integer = 0
             For Each dr As cBayNormalHourDR In lBayNormalHourList
                 ' A new bay resource is added only when BayID differs from the previous row. This
                 ' relies on all rows for one bay being adjacent in the list.
-                If dr.BayID <> i Then
-                    i = dr.BayID
-                    m_arBays.Add(New cTupleID2(dr.BayID, i2))
+                If dr.BayID <> iPrevBayID Then
+                    iPrevBayID = dr.BayID
+                    m_arBays.Add(New cTupleID2(dr.BayID, iBayIndex))
                     oResource = New Resource
                     oResource.Tag = dr.BayID
                     oResource.Text = dr.Description
                     dcSelTime.Resources.Add(oResource)
-                    i2 += 1
+                    iBayIndex += 1
                 End If
             Next
-            i2 = 0
+            iBayIndex = 0
             For Each bayTuple In m_arBays
                 Dim iBayID As Integer = bayTuple.ID
                 ' DayOfWeek runs from Sunday=0 to Saturday=6, so DayID runs from Sunday=1 to
@@ -193,11 +193,11 @@ Public Class fAppointment
                 tomApt.Text = m_oClientData.LangResource.GetTextC(ResTextClient.ciISP2_StaticARIClosedIconFree)
                 tomApt.Start = startTime
                 tomApt.End = CDate(mcSelectDate.SelectionStart.Date & " 23:59:59")
-                ' i2 counts up in the same order that m_arBays was filled, so it equals
+                ' iBayIndex counts up in the same order that m_arBays was filled, so it equals
                 ' bayTuple.ID2 for this bay.
-                tomApt.ResourceIndex = i2
+                tomApt.ResourceIndex = iBayIndex
                 dcSelTime.Appointments.Add(tomApt)
-                i2 += 1
+                iBayIndex += 1
             Next bayTuple
 
         End If
