@@ -285,7 +285,7 @@ Partial Public Class cLSAXR
     End Property
     Public Function PumpTest() As Boolean
 
-        Dim lResult As Boolean = False
+        Dim bResult As Boolean = False
         Dim iLedValue As Integer
 
         ' Start Test
@@ -300,21 +300,21 @@ Partial Public Class cLSAXR
             If String.Compare(strFirmwareVersion, 0, "1.104", 0, 5) < 0 Then
                 m_oDevice.HandsetClst(12, -1)
                 Threading.Thread.Sleep(3000)
-                lResult = m_oDevice.HandsetClst(14, -1)
-                If Not lResult Then
+                bResult = m_oDevice.HandsetClst(14, -1)
+                If Not bResult Then
                     m_oDevice.DeviceStatus("Pump Test FAILED")
                 End If
                 m_oDevice.PowerDown()
 
             ElseIf String.Compare(strFirmwareVersion, 0, "1.106", 0, 5) >= 0 Then
-                lResult = m_oDevice.HandsetClst(14, -1)
-                If Not lResult Then
+                bResult = m_oDevice.HandsetClst(14, -1)
+                If Not bResult Then
                     m_oDevice.DeviceStatus("Pump Test FAILED")
                 End If
                 m_oDevice.PowerDown()
 
             Else
-                lResult = True
+                bResult = True
             End If
         Else ' BRIDEVEL
 
@@ -368,19 +368,19 @@ Partial Public Class cLSAXR
                 Return False
             Else
                 m_oDevice.IrLed = False
-                lResult = True
+                bResult = True
             End If
         End If
 
         ' explicit check for passing pump test
-        If lResult Then
+        If bResult Then
             m_oDevice.DeviceStatus("Pump Test PASSED")
         End If
 
         ' Clear any Fail flags
         m_oDevice.ClearFailFlags()
 
-        Return lResult
+        Return bResult
 
     End Function
 

@@ -1064,7 +1064,7 @@ Public Class fAppointment
                 ' Example: at 10:37 with a 15-minute interval the search starts at 10:30. If every
                 ' bay has a booking beginning at 10:30, the next time tried is 10:45.
                 Dim dt As Date = CDate(RoundDateDownToInterval(Date.Now, TimeSpan.FromMinutes(15)))
-                Dim lFound As Boolean = False
+                Dim bFound As Boolean = False
                 ' Search for a starting slot. Each pass checks the bays in m_arBays order at time
                 ' dt, and the first bay with no booking starting at or running over dt wins. A
                 ' booking that begins at dt or is still running then blocks a slot, so a
@@ -1080,16 +1080,16 @@ Public Class fAppointment
                         If Not (m_filteredApptList Is Nothing) AndAlso
                              m_filteredApptList.Any(Function(a) (a.BeginDT = dt OrElse (a.BeginDT < dt AndAlso a.EndDT > dt)) AndAlso
                                                               (a.BayID = iT.ID)) Then
-                            lFound = True
+                            bFound = True
                         Else
-                            lFound = False
+                            bFound = False
                             Exit For
                         End If
                     Next
-                    If lFound Then
+                    If bFound Then
                         dt = dt.AddMinutes(15)
                     End If
-                Loop While lFound
+                Loop While bFound
 
                 ' This runs only for a new appointment, so an edited appointment keeps the time
                 ' and bay that SetApptTime set above.

@@ -267,12 +267,12 @@ Partial Public Class fInvoice
 
         Else
 
-            Dim dTmp As Integer = 0
+            Dim iTmp As Integer = 0
             Dim iPreviousOdometer As Integer = m_iOdometer
             ' TextChanged has already stripped non-digits, so parsing fails mainly on overflow
             ' above Integer.MaxValue (2147483647). In that case -1 is passed to
             ' ValidateStartingOdometer.
-            Dim iNewOdometer As Integer = If(Integer.TryParse(txtOdometer.Text, dTmp), dTmp, -1)
+            Dim iNewOdometer As Integer = If(Integer.TryParse(txtOdometer.Text, iTmp), iTmp, -1)
             Dim strMessage As String = m_oBusi.ValidateStartingOdometer(iNewOdometer)
 
             If Not String.IsNullOrEmpty(strMessage) Then
