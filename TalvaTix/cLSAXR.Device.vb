@@ -415,14 +415,14 @@ Partial Public Class cLSAXR
     Public ReadOnly Property Baseline As Integer
         Get
             ' CInt rounds half to even, so a baseline of 2.5 gives 2 and 3.5 gives 4.
-            Return CInt(m_oDevice.Baseline)
+            Return m_oDevice.Baseline
         End Get
     End Property
 
     Public ReadOnly Property Rise As Integer
         Get
             ' Rounded the same way as Baseline.
-            Return CInt(m_oDevice.Rise)
+            Return m_oDevice.Rise
         End Get
     End Property
     Public ReadOnly Property Port As String
@@ -435,7 +435,7 @@ Partial Public Class cLSAXR
 
     Public ReadOnly Property IsHmu() As Boolean
         Get
-            Return CBool(m_oDevice.HmbConnected)
+            Return m_oDevice.HmbConnected
         End Get
     End Property
 
@@ -616,36 +616,36 @@ Partial Public Class cLSAXR
 
     Public ReadOnly Property AirFlow As Integer
         Get
-            Return CInt(m_oDevice.AirFlow)
+            Return m_oDevice.AirFlow
         End Get
     End Property
 
     Public ReadOnly Property HumTone As Integer
         Get
-            Return CInt(m_oDevice.HumTone)
+            Return m_oDevice.HumTone
         End Get
     End Property
 
     Public ReadOnly Property HumIntensity As Integer
         Get
-            Return CInt(m_oDevice.HumIntensity)
+            Return m_oDevice.HumIntensity
         End Get
     End Property
 
     Public ReadOnly Property HumStability As Integer
         Get
-            Return CInt(m_oDevice.HumStability)
+            Return m_oDevice.HumStability
         End Get
     End Property
 #End Region
 
 #Region "Camera Methods"
     Public Function StoreClientImage() As Boolean
-        Return CBool(m_oDevice.StoreClientImage())
+        Return m_oDevice.StoreClientImage()
     End Function
 
     Public Function TakePicture() As Boolean
-        Return CBool(m_oDevice.TakePicture())
+        Return m_oDevice.TakePicture()
     End Function
 
     Public Function GetPicture() As Byte()
@@ -668,23 +668,23 @@ Partial Public Class cLSAXR
     End Sub
 
     Public Function SetCameraSerialNumber(ByVal sSerial As String) As Boolean
-        Return CBool(m_oDevice.SetCameraSerialNumber(sSerial))
+        Return m_oDevice.SetCameraSerialNumber(sSerial)
     End Function
 
     Public Function SetCameraLed(ByVal type As eLedTypes, ByVal state As eLedStates) As Boolean
-        Return CBool(m_oDevice.SetCameraLed(type, state))
+        Return m_oDevice.SetCameraLed(type, state)
     End Function
 
     Public Function GetCameraInfo(ByRef oInfo As cDeviceInfoDR) As Boolean
-        Return CBool(m_oDevice.GetCameraInfo(oInfo))
+        Return m_oDevice.GetCameraInfo(oInfo)
     End Function
 
     Public Function SetCameraInfo(ByVal oInfo As cDeviceInfoDR) As Boolean
-        Return CBool(m_oDevice.SetCameraInfo(oInfo))
+        Return m_oDevice.SetCameraInfo(oInfo)
     End Function
 
     Public Function GetNumberOfImages(ByRef iCount As Integer) As Boolean
-        Return CBool(m_oDevice.GetNumberOfImages(iCount))
+        Return m_oDevice.GetNumberOfImages(iCount)
     End Function
 #End Region
 
@@ -822,19 +822,19 @@ Partial Public Class cLSAXR
     End Sub
 
     Public Function UpdateHandsetFirmware(ByVal sFileName As String) As Boolean
-        Return CBool(m_oDevice.UpdateHandsetFirmware(sFileName))
+        Return m_oDevice.UpdateHandsetFirmware(sFileName)
     End Function
 
     Public Function UpdateRelayFirmware(ByVal sFileName As String) As Boolean
-        Return CBool(m_oDevice.UpdateRelayFirmware(sFileName))
+        Return m_oDevice.UpdateRelayFirmware(sFileName)
     End Function
 
     Public Function UpdateHmbFirmware(ByVal sFileName As String) As Boolean
-        Return CBool(m_oDevice.UpdateHmbFirmware(sFileName))
+        Return m_oDevice.UpdateHmbFirmware(sFileName)
     End Function
 
     Public Function UpdateCameraFirmware(ByVal sFileName As String) As Boolean
-        Return CBool(m_oDevice.UpdateCameraFirmware(sFileName))
+        Return m_oDevice.UpdateCameraFirmware(sFileName)
     End Function
 
     Public Sub DryGasDetect()

@@ -220,10 +220,10 @@ Public Class fAppointment
                     Dim fl As cFeeListLocClientDR = GetFeeInfo(appt.ServiceID, m_iClientFeeGroup)
                     ds.ServiceDesc = fl.Description
                     ds.ServiceID = appt.ServiceID
-                    ds.BeginDT = CDate(appt.BeginDT)
+                    ds.BeginDT = appt.BeginDT
                     ds.EndDT = CDate(appt.EndDT)
                     ds.BayID = appt.BayID
-                    ds.AppointmentID = CInt(appt.AppointmentID)
+                    ds.AppointmentID = appt.AppointmentID
                     retList.Add(ds)
                 End If
             End If
@@ -269,8 +269,8 @@ Public Class fAppointment
                     Dim appt As New ComponentGo.Calendars.Appointment
                     appt.BackColor = dcSelTime.FreeHourColor
                     appt.Text = m_oClientData.LangResource.GetTextC(ResTextClient.ciISP2_StaticARIClosedIconFree)
-                    appt.Start = CDate(dr.StartDT)
-                    appt.End = CDate(dr.EndDT)
+                    appt.Start = dr.StartDT
+                    appt.End = dr.EndDT
                     appt.ResourceIndex = bayTuppy.ID2
                     ' A closing whose end is before its start is skipped entirely. It is neither
                     ' merged nor drawn.
@@ -296,14 +296,14 @@ Public Class fAppointment
                                     ' minute after the closing ends. Example: a closed block
                                     ' 17:00–23:59:59 and a closing 15:00–18:00 leave the block at
                                     ' 18:01–23:59:59.
-                                    bayAppt.Start = CDate(appt.End.AddMinutes(1)) 'merge appointments into special closing
+                                    bayAppt.Start = appt.End.AddMinutes(1) 'merge appointments into special closing
                                     bayAppt.Text = ""
                                 ElseIf appt.Start >= bayAppt.Start AndAlso appt.End >= bayAppt.End AndAlso appt.Start <= bayAppt.End AndAlso bayAppt.ResourceIndex = bayTuppy.ID2 Then
                                     ' Case three: the special closing starts at or after the entry
                                     ' and ends at or after its end. The entry now ends one minute
                                     ' before the closing starts. Example: a block 0:00–8:00 and a
                                     ' closing 7:00–10:00 leave the block at 0:00–6:59.
-                                    bayAppt.End = CDate(appt.Start.AddMinutes(-1)) 'merge appointments after the end of special closing
+                                    bayAppt.End = appt.Start.AddMinutes(-1) 'merge appointments after the end of special closing
                                     bayAppt.Text = ""
                                 End If
                             End If
@@ -335,12 +335,12 @@ Public Class fAppointment
                     End If
                     .Note = txtNote.Text
                     If cbDuration.SelectedValue Is Nothing Then
-                        .EndDT = CDate(.BeginDT)
+                        .EndDT = .BeginDT
                     Else
                         ' The duration value counts 15-minute units. Example: a value of 4 gives
                         ' an EndDT 60 minutes after BeginDT. With no duration selected the
                         ' appointment has zero length.
-                        .EndDT = CDate(.BeginDT).AddMinutes(15 * cbDuration.SelectedValue)
+                        .EndDT = .BeginDT.AddMinutes(15 * cbDuration.SelectedValue)
                     End If
                     .AppointmentStatusID = AppointmentStatusID.Scheduled
 
@@ -414,7 +414,7 @@ Public Class fAppointment
                                                                               .programTypeID = CType(dsClient.ProgramTypeID, ProgramTypeID),
                                                                               .ConfigMode = m_oClientData.m_oAppConfig.GetConfigMode(),
                                                                               .ClientID = m_lClientID},
-                                "PlusClient", CInt(m_oClientData.LoginDR.WebUserID)).Result) AndAlso
+                                "PlusClient", m_oClientData.LoginDR.WebUserID).Result) AndAlso
                             MsgBox("Client not authorized for deinstall. Client needs to request a hearing for approval or call CydeZo for more information." & vbCrLf &
                                       "Continue anyway?",
                                       MsgBoxStyle.YesNo) = MsgBoxResult.No Then
@@ -556,7 +556,7 @@ Public Class fAppointment
 
                 ' m_iServiceID starts as 4 and is only a preselection. It has no effect if that ID
                 ' is not in the bound list.
-                cbService.SelectedValue = CInt(m_iServiceID)
+                cbService.SelectedValue = m_iServiceID
             End If
 
         End If
@@ -756,7 +756,7 @@ Public Class fAppointment
         cbClient.DisplayMember = "Description"
         cbClient.ValueMember = "ID"
         cbClient.DataSource = q.ToListDupe()
-        cbClient.SelectedValue = CLng(m_lClientID)
+        cbClient.SelectedValue = m_lClientID
         ' The client is fixed to the one passed to the constructor.
         cbClient.Enabled = False
         ' Until this point cbClient_SelectedValueChanged does nothing. This keeps the binding from
@@ -810,7 +810,7 @@ Public Class fAppointment
                     apt = New ComponentGo.Calendars.Appointment
                     apt.Text = dr.Description
 
-                    apt.Start = CDate(m_oAppointment.BeginDT)
+                    apt.Start = m_oAppointment.BeginDT
                     apt.End = CDate(m_oAppointment.EndDT)
                     apt.ResourceIndex = iResource
                     apt.Tag = m_oAppointment.AppointmentID
@@ -818,7 +818,7 @@ Public Class fAppointment
                 Else
                     apt.Text = dr.Description
 
-                    apt.Start = CDate(m_oAppointment.BeginDT)
+                    apt.Start = m_oAppointment.BeginDT
                     apt.End = CDate(m_oAppointment.EndDT)
                     apt.ResourceIndex = iResource
                 End If
@@ -829,7 +829,7 @@ Public Class fAppointment
     End Sub
 
     Private Sub SetApptTime(ByVal ApptDT As DateTime, ByVal BayIndex As Short)
-        Dim oSettings As cSettingsGeneral = CType(m_oClientData.SettingsGeneral, cSettingsGeneral)
+        Dim oSettings As cSettingsGeneral = m_oClientData.SettingsGeneral
         ' The first call creates the appointment from the current form values. Later calls move
         ' only its time, end and bay, and the other fields are filled in at save time.
         If m_oAppointment Is Nothing Then
@@ -859,7 +859,7 @@ Public Class fAppointment
                     ' counts as null for cNull. Otherwise the existing ID is kept.
                     If cNull.IsNullVal(m_iAppointmentID) Then
                         .AppointmentID = oSettings.SaveNextAppointmentID()
-                        m_iAppointmentID = CInt(.AppointmentID)
+                        m_iAppointmentID = .AppointmentID
                     Else
                         .AppointmentID = m_iAppointmentID
                     End If
@@ -999,7 +999,7 @@ Public Class fAppointment
         If Not (m_oAppointment Is Nothing) Then
             ' When editing, the calendar opens on the appointment's day. Otherwise it opens on
             ' DefaultDate, which is the construction time unless it was set.
-            mcSelectDate.SelectionStart = CDate(m_oAppointment.BeginDT).Date
+            mcSelectDate.SelectionStart = m_oAppointment.BeginDT.Date
         Else
             mcSelectDate.SelectionStart = m_dDefaultDate.Date
             bGotoApptDate = True
@@ -1030,7 +1030,7 @@ Public Class fAppointment
                 cbVehicle.SelectedValue = m_oAppointment.VehicleID
                 cbNewVehicle.SelectedValue = m_oAppointment.NewVehicleID
                 m_lVehicleID = CLng(m_oAppointment.VehicleID)
-                m_iAppointmentID = CInt(m_oAppointment.AppointmentID)
+                m_iAppointmentID = m_oAppointment.AppointmentID
                 txtNote.Text = m_oAppointment.Note
                 Dim bayID As Integer = 0
                 For Each iT As cTupleID2 In m_arBays
@@ -1039,7 +1039,7 @@ Public Class fAppointment
                         Exit For
                     End If
                 Next
-                SetApptTime(CDate(m_oAppointment.BeginDT), CShort(bayID))
+                SetApptTime(m_oAppointment.BeginDT, CShort(bayID))
             Else
                 m_iAppointmentID = -1
                 If m_iCurrentServiceID > 0 Then

@@ -65,8 +65,8 @@ Public Class fAppointmentSelect
         If (lstAppointment.SelectedItems.Count > 0) Then
             Dim oAppointment As PlusDataTransfer.cOfflineAppointmentSnapshotDR = lstAppointment.SelectedItem
             ' CInt throws if the ID does not fit in an Integer.
-            m_iAppointmentID = CInt(oAppointment.AppointmentID)
-            m_iServiceID = CInt(oAppointment.ServiceID)
+            m_iAppointmentID = oAppointment.AppointmentID
+            m_iServiceID = oAppointment.ServiceID
             m_lNewVehicleID = oAppointment.NewVehicleID
             ' Setting DialogResult ends a ShowDialog call. The form is only hidden, so these
             ' fields stay readable.

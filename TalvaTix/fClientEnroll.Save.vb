@@ -49,7 +49,7 @@ Partial Public Class fClientEnroll
 
         ' The location is fixed when the form is built. A later change to the general settings
         ' does not affect an open form.
-        Dim oGeneralSetting As cSettingsGeneral = CType(m_oClientData.SettingsGeneral, cSettingsGeneral)
+        Dim oGeneralSetting As cSettingsGeneral = m_oClientData.SettingsGeneral
         m_iLocationID = oGeneralSetting.LocationID
 
     End Sub

@@ -127,7 +127,7 @@ Partial Public Class fDebug
         ' 14:00 local next service date is stored as 14:00 +00:00.
         Dim nextServiceDTO As DateTimeOffset = New DateTimeOffset(nextServiceDT.Ticks, TimeSpan.Zero)
         ' CInt throws when the value does not fit in an Integer, and then nothing is saved.
-        Dim U As Integer = CInt(m_oClientData.LoginDR.WebUserID)
+        Dim U As Integer = m_oClientData.LoginDR.WebUserID
 
         For Each serial As String In installChangeSerials
             Dim oDR As cInstallChangeDR = New cInstallChangeDR() With {.Action = changeType, .dtChangeDate = currentLocDT, _
@@ -216,7 +216,7 @@ Partial Public Class fDebug
         Dim currentLocDT As DateTime = Date.Now
         Dim nextServiceDT As DateTime = GetNextServiceDate()
         Dim nextServiceDTO As DateTimeOffset = New DateTimeOffset(nextServiceDT.Ticks, TimeSpan.Zero)
-        Dim U As Integer = CInt(m_oClientData.LoginDR.WebUserID)
+        Dim U As Integer = m_oClientData.LoginDR.WebUserID
         Dim oDR As cInstallChangeDR = New cInstallChangeDR() With {.Action = eInstallChangeType.INSTALL_REMOVE_REPLACED, .dtChangeDate = currentLocDT,
             .dtNextServiceDate = nextServiceDTO, .LocationID = Me.m_oLocationMe.LocationID, _
             .Serial = cameraSerialToRemove, .VehicleID = vehicleId, .WebUserID = U}

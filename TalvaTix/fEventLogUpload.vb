@@ -398,7 +398,7 @@ Public Class fEventLogUpload
 
         ' The location from the log picks the combo entry. The combo then decides the location
         ' that gets sent.
-        m_iLocationID = CInt(m_oLogFile.LocationID)
+        m_iLocationID = m_oLogFile.LocationID
         txtVehicleID.Text = m_oLogFile.VehicleID
         txtClientID.Text = m_oLogFile.ClientID
         txtOdometer.Text = CStr(m_oLogFile.Odometer)
@@ -418,7 +418,7 @@ Public Class fEventLogUpload
         Try
             ' SelectedIndex throws for a value outside the 9 entries built in Load. The Catch then
             ' falls back to position 1.
-            cboServiceID.SelectedIndex = CInt(m_oLogFile.EventLogServiceID)
+            cboServiceID.SelectedIndex = m_oLogFile.EventLogServiceID
         Catch e As Exception
             cboServiceID.SelectedIndex = 1 'Monitoring Check
         End Try
@@ -447,7 +447,7 @@ Public Class fEventLogUpload
             ' The viewer is modal, so Process is enabled only after it closes.
             With New fEventLogView(m_fMainForm, m_oClientData)
                 .EventLogFile = txtEventLogPath.Text
-                .Mileage = CInt(m_oLogFile.Odometer)
+                .Mileage = m_oLogFile.Odometer
                 .ShowDialog(Me)
                 .Dispose()
             End With

@@ -738,7 +738,7 @@ Public Class fFLT_ServiceSelect
             End If
             .DryGasBlowTime = m_oLocationMe.DryGasBlowTime
             .DryGasPurgeTime = m_oLocationMe.DryGasPurgeTime
-            .AdjustedSolution = (PlusDeviceHandler.Device.getAltitudeAdjustedSolutionValue(m_oLocationMe.Elevation, CDec(m_oClientData.SettingsGeneral.SolutionValue / 1000)))
+            .AdjustedSolution = (PlusDeviceHandler.Device.getAltitudeAdjustedSolutionValue(m_oLocationMe.Elevation, m_oClientData.SettingsGeneral.SolutionValue / 1000))
             .DryGasEnable = m_oLocationMe.DryGas
             .Altitude = m_oLocationMe.Elevation
 

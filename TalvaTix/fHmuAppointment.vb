@@ -351,11 +351,11 @@ Public Class fHmuAppointment
                 End If
                 .Note = txtNote.Text
                 If cbDuration.SelectedValue Is Nothing Then
-                    .EndDT = CDate(.BeginDT)
+                    .EndDT = .BeginDT
                 Else
                     ' Same quarter-hour rule as SetApptTime: a value of 3 ends the appointment 45
                     ' minutes after BeginDT. With no duration chosen, it ends when it begins.
-                    .EndDT = CDate(.BeginDT).AddMinutes(15 * cbDuration.SelectedValue)
+                    .EndDT = .BeginDT.AddMinutes(15 * cbDuration.SelectedValue)
                 End If
                 .AppointmentStatusID = AppointmentStatusID.Scheduled
 
@@ -675,7 +675,7 @@ Public Class fHmuAppointment
                 If letter Is Nothing Then
                     letter = New ComponentGo.Calendars.Appointment
                     letter.Text = oService.Description
-                    letter.Start = CDate(m_oAppointment.BeginDT)
+                    letter.Start = m_oAppointment.BeginDT
                     letter.End = CDate(m_oAppointment.EndDT)
                     ' If the appointment's bay is not in m_arBays, resource index 0 is used.
                     letter.ResourceIndex = iResourceID
@@ -684,7 +684,7 @@ Public Class fHmuAppointment
 
                 Else
                     letter.Text = oService.Description
-                    letter.Start = CDate(m_oAppointment.BeginDT)
+                    letter.Start = m_oAppointment.BeginDT
                     letter.End = CDate(m_oAppointment.EndDT)
                     letter.ResourceIndex = iResourceID
                 End If
@@ -738,7 +738,7 @@ Public Class fHmuAppointment
                 ' the known ID is stamped on it, so the Tag lookup in AddCurrentAppointment
                 ' matches.
                 If cNull.IsNullVal(m_iAppointmentID) Then
-                    m_iAppointmentID = CInt(.AppointmentID)
+                    m_iAppointmentID = .AppointmentID
                 Else
                     .AppointmentID = m_iAppointmentID
                 End If
@@ -984,7 +984,7 @@ Public Class fHmuAppointment
 
 
         If Not m_oAppointment Is Nothing Then
-            mcSelectDate.SelectionStart = CDate(m_oAppointment.BeginDT).Date
+            mcSelectDate.SelectionStart = m_oAppointment.BeginDT.Date
         Else
             mcSelectDate.SelectionStart = m_dDefaultDate.Date
             bSetAppTime = True
@@ -1019,7 +1019,7 @@ Public Class fHmuAppointment
 
             With m_oAppointment
                 cbService.SelectedValue = .ServiceID
-                m_iAppointmentID = CInt(.AppointmentID)
+                m_iAppointmentID = .AppointmentID
                 txtNote.Text = .Note
             End With
 
@@ -1032,7 +1032,7 @@ Public Class fHmuAppointment
                 End If
             Next
 
-            SetApptTime(CDate(m_oAppointment.BeginDT), BIndex)
+            SetApptTime(m_oAppointment.BeginDT, BIndex)
         Else ' m_oAppointment is nothing
             m_iAppointmentID = -1
             ' Only these current services are preselected; any other keeps the default.

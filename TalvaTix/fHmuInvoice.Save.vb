@@ -552,9 +552,9 @@ Partial Public Class fHmuInvoice
                 m_oClientData.m_oAppConfig.isConfigModeAUSProd OrElse
                 m_oClientData.m_oAppConfig.isConfigModeEUTest OrElse
                 m_oClientData.m_oAppConfig.isConfigModeEUProd Then
-                lblNextApptDT.Text = CDate(m_oNextAppointment.BeginDT).ToShortTimeString & " on " & CDate(m_oNextAppointment.BeginDT).ToString("dddd, dd MMMM, yyyy")
+                lblNextApptDT.Text = m_oNextAppointment.BeginDT.ToShortTimeString & " on " & m_oNextAppointment.BeginDT.ToString("dddd, dd MMMM, yyyy")
             Else
-                lblNextApptDT.Text = CDate(m_oNextAppointment.BeginDT).ToShortTimeString & " on " & CDate(m_oNextAppointment.BeginDT).ToString("dddd, MMMM dd, yyyy")
+                lblNextApptDT.Text = m_oNextAppointment.BeginDT.ToShortTimeString & " on " & m_oNextAppointment.BeginDT.ToString("dddd, MMMM dd, yyyy")
             End If
         Else
             lblNextApptDT.Text = ""

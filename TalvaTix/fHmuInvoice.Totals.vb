@@ -410,7 +410,7 @@ Partial Public Class fHmuInvoice
                 Dim dPriorPayments As Decimal = GetHistoricalPaymentTotalLast3Days()
                 Dim dTotalPaid As Decimal = Decimal.Round(dCurrentPayment + dPriorPayments, 2, MidpointRounding.AwayFromZero)
 
-                Dim dMinPayment = CDec(m_oClientData.LSWebService.LocationGetMinimumPayment(m_oClientData.GetLocationIDCur, m_oClientData.GetJurisdictionID))
+                Dim dMinPayment = m_oClientData.LSWebService.LocationGetMinimumPayment(m_oClientData.GetLocationIDCur, m_oClientData.GetJurisdictionID)
                 dMinPayment = Decimal.Round(dMinPayment, 2, MidpointRounding.AwayFromZero)
 
                 ' The minimum is capped at the amount due. For example, a minimum of 50 with 30

@@ -159,7 +159,7 @@ Partial Public Class fInvoice
             ' appointment.
             If (fAppt.Appointment IsNot Nothing) Then
                 m_oNextAppointment = fAppt.Appointment
-                m_oBusi.NextAppointmentDT = CType(Me.m_oNextAppointment.BeginDT, DateTime)
+                m_oBusi.NextAppointmentDT = Me.m_oNextAppointment.BeginDT
                 butNextAppt.Text = m_oClientData.LangResource.GetTextC(ResTextClient.Update)
             End If
             fAppt.Dispose()
@@ -172,9 +172,9 @@ Partial Public Class fInvoice
             ' AUS and EU modes put the day before the month, as "dddd, dd MMMM, yyyy". Other modes
             ' use "dddd, MMMM dd, yyyy".
             If (m_oClientData.m_oAppConfig.isConfigModeAUSTest OrElse m_oClientData.m_oAppConfig.isConfigModeAUSProd OrElse m_oClientData.m_oAppConfig.isConfigModeEUTest OrElse m_oClientData.m_oAppConfig.isConfigModeEUProd) Then
-                lblNextApptDT.Text = CType(m_oNextAppointment.BeginDT, Date).ToShortTimeString() & " on " & (CType(m_oNextAppointment.BeginDT, Date).ToString("dddd, dd MMMM, yyyy"))
+                lblNextApptDT.Text = m_oNextAppointment.BeginDT.ToShortTimeString() & " on " & (m_oNextAppointment.BeginDT.ToString("dddd, dd MMMM, yyyy"))
             Else
-                lblNextApptDT.Text = CType(m_oNextAppointment.BeginDT, Date).ToShortTimeString() & " on " & (CType(m_oNextAppointment.BeginDT, Date).ToString("dddd, MMMM dd, yyyy"))
+                lblNextApptDT.Text = m_oNextAppointment.BeginDT.ToShortTimeString() & " on " & (m_oNextAppointment.BeginDT.ToString("dddd, MMMM dd, yyyy"))
             End If
 
         Else

@@ -273,7 +273,7 @@ Partial Public Class fInvoice
 
         ' The total owed is invoice plus previous balance plus adjustments, rounded half away from
         ' zero, so 10.005 becomes 10.01.
-        Dim dTotal As Decimal = Math.Round(CDec(m_oBusi.InvoiceAmt + m_oBusi.PrevBal + m_oBusi.TotalAdjustment), 2, MidpointRounding.AwayFromZero)
+        Dim dTotal As Decimal = Math.Round(m_oBusi.InvoiceAmt + m_oBusi.PrevBal + m_oBusi.TotalAdjustment, 2, MidpointRounding.AwayFromZero)
 
         ' Don't enforce minimum payment rules in disconnected mode
         If dTotal > 0 AndAlso m_oClientData.IsOnline = True Then

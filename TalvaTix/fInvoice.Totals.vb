@@ -282,17 +282,17 @@ Partial Public Class fInvoice
         ' m_bAutoLoading stays True only while the total fields and the next service date are
         ' being written.
         m_bAutoLoading = True
-        txtSubtotal.Text = cFormatter.RoundCurrency(CDec(Me.m_oBusi.TaxableAmt + Me.m_oBusi.NonTaxAmt)).ToString("C")
-        txtTaxes.Text = cFormatter.RoundCurrency(CDec(m_oBusi.TotalTax)).ToString("C")
-        txtPreviousBalance.Text = cFormatter.RoundCurrency(CDec(m_oBusi.PrevBal)).ToString("C")
-        txtInvoiceTotal.Text = cFormatter.RoundCurrency(CDec(Me.m_oBusi.InvoiceAmt + Me.m_oBusi.PrevBal)).ToString("C")
+        txtSubtotal.Text = cFormatter.RoundCurrency(Me.m_oBusi.TaxableAmt + Me.m_oBusi.NonTaxAmt).ToString("C")
+        txtTaxes.Text = cFormatter.RoundCurrency(m_oBusi.TotalTax).ToString("C")
+        txtPreviousBalance.Text = cFormatter.RoundCurrency(m_oBusi.PrevBal).ToString("C")
+        txtInvoiceTotal.Text = cFormatter.RoundCurrency(Me.m_oBusi.InvoiceAmt + Me.m_oBusi.PrevBal).ToString("C")
         txtTotalAdjustments.Text = cFormatter.RoundCurrency(m_oBusi.TotalAdjustment).ToString("C")
         txtTotalPayments.Text = cFormatter.RoundCurrency(m_oBusi.TotalPayment).ToString("C")
         ' New balance = invoice + previous balance - payments + adjustments. For example 100 + 20
         ' - 50 + 5 = 75. Adjustments are added as their stored total.
-        txtNewAccountBalance.Text = cFormatter.RoundCurrency(CDec(Me.m_oBusi.InvoiceAmt + Me.m_oBusi.PrevBal - Me.m_oBusi.TotalPayment + Me.m_oBusi.TotalAdjustment)).ToString("C")
+        txtNewAccountBalance.Text = cFormatter.RoundCurrency(Me.m_oBusi.InvoiceAmt + Me.m_oBusi.PrevBal - Me.m_oBusi.TotalPayment + Me.m_oBusi.TotalAdjustment).ToString("C")
         ' The stored balance is the unrounded value. The text box shows the rounded one.
-        m_dAccountBalance = CDec(Me.m_oBusi.InvoiceAmt + Me.m_oBusi.PrevBal - Me.m_oBusi.TotalPayment + Me.m_oBusi.TotalAdjustment)
+        m_dAccountBalance = Me.m_oBusi.InvoiceAmt + Me.m_oBusi.PrevBal - Me.m_oBusi.TotalPayment + Me.m_oBusi.TotalAdjustment
         If Not cNull.IsNullVal(m_oBusi.NextServiceDate) Then
             dtNextServiceDate.Value = m_oBusi.NextServiceDate
         End If

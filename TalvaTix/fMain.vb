@@ -900,7 +900,7 @@ Public Class fMain
         End If
 
 
-        ShowSystemMessages(CInt(m_oClientData.LoginDR.WebUserID), SystemMessageTypeID.StartupMessage, Me, m_oClientData.GetLocationIDCur)
+        ShowSystemMessages(m_oClientData.LoginDR.WebUserID, SystemMessageTypeID.StartupMessage, Me, m_oClientData.GetLocationIDCur)
 
         ' show expiration if less than 14 days
         If (m_oClientData.m_oAppConfig.ConfigMode.ToUpper = ConfigMode.DEV.ToString) OrElse

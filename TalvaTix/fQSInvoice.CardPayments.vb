@@ -49,9 +49,9 @@ Partial Public Class fQSInvoice
             OrElse m_oClientData.m_oAppConfig.isConfigModeAUSProd() _
             OrElse m_oClientData.m_oAppConfig.isConfigModeEUTest() _
             OrElse m_oClientData.m_oAppConfig.isConfigModeEUProd() Then
-                lblNextApptDT.Text = CDate(m_oNextAppointment.BeginDT).ToShortTimeString & " on " & CDate(m_oNextAppointment.BeginDT).ToString("dddd, dd MMMM, yyyy")
+                lblNextApptDT.Text = m_oNextAppointment.BeginDT.ToShortTimeString & " on " & m_oNextAppointment.BeginDT.ToString("dddd, dd MMMM, yyyy")
             Else
-                lblNextApptDT.Text = CDate(m_oNextAppointment.BeginDT).ToShortTimeString & " on " & CDate(m_oNextAppointment.BeginDT).ToString("dddd, MMMM dd, yyyy")
+                lblNextApptDT.Text = m_oNextAppointment.BeginDT.ToShortTimeString & " on " & m_oNextAppointment.BeginDT.ToString("dddd, MMMM dd, yyyy")
             End If
         Else
             lblNextApptDT.Text = ""

@@ -173,8 +173,8 @@ Partial Public Class fQSInvoice
 
         ' The stored balance is not rounded, unlike the displayed one. Example: invoice 100,
         ' previous 20, payments 50, adjustments -10 gives 60.
-        m_dAccountBalance = CDec(Me.m_oBusi.InvoiceAmt + Me.m_oBusi.PrevBal - Me.m_oBusi.TotalPayment + _
-                                 Me.m_oBusi.TotalAdjustment)
+        m_dAccountBalance = Me.m_oBusi.InvoiceAmt + Me.m_oBusi.PrevBal - Me.m_oBusi.TotalPayment + _
+                                 Me.m_oBusi.TotalAdjustment
 
         'update next service
         If Not cNull.IsNullVal(Me.m_oBusi.NextServiceDate) Then

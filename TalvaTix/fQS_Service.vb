@@ -470,7 +470,7 @@ Implements iQSServiceView
                     myReportViewer.ClientLastName = RecentReadings.ClientLastName
                     myReportViewer.client = m_oClientData
                     myReportViewer.eventlog = RecentReadings
-                    myReportViewer.odometer = CInt(RecentReadings.Odometer)
+                    myReportViewer.odometer = RecentReadings.Odometer
                     myReportViewer.ShowDialog(Me)
 
                     ' After the modal viewer closes, the photo files and client image it left

@@ -91,7 +91,7 @@ Partial Public Class fQS_ServiceSelect
       ' without closing the form.
       If WSUtils.WSRetry(Sub()
                            liAppointmentDR = m_oClientData.LSWebService.GetClientAppointments(m_oClientData.DataWebSession, m_iJurisdictionID,
-                                                                                              m_oServiceItems.ClientID, CInt(m_oClientData.LoginDR.WebUserID))
+                                                                                              m_oServiceItems.ClientID, m_oClientData.LoginDR.WebUserID)
                          End Sub, 3, 3000) = False Then
         bDisconnected = True
         Exit Sub

@@ -504,7 +504,7 @@ Partial Public Class fQS_ServiceSelect
         With oCalProps
             ' The stored solution value is divided by 1000, so a setting of 80 becomes 0.080. The
             ' altitude-adjusted value below starts from the same figure.
-            .Solution = CDec(m_oClientData.SettingsGeneral.SolutionValue / 1000)
+            .Solution = m_oClientData.SettingsGeneral.SolutionValue / 1000
             ' A location with no tolerance set falls back to 0.005.
             If IsNothing(m_oLocationMe.CalTolerance) Then
                 .Tolerance = 0.005D
@@ -513,7 +513,7 @@ Partial Public Class fQS_ServiceSelect
             End If
             .DryGasBlowTime = m_oLocationMe.DryGasBlowTime
             .DryGasPurgeTime = m_oLocationMe.DryGasPurgeTime
-            .AdjustedSolution = CDec(Device.getAltitudeAdjustedSolutionValue(m_oLocationMe.Elevation, CDec(m_oClientData.SettingsGeneral.SolutionValue / 1000)))
+            .AdjustedSolution = Device.getAltitudeAdjustedSolutionValue(m_oLocationMe.Elevation, m_oClientData.SettingsGeneral.SolutionValue / 1000)
             .DryGasEnable = m_oLocationMe.DryGas
             .Altitude = m_oLocationMe.Elevation
             ' These rise, baseline, temperature and interval limits are fixed for every location;

@@ -519,7 +519,7 @@ Partial Public Class fServiceR
                             'WI-30462 - USABILITY - Location=COLORADO Add confirmation when clicking download final data that asks technician is they're positive for a state where the service is not authorized					 
                             Dim fAllowFinalDownload As DialogResult = MessageBox.Show(m_oClientData.LangResource.GetTextC(PlusResource.ResTextClient.Finaldownloadisnotauthorizedthisactionwillbeanoticationdowboadwillbesentasttate), m_oClientData.LangResource.GetTextC(PlusResource.ResTextClient.FinalDownloadNotAuthorized), MessageBoxButtons.YesNo)
                             If fAllowFinalDownload <> DialogResult.Yes Then
-                                MessageBox.Show(CStr(m_oClientData.LangResource.GetTextC(ResTextClient.Downloadrequestunsupportedaretryscheduledfornextbusiness)))
+                                MessageBox.Show(m_oClientData.LangResource.GetTextC(ResTextClient.Downloadrequestunsupportedaretryscheduledfornextbusiness))
                                 If m_oClientData.IsOnline() Then
                                     m_oClientData.LSWebService.AddClientComment(m_oClientData.DataWebSession, m_iClientID, m_oClientData.GetJurisdictionID, m_oClientData.LoginDR.WebUserID, m_oClientData.LoginDR.FullName & " noted that the final download on " & Date.Now.ToShortDateString & " was not authorized by the state.")
                                 End If

@@ -521,7 +521,7 @@ Partial Public Class fServiceR
         Dim oProperties As New cCalibrationProperties
         With oProperties
             ' Divided by 1000, so a setting of 80 becomes 0.080 as Decimal.
-            .Solution = CType(m_oClientData.SettingsGeneral.SolutionValue / 1000, Decimal)
+            .Solution = m_oClientData.SettingsGeneral.SolutionValue / 1000
             If IsNothing(m_oLocationMe.CalTolerance) Then
                 ' This is the default tolerance when the location has none set.
                 .Tolerance = 0.005
@@ -532,7 +532,7 @@ Partial Public Class fServiceR
             .DryGasPurgeTime = m_oLocationMe.DryGasPurgeTime
             .DryGasEnable = m_oLocationMe.DryGas
             ' Uses the same scaled solution value, adjusted for the location's elevation.
-            .AdjustedSolution = CType(Device.getAltitudeAdjustedSolutionValue(m_oLocationMe.Elevation, CType(m_oClientData.SettingsGeneral.SolutionValue / 1000, Decimal)), Decimal)
+            .AdjustedSolution = Device.getAltitudeAdjustedSolutionValue(m_oLocationMe.Elevation, m_oClientData.SettingsGeneral.SolutionValue / 1000)
             .Altitude = m_oLocationMe.Elevation
             ' These limits are fixed here and are not taken from location settings.
             .MinRise = 25

@@ -90,7 +90,7 @@ Public Class fSettingsGeneral
             txtLogDirectory.Text &= "\"
         End If
 
-        With DirectCast(Me.m_oClientData.SettingsGeneral, cSettingsGeneral)
+        With Me.m_oClientData.SettingsGeneral
 
             .HandsetComm = cboHandsetComm.Text
             .DryGasComm = cboDryGasComm.Text
@@ -161,7 +161,7 @@ Public Class fSettingsGeneral
     End Sub
 
     Private Sub LoadLocalSettings()
-        With DirectCast(Me.m_oClientData.SettingsGeneral, cSettingsGeneral)
+        With Me.m_oClientData.SettingsGeneral
             cboHandsetComm.Text = .HandsetComm
             cboDryGasComm.Text = .DryGasComm
             txtLogDirectory.Text = .EventLogDirAppData

@@ -468,7 +468,7 @@ Public Class fWebBrowser
         Try
             Dim oSettings As PlusClientData.cSettingsGeneral = m_oClientData.SettingsGeneral
             If m_oProgressBar IsNot Nothing Then m_oProgressBar.Visible = False
-            Select Case PlusCommon.cURL.GetFileName(CStr(e.Url.AbsolutePath.ToLower))
+            Select Case PlusCommon.cURL.GetFileName(e.Url.AbsolutePath.ToLower)
                 Case "userlogin.aspx"
                     Dim aQueryParams() As String = e.Url.Query.Substring(1, e.Url.Query.Length - 1).Split(CChar("&"))
                     For Each sQueryParam As String In aQueryParams
