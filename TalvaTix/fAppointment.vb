@@ -1033,9 +1033,9 @@ Public Class fAppointment
                 m_iAppointmentID = m_oAppointment.AppointmentID
                 txtNote.Text = m_oAppointment.Note
                 Dim bayID As Integer = 0
-                For Each iT As cTupleID2 In m_arBays
-                    If iT.ID = m_oAppointment.BayID Then
-                        bayID = iT.ID2
+                For Each bayTuple As cTupleID2 In m_arBays
+                    If bayTuple.ID = m_oAppointment.BayID Then
+                        bayID = bayTuple.ID2
                         Exit For
                     End If
                 Next
@@ -1072,14 +1072,14 @@ Public Class fAppointment
                 ' every bay has a booking at dt, the search moves 15 minutes later and scans
                 ' again.
                 Do
-                    For Each iT As cTupleID2 In m_arBays
-                        currentBayIndex = iT.ID2
+                    For Each bayTuple As cTupleID2 In m_arBays
+                        currentBayIndex = bayTuple.ID2
                         ' m_filteredApptList holds only bookings dated today, not bookings for the
                         ' date in mcSelectDate. This matches a search that starts from the current
                         ' time.
                         If Not (m_filteredApptList Is Nothing) AndAlso
                              m_filteredApptList.Any(Function(a) (a.BeginDT = dt OrElse (a.BeginDT < dt AndAlso a.EndDT > dt)) AndAlso
-                                                              (a.BayID = iT.ID)) Then
+                                                              (a.BayID = bayTuple.ID)) Then
                             bFound = True
                         Else
                             bFound = False

@@ -127,12 +127,12 @@ Partial Public Class fDebug
         ' 14:00 local next service date is stored as 14:00 +00:00.
         Dim nextServiceDTO As DateTimeOffset = New DateTimeOffset(nextServiceDT.Ticks, TimeSpan.Zero)
         ' CInt throws when the value does not fit in an Integer, and then nothing is saved.
-        Dim U As Integer = m_oClientData.LoginDR.WebUserID
+        Dim iWebUserID As Integer = m_oClientData.LoginDR.WebUserID
 
         For Each serial As String In installChangeSerials
             Dim oDR As cInstallChangeDR = New cInstallChangeDR() With {.Action = changeType, .dtChangeDate = currentLocDT, _
                 .dtNextServiceDate = nextServiceDTO, .LocationID = Me.m_oLocationMe.LocationID, _
-                .Serial = serial, .VehicleID = vehicleId, .WebUserID = U}
+                .Serial = serial, .VehicleID = vehicleId, .WebUserID = iWebUserID}
             ' Matching is by value, so any serial equal to the FC100 relay serial is sent as
             ' INSTALL_REMOVE_SELECT_HS when authorizing LSAT, not only the entry added for the
             ' relay. While relay100serial is still empty, only an empty serial can match.
@@ -216,10 +216,10 @@ Partial Public Class fDebug
         Dim currentLocDT As DateTime = Date.Now
         Dim nextServiceDT As DateTime = GetNextServiceDate()
         Dim nextServiceDTO As DateTimeOffset = New DateTimeOffset(nextServiceDT.Ticks, TimeSpan.Zero)
-        Dim U As Integer = m_oClientData.LoginDR.WebUserID
+        Dim iWebUserID As Integer = m_oClientData.LoginDR.WebUserID
         Dim oDR As cInstallChangeDR = New cInstallChangeDR() With {.Action = eInstallChangeType.INSTALL_REMOVE_REPLACED, .dtChangeDate = currentLocDT,
             .dtNextServiceDate = nextServiceDTO, .LocationID = Me.m_oLocationMe.LocationID, _
-            .Serial = cameraSerialToRemove, .VehicleID = vehicleId, .WebUserID = U}
+            .Serial = cameraSerialToRemove, .VehicleID = vehicleId, .WebUserID = iWebUserID}
         m_oClientData.GetManifestWork.SaveManifestObject(ManifestItemType.InstallChange, oDR, m_oClientData.LoginDR.WebUserID)
     End Sub
 
