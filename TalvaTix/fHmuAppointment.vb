@@ -1047,7 +1047,6 @@ Public Class fHmuAppointment
         End If
 
 
-        Dim l As Integer = m_iClientTypeId
         If Not m_bFromInvoice AndAlso m_oAppointment Is Nothing Then
             ' Rounds down to the quarter hour, so 10:44 becomes 10:30. It then steps 15 minutes
             ' while every bay already has one of today's non-cancelled appointments beginning
