@@ -218,15 +218,15 @@ Partial Public Class fQS_ServiceSelect
         If m_oClientData.IsOnline AndAlso TypeOf m_oDevice Is FC250 Then 'Ensure that the correct handset brand is being used.
           Dim handsetID = m_oClientData.LSWebService.QS_GetClientBrandID(m_oClientData.DataWebSession, fVehicleSelectionWindow.ClientID, m_oClientData.GetJurisdictionID)
           Select Case handsetID
-            Case 3
-              If m_oDevice.manufacturerID <> 2 Then
+            Case PlusDomain.BrandID.Alremex
+              If m_oDevice.manufacturerID <> L250_DLL.Protocol.Engineering.ManufacturingConfig.ALREMEX Then
                 MessageBox.Show(m_oClientData.LangResource.GetTextC(ResTextClient.qs_wrong_handset_Active5))
                 m_oDevice.Disconnect()
                 Me.Close()
                 Exit Sub
               End If
-            Case 1
-              If m_oDevice.manufacturerID <> 1 Then
+            Case PlusDomain.BrandID.CydeZo
+              If m_oDevice.manufacturerID <> L250_DLL.Protocol.Engineering.ManufacturingConfig.CYDEZO Then
                 MessageBox.Show(m_oClientData.LangResource.GetTextC(ResTextClient.qs_wrong_handset_Sagemcom))
                 m_oDevice.Disconnect()
                 Me.Close()
