@@ -687,7 +687,7 @@ Public Class fAppointment
     Private Sub BindClientDropDown()
         ' Prevent btnSelectDT_Click (aka CbBays SelectedIndexChanged) from being fired
         m_bIsLoading = True
-        Dim sNameSuffix As List(Of cTupleID) = m_oClientData.GetDataStatic.GetNameSuffixList()
+        Dim lNameSuffix As List(Of cTupleID) = m_oClientData.GetDataStatic.GetNameSuffixList()
         ' *** Bind cbClients with Clients 
         ' *** For Installed directly or through a sale
         Dim retList As List(Of cOfflineSnapshotDR) = m_oClientData.GetDataLocation(CType(m_iClientLocationID, LocationID)).LoadSnapshotsList()
@@ -700,7 +700,7 @@ Public Class fAppointment
             retList = (From r In retList Order By r.ClientID).ToList
             For Each dr As cOfflineSnapshotDR In retList
                 If dr.ClientID <> lngTempID Then
-                    clientDDItem = dr.LastName & m_oClientData.GetDataStatic.GetNameSuffixWithSpace(dr.NameSuffixID, sNameSuffix)
+                    clientDDItem = dr.LastName & m_oClientData.GetDataStatic.GetNameSuffixWithSpace(dr.NameSuffixID, lNameSuffix)
                     clientDDItem = clientDDItem & ", " & dr.FirstName & " " & dr.MidName
                     clientDDItem = clientDDItem & " (" & dr.ClientID & ") "
                     q.Add(New cTupleLong(dr.ClientID, clientDDItem))
@@ -733,7 +733,7 @@ Public Class fAppointment
                 If mItem.TransactionType = ManifestItemEnum.KA_MANIFEST_Client Then
                     Dim oClient As cClient = m_oClientData.GetManifestWork().LoadTransactionObject(Of cClient)(mItem)
                     If Not oClient Is Nothing Then
-                        clientDDItem = oClient.LastName & m_oClientData.GetDataStatic.GetNameSuffixWithSpace(CInt(oClient.NameSuffixID), sNameSuffix)
+                        clientDDItem = oClient.LastName & m_oClientData.GetDataStatic.GetNameSuffixWithSpace(CInt(oClient.NameSuffixID), lNameSuffix)
                         clientDDItem = clientDDItem & ", " & oClient.FirstName & " " & oClient.MidName
                         clientDDItem &= " (" & oClient.ClientID & ") "
                         q.Add(New cTupleLong(CLng(oClient.ClientID), clientDDItem))

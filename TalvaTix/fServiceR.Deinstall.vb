@@ -215,8 +215,8 @@ Partial Class fServiceR
                     ' throws if the rule value cannot be converted.
                     If Not oFinalEventlog Is Nothing Then bDownloadAllEOP = CBool(oFinalEventlog.Value)
                     If bDownloadAllEOP Then
-                        Dim sFinalCheck As DialogResult = MessageBox.Show(m_oClientData.LangResource.GetTextC(3437), m_oClientData.LangResource.GetTextC(3436), MessageBoxButtons.YesNo)
-                        Select Case sFinalCheck
+                        Dim eFinalCheck As DialogResult = MessageBox.Show(m_oClientData.LangResource.GetTextC(3437), m_oClientData.LangResource.GetTextC(3436), MessageBoxButtons.YesNo)
+                        Select Case eFinalCheck
                             Case Windows.Forms.DialogResult.Yes
                                 m_bFinalDownload = True
                                 ' For this conviction state a Yes still needs a second
@@ -357,8 +357,8 @@ Partial Class fServiceR
                     Dim bDownloadAllEOP As Boolean = False
                     If Not oFinalEventlog Is Nothing Then bDownloadAllEOP = CBool(oFinalEventlog.Value)
                     If bDownloadAllEOP Then
-                        Dim sFinalCheck As DialogResult = MessageBox.Show(m_oClientData.LangResource.GetTextC(3437), m_oClientData.LangResource.GetTextC(3436), MessageBoxButtons.YesNo)
-                        Select Case sFinalCheck
+                        Dim eFinalCheck As DialogResult = MessageBox.Show(m_oClientData.LangResource.GetTextC(3437), m_oClientData.LangResource.GetTextC(3436), MessageBoxButtons.YesNo)
+                        Select Case eFinalCheck
                             Case Windows.Forms.DialogResult.Yes
                                 m_bFinalDownload = True
                                 If m_oClientSnapshot.ConvictionStateID = PlusDomain.RegionID.CT_STATE And m_bFinalDownload Then

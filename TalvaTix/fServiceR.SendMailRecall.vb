@@ -242,14 +242,14 @@ Partial Public Class fServiceR
                     If m_oClientSnapshot.Indigent = True AndAlso m_oClientData.GetJurisdictionID <> JurisdictionID.NM Then
                         MessageBox.Show(m_oClientData.LangResource.GetTextC(ResTextClient.VoucherNotIssuedThisClientIsIndigent_), m_oClientData.LangResource.GetTextC(ResTextClient.Warning_), MessageBoxButtons.OK)
                     Else
-                        Dim lContInvID As Integer = m_oClientData.LSWebService.SaveContractorInvoice(m_oClientData.DataWebSession, m_iClientID, m_iVehicleID, m_oClientData.GetLocationIDCur, m_oInterlock.LogServiceDate, ServiceID.SendMail, m_oClientData.LoginDR.WebUserID, m_oClientData.GetJurisdictionID)
+                        Dim iContInvID As Integer = m_oClientData.LSWebService.SaveContractorInvoice(m_oClientData.DataWebSession, m_iClientID, m_iVehicleID, m_oClientData.GetLocationIDCur, m_oInterlock.LogServiceDate, ServiceID.SendMail, m_oClientData.LoginDR.WebUserID, m_oClientData.GetJurisdictionID)
 
                         ' A zero or negative invoice ID is treated as a failed invoice.
-                        If lContInvID > 0 Then
+                        If iContInvID > 0 Then
                             ' Built by plain concatenation with no URL encoding. Enum values go in
                             ' as their numbers. BeginDT follows the current culture's short date
                             ' format, so the same date can read differently on different machines.
-                            Dim sAddress As String = "reporting.aspx?mode=run&ID=816&ClientID=" & m_iClientID & "&SPIDs=" & m_oClientData.GetLocationIDCur() & "&BeginDT=" & m_oInterlock.LogServiceDate.ToShortDateString() & "&ServiceID=" & ServiceID.SendMail & "&ContractorInvoiceID=" & lContInvID & "&VehicleID=" & m_iVehicleID & "&ServicePaymentID=" & enumServicePaymentID.DeviceMonitorCalibration
+                            Dim sAddress As String = "reporting.aspx?mode=run&ID=816&ClientID=" & m_iClientID & "&SPIDs=" & m_oClientData.GetLocationIDCur() & "&BeginDT=" & m_oInterlock.LogServiceDate.ToShortDateString() & "&ServiceID=" & ServiceID.SendMail & "&ContractorInvoiceID=" & iContInvID & "&VehicleID=" & m_iVehicleID & "&ServicePaymentID=" & enumServicePaymentID.DeviceMonitorCalibration
 
                             Dim frmBrowser As fWebBrowser = m_fMainForm.CreateWebBrowserDlg(sAddress)
                             AddHandler frmBrowser.ServerEvent, AddressOf Handle_ServerEvent
@@ -480,10 +480,10 @@ Partial Public Class fServiceR
                         ' Direct pay is checked against ServiceID.SendMail, while the invoice and
                         ' the report URL use DeviceServiceFEP_NC1_Monitor. The invoice call and
                         ' the URL must keep the same ID.
-                        Dim lContInvID As Integer = m_oClientData.LSWebService.SaveContractorInvoice(m_oClientData.DataWebSession, m_iClientID, m_iVehicleID, m_oClientData.GetLocationIDCur, m_oInterlock.LogServiceDate, ServiceID.DeviceServiceFEP_NC1_Monitor, m_oClientData.LoginDR.WebUserID, m_oClientData.GetJurisdictionID)
+                        Dim iContInvID As Integer = m_oClientData.LSWebService.SaveContractorInvoice(m_oClientData.DataWebSession, m_iClientID, m_iVehicleID, m_oClientData.GetLocationIDCur, m_oInterlock.LogServiceDate, ServiceID.DeviceServiceFEP_NC1_Monitor, m_oClientData.LoginDR.WebUserID, m_oClientData.GetJurisdictionID)
 
-                        If lContInvID > 0 Then
-                            Dim sAddress As String = "reporting.aspx?mode=run&ID=816&ClientID=" & m_iClientID & "&SPIDs=" & m_oClientData.GetLocationIDCur() & "&BeginDT=" & m_oInterlock.LogServiceDate.ToShortDateString() & "&ServiceID=" & ServiceID.DeviceServiceFEP_NC1_Monitor & "&ContractorInvoiceID=" & lContInvID & "&VehicleID=" & m_iVehicleID & "&ServicePaymentID=" & enumServicePaymentID.InstallOnTimeService
+                        If iContInvID > 0 Then
+                            Dim sAddress As String = "reporting.aspx?mode=run&ID=816&ClientID=" & m_iClientID & "&SPIDs=" & m_oClientData.GetLocationIDCur() & "&BeginDT=" & m_oInterlock.LogServiceDate.ToShortDateString() & "&ServiceID=" & ServiceID.DeviceServiceFEP_NC1_Monitor & "&ContractorInvoiceID=" & iContInvID & "&VehicleID=" & m_iVehicleID & "&ServicePaymentID=" & enumServicePaymentID.InstallOnTimeService
 
                             Dim frmBrowser As fWebBrowser = m_fMainForm.CreateWebBrowserDlg(sAddress)
                             AddHandler frmBrowser.ServerEvent, AddressOf Handle_ServerEvent
