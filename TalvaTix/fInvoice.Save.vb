@@ -177,24 +177,24 @@ Partial Public Class fInvoice
 
         'Check to save for the Next Check In date.
         If m_oVehicleSnapshot.ConvictionStateID = StateID.MA AndAlso m_oVehicleSnapshot.ProgramTypeID <> ProgramTypeID.Voluntary AndAlso m_iServiceID <> ServiceID.StaticRamp AndAlso m_iServiceID <> ServiceID.ServiceReminder Then
-            Dim oNextCheckInDate As DateTime = m_oClientData.LSWebService.GetMaxNextCheckInDate(m_oClientData.DataWebSession, m_lVehicleID, m_oClientData.GetJurisdictionID, m_oClientData.LoginDR.WebUserID)
+            Dim dNextCheckInDate As DateTime = m_oClientData.LSWebService.GetMaxNextCheckInDate(m_oClientData.DataWebSession, m_lVehicleID, m_oClientData.GetJurisdictionID, m_oClientData.LoginDR.WebUserID)
 
             If m_iServiceID = ServiceID.InstallPrimary Or m_iServiceID = ServiceID.InstallPrimaryCellular Then
                 Dim oLocation As cLocationDR = m_oClientData.GetLocationDR(m_oClientData.GetLocationIDCur())
                 ' Installs replace the web service value with today plus 30 days, so the window
                 ' becomes days 25 to 30 from today.
-                oNextCheckInDate = DateTime.Now.Date.AddDays(30)
+                dNextCheckInDate = DateTime.Now.Date.AddDays(30)
             End If
 
             If m_iServiceID <> ServiceID.ServiceReminder Then
                 ' MinValue means no check-in date came back for this vehicle, so the window check
                 ' is skipped entirely.
-                If oNextCheckInDate <> DateTime.MinValue Then
+                If dNextCheckInDate <> DateTime.MinValue Then
                     ' The next service date must fall in a five-day window ending on the check-in
                     ' date. If the check-in is day 20 of a month, days 15 to 20 pass, and day 14
                     ' or day 21 opens the override flow.
-                    If (m_oBusi.NextServiceDate.Date < oNextCheckInDate.Date.AddDays(-5)) Or (m_oBusi.NextServiceDate.Date > oNextCheckInDate.Date) Then
-                        MsgBox(m_oClientData.LangResource.GetTextC(ResTextClient.fInvoice_CheckSaveWarnings_MANCIWarning1) & oNextCheckInDate.Date.AddDays(-5).ToShortDateString() & m_oClientData.LangResource.GetTextC(ResTextClient.fInvoice_CheckSaveWarnings_MANCIWarning2) & oNextCheckInDate.Date.ToShortDateString() & m_oClientData.LangResource.GetTextC(ResTextClient.fInvoice_CheckSaveWarnings_MANCIWarning3))
+                    If (m_oBusi.NextServiceDate.Date < dNextCheckInDate.Date.AddDays(-5)) Or (m_oBusi.NextServiceDate.Date > dNextCheckInDate.Date) Then
+                        MsgBox(m_oClientData.LangResource.GetTextC(ResTextClient.fInvoice_CheckSaveWarnings_MANCIWarning1) & dNextCheckInDate.Date.AddDays(-5).ToShortDateString() & m_oClientData.LangResource.GetTextC(ResTextClient.fInvoice_CheckSaveWarnings_MANCIWarning2) & dNextCheckInDate.Date.ToShortDateString() & m_oClientData.LangResource.GetTextC(ResTextClient.fInvoice_CheckSaveWarnings_MANCIWarning3))
                         If m_bAllowMASkipDate Then
                             Dim oPwdPrompt As New fPassword(m_oClientData)
                             oPwdPrompt.ShowDialog()
@@ -242,14 +242,14 @@ Partial Public Class fInvoice
         End If
 
         If m_oBusi.ManualServiceDate Then
-            Dim iKK As DateTime = Date.Now
-            Dim kk As DateTime = dtNextServiceDate.Value
+            Dim dNow As DateTime = Date.Now
+            Dim dNextServiceDate As DateTime = dtNextServiceDate.Value
             ' Abs makes both past and future dates count, so with a 30-day interval, a date 45
             ' days either side of today is rejected unless a card is active.
-            Dim iDayDiff As Integer = Math.Abs((iKK - kk).Days)
+            Dim iDayDiff As Integer = Math.Abs((dNow - dNextServiceDate).Days)
             If iDayDiff > m_iLocationMonitoringIntvl Then
                 If Not bActiveCard Then
-                    MsgBox(m_oClientData.LangResource.GetTextC(ResTextClient.InvoiceMsg_MonitorDateError1) & m_iLocationMonitoringIntvl & m_oClientData.LangResource.GetTextC(ResTextClient.InvoiceMsg_MonitorDateError2) & iKK.Date.ToShortDateString() & m_oClientData.LangResource.GetTextC(ResTextClient.fInvoice_ManualDate_Reason),
+                    MsgBox(m_oClientData.LangResource.GetTextC(ResTextClient.InvoiceMsg_MonitorDateError1) & m_iLocationMonitoringIntvl & m_oClientData.LangResource.GetTextC(ResTextClient.InvoiceMsg_MonitorDateError2) & dNow.Date.ToShortDateString() & m_oClientData.LangResource.GetTextC(ResTextClient.fInvoice_ManualDate_Reason),
                     MsgBoxStyle.OkOnly, m_oClientData.LangResource.GetTextC(ResTextClient.InvoiceMsg_MonitorDateErrorTltle))
                     dtNextServiceDate.Focus()
                     dtNextServiceDate.Select()
@@ -258,10 +258,9 @@ Partial Public Class fInvoice
             End If
 
             If bActiveCard Then
-                Dim iDay As DateTime = kk
                 ' With an active card, the manual date may be at most today plus the vehicle's own
                 ' monitoring interval. The location interval check above does not apply to it.
-                If iDay > DateTime.Now.Date.AddDays(m_oVehicleSnapshot.MonIntvl) Then
+                If dNextServiceDate > DateTime.Now.Date.AddDays(m_oVehicleSnapshot.MonIntvl) Then
                     MsgBox(m_oClientData.LangResource.GetTextC(ResTextClient.InvoiceMsg_MonitorDateError1) & m_oVehicleSnapshot.MonIntvl & m_oClientData.LangResource.GetTextC(ResTextClient.InvoiceMsg_MonitorDateError4))
                     dtNextServiceDate.Focus()
                     dtNextServiceDate.Select()
