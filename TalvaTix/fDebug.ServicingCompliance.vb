@@ -47,7 +47,7 @@ Partial Public Class fDebug
 
         ' The install, check-in and removal branches test the mapped event-log service, but the
         ' vehicle-change branch tests serviceID itself.
-        Dim otheSwitch As PlusDomain.EventLogServiceID = m_oClientData.GetDataStatic.GetEventLogServiceXREF(serviceID)
+        Dim eLServiceID As PlusDomain.EventLogServiceID = m_oClientData.GetDataStatic.GetEventLogServiceXREF(serviceID)
 
         ' Without ClientData nothing can be sent to the state, so the service is stopped rather
         ' than passed.
@@ -77,9 +77,9 @@ Partial Public Class fDebug
             servicesToInstallOrCheckIn.Add(EventLogServiceID.AlcoholTest)
             servicesToInstallOrCheckIn.Add(EventLogServiceID.VehicleUpgrade)
 
-            DebugPrint("Calling InstallOrCheckIn for service " & CInt(otheSwitch))
+            DebugPrint("Calling InstallOrCheckIn for service " & CInt(eLServiceID))
 
-            If servicesToInstallOrCheckIn.Contains(otheSwitch) Then
+            If servicesToInstallOrCheckIn.Contains(eLServiceID) Then
 
                 If Not scc.IsInstalled Then
 
@@ -159,7 +159,7 @@ Partial Public Class fDebug
 
                 End If
 
-            ElseIf otheSwitch = EventLogServiceID.Removal Then
+            ElseIf eLServiceID = EventLogServiceID.Removal Then
                 ' Eligibility is asked for before the reason dialog but acted on only after a
                 ' reason is picked. Cancelling the dialog stops the service whatever the state
                 ' answered.
@@ -401,12 +401,12 @@ Partial Public Class fDebug
             Dim strMessage As String = cValidationError.ToStringCollection(lErrors, vbNewLine)
             'give the user a chance to enter the data here and continue - only works for mileage right now
             If lErrors.Count = 1 And lErrors(0).Fieldname = "Mileage" Then
-                Dim imileageResut As Long = 0
+                Dim lMileageResult As Long = 0
                 ' A non-number, or a value outside 1 to 999999 such as 0 or 1000000, falls through
                 ' to the error message and log.
-                If Long.TryParse(InputBox(lErrors(0).ErrorMessage, m_oClientData.LangResource.GetTextC(2687), "0"), imileageResut) Then
-                    If imileageResut >= 1 And imileageResut <= 999999 Then
-                        m_iOdometer = CInt(imileageResut)
+                If Long.TryParse(InputBox(lErrors(0).ErrorMessage, m_oClientData.LangResource.GetTextC(2687), "0"), lMileageResult) Then
+                    If lMileageResult >= 1 And lMileageResult <= 999999 Then
+                        m_iOdometer = CInt(lMileageResult)
                         Return True
                     End If
                 End If

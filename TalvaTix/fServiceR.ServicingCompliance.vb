@@ -199,10 +199,10 @@ Partial Public Class fServiceR
                 ' whose VehicleID matches m_fInvoice, so m_fInvoice must be set before this runs.
                 ' The credit is saved to the manifest invoice, not to a live form.
                 For Each installManifest As cManifestItemDR In installItems
-                    Dim invoice1 = m_oClientData.GetManifestWork().LoadTransactionObject(Of cInvoice)(installManifest)
-                    If invoice1 IsNot Nothing AndAlso invoice1.VehicleID = m_fInvoice.VehicleID Then
-                        invoice1.Payments.Add(New cPayment(-1, "Financial Assistance - State of Colorado", PayType.Credit, Date.Now, "", financialAssistanceAmount))
-                        m_oClientData.GetManifestWork.SaveManifestObject(ManifestItemType.ClientInstall, invoice1, WebUserID.None)
+                    Dim installInvoice = m_oClientData.GetManifestWork().LoadTransactionObject(Of cInvoice)(installManifest)
+                    If installInvoice IsNot Nothing AndAlso installInvoice.VehicleID = m_fInvoice.VehicleID Then
+                        installInvoice.Payments.Add(New cPayment(-1, "Financial Assistance - State of Colorado", PayType.Credit, Date.Now, "", financialAssistanceAmount))
+                        m_oClientData.GetManifestWork.SaveManifestObject(ManifestItemType.ClientInstall, installInvoice, WebUserID.None)
                         Exit For
                     End If
                 Next
