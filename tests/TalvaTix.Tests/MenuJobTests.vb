@@ -1,5 +1,5 @@
 ''' <summary>
-''' The main window's menu jobs (File › Settings, Debug, Change Solution, Help › Welcome, Manual Event Log Upload) and
+''' The main window's menu jobs (File › Settings, Debug, Change Solution, Help › Welcome, Manual Event Log Upload), the periodic sync's log upload and
 ''' PlusClientHelper's presenters with their views, against the back-end stand-in and the handset simulator, on the
 ''' forms thread of ServiceTests. Runs under Xvfb.
 ''' </summary>
@@ -287,6 +287,62 @@ Public Class MenuJobTests
             Environment.SetEnvironmentVariable("DEVICE_SIMULATOR", "127.0.0.1:" & m_oSim.Port)
             oSim.Stop()
         End Try
+    End Sub
+
+    <Fact>
+    Public Sub LogFolderThatCannotBeMadeLeavesTheNextSyncFree()
+        m_oService.OnFormsThread(
+            Sub()
+                Dim oMain As TalvaTix.fMain = LoggedInMain()
+                ' The settings folder is a file here, so the log folder under it cannot be made.
+                Dim sConfig As String = IO.Path.Combine(IO.Path.GetTempPath(), "xdgfile_" & Guid.NewGuid().ToString("N"))
+                IO.File.WriteAllText(sConfig, "")
+                Dim sBefore As String = Environment.GetEnvironmentVariable("XDG_CONFIG_HOME")
+                Environment.SetEnvironmentVariable("XDG_CONFIG_HOME", sConfig)
+                Try
+                    GetType(TalvaTix.fMain).GetMethod("UploadLLFFiles", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance, Nothing, {GetType(Boolean)}, Nothing).Invoke(oMain, New Object() {False})
+                Finally
+                    Environment.SetEnvironmentVariable("XDG_CONFIG_HOME", sBefore)
+                    IO.File.Delete(sConfig)
+                End Try
+                ' The timer's next tick sends and syncs only when no transfer is marked running.
+                Assert.False(oMain.IsFileTransfering)
+                oMain.Dispose()
+            End Sub)
+    End Sub
+
+    <Fact>
+    Public Sub ManualEventLogUploadOfflineSaysTheUnitIsNotFound()
+        m_oService.OnFormsThread(
+            Sub()
+                Dim oMain As TalvaTix.fMain = LoggedInMain()
+                ' A log of the seeded unit installed in client 5001's vehicle, as a service writes it.
+                Dim sLog As String = IO.Path.Combine(IO.Path.GetTempPath(), "offline_" & Guid.NewGuid().ToString("N") & ".evt")
+                Dim oLog As New LSA_DeviceCommon.cEventLogSerializable With {.HandsetSerialNumber = "0250130", .RelaySerialNumber = "R200001", .ClientID = 5001,
+                    .VehicleID = 500101, .Odometer = 48210, .LocationID = ServiceFixture.k_Location, .ClientFirstName = "Dana", .ClientLastName = "Driver", .ServiceDate = DateTimeOffset.Now}
+                oLog.Events.Add(New LSA_DeviceCommon.SerializableEventLogDetailItem With {.EventCode = CInt(PlusDomain.EventLogCodeID.PwrOn), .EventDate = DateTimeOffset.Now.AddHours(-1)})
+                LSA_DeviceCommon.cEventLogSerializable.EncryptEventlog(oLog, sLog)
+                ' Offline, the location's jurisdiction cannot be looked up.
+                oMain.m_oClientData.SetOnlineStateOff()
+                Dim f As New TalvaTix.fEventLogUpload(oMain, oMain.m_oClientData)
+                ' The viewer the read log is shown in is closed as it opens.
+                Dim tViewer As New Timer With {.Interval = 250, .Enabled = True}
+                AddHandler tViewer.Tick, Sub() Application.OpenForms.OfType(Of TalvaTix.fEventLogView)().ToList().ForEach(Sub(v) v.Close())
+                f.Show()
+                Application.DoEvents()
+                ' What Browse does with the picked file.
+                ServiceTests.Find(f, "txtEventLogPath").Text = sLog
+                f.SetupDisplay()
+                tViewer.Dispose()
+                CType(ServiceTests.Find(f, "dtNextSvcDate"), DateTimePicker).Value = Date.Today.AddDays(30)
+                ServiceTests.Click(ServiceTests.Find(f, "butProcess"))
+                Application.DoEvents()
+                ' The unit check's message is the only one, and the form is done.
+                Assert.Equal(oMain.m_oClientData.LangResource.GetTextC(PlusResource.ResTextClient._1976), m_oService.m_rMessages.Single())
+                Assert.True(f.IsDisposed)
+                Assert.False(IO.File.Exists(IO.Path.Combine(m_f.DataDir, "files", "EventLogError", IO.Path.GetFileName(sLog))))
+                oMain.Dispose()
+            End Sub)
     End Sub
 
 End Class

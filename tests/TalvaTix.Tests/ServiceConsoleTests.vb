@@ -2,7 +2,7 @@
 ''' The service console's firmware and toolbar jobs against the back-end stand-in and the handset simulator, on the forms
 ''' thread of ServiceTests. Runs under Xvfb.
 ''' </summary>
-Public Class QuickServiceTests
+Public Class ServiceConsoleTests
     Implements IClassFixture(Of ServiceFixture), IDisposable
 
     Private ReadOnly m_f As ServiceFixture
