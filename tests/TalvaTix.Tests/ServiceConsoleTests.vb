@@ -23,20 +23,6 @@ Public Class ServiceConsoleTests
         m_oService.Dispose()
     End Sub
 
-    ''' <summary>The service console, shown, with the simulator's handset connected and its toolbar set as Connect leaves it.</summary>
-    Private Shared Function ServiceConsole(ByVal oClientData As PlusClientData.cClientData) As TalvaTix.fServiceR
-        Const eMember As Reflection.BindingFlags = Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance
-        Dim f As New TalvaTix.fServiceR(Nothing, oClientData)
-        f.Show()
-        Application.DoEvents()
-        Dim oDevice = CType(PlusDeviceHandler.cDeviceFactory.GetFC250(oClientData, False), PlusDeviceHandler.FC250)
-        Assert.True(oDevice.Connect("", "", False, True, True, False))
-        GetType(TalvaTix.fServiceR).GetProperty("m_oInterlock", eMember).SetValue(f, oDevice)
-        GetType(TalvaTix.fServiceR).GetField("m_bConnected", eMember).SetValue(f, True)
-        GetType(TalvaTix.fServiceR).GetMethod("ToggleToolbarButtons", eMember).Invoke(f, Nothing)
-        Return f
-    End Function
-
     <Fact>
     Public Sub ForcedHandsetFirmwareUpdateFlashesTheNewestRevisionOfTheRepository()
         m_oService.OnFormsThread(
@@ -57,7 +43,7 @@ Public Class ServiceConsoleTests
                 UnifiedLocalRepository.UnifiedLocalRepositoryManager.UnifiedLocalRepositoryRootFolder = sFolder
                 Try
                     IO.File.WriteAllText(IO.Path.Combine(sFolder, "FirmwareRevisions.json"), Newtonsoft.Json.JsonConvert.SerializeObject(oRepository))
-                    Using f As TalvaTix.fServiceR = ServiceConsole(oClientData)
+                    Using f As TalvaTix.fServiceR = m_oService.ServiceConsole(oClientData)
                         Dim oForce As Reflection.MethodInfo = GetType(TalvaTix.fServiceR).GetMethod("ForceFwUpdate", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
                         Assert.True(CBool(oForce.Invoke(f, New Object() {PlusDomain.UnitTypeID.HandsetFW})))
                     End Using
@@ -75,7 +61,7 @@ Public Class ServiceConsoleTests
                 ' The seeded technician holds no OptionUpdates right.
                 Dim oClientData As PlusClientData.cClientData = m_f.LoggedInClient()
                 Assert.False(oClientData.HasToken(PlusDomain.SecTokID.OptionUpdates))
-                Using f As TalvaTix.fServiceR = ServiceConsole(oClientData)
+                Using f As TalvaTix.fServiceR = m_oService.ServiceConsole(oClientData)
                     Assert.False(ServiceTests.ToolItem(f, "tbutOption").Enabled)
                 End Using
             End Sub)

@@ -149,7 +149,7 @@ Public Class ServiceTests
     ''' The service console, shown, with the simulator's handset as the unit it connected and its toolbar set as its
     ''' Connect leaves it (Connect itself takes the device type from the main window).
     ''' </summary>
-    Private Function ServiceConsole(ByVal oClientData As PlusClientData.cClientData) As TalvaTix.fServiceR
+    Friend Function ServiceConsole(ByVal oClientData As PlusClientData.cClientData) As TalvaTix.fServiceR
         Dim f As New TalvaTix.fServiceR(Nothing, oClientData)
         f.Show()
         Application.DoEvents()
