@@ -518,11 +518,6 @@ namespace L250_DLL
             public byte accelerationRampCurve { get; set; }
             [UnifiedOption("vehicleClassification", typeof(int), DbStorageUnitType.Default, 1)]
             public VmsVehicleClass vehicleClassification { get; set; }
-            /// <summary>
-            /// Multiple options share the storage key "msoValuesinMph0_9": this property and
-            /// msoValuesinMph0_9 above both declare it. Anything that looks options up by key will
-            /// see the same name for both, so keep the two in step before relying on either.
-            /// </summary>
             [UnifiedOption("maxSpeedOffset", typeof(int), DbStorageUnitType.Default, 1)]
             public sbyte maxSpeedOffset { get; set; }
             [UnifiedOption("pwmIdleLimit", typeof(int), DbStorageUnitType.Default, 1)]
@@ -611,7 +606,7 @@ namespace L250_DLL
             public HmiOverrideType hmiOverrideType { get; set; }
             [UnifiedOption("hmiOverrideDays", typeof(int), DbStorageUnitType.Default, 1)]
             public byte hmiOverrideDays { get; set; }
-            [UnifiedOption("msoValuesinMph0_9", typeof(int), DbStorageUnitType.Default, 1)]
+            [UnifiedOption("hmiAdderValuesinMph0_9", typeof(int), DbStorageUnitType.Default, 1)]
             public byte hmiAdderValuesinMph0_9 { get; set; }
             [UnifiedOption("hmiAdderValuesinMph10_19", typeof(int), DbStorageUnitType.Default, 1)]
             public byte hmiAdderValuesinMph10_19 { get; set; }

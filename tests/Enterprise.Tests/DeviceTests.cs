@@ -1,4 +1,5 @@
 using System;
+using System.Collections.Generic;
 using System.Configuration;
 using System.Globalization;
 using System.IO;
@@ -211,6 +212,19 @@ namespace Enterprise.Tests
                 sim.Stop();
                 Environment.SetEnvironmentVariable("DEVICE_SIMULATOR", saved);
             }
+        }
+
+        [Fact]
+        public void Vms_options_saved_and_loaded_keep_the_hmi_adder_apart_from_the_mso_value()
+        {
+            Protocol.VmsConfiguration saved = new Protocol.VmsConfiguration { msoValuesinMph0_9 = 5, hmiAdderValuesinMph0_9 = 7 };
+            IDictionary<string, object> options = new Dictionary<string, object>();
+            typeof(PlusDeviceHandler.Device).GetMethod("DeviceOptionsToDictionary", BindingFlags.Instance | BindingFlags.NonPublic)
+                .MakeGenericMethod(typeof(Protocol.VmsConfiguration)).Invoke(m_f.Device, new object[] { saved, options });
+            Protocol.VmsConfiguration loaded = (Protocol.VmsConfiguration)typeof(PlusDeviceHandler.Device).GetMethod("DeviceOptionsFromDictionary", BindingFlags.Instance | BindingFlags.NonPublic)
+                .MakeGenericMethod(typeof(Protocol.VmsConfiguration)).Invoke(m_f.Device, new object[] { options, new Protocol.VmsConfiguration() });
+            Assert.Equal(5, loaded.msoValuesinMph0_9);
+            Assert.Equal(7, loaded.hmiAdderValuesinMph0_9);
         }
 
         [Fact]
