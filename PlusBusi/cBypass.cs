@@ -403,6 +403,7 @@ namespace PlusBusi
         {
             DbSet<Vehicle> oDbVehicle = RepoJur().Vehicles;
             Vehicle oExistVehicle;
+            Client oClient;
             BypassCodeTypeID iCodeType;
 
             EventLog NewEvenLog;
@@ -411,6 +412,7 @@ namespace PlusBusi
             oExistVehicle = oDbVehicle
                 .Where(v => v.ClientID == ClientID
                     && v.Installs.Any(i => i.RemDate == null && i.Unit.Serial == Serial)).FirstOrDefault();
+            oClient = RepoJur().Clients.FirstOrDefault(c => c.ClientID == ClientID);
 
             // A null or non-numeric CodeType becomes -1. Any value other than OverrideCode is
             // recorded as "Mechanics Code", including NaturalDisasterCode.
@@ -419,15 +421,15 @@ namespace PlusBusi
             //Insert into Event_log
             NewEvenLog = new EventLog
             {
-                VehicleID = oExistVehicle.VehicleID,
+                VehicleID = oExistVehicle?.VehicleID,
                 EventLogServiceID = (int)EventLogServiceID.EventLogService,
                 LocationID = (int)LocationID.LSA,
                 TransactionType = iCodeType == BypassCodeTypeID.OverrideCode ? "Override Code" : "Mechanics Code",
                 SerialNumber = Serial,
                 ServiceDate = LocalTime,
                 EventCount = 0,
-                Client_FName = oExistVehicle.Client.FirstName,
-                Client_LName = oExistVehicle.Client.LastName,
+                Client_FName = oClient.FirstName,
+                Client_LName = oClient.LastName,
                 Comments = (iCodeType == BypassCodeTypeID.OverrideCode ? "Override Code" : "Mechanics Code") + ": " + sBypassCodeMessage,
                 AddBy = (int)UserID,
                 AddDT = cFormatter.GetSystemDate(),

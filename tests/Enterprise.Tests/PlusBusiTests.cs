@@ -92,5 +92,23 @@ namespace Enterprise.Tests
             Assert.Equal("", cVehicle.Validate_VIN_Format("1M8GDM9A1KP042788", ref iYear, out sErr));
             Assert.NotEmpty(sErr);
         }
+
+        [Fact]
+        public void BypassCode_IsRecordedWithTheClientsName_OnTheVehicleTheUnitIsInstalledOnOrWithoutOne()
+        {
+            var oDb = new DatabaseFixture();
+            long lClientID = System.Convert.ToInt64(oDb.Sql("INSERT INTO client (firstname, lastname) VALUES ('Ann', 'Lee') RETURNING clientid"));
+            long lVehicleID = System.Convert.ToInt64(oDb.Sql("INSERT INTO vehicle (clientid) VALUES (@p0) RETURNING vehicleid", lClientID));
+            int iUnitID = System.Convert.ToInt32(oDb.Sql("INSERT INTO unit (serial) VALUES (@p0) RETURNING unitid", "I" + lClientID));
+            oDb.Sql("INSERT INTO install (vehicleid, unitid) VALUES (@p0, @p1)", lVehicleID, iUnitID);
+            foreach (string sSerial in new[] { "I" + lClientID, "N" + lClientID })
+            {
+                cBypass oBypass = cPlusBusiBase.Create<cBypass>(Jur(JurisdictionID.TEST));
+                oBypass.ClientID = lClientID; oBypass.Serial = sSerial; oBypass.CodeType = (int)BypassCodeTypeID.OverrideCode; oBypass.UserID = (WebUserID)1;
+                oBypass.SaveBypassCode("123456", System.DateTime.Now);
+            }
+            Assert.Equal("Lee " + lVehicleID, oDb.Sql("SELECT client_lname || ' ' || vehicleid FROM eventlog WHERE serialnumber = @p0", "I" + lClientID));
+            Assert.Equal("Lee -", oDb.Sql("SELECT client_lname || ' ' || coalesce(vehicleid::text, '-') FROM eventlog WHERE serialnumber = @p0", "N" + lClientID));
+        }
     }
 }
