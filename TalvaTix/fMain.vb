@@ -2167,7 +2167,7 @@ OFFLINE:
         Dim wuid As String = m_oClientData.LoginDR.WebUserID()
         Dim locid As String = m_oClientData.GetLocationIDCur()
         Dim LSWebCredentials As New PlusWebCommon.OAuth()
-        Dim OAuthSecret As String = "YOUR_OAUTH_SECRET"
+        Dim OAuthSecret As String = System.Configuration.ConfigurationManager.AppSettings("OAuthSecret").ToString()
         Dim ts As String = LSWebCredentials.GenerateTimeStamp()
         Dim hash As String = PlusWebCommon.OAuth.GetHashString(wuid + ts + OAuthSecret)
         Dim scaninvUrl As String = System.Configuration.ConfigurationManager.AppSettings("GARNORENAppBaseURL").ToString()
