@@ -400,7 +400,7 @@ Partial Public Class fDebug
             ' A blank handset serial read from the device is treated like no communication: the
             ' user types the serial, and it is uppercased. A blank entry returns False.
             If m_bNoComm OrElse String.IsNullOrWhiteSpace(sHandsetSerial) Then
-                Dim fNewSerial As New fSerial
+                Dim fNewSerial As New fSerial(m_oClientData)
                 fNewSerial.ShowDialog(Me)
                 If String.IsNullOrWhiteSpace(fNewSerial.Serial) Then Return False
                 m_sSerialNumber = fNewSerial.Serial.ToUpper

@@ -9,10 +9,11 @@ Public Class fSerial
 #Region "Constructor"
 
 	' Initialize variables on load
-	Public Sub New()
+	Public Sub New(ByVal oClientData As IClientData)
 		' This call is required by the Windows Form Designer.
 		InitializeComponent()
 
+		m_oClientData = oClientData
 	End Sub
 
 #End Region

@@ -93,7 +93,7 @@ Partial Public Class fServiceR
 
             '=====[ Prompt user for serial number if bNocomm is checked ]======================================================================
             If m_bNoComm OrElse (String.IsNullOrWhiteSpace(sSerial)) Then
-                Dim fSerial As New fSerial
+                Dim fSerial As New fSerial(m_oClientData)
 
                 fSerial.ShowDialog(Me)
                 ' Cancelling or leaving the serial blank ends the connect without

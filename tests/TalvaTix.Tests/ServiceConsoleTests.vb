@@ -67,4 +67,24 @@ Public Class ServiceConsoleTests
             End Sub)
     End Sub
 
+    <Fact>
+    Public Sub NoCommConnectTakesTheSerialNumberTypedAtItsPrompt()
+        m_oService.OnFormsThread(
+            Sub()
+                Using f As TalvaTix.fServiceR = m_oService.ServiceConsole(m_f.LoggedInClient()), tAnswer As New Timer With {.Interval = 250, .Enabled = True}
+                    ' The serial prompt is answered as soon as it shows.
+                    AddHandler tAnswer.Tick,
+                        Sub()
+                            For Each fSerial As TalvaTix.fSerial In Application.OpenForms.OfType(Of TalvaTix.fSerial)().Where(Function(x) x.Visible).ToList()
+                                ServiceTests.Find(fSerial, "txtSerialNumber").Text = "fc100999"
+                                ServiceTests.Click(ServiceTests.Find(fSerial, "butOK"))
+                            Next
+                        End Sub
+                    Const eMember As Reflection.BindingFlags = Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance
+                    GetType(TalvaTix.fServiceR).GetMethod("OnConnect", eMember).Invoke(f, New Object() {True})
+                    Assert.Equal("FC100999", CStr(GetType(TalvaTix.fServiceR).GetField("m_sSerialNumber", eMember).GetValue(f)))
+                End Using
+            End Sub)
+    End Sub
+
 End Class
