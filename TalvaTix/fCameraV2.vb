@@ -71,11 +71,14 @@ Public Class fCameraV2
         fCameraV2PhotoWaitInstance = New fCameraV2PhotoWait(0)
         fCameraV2PhotoWaitInstance.ShowDialog()
         fCameraV2PhotoWaitInstance.Dispose()
+        m_oCameraV2SearchingWait = New fCameraV2SearchingWait(m_oClientData, m_iClientID)
+        m_oCameraV2SearchingWait.ShowDialog()
+        m_oCameraV2SearchingWait.Dispose()
 
         Cursor = Cursors.Default
-        ' The window closes after one attempt, so taking another picture needs the window opened
-        ' again.
-        Me.Close()
+        ' Without a photo to save, the window closes after the one attempt, so taking another
+        ' picture needs the window opened again. A photo received stays shown until Save.
+        If Not butSaveImage.Enabled Then Me.Close()
     End Sub
 
     Private Sub btnSaveImage_Click(sender As Object, e As EventArgs) Handles butSaveImage.Click

@@ -1,5 +1,5 @@
 ''' <summary>
-''' Fleet Service's client selection, the MMU Service's client check and its invoice, against the back-end stand-in (ServiceFixture).
+''' Fleet Service's client selection, the MMU Service's client check, its reference photo and its invoice, against the back-end stand-in (ServiceFixture).
 ''' Runs under Xvfb.
 ''' </summary>
 Public Class FleetMmuTests
@@ -174,6 +174,27 @@ Public Class FleetMmuTests
             oMain.Dispose()
             oSim.Stop()
         End Try
+    End Sub
+
+    <Fact>
+    Public Sub MmuReferencePhotoOfTheCellAppIsShownAndCanBeSaved()
+        Dim oClientData As PlusClientData.cClientData = m_f.LoggedInClient()
+        ' The photo the cell app took of client 5002, as it reaches the back end.
+        Using oPhoto As New Drawing.Bitmap(8, 6), ms As New IO.MemoryStream()
+            oPhoto.Save(ms, Drawing.Imaging.ImageFormat.Png)
+            oClientData.LSWebService.UploadReferenceImage(oClientData.DataWebSession, 1, 5002, ms.ToArray())
+        End Using
+        Using f As New TalvaTix.fCameraV2(Nothing, oClientData)
+            f.ClientID = 5002
+            f.SetDeviceObject(PlusDeviceHandler.cDeviceFactory.GetFC250(oClientData, False))
+            f.Show()
+            Dim pbPhoto As PictureBox = CType(Find(f, "pbDeviceImage"), PictureBox), butSave As Control = Find(f, "butSaveImage")
+            Click(Find(f, "btnTakePicture"))
+            Assert.NotNull(pbPhoto.Image)
+            Assert.True(butSave.Enabled)
+            Click(butSave)
+            Assert.True(f.PhotoSaved)
+        End Using
     End Sub
 
     Private Shared Function Find(ByVal f As Control, ByVal sName As String) As Control
