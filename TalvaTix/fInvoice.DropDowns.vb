@@ -156,8 +156,9 @@ Partial Public Class fInvoice
                 .DataSource = m_oBusi.UpdateDetailsForRecurringPaymentsOnline(bActiveCard, IsUnInvoiced, m_colFeeList, _LocationDR.DisallowServicePayments)
 
             Else
-                ' Offline mode needs a snapshot for this client and m_oVehicleSnapshot;
-                ' FirstOrDefault gives Nothing when the client has no snapshot.
+                ' Offline mode takes the card and billing days from the client's snapshot; a client
+                ' kept only in the manifest has none, so no active card and no recurring billing days.
+                If _colClientVehicleSnapshot Is Nothing Then _colClientVehicleSnapshot = New cOfflineSnapshotDR
                 .DataSource = m_oBusi.UpdateDetailsForRecurringPayments(_colClientVehicleSnapshot.ClientHasActiveCard, m_oVehicleSnapshot.PaidToDT, _colClientVehicleSnapshot.RecurringBillingDays, _LocationDR.DisallowServicePayments)
             End If
 

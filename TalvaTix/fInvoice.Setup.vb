@@ -30,10 +30,10 @@ Partial Public Class fInvoice
             Dim oClientSnapshot As cOfflineSnapshotDR = oDataLocation.GetSnapshotsForClient(m_iClientID).FirstOrDefault()
             ' The client's fee group is copied only when the vehicle has none, so a fee group
             ' already on the vehicle is kept.
-            If m_oVehicleSnapshot.FeeGroupID = 0 AndAlso oClientSnapshot.isValid Then
+            If m_oVehicleSnapshot.FeeGroupID = 0 AndAlso oClientSnapshot IsNot Nothing AndAlso oClientSnapshot.isValid Then
                 m_oVehicleSnapshot.FeeGroupID = oClientSnapshot.FeeGroupID
             End If
-            If oClientSnapshot.isValid Then
+            If oClientSnapshot IsNot Nothing AndAlso oClientSnapshot.isValid Then
                 m_bClientHasActiveCard = oClientSnapshot.ClientHasActiveCard()
             End If
             If m_oVehicleSnapshot.ClientID = 0 Then

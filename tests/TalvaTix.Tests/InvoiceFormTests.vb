@@ -45,4 +45,43 @@ Public Class InvoiceFormTests
         oMain.Dispose()
     End Sub
 
+    <Fact>
+    Public Sub InvoiceOfflineLoadsForAClientAndVehicleKeptOnlyInTheManifest()
+        Dim oClientData As PlusClientData.cClientData = m_f.LoggedInClient()
+        Dim oMain As New TalvaTix.fMain()
+        oMain.m_oClientData = oClientData
+        Dim rErrors As New List(Of String)
+        AddHandler oClientData.ClientDataMessage, Sub(iLevel, sMessage, sDetails) rErrors.Add(sMessage)
+        ' A client and vehicle made offline: in the manifest, with no snapshot at the location.
+        Dim oClient As PlusBusi.cClient = PlusBusi.cPlusBusiBase.Create(Of PlusBusi.cClient)(oClientData.GetJurInfo(), Nothing)
+        oClient.ClientID = 5009L : oClient.LocationID = CInt(ServiceFixture.k_Location) : oClient.FeeGroupID = 1 : oClient.FirstName = "Olive" : oClient.LastName = "Offline"
+        Dim oVehicle As PlusBusi.cVehicle = PlusBusi.cPlusBusiBase.Create(Of PlusBusi.cVehicle)(oClientData.GetJurInfo())
+        oVehicle.VehicleID = 500901L : oVehicle.ClientID = 5009L : oVehicle.VehYear = "2020" : oVehicle.Model = "Golf" : oVehicle.PaidToDt = Date.Today.AddDays(30)
+        oClientData.GetManifestWork().SaveManifestObject(PlusBusi.ManifestItemType.Client, oClient)
+        oClientData.GetManifestWork().SaveManifestObject(PlusBusi.ManifestItemType.Vehicle, oVehicle)
+        oClientData.SetOnlineStateOff()
+        Try
+            Using f As New TalvaTix.fInvoice(oMain, Nothing, oClientData, Nothing)
+                f.ClientID = 5009
+                f.VehicleID = 500901
+                f.ClientLocationID = ServiceFixture.k_Location
+                f.SerialNumber = "0250123"
+                f.NextInvoiceNumber = 1
+                f.AppointmentID = 0
+                f.Odometer = 1200
+                f.ServiceID = PlusDomain.ServiceID.SCHEDULED_CAL
+                f.DefaultDate = Date.Now
+                f.Show()
+                Application.DoEvents()
+                Assert.Empty(rErrors)
+                Assert.Equal({"Scheduled calibration"}, CType(ServiceTests.Find(f, "dgvDetail"), DataGridView).Rows.Cast(Of DataGridViewRow)().Select(Function(r) CType(r.DataBoundItem, PlusDataTransfer.cInvoiceDetail).Description))
+            End Using
+        Finally
+            ' Back online, the manifest is sent so that no other test finds the client.
+            oClientData.OnlineCheck()
+            oClientData.GetManifestWork().CompleteManifestAndSync()
+            oMain.Dispose()
+        End Try
+    End Sub
+
 End Class
