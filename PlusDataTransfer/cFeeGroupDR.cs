@@ -7,5 +7,6 @@ namespace PlusDataTransfer
     {
         public int FeeGroupId { get; set; }
         public int FeeGroupTypeId { get; set; }
+        public string Description { get; set; }
     }
 }

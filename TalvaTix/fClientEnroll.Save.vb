@@ -437,15 +437,15 @@ Partial Public Class fClientEnroll
 
     ''' <summary>
     ''' Only fee groups whose FeeGroupTypeId equals the chosen type are offered. An unknown type
-    ''' leaves just the blank entry.
+    ''' leaves just the no-fee-group entry.
     ''' </summary>
     Private Sub UpdateFeeGroupOptions(feeGroupTypeId As Integer)
         ' Get the fee groups that belong to the selected Fee Group Type
         Dim typeFeeGroups = m_feeGroups.Where(Function(x) x.FeeGroupTypeId = feeGroupTypeId).ToList()
-        ' Add a blank item to the top of the list
-        typeFeeGroups.Insert(0, New PlusDataTransfer.cFeeGroupDR())
+        ' Add the no-fee-group item (FeeGroupId 0) to the top of the list
+        typeFeeGroups.Insert(0, New PlusDataTransfer.cFeeGroupDR() With {.Description = m_oClientData.LangResource.GetTextC(PlusResource.ResTextClient.ClientFeeGroupNone)})
 
-        BindCombo(Me.cbFeeGroup, typeFeeGroups, m_oClientData.LangResource.GetTextC(PlusResource.ResTextClient.ClientFeeGroupNone), "FeeGroupId", True)
+        BindCombo(Me.cbFeeGroup, typeFeeGroups, "Description", "FeeGroupId", True)
     End Sub
 
 #End Region

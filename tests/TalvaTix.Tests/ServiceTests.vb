@@ -589,4 +589,23 @@ Public Class ServiceTests
             End Sub)
     End Sub
 
+    <Fact>
+    Public Sub OfflineClientEnrollListsTheFeeGroupsOfTheChosenTypeByName()
+        OnFormsThread(
+            Sub()
+                Dim oClientData As PlusClientData.cClientData = m_f.LoggedInClient()
+                Using f As New TalvaTix.fClientEnroll(Nothing, oClientData)
+                    ' Shown with its client lists bound and the location's fee groups as its Load keeps them (the rest of the Load is left out).
+                    Const eMember As Reflection.BindingFlags = Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance
+                    GetType(Form).GetEvent("Load").RemoveEventHandler(f, [Delegate].CreateDelegate(GetType(EventHandler), f, GetType(TalvaTix.fClientEnroll).GetMethod("fClientEnroll_Load", eMember)))
+                    f.Show()
+                    GetType(TalvaTix.fClientEnroll).GetField("m_feeGroups", eMember).SetValue(f, oClientData.GetDataStatic().GetFeeGroupListByLocation(ServiceFixture.k_Location))
+                    GetType(TalvaTix.fClientEnroll).GetMethod("BindClientDropDowns", eMember).Invoke(f, Nothing)
+                    CType(Find(f, "cbFeeGroupType"), ComboBox).SelectedValue = 4
+                    Dim cb As ComboBox = CType(Find(f, "cbFeeGroup"), ComboBox)
+                    Assert.Equal({oClientData.LangResource.GetTextC(PlusResource.ResTextClient.ClientFeeGroupNone), "Standard", "Camera"}, cb.Items.Cast(Of Object)().Select(Function(x) cb.GetItemText(x)))
+                End Using
+            End Sub)
+    End Sub
+
 End Class
