@@ -139,6 +139,19 @@ namespace Enterprise.Tests
         }
 
         [Fact]
+        public void FL_CommentOnAReportWithoutACommentField_FailsAndIsNeitherApprovedNorSavedToTheClient()
+        {
+            long lClientID = NewClient();
+            int iReportID = Convert.ToInt32(m_oDb.Sql("INSERT INTO dhsmvreport (clientid, dhsmvreporttypeid, rpttext) VALUES (@p0, 1, '01') RETURNING dhsmvreportid", lClientID));
+            var oFL = new FENNEVIK.cFLReport(Jur(JurisdictionID.FL), m_oConfig);
+
+            Assert.ThrowsAny<Exception>(() => oFL.UpdateDHSMVComment(iReportID, "Lockout 2", (WebUserID)1, true));
+
+            Assert.Equal(false, m_oDb.Sql("SELECT approved FROM dhsmvreport WHERE dhsmvreportid = @p0", iReportID));
+            Assert.Equal(0L, m_oDb.Sql("SELECT count(*) FROM clientcomment WHERE clientid = @p0", lClientID));
+        }
+
+        [Fact]
         public void MN_InvoiceSavedTwice_DrawsItsGrantPaymentDownOnce()
         {
             long lClientID = NewClient();
