@@ -1383,9 +1383,7 @@ namespace PlusDataMgr
         /// </summary>
         public decimal getClientCurrentBalance(long iClientID)
         {
-            // This connection is not wrapped in a using block, so it stays open after the method
-            // returns.
-            NpgsqlConnection oConn = this.GetConnectionJur();
+            using (NpgsqlConnection oConn = this.GetConnectionJur())
             using (NpgsqlCommand oCmd = new NpgsqlCommand())
             {
                 oCmd.CommandText = "select dbo.ClientBalance(@ClientID)";
@@ -1457,7 +1455,7 @@ namespace PlusDataMgr
         /// </summary>
         public virtual void SaveCreditCardPayment(cPayment oItem, int iInvoiceID, WebUserID AuditID)
         {
-            NpgsqlConnection oConn = this.GetConnectionJur();
+            using (NpgsqlConnection oConn = this.GetConnectionJur())
             using (NpgsqlCommand oCmd = new NpgsqlCommand())
             {
                 oCmd.CommandType = CommandType.StoredProcedure;

@@ -86,6 +86,18 @@ namespace Enterprise.Tests
         }
 
         [Fact]
+        public void ClientBalanceAndCreditCardPayment_GiveTheirConnectionBack()
+        {
+            long lClientID = NewClient();
+            int iInvoiceID = Convert.ToInt32(m_oDb.Sql("INSERT INTO invoice (clientid, invoiceamt) VALUES (@p0, 20) RETURNING invoiceid", lClientID));
+            var oMgr = new cInvoiceMgr(m_oConfig, Jur + ";Maximum Pool Size=1;Timeout=2");
+
+            oMgr.SaveCreditCardPayment(new cPayment(null, "Card", 2, DateTime.Now, "C1", 5m), iInvoiceID, (WebUserID)1);
+            Assert.Equal(15m, oMgr.getClientCurrentBalance(lClientID));
+            Assert.Equal(15m, oMgr.getClientCurrentBalance(lClientID));
+        }
+
+        [Fact]
         public void ClientComment_SavedAndListed_ClientChangesAreAudited()
         {
             long lClientID = NewClient();
