@@ -1369,14 +1369,13 @@ namespace PlusDomain
     public enum MailInstallStatusID
     {
         /// <summary>
-        /// Removed is set explicitly to 5, and SendMail also reaches 5 by counting up. The two are
-        /// equal, so a stored 5 cannot tell them apart.
+        /// Removed is 5; SendMail is set apart at 6 so a stored status tells the two apart.
         /// </summary>
         Planned = 1,
         SendMailConfirm,
         Installed,
         Canceled,
-        SendMail,
+        SendMail = 6,
         Removed = 5
     }    
 

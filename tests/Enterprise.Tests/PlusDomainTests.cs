@@ -32,5 +32,12 @@ namespace Enterprise.Tests
             Assert.Contains((int)EventLogServiceID.SwapIn, PlusData.EventLogServiceInstalls);
             Assert.Contains((int)EventLogServiceID.SwapOut, PlusData.EventLogServiceDeinstalls);
         }
+
+        [Fact]
+        public void MailInstallStatus_StoredAndReadBack_KeepsRemovedApartFromSendMail()
+        {
+            Assert.Equal("Removed", ((MailInstallStatusID)(int)MailInstallStatusID.Removed).ToString());
+            Assert.Equal("SendMail", ((MailInstallStatusID)(int)MailInstallStatusID.SendMail).ToString());
+        }
     }
 }
