@@ -856,6 +856,7 @@ namespace L250_DLL
 
             //----------------------------------------------------------------------------------------------------
             UInt16 rawDetail;
+            Double parsedDetails;   // details as Parse decoded them from rawDetail
             PropertyInfo[] _PropertyInfos = null;
 
 
@@ -883,7 +884,7 @@ namespace L250_DLL
             {
                 // A 16-bit sum of the bytes ToByteArray writes, wrapping on overflow: bytes adding
                 // to 70000 give 4464. That byte string includes the current crc field, the
-                // unmasked event id and details cast to 16 bits, not the raw words read in.
+                // unmasked event id, not the raw id read in, and the detail word.
                 UInt16 _crc = 0;
                 byte[] tmpBlcok = this.ToByteArray();
                 for (int i = 0; i < tmpBlcok.Length; i++)
@@ -916,6 +917,7 @@ namespace L250_DLL
                 // arrival, 3 undefined. For rawDetail 0x4123 this gives RETEST.
                 this.testType = (TestType)(((UInt16)rawDetail & (UInt16)DetailMask.RETEST_NUM) >> 14);
                 this.details = ExtractDetails();
+                this.parsedDetails = this.details;
             }
 
             /// <summary>
@@ -936,6 +938,7 @@ namespace L250_DLL
                 this.testType = (TestType)(((UInt16)rawDetail & (UInt16)DetailMask.RETEST_NUM) >> 14);
 
                 this.details = ExtractDetails();
+                this.parsedDetails = this.details;
 
             }
 
@@ -951,8 +954,9 @@ namespace L250_DLL
                 bWriter.Write(this.dateTime.ToByteArray());
                 bWriter.Write(this.referenceNumber); //referenceNumber
                 bWriter.Write((UInt16)this.eventId); // eventId
-                // The cast drops any fraction, so a decoded 0.029 is written as 0.
-                bWriter.Write((UInt16)this.details); //details
+                // A parsed event goes out with the detail word it came with, not its scaled value;
+                // details set by the caller go out as the word itself.
+                bWriter.Write(this.details == this.parsedDetails ? this.rawDetail : (UInt16)this.details); //details
                 bWriter.Write(this.crc); //crc        
 
                 return bytes.ToArray();

@@ -309,6 +309,19 @@ namespace Enterprise.Tests
         }
 
         [Fact]
+        public void Event_parsed_and_written_again_keeps_its_detail_word()
+        {
+            foreach (var (id, raw) in new[] { (Protocol.Events.EVENT_HS_BRAC, 0x4123), (Protocol.Events.EVENT_HS_CAR_BATTERY_VOLTAGE, 125), (Protocol.Events.EVENT_HS_BREATH_TEMP_DATA, 0x80C8) })
+            {
+                byte[] block = new Protocol.Event { eventId = id, details = raw, referenceNumber = 7 }.ToByteArray();
+                int index = 0;
+                Protocol.Event parsed = new Protocol.Event();
+                parsed.Parse(ref block, ref index);
+                Assert.Equal(block, parsed.ToByteArray());
+            }
+        }
+
+        [Fact]
         public void Clock_sync_sets_the_units_clock()
         {
             Assert.True(m_f.Device.m_oDevice.SetCurrentTime(new DateTime(2030, 1, 2, 3, 4, 5)) > 0);
