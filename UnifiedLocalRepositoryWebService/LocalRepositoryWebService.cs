@@ -58,11 +58,10 @@ namespace UnifiedLocalRepositoryWebService
 
 
         /// <summary>
-        /// WebGet carries no body and the template has no query variable, so the array parameter is
-        /// bound only if the request supplies it another way.
+        /// An array cannot travel in a query string, so the ids come as the JSON body of a POST.
         /// </summary>
         [OperationContract]
-        [WebGet(UriTemplate = "/LoadOptionsRepository", RequestFormat = WebMessageFormat.Json, ResponseFormat = WebMessageFormat.Json)]
+        [WebInvoke(Method = "POST", UriTemplate = "/LoadOptionsRepository", RequestFormat = WebMessageFormat.Json, ResponseFormat = WebMessageFormat.Json)]
         public string LoadOptionsRepository(int[] unitOptionSetIds)
         {
             // Returns an already serialized string, so the Json response format wraps it again as
@@ -71,7 +70,7 @@ namespace UnifiedLocalRepositoryWebService
         }
 
         [OperationContract]
-        [WebGet(UriTemplate = "/LoadFirmwareRevisionRepository", RequestFormat = WebMessageFormat.Json, ResponseFormat = WebMessageFormat.Json)]
+        [WebGet(UriTemplate = "/LoadFirmwareRevisionRepository?JurisdictionID={JurisdictionID}", RequestFormat = WebMessageFormat.Json, ResponseFormat = WebMessageFormat.Json)]
         public string LoadFirmwareRevisions(Int32 JurisdictionID)
         {
             return JsonConvert.SerializeObject(new UnifiedBusiness.FirmwareRevision().GetFirmwareRevisions(JurisdictionID));
