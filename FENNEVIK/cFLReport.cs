@@ -113,26 +113,30 @@ namespace FENNEVIK
 
             sUpdatedRptLine = sRawReportLine;
 
-            // A failing entry (such as a field the report type does not have) throws, so the caller
-            // saves nothing of the edit.
-            List<DHSMVReportDO.FieldDef> fldList = DHSMVReportDO.GetFieldDefinitions((DHSMVReportTypeID)int.Parse(sRawReportLine.Truncate(2)));
-            int iFieldOffset;
-            int iFldID;
-            string sFieldVal;
-
-            for (int i = 0; i < aNewData.Count; i++)
+            // A failing entry (such as a field the report type does not have) throws on to the
+            // caller, so nothing of the edit is saved.
+            try
             {
-                // The tuple ID is the field's index in the definition list, not a character
-                // offset.
-                iFldID = aNewData[i].ID;
-                sFieldVal = DHSMVReportDO.GetValidFieldText(fldList[iFldID], aNewData[i].Description);
-                iFieldOffset = DHSMVReportDO.GetFieldOffset(fldList, iFldID);
-                // This keeps the text before the field, inserts the new value, and resumes
-                // after the old field's length. For example, offset 10 and length 5 keep
-                // characters 0-9 and continue from index 15. The line keeps its length only if
-                // sFieldVal is exactly m_iLength long.
-                sUpdatedRptLine = sUpdatedRptLine.Substring(0, iFieldOffset) + sFieldVal + sUpdatedRptLine.Substring(iFieldOffset + fldList[iFldID].m_iLength);
+                List<DHSMVReportDO.FieldDef> fldList = DHSMVReportDO.GetFieldDefinitions((DHSMVReportTypeID)int.Parse(sRawReportLine.Truncate(2)));
+                int iFieldOffset;
+                int iFldID;
+                string sFieldVal;
+
+                for (int i = 0; i < aNewData.Count; i++)
+                {
+                    // The tuple ID is the field's index in the definition list, not a character
+                    // offset.
+                    iFldID = aNewData[i].ID;
+                    sFieldVal = DHSMVReportDO.GetValidFieldText(fldList[iFldID], aNewData[i].Description);
+                    iFieldOffset = DHSMVReportDO.GetFieldOffset(fldList, iFldID);
+                    // This keeps the text before the field, inserts the new value, and resumes
+                    // after the old field's length. For example, offset 10 and length 5 keep
+                    // characters 0-9 and continue from index 15. The line keeps its length only if
+                    // sFieldVal is exactly m_iLength long.
+                    sUpdatedRptLine = sUpdatedRptLine.Substring(0, iFieldOffset) + sFieldVal + sUpdatedRptLine.Substring(iFieldOffset + fldList[iFldID].m_iLength);
+                }
             }
+            catch { throw; }
 
             return sUpdatedRptLine;
         }
