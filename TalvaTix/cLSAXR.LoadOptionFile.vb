@@ -61,7 +61,7 @@ Partial Public Class cLSAXR
             oDevice.Settings.First_Lockout_Time_Fail = LoadOptionFileInfo.ReadLine
             oDevice.Settings.Lockout_Violation = LoadOptionFileInfo.ReadLine
             oDevice.Settings.High_Brac_Lockout = LoadOptionFileInfo.ReadLine
-            ' Max_Lockout_vio is read again further down, and that later value is the one kept.
+            ' The early recall count of lockout violations is read further down, as BuildOptionFile writes it.
             oDevice.Settings.Max_Lockout_vio = LoadOptionFileInfo.ReadLine
             oDevice.Settings.Max_High_Brac_Temp_Lockout = LoadOptionFileInfo.ReadLine
             oClient.OverrideGrace = LoadOptionFileInfo.ReadLine
@@ -86,7 +86,7 @@ Partial Public Class cLSAXR
             oDevice.Settings.Too_Many_Fails = LoadOptionFileInfo.ReadLine
             oDevice.Settings.Max_Startup_Violation = LoadOptionFileInfo.ReadLine
             oDevice.Settings.Max_Running_Retest = LoadOptionFileInfo.ReadLine
-            oDevice.Settings.Max_Lockout_vio = LoadOptionFileInfo.ReadLine
+            oDevice.Settings.Max_Lockout_vio_Early_Recall = LoadOptionFileInfo.ReadLine
             oDevice.Settings.Max_High_Brac_OnOff = LoadOptionFileInfo.ReadLine
             oDevice.Settings.Max_Disconnects_OnOff = LoadOptionFileInfo.ReadLine
             oDevice.Settings.Too_Many_Fails_OnOff = LoadOptionFileInfo.ReadLine

@@ -149,12 +149,12 @@ Partial Public Class fOptions
             .Max_Lockout_Vio_OnOff = chkMaxLockoutsViolations.Checked
             .Max_Lockout_Applied = chkMaxLockoutsRecall.Checked
             If chkMaxLockoutsViolations.Checked Then
-                .Max_Lockout_vio = CInt(txtMaxLockoutsViolations.Text)
+                .Max_Lockout_vio_Early_Recall = CInt(txtMaxLockoutsViolations.Text)
                 .Max_Lockout_Grace = CInt(txtMaxLockoutsViolationsGrace.Text)
             Else
                 txtMaxLockoutsViolations.Text = ""
                 txtMaxLockoutsViolationsGrace.Text = ""
-                .Max_Lockout_vio = 255
+                .Max_Lockout_vio_Early_Recall = 255
                 .Max_Lockout_Applied = False
             End If
             

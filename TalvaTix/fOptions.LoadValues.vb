@@ -66,8 +66,8 @@ Partial Public Class fOptions
         chkHighBracLockout.Checked = m_oDeviceSettings.Settings.High_Brac_Lockout
         txtHighBracLockoutTime.Text = CStr(m_oDeviceSettings.Settings.High_Brac_Lockout_Time)
         txtMaxHighBracs.Text = CStr(m_oDeviceSettings.Settings.Max_High_Brac_Temp_Lockout)
-        ' The same Max_Lockout_vio value also fills txtMaxLockoutsViolations further down, so the
-        ' two boxes show one setting.
+        ' The early recall count of lockout violations is Max_Lockout_vio_Early_Recall, which fills
+        ' txtMaxLockoutsViolations further down.
         txtMaxLockouts.Text = CStr(m_oDeviceSettings.Settings.Max_Lockout_vio)
         txtMaxAttempts.Text = CStr(m_oDeviceSettings.Settings.Max_Attempts)
 
@@ -180,7 +180,7 @@ Partial Public Class fOptions
         chkMaxLockoutsRecall.Checked = m_oDeviceSettings.Settings.Max_Lockout_Applied
 
         If m_oDeviceSettings.Settings.Max_Lockout_Vio_OnOff = True Then
-            txtMaxLockoutsViolations.Text = CStr(m_oDeviceSettings.Settings.Max_Lockout_vio)
+            txtMaxLockoutsViolations.Text = CStr(m_oDeviceSettings.Settings.Max_Lockout_vio_Early_Recall)
             txtMaxLockoutsViolationsGrace.Text = CStr(m_oDeviceSettings.Settings.Max_Lockout_Grace)
         Else
             txtMaxLockoutsViolations.Text = ""

@@ -68,6 +68,32 @@ Public Class ServiceConsoleTests
     End Sub
 
     <Fact>
+    Public Sub OptionsUploadKeepsTheMaxLockoutsTypedOnTheLockoutPage()
+        m_oService.OnFormsThread(
+            Sub()
+                Dim oClientData As PlusClientData.cClientData = m_f.LoggedInClient()
+                Dim oDevice As PlusDeviceHandler.Device = PlusDeviceHandler.cDeviceFactory.GetFC250(oClientData, False)
+                Assert.True(oDevice.Connect("", "", False, True, True, False))
+                oDevice.VehicleID = 500201
+                ' The vehicle's unit's options as the console's Download Options opens them; its early recall on lockout violations is off.
+                Using f As New TalvaTix.fOptions(oClientData)
+                    f.DeviceOptions = oDevice.DownloadDeviceOptions()
+                    f.ClientOptions = oDevice.DownloadClientOptions()
+                    f.SetDeviceObject(oDevice)
+                    f.AllowEdit = True
+                    f.Show()
+                    Application.DoEvents()
+                    CType(ServiceTests.Find(f, "chkLockoutViolation"), CheckBox).Checked = True
+                    ServiceTests.Find(f, "txtMaxLockouts").Text = "4"
+                    ServiceTests.Click(ServiceTests.ToolItem(f, "tbutUploadOptions"))
+                    Assert.Equal({"UploadComplete"}, m_oService.m_rMessages)
+                    Assert.Equal(4, f.DeviceOptions.Settings.Max_Lockout_vio)
+                End Using
+                oDevice.Disconnect()
+            End Sub)
+    End Sub
+
+    <Fact>
     Public Sub NoCommConnectTakesTheSerialNumberTypedAtItsPrompt()
         m_oService.OnFormsThread(
             Sub()
