@@ -191,8 +191,6 @@ Partial Public Class fHmuInvoice
 
         '8/4/15 New formula for how many days they pay for....
 
-        Dim endOfInvoiceCoverage As DateTime = DateTime.Today.AddDays(m_oServiceItems.MMU_MonitorInterval + 1).AddSeconds(-1) ' <-- Original formula
-
         ' The paid-to date is the begin date plus DaysPaid, so with 90 days paid it lands 90 days
         ' after BeginPaidToDT.
         m_oBusi.MMUPaidToDT = m_oBusi.BeginPaidToDT.AddDays(m_oBusi.DaysPaid)
@@ -208,6 +206,7 @@ Partial Public Class fHmuInvoice
             Case "Y"
                 tmpMultiplier = 365
         End Select
+        Dim endOfInvoiceCoverage As DateTime = DateTime.Today.AddDays(m_oServiceItems.MMU_MonitorInterval * tmpMultiplier + 1).AddSeconds(-1)
 
         '3/30/15 Must extend the Next service date based on the interval unit
         Dim endOfServiceNextDate As DateTime = DateTime.Today.AddDays(m_oServiceItems.MMU_MonitorInterval * tmpMultiplier + 1).AddSeconds(-1)

@@ -84,4 +84,21 @@ Public Class InvoiceFormTests
         End Try
     End Sub
 
+    <Fact>
+    Public Sub MmuInvoiceForAOneMonthIntervalSetsTheNextServiceDateAMonthOn()
+        Dim oClientData As PlusClientData.cClientData = m_f.LoggedInClient()
+        Dim oMain As New TalvaTix.fMain()
+        oMain.m_oClientData = oClientData
+        ' As fHMU_ConnectPrompt hands it over for a client monitored every month; one month is paid.
+        Dim oArgs As New PlusDeviceHandler.Device.MMUServiceArgs With {
+            .ServiceID = PlusDomain.ServiceID.PAM_MonthlyMonitor, .ClientID = 5002, .VehicleID = 500201, .LocationID = ServiceFixture.k_Location, .JurisdictionID = 1,
+            .WebUserID = 101, .FeeGroupID = 1, .MMU_MonitorInterval = 1, .MMU_MonitorIntervalUnit = "M", .MMU_BaseSerial = "0250126"}
+        Using f As New TalvaTix.fHmuInvoice(oMain, oClientData, PlusDomain.ServiceID.PAM_MonthlyMonitor, oArgs)
+            f.Show()
+            Application.DoEvents()
+            Assert.Equal(Date.Today.AddDays(30), CType(ServiceTests.Find(f, "dtNextServiceDate"), DateTimePicker).Value.Date)
+        End Using
+        oMain.Dispose()
+    End Sub
+
 End Class
