@@ -60,9 +60,9 @@ Partial Public Class fInvoice
         Else
             m_MonitoringIntvl = m_oVehicleSnapshot.MonIntvl
             If m_MonitoringIntvl <= 0 Then
-                m_MonitoringIntvl = m_oClientData.GetLocationDR(m_iClientLocationID).MonitorInterval
+                m_MonitoringIntvl = If(m_oClientData.GetLocationDR(m_iClientLocationID)?.MonitorInterval, 0)
             End If
-            m_iLocationMonitoringIntvl = m_oClientData.GetLocationDR(m_iClientLocationID).MonitorInterval
+            m_iLocationMonitoringIntvl = If(m_oClientData.GetLocationDR(m_iClientLocationID)?.MonitorInterval, 0)
         End If
         ' When online, the direct-pay check from the service replaces any value taken from the
         ' client snapshot above.

@@ -101,4 +101,33 @@ Public Class InvoiceFormTests
         oMain.Dispose()
     End Sub
 
+    <Fact>
+    Public Sub InvoiceOfflineLoadsWithNoRecordOfTheLocation()
+        Dim oClientData As PlusClientData.cClientData = m_f.LoggedInClient()
+        Dim oMain As New TalvaTix.fMain()
+        oMain.m_oClientData = oClientData
+        Dim rErrors As New List(Of String)
+        AddHandler oClientData.ClientDataMessage, Sub(iLevel, sMessage, sDetails) rErrors.Add(sMessage)
+        ' Offline, with no record of the location on disk (the next login downloads it again).
+        IO.File.Delete(oClientData.GetLocationPath(ServiceFixture.k_Location, "static/Location.json"))
+        oClientData.SetOnlineStateOff()
+        Try
+            Using f As New TalvaTix.fInvoice(oMain, Nothing, oClientData, Nothing)
+                f.ClientID = 5002
+                f.VehicleID = 500201
+                f.ClientLocationID = ServiceFixture.k_Location
+                f.SerialNumber = "0250779"
+                f.NextInvoiceNumber = 1
+                f.ServiceID = PlusDomain.ServiceID.SCHEDULED_CAL
+                f.DefaultDate = Date.Now
+                f.Show()
+                Application.DoEvents()
+                Assert.Empty(rErrors)
+            End Using
+        Finally
+            oClientData.OnlineCheck()
+            oMain.Dispose()
+        End Try
+    End Sub
+
 End Class
