@@ -103,7 +103,7 @@ Partial Public MustInherit Class MMUService
         ' If the repository can't be loaded, no update is attempted and the step fails.
         If UnifiedLocalRepository.UnifiedLocalRepositoryManager.GetFirmwareRevisionsFromRepository(oRev) Then
             fwUpdateResult = m_oDevice.CheckForFirmwareUpdateFromRepository(oRev)
-            bRes = fwUpdateResult <> PlusDeviceHandler.Device.eFirmwareUpdateResult.Complete
+            bRes = fwUpdateResult <> PlusDeviceHandler.Device.eFirmwareUpdateResult.Failed
         Else
             bRes = False
         End If

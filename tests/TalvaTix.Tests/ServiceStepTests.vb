@@ -175,6 +175,23 @@ Public Class ServiceStepTests
     End Sub
 
     <Fact>
+    Public Sub AnMmuFirmwareUpdateThatFailsFailsItsStep()
+        ' The local repository names handset firmware 1116, newer than the unit's, whose image is not in the unit's folder.
+        Dim oRepository As New UnifiedBusiness.FirmwareRevision.FirmwareRevisionRepository With {.JurisdictionID = 1}
+        oRepository.FirmwareRevisionItems.Add(New UnifiedBusiness.FirmwareRevision.FirmwareRevisionItem With {.DeviceDisplayDescription = "1116", .FileName = "hs_1116.bin", .UnitTypeID = PlusDomain.UnitTypeID.SL_500_70})
+        Dim sFile As String = IO.Path.Combine(UnifiedLocalRepository.UnifiedLocalRepositoryManager.UnifiedLocalRepositoryRootFolder, "FirmwareRevisions.json")
+        IO.File.WriteAllText(sFile, Newtonsoft.Json.JsonConvert.SerializeObject(oRepository))
+        m_oClientData.SettingsGeneral.FirmwareDirAppData = IO.Path.Combine(IO.Path.GetTempPath(), Guid.NewGuid().ToString("N"))
+        Using oBackEnd As New ServiceFixture()
+            Dim oClientData As PlusClientData.cClientData = oBackEnd.LoggedInClient()
+            Dim oService As New TalvaTix.MMUMonitor(m_oDevice, New TestView(), oClientData, New PlusDeviceHandler.Device.MMUServiceArgs(), Nothing)
+            Dim oStep As TalvaTix.ServiceStep = oService.Steps.Single(Function(x) x.Description = oClientData.LangResource.GetTextC(2943))
+            Assert.Equal(TalvaTix.eServiceStepResult.Fail, oStep.RunMethod()().Result)
+        End Using
+        IO.File.Delete(sFile)
+    End Sub
+
+    <Fact>
     Public Sub APumpTestThatFailsLeavesTheIrLedOff()
         Environment.SetEnvironmentVariable("SERIAL_DEVICE_SERIAL", "FC100124")
         Try
