@@ -241,7 +241,7 @@ Partial Public MustInherit Class MMUService
                                                          m_view.UpdateProgress(50, "", eServiceStepResult.InProcess)
                                                          ' A saved photo counts as success without a sampler
                                                          ' board. With one, the upload must also succeed.
-                                                         Return IIf(m_oDevice.SamplerBoardConnected, ProcessUploadImage(), True)
+                                                         Return If(m_oDevice.SamplerBoardConnected, ProcessUploadImage(), True)
                                                      End Function, 3, 0) Then
                     ' This message appears only after every attempt has failed.
                     MessageBox.Show(m_oClientData.LangResource.GetTextC(PlusResource.ResTextClient.textServicePictureFailed))
