@@ -1278,9 +1278,9 @@ Public Class QSService
 
                 Dim sLogLocation As String
 
-                If (m_oDevice.DownloadEventLog(m_oServiceItems.EventLogServiceID, True, sLogLocation, False, True, False, False, Nothing, IsCameraAttached, m_oServiceItems.InCameraFeeGroupType, False).result <> Device.eEventLogDownloadResult.Successful) Then
+                If (m_oDevice.DownloadEventLog(m_oServiceItems.EventLogServiceID, True, sLogLocation, False, True, False, False, Nothing, IsCameraAttached, m_oServiceItems.InCameraFeeGroupType, False).result = Device.eEventLogDownloadResult.Successful) Then
                     RaiseEvent UpdateProgress(Me, New ServiceProgressArgs(25, "Empty Device Check", eServiceStepResult.InProcess))
-                    'Clear out the device info when unsuccessful
+                    'Clear out the device info when successful
                     m_oDevice.ClearClientInfo()
                     m_oDevice.ClearDeviceInfo()
                     m_oDevice.ClearEventLog()

@@ -14,7 +14,8 @@ Public Class ServiceStepTests
         m_oSim.Start()
         Environment.SetEnvironmentVariable("DEVICE_SIMULATOR", "127.0.0.1:" & m_oSim.Port)
         Dim oConfig As Configuration.Configuration = Configuration.ConfigurationManager.OpenExeConfiguration(Configuration.ConfigurationUserLevel.None)
-        For Each oSetting In {Tuple.Create("ConfigMode", "TEST"), Tuple.Create("CryptKey", "test-key"), Tuple.Create("ClientDataDirectory", IO.Path.Combine(IO.Path.GetTempPath(), "stepclient_" & Guid.NewGuid().ToString("N")))}
+        For Each oSetting In {Tuple.Create("ConfigMode", "TEST"), Tuple.Create("CryptKey", "test-key"), Tuple.Create("ClientDataDirectory", IO.Path.Combine(IO.Path.GetTempPath(), "stepclient_" & Guid.NewGuid().ToString("N"))),
+                              Tuple.Create("QS_SFTPAddress", "127.0.0.1"), Tuple.Create("QS_SFTPPort", "1"), Tuple.Create("QS_SFTPUser", "plus")}   ' an event log server that refuses
             ' A value already there is kept; each is written again so the section is saved.
             Dim sValue As String = If(oConfig.AppSettings.Settings(oSetting.Item1)?.Value, oSetting.Item2)
             oConfig.AppSettings.Settings.Remove(oSetting.Item1)
@@ -189,6 +190,27 @@ Public Class ServiceStepTests
             Assert.Equal(TalvaTix.eServiceStepResult.Fail, oStep.RunMethod()().Result)
         End Using
         IO.File.Delete(sFile)
+    End Sub
+
+    <Fact>
+    Public Sub QuickInstallOnAUnitStillHoldingAClientClearsItOnceItsLogIsDownloaded()
+        ' A handset still installed on client 5002's vehicle 500201.
+        Dim oSim As New DeviceSimulator.Simulator(0, 250779, 1116, False, False, 0.08F, False, 500201)
+        oSim.Start()
+        Environment.SetEnvironmentVariable("DEVICE_SIMULATOR", "127.0.0.1:" & oSim.Port)
+        Using oBackEnd As New ServiceFixture()
+            Dim oClientData As PlusClientData.cClientData = oBackEnd.LoggedInClient()
+            Dim oDevice As PlusDeviceHandler.FC250 = CType(PlusDeviceHandler.cDeviceFactory.GetFC250(oClientData, False), PlusDeviceHandler.FC250)
+            Assert.True(oDevice.Connect("", "", False, True, True, False))
+            Dim oArgs As New PlusDeviceHandler.Device.QuickServiceArgs With {.HandsetSerial = oDevice.HandsetSerialNumber, .CameraSerial = oDevice.CameraSerialNumber, .IsHandsetOnlyService = True, .EventLogServiceID = 1}
+            Dim oService As New TalvaTix.QSService(oDevice, oClientData, oArgs, PlusDomain.QSServiceID.Install, oClientData.LSWebService, 1, Nothing, True)
+            Assert.Equal(TalvaTix.eServiceStepResult.Success, oService.EmptyDeviceCheck().Result)
+            oDevice.Connect("", "", False, True, True, False)
+            Assert.Equal(0L, oDevice.ClientID)
+            oDevice.Disconnect()
+            oDevice.StopLLFWriter()
+        End Using
+        oSim.Stop()
     End Sub
 
     <Fact>
