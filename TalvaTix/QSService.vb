@@ -335,6 +335,7 @@ Public Class QSService
         m_oServiceItems = serviceItems
         m_oWebService = webservice
         m_oServiceTypeID = serviceID
+        m_ServiceType = serviceID
         m_iJurisdictionID = jurID
         m_bSkipCalibration = serviceItems.SkipCalibration
         calibrationProperties = serviceItems.CalibrationInfo

@@ -207,6 +207,9 @@ Public Class ServiceStepTests
             Assert.Equal(TalvaTix.eServiceStepResult.Success, oService.EmptyDeviceCheck().Result)
             oDevice.Connect("", "", False, True, True, False)
             Assert.Equal(0L, oDevice.ClientID)
+            ' An install writes the PC's time zone to the unit: its hours, bit 7 set west of UTC (the unit read before held 5).
+            Dim iHours As Integer = CInt(TimeZoneInfo.Local.BaseUtcOffset.TotalHours)
+            Assert.Equal(Math.Abs(iHours) + If(iHours < 0, &H80, 0), CInt(oDevice.GetHandsetOptions().timeZone))
             oDevice.Disconnect()
             oDevice.StopLLFWriter()
         End Using
