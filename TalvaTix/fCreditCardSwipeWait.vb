@@ -105,6 +105,14 @@ Public Class fCreditCardSwipeWait
             Me.Close()
         End If
     End Sub
+
+    ''' <summary>
+    ''' A transaction that threw raised neither event: the form closes with no reply, which the
+    ''' caller reports as no answer from the gateway.
+    ''' </summary>
+    Private Sub TaldeToProcess_RunWorkerCompleted(ByVal sender As Object, ByVal e As RunWorkerCompletedEventArgs) Handles TaldeToProcess.RunWorkerCompleted
+        If e.Error IsNot Nothing Then Me.Close()
+    End Sub
 #End Region
  
 #End Region
