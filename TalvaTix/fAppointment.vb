@@ -978,9 +978,9 @@ Public Class fAppointment
 
     Private Sub fAppointment_KeyPress(ByVal sender As Object, ByVal e As KeyPressEventArgs) Handles Me.KeyPress
         ' KeyPreview is set in Load, so in debug builds an uppercase Q typed anywhere on the form
-        ' reaches this handler.
+        ' reaches this handler; the test hook runs only with the DeviceDebugMode setting on.
 #If DEBUG Then
-        If e.KeyChar = "Q"c Then
+        If e.KeyChar = "Q"c AndAlso m_oClientData.IsConfigDeviceDebugMode() Then
             HandleRanorexSetAppt()
         End If
 #End If

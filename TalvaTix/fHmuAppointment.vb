@@ -965,9 +965,10 @@ Public Class fHmuAppointment
 
     Private Sub fHmuAppointment_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles Me.KeyPress
         ' ChrW(Keys.Q) is the upper-case Q character, and Load turns KeyPreview on. In debug
-        ' builds, typing a capital Q in any control, including the note, runs this slot search.
+        ' builds with the DeviceDebugMode setting on, typing a capital Q in any control, including
+        ' the note, runs this slot search.
 #If DEBUG Then
-        If e.KeyChar = ChrW(Keys.Q) Then HandleRanorexSetAppt()
+        If e.KeyChar = ChrW(Keys.Q) AndAlso m_oClientData.IsConfigDeviceDebugMode() Then HandleRanorexSetAppt()
 #End If
     End Sub
 
