@@ -105,4 +105,33 @@ Public Class MainWindowTests
         End Try
     End Sub
 
+    <Fact>
+    Public Sub CardChargeThatThrowsEndsTheWaitDialogWithNoReply()
+        ' A blank gateway address makes the charge throw in the worker (a file request where HTTP is expected).
+        Dim oTransact As New TaldeTo.Transact() With {.transURL = ""}
+        Dim oRequest As New TaldeTo.Transact.ProcessTransactionRequest() With {.username = "talvatix", .password = "local-merchant", .transtype = "SALE",
+            .amount = "25.00", .cc = "4111111111111111", .expdate = "1229", .name = "DANA DRIVER", .custid = "5001"}
+        ' Mono's WindowsFormsSynchronizationContext posts the worker's completion to one control: as in the program,
+        ' one of the thread that shows the dialog.
+        Dim oPostTo As Reflection.FieldInfo = GetType(WindowsFormsSynchronizationContext).GetField("invoke_control", Reflection.BindingFlags.Static Or Reflection.BindingFlags.NonPublic)
+        Dim oPrevious As Object = oPostTo.GetValue(Nothing)
+        Dim oControl As New Control()
+        oControl.CreateControl()
+        oPostTo.SetValue(Nothing, oControl)
+        Dim bForced As Boolean = False
+        Using fWait As New TalvaTix.fCreditCardSwipeWait(Nothing, oTransact, oRequest), oTimer As New Timer() With {.Interval = 15000}
+            ' The dialog has no close box: if it does not end itself, the test ends it after 15 s.
+            AddHandler oTimer.Tick, Sub()
+                                        bForced = True
+                                        fWait.Close()
+                                    End Sub
+            oTimer.Start()
+            fWait.ShowDialog()
+            oPostTo.SetValue(Nothing, oPrevious)
+            Assert.False(bForced, "Still waiting after 15 s.")
+            ' fCreditCardSwipe reports a missing reply as no answer from the gateway.
+            Assert.Null(fWait.Reply)
+        End Using
+    End Sub
+
 End Class

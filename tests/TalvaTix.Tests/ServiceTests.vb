@@ -574,6 +574,31 @@ Public Class ServiceTests
     End Sub
 
     <Fact>
+    Public Sub CapitalQTypedInTheAppointmentNoteLeavesTheChosenSlot()
+        OnFormsThread(
+            Sub()
+                Dim oMain As New TalvaTix.fMain()
+                oMain.m_oClientData = m_f.LoggedInClient()
+                Dim dtBegin As Date = Date.Today.AddDays(2).AddHours(10)
+                Using f As New TalvaTix.fAppointment(oMain, oMain.m_oClientData, Nothing, 5002, ServiceFixture.k_Location, PlusDomain.InstallStatusID.Installed)
+                    f.Show()
+                    Application.DoEvents()
+                    Dim oCalendar As Control = Find(f, "dcSelTime")
+                    CType(oCalendar.GetType().GetField("DateTimeClick", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(oCalendar), [Delegate]).DynamicInvoke(oCalendar, New ComponentGo.Calendars.DateTimeClickEventArgs(dtBegin, 0))
+                    ' Typed as the window system delivers it: a WM_CHAR message to the note box for each key.
+                    Dim oNote As Control = Find(f, "txtNote")
+                    For Each c As Char In "Quarterly check"
+                        GetType(TextBoxBase).GetMethod("WndProc", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).Invoke(oNote, {Message.Create(oNote.Handle, &H102, New IntPtr(AscW(c)), IntPtr.Zero)})
+                    Next
+                    Application.DoEvents()
+                    Assert.Equal("Quarterly check", oNote.Text)
+                    Assert.Equal(dtBegin, CDate(NewAppointment(f).BeginDT))
+                End Using
+                oMain.Dispose()
+            End Sub)
+    End Sub
+
+    <Fact>
     Public Sub ClientIDWithADecimalPointIsNotSetOnTheHandset()
         OnFormsThread(
             Sub()
