@@ -363,6 +363,8 @@ namespace PlusDeviceHandler
         private static object ToDeviceValue(object value, Type type, UnifiedOptionAttribute a)
         {
             System.Globalization.CultureInfo inv = System.Globalization.CultureInfo.InvariantCulture;
+            if (value is string s && a.ValueType == typeof(TimeSpan))
+                value = TimeSpan.Parse(s, inv);
             if (type == typeof(L250_DLL.Protocol.DateTime250))
             {
                 if (value is TimeSpan ts)
@@ -370,8 +372,6 @@ namespace PlusDeviceHandler
                 DateTime dt = value is DateTime d ? d : DateTime.Parse(value.ToString(), inv);
                 return new L250_DLL.Protocol.DateTime250().FromSystemDateTime(dt);
             }
-            if (value is string s && a.ValueType == typeof(TimeSpan))
-                value = TimeSpan.Parse(s, inv);
             if (value is TimeSpan span)
                 value = Units(span, a.UnitType);
             if (type.IsEnum)

@@ -215,6 +215,17 @@ namespace Enterprise.Tests
         }
 
         [Fact]
+        public void Options_the_back_end_sends_as_text_write_each_period_as_its_length()
+        {
+            // As the seed holds them: an 8-hour lockout and a 5-day grace period.
+            IDictionary<string, object> options = new Dictionary<string, object> { { "High Brac Lockout Period", "08:00:00" }, { "Max Startup Grace Period", "5.00:00:00" } };
+            Protocol.HandsetOptions hs = (Protocol.HandsetOptions)typeof(PlusDeviceHandler.Device).GetMethod("DeviceOptionsFromDictionary", BindingFlags.Instance | BindingFlags.NonPublic)
+                .MakeGenericMethod(typeof(Protocol.HandsetOptions)).Invoke(m_f.Device, new object[] { options, new Protocol.HandsetOptions() });
+            Assert.Equal(new[] { 0, 8, 0 }, new int[] { hs.highBacLockoutDateSetting.day, hs.highBacLockoutDateSetting.hour, hs.highBacLockoutDateSetting.minute });
+            Assert.Equal(new[] { 5, 0, 0 }, new int[] { hs.gracePeriodStart.day, hs.gracePeriodStart.hour, hs.gracePeriodStart.minute });
+        }
+
+        [Fact]
         public void Vms_options_saved_and_loaded_keep_the_hmi_adder_apart_from_the_mso_value()
         {
             Protocol.VmsConfiguration saved = new Protocol.VmsConfiguration { msoValuesinMph0_9 = 5, hmiAdderValuesinMph0_9 = 7 };
